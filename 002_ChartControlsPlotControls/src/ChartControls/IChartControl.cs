@@ -1,0 +1,19 @@
+using Charts;
+using ChartControls.Plots;
+using System.Windows.Forms;
+
+namespace ChartControls
+{
+    /// <summary>
+    /// What the menu items need from a chart host: its chart, period changes, and the three ways to
+    /// add a plot.
+    /// </summary>
+    public interface IChartControl
+    {
+        Chart Chart { get; }
+        void ChangePeriod(int n);
+        void addOverlay(Plot p);
+        void addIndicator(Plot p);
+        void addIndicator2(Plots.Indicator2 p);
+    }
+}

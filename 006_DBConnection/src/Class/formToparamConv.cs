@@ -1,0 +1,9 @@
+namespace DBConnection.Class
+{
+    /// <summary>
+    /// Declares no members.
+    /// </summary>
+    class formToparamConv
+    {
+    }
+}

@@ -1,0 +1,38 @@
+using System;
+
+namespace FEAPI.Common
+{
+    /// <summary>
+    /// Instances can only be made inside this class, because the constructor is private.
+    /// </summary>
+    public class DictionaryFieldType
+    {
+        private int numericCode;
+        
+        private DictionaryFieldType(int numericcode)
+        {
+            numericCode = (int)numericcode;
+        }
+         
+        public int value()
+        {
+           return numericCode;
+        }
+    
+        public static DictionaryFieldType getFieldName(int value)
+        {
+            
+            foreach (DictionaryFieldType objDictmsgValue in Enum.GetValues(typeof(DictionaryFieldType)))
+            {
+
+                if (objDictmsgValue.value() == value)
+                {
+                    return objDictmsgValue;
+                }
+            }
+            // No matching code gives null.
+            return null;
+        }
+        
+    }
+}

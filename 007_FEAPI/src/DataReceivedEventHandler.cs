@@ -1,0 +1,5 @@
+using FEAPI.Common;
+
+namespace FEAPI
+{
+}

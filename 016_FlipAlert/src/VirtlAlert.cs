@@ -1,0 +1,48 @@
+using System;
+using OMS_Messages;
+
+namespace Flip_Alert
+{
+    /// <summary>
+    /// Base class for the order and message callbacks raised from alerts. Each virtual throws until
+    /// the host overrides it, and the public wrappers only forward to those overrides.
+    /// </summary>
+    public class VirtlAlert
+    {
+     
+
+        public virtual int SendAlertOrder(Trading.OrderInfo m_OrdInfo)
+        {
+            throw new System.Exception("The method is not implemented.");
+        }
+
+        /// <summary>
+        /// Returns whatever int the override returns.
+        /// </summary>
+        public int SendNewAlertOrder(Trading.OrderInfo m_OrdInfo)
+        {
+            return SendAlertOrder(m_OrdInfo);
+
+        }
+        public virtual void ShowAlertMessage(Trading.MsgStruct Message)
+        {
+            throw new System.Exception("The method is not implemented.");
+        }
+        public void ShowNewAlertMessage(Trading.MsgStruct Message)
+        {
+            ShowAlertMessage(Message);
+        }
+
+        public virtual int ModifyAlertOrder(Trading.OrderInfo m_OrdInfo)
+        {
+            throw new System.Exception("The method is not implemented.");
+        }
+
+        public int AlertModifyOrder(Trading.OrderInfo m_OrdInfo)
+        {
+            return ModifyAlertOrder(m_OrdInfo);
+        }
+
+
+    }
+}
