@@ -355,7 +355,7 @@ namespace CA
       {        
         if ( a[i].Length > 0 && a[i][0] == '#' )
           break;
-        sb.AppendLine( a[i] );
+        sb.Append( a[i] + "\r\n" ); // CryptoStreamReader.ReadAllLines splits on "\r\n"
       }
 
       if ( sb.Length > 0 )
