@@ -1,4 +1,5 @@
 using System.Threading;
+using CA;
 using System.Text;
 using System.Collections.Generic;
 

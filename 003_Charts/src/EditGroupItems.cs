@@ -11,7 +11,7 @@ namespace Charts {
 		private EditItem[] items; // items to be edited
 		private GroupBox g;
 
-		public EditGroupItems(string caption,EditItem[] items):base(caption,new GroupBox()) {
+		public EditGroupItems(string caption,params EditItem[] items):base(caption,new GroupBox()) {
 			this.items = items;
 			this.g = (GroupBox)control;
 		}

@@ -6,11 +6,10 @@ namespace Charts
 {
 	public abstract class Indicator : Plot
 	{
-		private IndicatorRenderer[] r;
+		private IndicatorRenderer[] r { get { return GetRenderers(); } }
 		
 		public Indicator()
 		{
-			r = GetRenderers();
 		}
 
 		public override void ComputeMinMax(int start, int end, bool comparing)
@@ -46,8 +45,6 @@ namespace Charts
 		public override void ShowTips(Plotter d, int p, int y)
 		{
 			int[] pts = getPoints();
-			// Uses the renderers cached at construction, while Draw and ComputeMinMax ask
-			// GetRenderers again.
 			for(int i = 0; i < r.Length; i++)r[i].ShowTips(pts, d, p, y);
 		}
 		

@@ -34,7 +34,7 @@ namespace Charts
 			dvalues=val;
 			values=valc;
 		}
-		public void SetNames(string[] names)
+		public void SetNames(params string[] names)
 		{
 			this.names=names;
 		}

@@ -181,7 +181,7 @@ namespace Charts
 		EditableInteger kperiod;
 		EditableInteger kslowing;
 		EditableInteger speriod;
-		EditableAvgMethod smethod;
+		EditableAverageMethod smethod;
 		LineStyleRenderer r;
 		LineStyleRenderer rs;
 		HorizontalGuide[] hg;
@@ -202,7 +202,7 @@ namespace Charts
 			kperiod = new EditableInteger("%K Period", 5);
 			kslowing = new EditableInteger("%K Slowing", 3);
 			speriod = new EditableInteger("%D period", 3);
-			smethod = new EditableAvgMethod("%D Smoothe", 0);
+			smethod = new EditableAverageMethod("%D Smoothe", 0);
 			r = new LineStyleRenderer(Color.Red);
 			rs = new LineStyleRenderer(Color.Black);
 			hg = new HorizontalGuide[]{ 

@@ -105,8 +105,8 @@ namespace Charts
 			Point pt = c.PointToScreen(new Point(x, y));
 			Location = pt;
 			Visible = true;
-			// Unlike Show, this adds SWP_NOACTIVATE to the flags.
-			SetWindowPos(this.Handle, HWND_TOPMOST, pt.X, pt.Y,this.Width, this.Height, SWP_NOACTIVATE | SWP_SHOWWINDOW);
+			// Placed through managed bounds (user32 SetWindowPos is not there under Mono); it is not activated.
+			SetBounds(pt.X, pt.Y, this.Width, this.Height);
 		}
 
 		// A CreateParams member is required to pass our creationparams into the Control threhead code

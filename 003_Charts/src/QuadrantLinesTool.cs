@@ -40,7 +40,7 @@ namespace Charts
 			if (float.IsNaN(high) || float.IsNaN(low)) return;
 
 			Pen p=new Pen(LinePen.Color);
-			LineDashStyles.SetDashStyle(p,DashStyle.Dash);
+			p.DashStyle=DashStyle.Dash;
 			float pr=high-low;
 			// Fractions of the range; e.g. low 100 and high 120 give 100, 105, 110, 115, 120.
 			float[] y={0,1/4.0f,1/2.0f,3/4.0f,1};

@@ -5,6 +5,7 @@ namespace FEAPI
     /// </summary>
     public enum ConnectionProtocol
     {
+        NONE = 0,
         TCP = 1,
         UDP = 2,
         HTTP = 3,

@@ -12,6 +12,11 @@ namespace FEAPI
         /// </summary>
         SUBUNSUB = 2,
         PUBLISH = 4,
+        /// <summary>
+        /// Stream and close requests go out with the values of SUBSCRIBE and UNSUBSCRIBE.
+        /// </summary>
+        REQUEST_STREAM = 2,
+        REQUEST_CLOSE = 3,
     }
 
     public enum SubscriptionReqType
@@ -32,6 +37,7 @@ namespace FEAPI
     {
 
         FrameworkPool = 1,
-        SingleThreaded = 2
+        SingleThreaded = 2,
+        FeedConnectionThread = 3
     }
 }

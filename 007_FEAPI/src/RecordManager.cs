@@ -252,7 +252,7 @@ namespace FEAPI
                     // Subscribers are notified before the cache is updated. A failing client
                     // therefore skips the cache update, and the exception is only logged.
                     msgCache.UpdateCache(subject, msg);
-                    if (Logger.CurrrentLogLevel == LogLevel.Debug && msg.Contains("GEN_MESSAGE_5"))
+                    if (Logger.CurrrentLogLevel == LogLevel.DEBUG && msg.Contains("GEN_MESSAGE_5"))
                     {
                         Logger.Debug("UI update logging. Message:" + msg.MsgToString());
                     }

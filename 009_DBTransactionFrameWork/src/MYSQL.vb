@@ -499,7 +499,7 @@ Start:
         Dim Reader As MySqlDataReader
         Dim SearchData As SearchData = New SearchData()
         Try
-            Using Connection = GetConnection()
+            Connection = GetConnection() : Using Connection
                 Command = CreateCommand(DBCommand, True)
                 Command.Connection = Connection
 

@@ -456,7 +456,7 @@ Partial Public Class Handler
                         ' The picker format is applied on every call unless CustomDateFormat is
                         ' set. The same flag stops grid DateTime columns from being reformatted.
                         If Not CustomDateFormat Then
-                            dtp.Format = DateTimePickerFormat.Custom
+                            dtp.Format = System.Windows.Forms.DateTimePickerFormat.Custom
                             dtp.CustomFormat = sDatePickerFormat
                         End If
 

@@ -40,7 +40,7 @@ Partial Public Class Handler
             End If
         Catch ex As Exception
             ' An error in the rights check is reported, and setup still goes on below.
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
         End Try
 
         Try
@@ -234,7 +234,7 @@ Partial Public Class Handler
                 MsgError(lKeyResult.ErrorMsg)
             End If
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
         End Try
     End Sub
 
@@ -609,7 +609,7 @@ Partial Public Class Handler
                         RaiseEvent AfterMainSearch(Sender, e)
                     End If
                 Catch ex As Exception
-                    Message.HandleError(ex)
+                    Message.Message.HandleError(ex)
                 Finally
                     objMainSearchInfo.SearchCommand = Nothing
                     objMainSearchInfo.WhereCondition = ""
@@ -627,7 +627,7 @@ Partial Public Class Handler
                         objMainSearchInfo = CloneObjSearch
                     End If
                 Catch ex As Exception
-                    Message.HandleError(ex)
+                    Message.Message.HandleError(ex)
                 Finally
                     objMainSearchInfo.SearchCommand = Nothing
                     objMainSearchInfo.WhereCondition = ""
@@ -641,6 +641,8 @@ Partial Public Class Handler
         Compare    ' Compare With Next Version
         Extract    ' Extract All Versions
         Full       ' All Version with Extended Detail
+        Standard = Compare
+        Off = ViewOnly
     End Enum
 
     Public Enum CurrentEvent
@@ -652,6 +654,8 @@ Partial Public Class Handler
         Save = 6
         MainSearch = 7
         AuditTrail = 8
+        Find = 9
+        exitt = 10
     End Enum
 
     ''' <summary>
@@ -671,17 +675,16 @@ Partial Public Class Handler
         Save = 5
         Delete = 6
         AuditTrail = 7
+        RemoveMyText = Lock
+        EnableMe = Unlock
+        ResetMe = ClearAndLock
+        DisableMe = ClearAndLock
+        ClearMyData = ClearAndUnlock
     End Enum
     Public Enum LockResult
         Locked = 0
         SameUserLocked = 1
         AnotherUserLocked = 2
-    End Enum
-    Public Enum UnLockResult
-        UnLocked = 0
-        NotLocked = 1
-        SameUserFromAnotherFormLocked = 2
-        AnotherUserLocked = 3
     End Enum
 
     Public Shared Property MandatoryForeColor() As Color

@@ -78,13 +78,13 @@ Partial Public Class Handler
     ''' </summary>
     Friend Shared AuditTrailDT As DataTable
     Public strOpr As String
-    Private arr As ArrayList
+    Private arr As New ArrayList
     Private t_AuditTrail As Thread
     Private DTLocal As DataTable
     Private DTGrids As DataTable
     Private DTGridStructure As DataTable
     Private DTGridDtls As DataTable
-    Private _MandatoryItem As Hashtable
+    Private _MandatoryItem As New Hashtable
 
     Public Event Delete As DeleteEventHandler
     Public Event Cancel As CancelEventHandler

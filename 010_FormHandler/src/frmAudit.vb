@@ -217,7 +217,7 @@ Public Class frmAudit
     End Sub
     Private Function ValidateDeletion() As Boolean
 
-        If Message.MsgYesNo("Do you want to delete data", "Confirm") = System.Windows.Forms.DialogResult.No Then
+        If Message.Message.MsgYesNo("Do you want to delete data", "Confirm") = System.Windows.Forms.DialogResult.No Then
             Return False
         End If
         Return True
@@ -859,7 +859,7 @@ Public Class frmAudit
             Cursor = Cursors.Arrow
 
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
             Cursor = Cursors.Arrow
         End Try
     End Sub
@@ -1114,7 +1114,7 @@ Public Class frmAudit
             lvwList.Focus()
 
         Catch objError As Exception
-            Message.HandleError(objError)
+            Message.Message.HandleError(objError)
         End Try
     End Sub
 
@@ -1598,7 +1598,7 @@ Public Class frmAudit
             End If
 
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
             Cursor = Cursors.Arrow
         End Try
     End Sub
@@ -1791,7 +1791,7 @@ Public Class frmAudit
             Next
             oResult = Handler.ATIDBOperation.Execute(oTran)
             If oResult.Result = 0 Then
-                Message.MsgError(oResult.ErrorMsg, "")
+                Message.Message.MsgError(oResult.ErrorMsg, "")
             End If
             ' Items are removed back to front because each removal shrinks SelectedItems.
             For i = lvwList.SelectedItems.Count - 1 To 0 Step -1
@@ -1802,7 +1802,7 @@ Public Class frmAudit
             oData = Nothing
             oResult = Nothing
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
         End Try
     End Sub
 
@@ -1842,7 +1842,7 @@ Public Class frmAudit
             End If
 
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
         End Try
     End Sub
 

@@ -134,7 +134,7 @@ Public Class frmColour
             DBTrans.AddDBCommand(DBCmd)
 
             'Execute the transaction
-            DBRes = IDBOperation.Execute(DBTrans)
+            DBRes = Handler.IDBOperation.Execute(DBTrans)
 
             If DBRes.Result = DBKeyResult.ExecuteResult.Failure Then
                 Message.Message.MsgError(DBRes.ErrorMsg, "")

@@ -158,6 +158,26 @@ Public Class OracleDB
         gObjConOracle.ConnectionString = lsConnectionString
         gObjConOracle.Open()
     End Sub
+    Dim lObjTrans As OracleTransaction
+    Sub OpenConnection(ByVal lsConnectionString As String)
+        If gObjConOracle.State = ConnectionState.Open Then
+            gObjConOracle.Close()
+        End If
+        gObjConOracle.ConnectionString = lsConnectionString
+        gObjConOracle.Open()
+    End Sub
+    Sub Close()
+        gObjConOracle.Close()
+    End Sub
+    Sub BeginTransaction()
+        lObjTrans = gObjConOracle.BeginTransaction()
+    End Sub
+    Sub Commit()
+        lObjTrans.Commit()
+    End Sub
+    Sub RollBack()
+        lObjTrans.Rollback()
+    End Sub
     Function ExecuteAllRequest(ByVal lArrListRequest As ArrayList) As String
         Return "Success"
     End Function
@@ -218,6 +238,16 @@ Public Class SQLDB
         Catch ex As Exception
 
         End Try
+    End Sub
+    Sub OpenConnection(ByVal lsConnectionString As String)
+        If lObjConnection.State = ConnectionState.Open Then
+            lObjConnection.Close()
+        End If
+        lObjConnection.ConnectionString = lsConnectionString
+        lObjConnection.Open()
+    End Sub
+    Sub Close()
+        lObjConnection.Close()
     End Sub
     Sub BeginTransaction()
         lObjTrans = lObjConnection.BeginTransaction()

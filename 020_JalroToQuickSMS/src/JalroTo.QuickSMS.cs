@@ -18,6 +18,9 @@ namespace JalroTo.QuickSMS
         private string URL_BALANCE;
         private string URL_GETGROUP;
         private string URL_GROUPMSG;
+        // Base address of the gateway, from the host's config. Read once: under Mono the first
+        // HttpUtility.UrlEncode swaps in System.Web's configuration, after which app settings are empty.
+        private static readonly string Gateway = System.Configuration.ConfigurationManager.AppSettings["QuickSMSGateway"] ?? "http://gateway.example";
 
 
         #endregion
@@ -29,11 +32,11 @@ namespace JalroTo.QuickSMS
             sUserName = UserCode;
             sPassword = Password;
             sSenderid = Senderid;
-            URL_SMS = "http://gateway.example/SMS/rest/sms";
-            URL_CSVUPLOAD = "http://gateway.example/SMS/rest/fileupload";
-            URL_BALANCE = "http://gateway.example/SMS/rest/balance";
-            URL_GETGROUP = "http://gateway.example/SMS/rest/grouplist";
-            URL_GROUPMSG = "http://gateway.example/SMS/rest/groupmessage";
+            URL_SMS = Gateway + "/SMS/rest/sms";
+            URL_CSVUPLOAD = Gateway + "/SMS/rest/fileupload";
+            URL_BALANCE = Gateway + "/SMS/rest/balance";
+            URL_GETGROUP = Gateway + "/SMS/rest/grouplist";
+            URL_GROUPMSG = Gateway + "/SMS/rest/groupmessage";
 
         }
 
@@ -445,6 +448,7 @@ namespace JalroTo.QuickSMS
                         responseText = String.Format("Unable to read response content. StatusCode={0}.", resp.StatusCode);
                         break;
                 }
+                resp.Close();
             }
             catch (Exception ex)
             {

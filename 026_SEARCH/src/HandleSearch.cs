@@ -65,6 +65,7 @@ namespace SEARCH
         {
             // Modal: this call returns only after the dialog closes.
             frmSearch frmSearchObj = new frmSearch(_SearchInfo, Sender);
+            frmSearchObj.SearchHandler = this;
             frmSearchObj.ShowDialog();
         }
           

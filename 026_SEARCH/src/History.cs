@@ -115,7 +115,7 @@ namespace SEARCH
             {
                 // Errors are reported and swallowed, so a failed history write never stops the
                 // selection.
-                Message.Message.HandleError(oExce, false, false);
+                Message.Message.HandleError(oExce);
             }
         }
         /// <summary>

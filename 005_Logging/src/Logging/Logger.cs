@@ -10,7 +10,7 @@ using System.Threading;
 
 namespace Logging
 {
-    public enum LogType { Info = 1, Warning = 2, Error = 3 }
+    public enum LogType { Info = 1, Warning = 2, Error = 3, ERROR = Error, Information = Info, Exception = Error, FILE = Info }
    
 
 

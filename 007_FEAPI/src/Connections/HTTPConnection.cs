@@ -175,7 +175,7 @@ namespace FEAPI.Connections
                 Stream receiveStream = stateObject.WebResponseStream;               
 
                 int iRx = receiveStream.EndRead(asyncResult);
-                // An empty read adds no packet but still posts another read.
+                // An empty read is the end of the stream: no further read is posted.
                 if (iRx > 0)
                 {                                          
                     // Passes the shared byteBuffer together with the number of bytes this read
@@ -184,6 +184,7 @@ namespace FEAPI.Connections
                     oPacketProcessor.OfferPackets(packet);
                 }
 
+                if (iRx > 0)
                 receiveStream.BeginRead(stateObject.byteBuffer, 0, stateObject.byteBuffer.Length, new AsyncCallback(ReceiveCallback), stateObject);
             }
             catch (System.ObjectDisposedException)

@@ -3,7 +3,7 @@ using System.Net.Sockets;
 using System.Threading;
 using TIBCO.Rendezvous;
 using System.Collections.Generic;
-using FEAPI.Util;
+using FEAPI.Utility;
 using System.Reflection;
 namespace FEAPI.Connections
 {

@@ -372,8 +372,7 @@ namespace FEAPI.Connections
                 StateObject state = (StateObject)ar.AsyncState;
                 int bytesRead = state.WorkSocket.EndReceive(ar);
 
-                // Zero bytes means the peer closed. The code still calls BeginReceive again after
-                // that.
+                // Zero bytes means the peer closed: no further receive is posted.
                 if (bytesRead > 0)
                 {
                     // Packet is given the shared byteBuffer, which the next receive overwrites, so
@@ -383,6 +382,7 @@ namespace FEAPI.Connections
 
                 }
 
+                if (bytesRead > 0)
                 state.WorkSocket.BeginReceive(state.byteBuffer, 0, state.byteBuffer.Length, 0,
                                 new AsyncCallback(ReceiveCallback), state);
 

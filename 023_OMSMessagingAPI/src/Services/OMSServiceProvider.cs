@@ -1,13 +1,11 @@
 using OMSMessagingAPI.LiveUpdation;
 using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.Messages.AS.Request;
-using OMSMessagingAPI.Messages.Base.Request;
 using OMSMessagingAPI.Messages.Order.request;
 using OMSMessagingAPI.Messages.Order.Request;
 using OMSMessagingAPI.Messages.Report.Request;
 using OMSMessagingAPI.Messages.RMS.Request;
 using OMSMessagingAPI.Messages.Risk.Request;
-using OMSMessagingAPI.Processor.Process;
 using OMSMessagingAPI.Transport;
 using System;
 using System.Collections;

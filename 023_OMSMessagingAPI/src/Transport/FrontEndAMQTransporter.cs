@@ -9,9 +9,6 @@ using OMSMessagingAPI.Transport;
 using OMSMessagingAPI.Util;
 using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.Messages.RMS.Request;
-using OMSMessagingAPI.Messages.OE;
-using OMSMessagingAPI.Messages.OE.Request;
-using OMSMessagingAPI.Messages.OE.Response;
 
 using Apache.NMS;
 using Apache.NMS.ActiveMQ;

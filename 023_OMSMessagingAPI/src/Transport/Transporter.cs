@@ -1,6 +1,5 @@
 using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.LiveUpdation;
-using OMSMessagingAPI.Topic.Impl;
 using Apache.NMS;
 
 namespace OMSMessagingAPI.Transport

@@ -1,6 +1,5 @@
 using Apache.NMS;
 using Apache.NMS.ActiveMQ.Commands;
-using OMSMessagingAPI.Logger;
 using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.Messages.Order.Request;
 using OMSMessagingAPI.Messages.Order.request;

@@ -35,6 +35,8 @@ namespace OMSMessagingAPI.Util
     BYTESARRAY,
     UNICODE,
     REPEATING,
+    DATASET,
+    LIST,
     /// <summary>
     /// NULL is pinned to 100 while the members above it count up from 0 (OTHER = 0 through
     /// REPEATING = 17). Adding a member anywhere above shifts every later value, so append new

@@ -32,21 +32,19 @@ namespace OMSMessagingAPI.Util
                 assembly = Assembly.LoadFrom(AppDomain.CurrentDomain.BaseDirectory + @"//OMSMessagingAPI.dll");
 
                 //Load the message type to DTO class mapping into the hashtable for runtime reflection
-                DTOStore.Add(MessageTypes.getMessageType(MessageType.OMS_GENERAL), "OMSMessagingAPI.Messages.MSGeneralMessageDTO");
+                DTOStore.Add(MessageTypes.getMessageType(MessageType.OMS_GENERAL), "OMSMessagingAPI.Messages.OMSGeneralMessageDTO");
                 // Hashtable.Add throws on a duplicate key, so two message types that resolve to
                 // the same number make the constructor fail and the mapper can't be built.
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.AUTHETICATION_REQUEST), "OMSMessagingAPI.Messages.AS.Request.AuthenticationRequestDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.AUTHETICATION_RESPONSE), "OMSMessagingAPI.Messages.AS.Response.AuthenticationResponseDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.LOGOUT_REQUEST), "OMSMessagingAPI.Messages.AS.Request.LogoutRequestDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.LOGOUT_RESPONSE), "OMSMessagingAPI.Messages.AS.Response.LogoutResponseDTO");
-                DTOStore.Add(MessageTypes.getMessageType(MessageType.CHANGE_PASSWORD_REQUEST), "OMSMessagingAPI.Messages.AS.Request.ChangePasswdRequestDTO");
+                DTOStore.Add(MessageTypes.getMessageType(MessageType.CHANGE_PASSWORD_REQUEST), "OMSMessagingAPI.Messages.AS.Request.ChangePasswordRequestDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.CHANGE_PASSWORD_RESPONSE), "OMSMessagingAPI.Messages.AS.Response.ChangePasswordResponseDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.RESET_PASSWORD_REQUEST), "OMSMessagingAPI.Messages.AS.Request.ResetPasswordRequestDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.RESET_PASSWORD_RESPONSE), "OMSMessagingAPI.Messages.AS.Response.ResetPasswordResponseDTO");
-                // These two names begin with a space. assembly.GetType takes the string as given,
-                // so the name must match the class exactly for the lookup to succeed.
-                DTOStore.Add(MessageTypes.getMessageType(MessageType.FORGOT_PASSWORD_REQUEST), " OMSMessagingAPI.Messages.AS.Response.ForgotPasswordRequestDTO");
-                DTOStore.Add(MessageTypes.getMessageType(MessageType.FORGOT_PASSWORD_RESPONSE), " OMSMessagingAPI.Messages.AS.Response.ForgotPasswordResponseDTO");
+                DTOStore.Add(MessageTypes.getMessageType(MessageType.FORGOT_PASSWORD_REQUEST), "OMSMessagingAPI.Messages.AS.Request.ForgotPasswordRequestDTO");
+                DTOStore.Add(MessageTypes.getMessageType(MessageType.FORGOT_PASSWORD_RESPONSE), "OMSMessagingAPI.Messages.AS.Response.ForgotPasswordResponseDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.NEW_ORDER_REQUEST), "OMSMessagingAPI.Messages.Order.request.NewOrderDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.MODIFY_ORDER_REQUEST), "OMSMessagingAPI.Messages.Order.request.ModifyOrderDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.CANCEL_ORDER_REQUEST), "OMSMessagingAPI.Messages.Order.request.CancelOrderDTO");
@@ -54,7 +52,7 @@ namespace OMSMessagingAPI.Util
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.MODIFY_ORDER_RESPONSE), "OMSMessagingAPI.Messages.Order.response.ModifyOrderResponseDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.CANCEL_ORDER_RESPONSE), "OMSMessagingAPI.Messages.Order.response.CancelOrderResponseDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.ORDER_STATUS), "OMSMessagingAPI.Messages.Order.Response.OrderStatusDTO");
-                DTOStore.Add(MessageTypes.getMessageType(MessageType.REPORT_REQUEST), "OMSMessagingAPI.Messages.Report.Request.ReportRequestDTO");
+                DTOStore.Add(MessageTypes.getMessageType(MessageType.REPORT_REQUEST), "OMSMessagingAPI.Messages.Report.Request.ReportRequest");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.REPORT_RESPONSE), "OMSMessagingAPI.Messages.Report.Response.ReportResponse");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.CREDIT_REQUEST), "OMSMessagingAPI.Messages.Risk.Request.CRRequestDTO");
                 DTOStore.Add(MessageTypes.getMessageType(MessageType.CREDIT_RESPONSE), "OMSMessagingAPI.Messages.Risk.Response.CRResponseDTO");

@@ -10,10 +10,13 @@ namespace Tests
 {
   public class CATests
   {
-    [Fact]
-    public void InitReadsCachesAndExtendsThemFromServer()
+    // CAActions keeps its URLs and data in statics: the process initialises it once, for 001's and 003's tests.
+    static string dir;
+    public static readonly List<string> asked = new List<string>();
+    public static string InitOnce()
     {
-      string dir = Path.Combine( Path.GetTempPath(), "ca_" + Guid.NewGuid().ToString( "N" ) );
+      if ( dir != null ) return dir;
+      dir = Path.Combine( Path.GetTempPath(), "ca_" + Guid.NewGuid().ToString( "N" ) );
       string cadir = dir + "/FlipCharts/CA";
       Directory.CreateDirectory( cadir );
       // persistent caches as the program leaves them: CA.DAT and MAP.DAT encrypted, the others plain
@@ -27,11 +30,10 @@ namespace Tests
       File.WriteAllText( cadir + "/Times.txt", "61|-|33300|55800\n" );
 
       Dictionary<string,string> bodies = new Dictionary<string,string>();
-      bodies["/ca"] = "60101|20090310|S|1|5|x\n60101|20080105|B|1|2|x\n#error\n60102|20090101|B|1|1|x\n";
+      bodies["/ca"] = "60101|20090310|S|1|5|x\n60101|20080105|B|1|2|x\n#error\n60102|20090101|B|1|1|x\n101|20200608|S|2|1|0\n";
       bodies["/map"] = "60102|60202\n";
       bodies["/eqbe"] = "7002|60102\n";
-      bodies["/times"] = "61|20090310|36000|54000\n";
-      List<string> asked = new List<string>();
+      bodies["/times"] = "61|20090310|36000|54000\n1|-|0|86399\n";
       string root;
       HttpListener l = LocalHttp.Start( q =>
       {
@@ -44,6 +46,13 @@ namespace Tests
       }
       finally { l.Stop(); }
 
+      return dir;
+    }
+
+    [Fact]
+    public void InitReadsCachesAndExtendsThemFromServer()
+    {
+      string cadir = InitOnce() + "/FlipCharts/CA";
       // each URL asked from the number of cached lines on
       Assert.Contains( "/ca?n=1", asked );
       Assert.Contains( "/map?n=1", asked );
@@ -75,8 +84,7 @@ namespace Tests
       string[] lines = r.ReadAllLines();
       r.Close();
       Assert.Equal( new string[] { "60101|20080105|B|1|2|x", "60101|20090310|S|1|5|x", "60101|20080105|B|1|2|x" }, lines );
-      Assert.Equal( 2, File.ReadAllLines( cadir + "/Times.txt" ).Length );
-      Directory.Delete( dir, true );
+      Assert.Equal( 3, File.ReadAllLines( cadir + "/Times.txt" ).Length );
     }
   }
 }

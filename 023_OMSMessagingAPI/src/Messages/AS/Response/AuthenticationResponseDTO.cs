@@ -111,7 +111,7 @@ namespace OMSMessagingAPI.Messages.AS.Response
 
             // This value is read but never compared with anything, so the creation time does not
             // affect whether validation passes.
-            long creationTime = objHeader.getCreationTime();
+            DateTime creationTime = objHeader.getCreationTime();
             if (objHeader.getMessageType() == 0)
             {
                 throw new FrontEndException(OMSFrontEndErrorCode.getErrorCode(OMSFrontEndErrorCodes.MESSAGE_TYPE_SHOULD_NOT_BE_NULL), ErrorCategory.getErrorCategory(ErrorCategorys.FRONT_END_EXCEPTION), "Message ID Should not be Null");

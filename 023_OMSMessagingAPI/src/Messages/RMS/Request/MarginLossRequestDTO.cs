@@ -4,7 +4,6 @@ using OMSMessagingAPI;
 using OMSMessagingAPI.Services;
 using OMSMessagingAPI.Exceptions;
 using OMSMessagingAPI.Util;
-using OMSMessagingAPI.Messages.Core.Request;
 
 
 namespace OMSMessagingAPI.Messages.RMS.Request

@@ -4,7 +4,6 @@ using OMSMessagingAPI;
 using OMSMessagingAPI.Messages.Order;
 using OMSMessagingAPI.Exceptions;
 using OMSMessagingAPI.Util;
-using OMSMessagingAPI.Messages.Core.Request;
 
 namespace OMSMessagingAPI.Messages.Report.Request
 {

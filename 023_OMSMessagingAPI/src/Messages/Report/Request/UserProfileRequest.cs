@@ -23,8 +23,8 @@ namespace OMSMessagingAPI.Messages.Report.Request
                 // The back end uses the bean name, method (report type) and response message type
                 // to dispatch the report, so all three must stay consistent.
                 setBeanName("ReportBean");
-                setMethodName((int)RptType.UserProfile);
-                setRptResponseMsgType((int)RptRspMsgType.UserProfileList);     
+                setMethodName((int)MethodNamesValues.GET_USER_PROFILE);
+                setRptResponseMsgType((int)RptResponseMsgTypeVal.STRING_MESSAGE);     
         }
 
         public String getUserCode()

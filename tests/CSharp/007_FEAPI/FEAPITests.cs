@@ -1,0 +1,248 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using FEAPI;
+using FEAPI.Common;
+using Xunit;
+
+namespace Tests
+{
+  // Market-data API (007) through SessionManager -> Session.Connect -> subscribe against the feed
+  // stand-in (stubs/feed-server, started by its start.sh: TCP 6000, HTTP 8003, UDP to 6001).
+  // One collection: the API keeps its link state in statics shared by every session of the process.
+  [Collection( "FEAPI" )]
+  public class FEAPITests
+  {
+    class Client : IRecordUpdateClient
+    {
+      public readonly List<MDSMsg> Updates = new List<MDSMsg>();
+      public readonly List<int> Threads = new List<int>();
+      public string ListenSubject { get; set; }
+      public string RemoveSubject { get; set; }
+      public int ViewType { get; set; }
+      public void OnUpdate( MDSMsg msg ) { lock ( Updates ) { Updates.Add( msg ); Threads.Add( Thread.CurrentThread.ManagedThreadId ); Monitor.PulseAll( Updates ); } }
+      public void OnSystemMessage( MDSMsg msg ) { }
+
+      // Waits for an update that carries field fid; true when one came in time.
+      public MDSMsg WaitFor( int fid, int ms = 8000 )
+      {
+        DateTime end = DateTime.Now.AddMilliseconds( ms );
+        lock ( Updates )
+          while ( true )
+          {
+            MDSMsg m = Updates.Find( u => u.getField( fid ) != null );
+            if ( m != null || DateTime.Now > end ) return m;
+            Monitor.Wait( Updates, 200 );
+          }
+      }
+      public void Clear() { lock ( Updates ) Updates.Clear(); }
+    }
+
+    static string Def { get { return Path.Combine( Path.GetDirectoryName( typeof( Config ).Assembly.Location ), "Config", "FIELDS.DEF" ); } }
+
+    static Config NewConfig( ConnectionProtocol protocol, int port )
+    {
+      Config c = new Config();
+      c.SessionName = "T" + Guid.NewGuid().ToString( "N" );
+      c.UserCode = "tester";
+      c.HostNameOrAddress = "127.0.0.1";
+      c.Protocol = protocol;
+      c.RemoteEndPort = port;
+      c.DefinitionFile = Def;
+      c.UseConnectionPacketQueue = true;
+      c.DisableFERequestLog = true;
+      c.InActivityPollInterval = 2;
+      c.InActivityPingCount = 1;
+      c.InActivityRetryInterval = 1;
+      c.RetryInterval = 1;
+      c.ConnectionTimeOut = 5;
+      c.MessageTimeOut = 5;
+      return c;
+    }
+
+    static Session Connect( Config c )
+    {
+      Session s = SessionManager.getInstance().CreateSession( c );
+      MDSMsg reply = s.Connect();
+      Assert.Equal( 0, (int)reply.getField( "ERROR_CD" ).GetFirstElement() );
+      Assert.False( string.IsNullOrEmpty( s.getSessionId() ) );
+      return s;
+    }
+
+    static MDSMsg Request( Session s, SubscriptionReqType type, Client c )
+    {
+      SubscriptionRequest r = new SubscriptionRequest( type );
+      r.Add( c );
+      return s.subscribe( r );
+    }
+
+    [Fact]
+    public void LoginSubscribeUpdateAndUnsubscribe()
+    {
+      Config cfg = NewConfig( ConnectionProtocol.TCP, 6000 );
+      Session s = Connect( cfg );
+      try
+      {
+        Client c = new Client { ListenSubject = "1.0.1.RELIANCE", RemoveSubject = "1.0.1.RELIANCE" };
+        Assert.Null( Request( s, SubscriptionReqType.SingleSubscribe, c ).getField( "ERROR_CD" ) );
+        MDSMsg m = c.WaitFor( 10 );
+        Assert.NotNull( m );
+        Assert.Equal( "1.0.1.RELIANCE", m.getField( 76 ).GetFirstElement() );
+        Assert.IsType<double>( m.getField( 10 ).GetFirstElement() );
+
+        Request( s, SubscriptionReqType.SingleUnsubscribe, c );
+        Assert.False( s.SubscriptionPoolState().ContainsKey( "1.0.1.RELIANCE" ) );
+        Thread.Sleep( 500 );
+        c.Clear();
+        Assert.Null( c.WaitFor( 76, 2000 ) );
+      }
+      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+    }
+
+    [Fact]
+    public void SubscribeUnsubscribeMovesTheStreamAndRequestReplyAnswers()
+    {
+      Config cfg = NewConfig( ConnectionProtocol.TCP, 6000 );
+      Session s = Connect( cfg );
+      try
+      {
+        Client c = new Client { ListenSubject = "1.0.1.RELIANCE" };
+        Request( s, SubscriptionReqType.SingleSubscribe, c );
+        Assert.NotNull( c.WaitFor( 10 ) );
+        // one request: listen to TCS, drop RELIANCE (sent in GEN_MESSAGE_1)
+        c.ListenSubject = "1.0.1.TCS";
+        c.RemoveSubject = "1.0.1.RELIANCE";
+        Request( s, SubscriptionReqType.SubcribeUnsubscribe, c );
+        Thread.Sleep( 500 );
+        c.Clear();
+        Thread.Sleep( 2500 );
+        lock ( c.Updates )
+        {
+          Assert.NotEmpty( c.Updates );
+          Assert.All( c.Updates, u => Assert.Equal( "1.0.1.TCS", u.getField( 76 ).GetFirstElement() ) );
+        }
+
+        // request/reply: a snapshot of the subject, or an error for one the feed does not know
+        Client r = new Client { ListenSubject = "2.0.0.NIFTY" };
+        Request( s, SubscriptionReqType.RequestReply, r );
+        Assert.Equal( 18350.20, (double)r.WaitFor( 10 ).getField( 10 ).GetFirstElement(), 2 );
+        Client u2 = new Client { ListenSubject = "9.9.9.NONE" };
+        Request( s, SubscriptionReqType.RequestReply, u2 );
+        Assert.Equal( 1, (int)u2.WaitFor( 102 ).getField( "ERROR_CD" ).GetFirstElement() );
+      }
+      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+    }
+
+    [Fact]
+    public void ReconnectsAndResubscribesAfterServerDrop()
+    {
+      Config cfg = NewConfig( ConnectionProtocol.TCP, 6000 );
+      Session s = Connect( cfg );
+      try
+      {
+        Client c = new Client { ListenSubject = "1.0.1.RELIANCE" };
+        Request( s, SubscriptionReqType.SingleSubscribe, c );
+        Assert.NotNull( c.WaitFor( 10 ) );
+        string first = s.getSessionId();
+        Request( s, SubscriptionReqType.RequestReply, new Client { ListenSubject = "FEED.DROP" } );
+        DateTime end = DateTime.Now.AddSeconds( 40 );
+        while ( s.getSessionId() == first && DateTime.Now < end ) Thread.Sleep( 200 );
+        Assert.NotEqual( first, s.getSessionId() );
+        c.Clear();
+        Assert.NotNull( c.WaitFor( 10 ) );
+      }
+      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+    }
+
+    [Fact]
+    public void ConnectToClosedPortGivesConnectionError()
+    {
+      Config cfg = NewConfig( ConnectionProtocol.TCP, 1 );
+      Session s = SessionManager.getInstance().CreateSession( cfg );
+      Assert.Equal( ErrorCodes.CONNECTION_ERROR, (int)s.Connect().getField( "ERROR_CD" ).GetFirstElement() );
+      Assert.Equal( "", s.getSessionId() );
+    }
+
+    [Fact]
+    public void HttpLoginStreamsUpdatesOnTheOpenResponse()
+    {
+      Config cfg = NewConfig( ConnectionProtocol.HTTP, 8003 );
+      Session s = Connect( cfg );
+      try
+      {
+        Client c = new Client { ListenSubject = "1.0.1.TCS" };
+        Request( s, SubscriptionReqType.SingleSubscribe, c );
+        Assert.Equal( "1.0.1.TCS", c.WaitFor( 10 ).getField( 76 ).GetFirstElement() );
+      }
+      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+    }
+
+    [Fact]
+    public void UdpDatagramsFillTheNetworkCacheForNewSubscribers()
+    {
+      UdpClient probe = new UdpClient( new IPEndPoint( IPAddress.Loopback, 0 ) );
+      int port = ( (IPEndPoint)probe.Client.LocalEndPoint ).Port;
+      probe.Close();
+      Config cfg = NewConfig( ConnectionProtocol.UDP, 6000 );
+      cfg.HelperProtocol = ConnectionProtocol.TCP;
+      cfg.LocalEndPort = port;
+      Session s = Connect( cfg );
+      try
+      {
+        // a datagram for a subject nobody subscribes to goes to the network cache...
+        MDSMsg m = new MDSMsg();
+        m.addField( "_SEND_SUBJECT", "7.7.7.UDP" );
+        m.addField( 76, "7.7.7.UDP" );
+        m.addField( 10, 12.5 );
+        byte[] frame = new CodecImp().encodeData( m );
+        using ( UdpClient u = new UdpClient() ) u.Send( frame, frame.Length, new IPEndPoint( IPAddress.Loopback, port ) );
+        Thread.Sleep( 1000 );
+        // ...and is handed to the first subscriber inside subscribe, on the caller's thread
+        Client c = new Client { ListenSubject = "7.7.7.UDP" };
+        Request( s, SubscriptionReqType.SingleSubscribe, c );
+        lock ( c.Updates )
+        {
+          Assert.NotEmpty( c.Updates );
+          Assert.Equal( Thread.CurrentThread.ManagedThreadId, c.Threads[0] );
+          Assert.Equal( 12.5, c.Updates[0].getField( 10 ).GetFirstElement() );
+        }
+      }
+      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+    }
+
+    [Fact]
+    public void CodecWireFormatAndBranches()
+    {
+      DataDictionary.setDefFile( Def );
+      // header (MSG_LENGTH=1, count), then id/value pairs; strings end with 0x80 on the last byte
+      MDSMsg small = new MDSMsg();
+      small.addField( 76, "AB" );
+      Assert.Equal( new byte[] { 0, 0, 0, 5, 0x81, 0x81, 0xCC, 0x41, 0xC2 }, new CodecImp().encodeData( small ) );
+      // the header count limits what is read: a second pair after it is ignored
+      Assert.Equal( 1, new CodecImp().decodeData( new byte[] { 0x81, 0x81, 0xCC, 0x41, 0xC2, 0xCC, 0xDA } ).getField( 76 ).Cast<object>().Count() );
+      Assert.Throws<Exception>( () => new CodecImp().decodeData( new byte[] { 0x81, 0x81, 0xE3, 0x81 } ) );
+
+      MDSMsg m = new MDSMsg();
+      m.addField( "NET_CHANGE", -3.257 );          // signed numeric, precision 2: truncated to -3.25
+      m.addField( "OI_CHANGE", -70 );              // signed integer: sign in bit 6 of the first byte
+      m.addField( "VOLUME", 5000000000L );
+      m.addField( "GEN_BINARY_1", new byte[] { 0, 0x80, 0xFF } );
+      m.addField( "BEST_BUY_PRICE", 10.5 );        // repeated field: one pair per value
+      m.addField( "BEST_BUY_PRICE", 10.25 );
+      byte[] frame = new CodecImp().encodeData( m );
+      Assert.Equal( frame.Length - 4, IPAddress.NetworkToHostOrder( BitConverter.ToInt32( frame, 0 ) ) );
+      byte[] body = new byte[frame.Length - 4];
+      Buffer.BlockCopy( frame, 4, body, 0, body.Length );
+      MDSMsg d = new CodecImp().decodeData( body );
+      Assert.Equal( -3.25, (double)d.getField( "NET_CHANGE" ).GetFirstElement(), 6 );
+      Assert.Equal( -70, d.getField( "OI_CHANGE" ).GetFirstElement() );
+      Assert.Equal( 5000000000L, d.getField( "VOLUME" ).GetFirstElement() );
+      Assert.Equal( new byte[] { 0, 0x80, 0xFF }, d.getField( "GEN_BINARY_1" ).GetFirstElement() );
+      Assert.Equal( new object[] { 10.5, 10.25 }, d.getField( "BEST_BUY_PRICE" ).Cast<object>().ToArray() );
+    }
+  }
+}
