@@ -9,3 +9,4 @@ bash stubs/Excel/register.sh
 bash stubs/sms-gateway/start.sh
 bash stubs/chart-server/start.sh
 bash stubs/feed-server/start.sh
+bash stubs/chat-server/start.sh
