@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-using Plots;
+using Charts;
 
 namespace ChartControls.PlotControls
 {
@@ -21,7 +21,7 @@ namespace ChartControls.PlotControls
 
 		private void clicked(object sender, EventArgs e)
 		{
-			cc.addIndicator(new AccumulationDistribution(cc.Chart));
+			cc.addIndicator(new AccumulationDistribution());
 		}
 	}
 }

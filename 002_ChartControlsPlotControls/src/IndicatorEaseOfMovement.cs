@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using Charts;
-using ChartControls.Plots;
 
 namespace ChartControls.PlotControls
 {
@@ -23,7 +22,7 @@ namespace ChartControls.PlotControls
         /// </summary>
         void clicked(object sender, EventArgs e)
         {
-            cc.addIndicator(new EaseOfMovement(cc.Chart));
+            cc.addIndicator(new EaseOfMovement());
         }
     }
 }

@@ -1,13 +1,13 @@
 using System;
 using System.Windows.Forms;
 
-using Plots;
+using Charts;
 
 namespace ChartControls.PlotControls
 {
 	/// <summary>
-	/// Menu entry for Klinger Oscillator. It uses addIndicator2 so its average line is computed
-	/// too.
+	/// Menu entry for Klinger Oscillator, which the chart library names Klinger Volume
+	/// Oscillator.
 	/// </summary>
 	public class IndicatorKlingerOscillator : ToolStripMenuItem
 	{
@@ -22,7 +22,7 @@ namespace ChartControls.PlotControls
 
 		private void clicked(object sender, EventArgs e)
 		{
-			cc.addIndicator2(new KlingerOscillator(cc.Chart));
+			cc.addIndicator(new KlingerVolumeOscillator());
 		}
 	}
 }

@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-using Plots;
+using Charts;
 
 namespace ChartControls.PlotControls
 {
@@ -22,7 +22,7 @@ namespace ChartControls.PlotControls
 
 		private void clicked(object sender, EventArgs e)
 		{
-			cc.addIndicator(new LinearRegressionSlope(cc.Chart));
+			cc.addIndicator(new LinearRegressionSlope());
 		}
 	}
 }

@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-using Plots;
+using Charts;
 
 namespace ChartControls.PlotControls
 {
@@ -24,7 +24,7 @@ namespace ChartControls.PlotControls
 		/// </summary>
 		private void clicked(object sender, EventArgs e)
 		{
-			cc.addIndicator(new PriceOscillator(cc.Chart));
+			cc.addIndicator(new PriceOscillator());
 		}
 	}
 }

@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using Charts;
-using ChartControls.Plots;
 
 namespace ChartControls.PlotControls
 {
@@ -20,7 +19,7 @@ namespace ChartControls.PlotControls
         }
         void clicked(object sender, EventArgs e)
         {
-            cc.addIndicator(new RelativeVolatilityIndex(cc.Chart));
+            cc.addIndicator(new RelativeVolatilityIndex());
         }
     }
 }

@@ -1,13 +1,13 @@
 using System;
 using System.Windows.Forms;
 
-using Plots;
+using Charts;
 
 namespace ChartControls.PlotControls
 {
 	/// <summary>
-	/// Menu entry for the Stochastic Oscillator. It uses addIndicator2 so its average line is
-	/// computed too.
+	/// Menu entry for the Stochastic Oscillator; the plot computes its %D average line itself, so
+	/// it goes through addIndicator.
 	/// </summary>
 	public class IndicatorStochasticOscillator : ToolStripMenuItem
 	{
@@ -22,7 +22,7 @@ namespace ChartControls.PlotControls
 
 		private void clicked(object sender, EventArgs e)
 		{
-			cc.addIndicator2(new StochasticOscillator(cc.Chart));
+			cc.addIndicator(new StochasticOscillator());
 		}
 	}
 }

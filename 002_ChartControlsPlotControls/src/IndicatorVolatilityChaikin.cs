@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using Charts;
-using ChartControls.Plots;
 
 namespace ChartControls.PlotControls
 {
@@ -19,7 +18,7 @@ namespace ChartControls.PlotControls
         }
         void clicked(object sender, EventArgs e)
         {
-            cc.addIndicator(new VolatilityChaikin(cc.Chart));
+            cc.addIndicator(new VolatilityChaikin());
         }
     }
 }

@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 
-using Plots;
+using Charts;
 
 namespace ChartControls.PlotControls
 {
@@ -25,7 +25,7 @@ namespace ChartControls.PlotControls
 		/// </summary>
 		private void clicked(object sender, EventArgs e)
 		{
-			cc.addOverlay(new BollingerBands(cc.Chart));
+			cc.addOverlay(new BollingerBands());
 		}
 	}
 }

@@ -1,6 +1,5 @@
 using Charts;
 using System.Windows.Forms;
-using ChartControls.Plots;
 
 namespace ChartControls.PlotControls
 {

@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using Charts;
-using ChartControls.Plots;
 
 namespace ChartControls.PlotControls
 {
@@ -19,7 +18,7 @@ namespace ChartControls.PlotControls
         }
         void clicked(object sender, EventArgs e)
         {
-            cc.addOverlay(new WildersSmoothing(cc.Chart));
+            cc.addOverlay(new WildersSmoothing());
         }
     }
 }

@@ -10,7 +10,7 @@ namespace Charts
 	/// indicator gets its own) over a shared time axis. It owns the time scale, the visible range
 	/// [Start, End), the colours, the line-study tools and the notes that span every panel.
 	/// </summary>
-	public class Chart : Control
+	public partial class Chart : Control
 	{
 		ChartPanels panels;
 		ChartPanel main;

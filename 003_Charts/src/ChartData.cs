@@ -6,7 +6,7 @@ namespace Charts {
 	/// Holds raw daily and intraday prices for one symbol and builds the grouped, split-adjusted
 	/// bars the chart draws.
 	/// </summary>
-	public class ChartData {
+	public partial class ChartData {
 		
 		public
 		delegate 

@@ -152,6 +152,7 @@ namespace Charts
 		public ComparePlot() { compare = true; }
 		public void SetColor(Color c) { color = c; }
 		public void SetData(ChartData cd) { this.cd = cd; }
+		public ChartData Data { get { return cd; } }
 		public void SetDataControl(DataControl dc) { this.dc = dc; }
 		public override void SetChart(Chart chart) { this.chart = chart; }
 		public override void Compute() { }

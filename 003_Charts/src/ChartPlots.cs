@@ -49,6 +49,7 @@ namespace Charts
         }
 
         public Plotter Plotter { get { return plotter; }}
+        public ChartItemsCollection<Plot> Plots { get { return plots; }}
         public bool Comparing { get { return compare > 0; }}
 
         /// <summary>

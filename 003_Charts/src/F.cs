@@ -6,7 +6,7 @@ namespace Charts
 	/// Indicator calculations over the chart's aggregated prices. Every result has one value per
 	/// bar of the data; bars before enough history give NaN.
 	/// </summary>
-	public class F
+	public partial class F
 	{
 		ChartData data;
 		public F(ChartData data) { this.data = data; }

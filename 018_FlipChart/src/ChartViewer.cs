@@ -1,6 +1,5 @@
 using Charts;
 using ChartControls;
-using Plots;
 using System.Windows.Forms;
 
 namespace FlipChart
@@ -13,7 +12,7 @@ namespace FlipChart
     {
         private Symbol sym;
         private Symbol dummy;
-        private ChartView cv = new ChartView();
+        private ChartControls.ChartView cv = new ChartControls.ChartView();
         private FlipCompareLine[] cplots = new FlipCompareLine[0];
 
         public ChartViewer()
@@ -22,7 +21,7 @@ namespace FlipChart
             this.Controls.Add(cv);
             this.ContextMenuStrip = new ChartMenu(this);
             // Start at a period of 60, which counts as intraday since it is under 86400.
-            cv.Chart.State.Period = 60;
+            cv.Chart.Period = 60; cv.Chart.Intraday = true;
         }
 
         public void EnableLineStudies()
@@ -69,7 +68,7 @@ namespace FlipChart
         // User control the chart period - caused when combox change.
         public void ChangePeriod(int n)
         {
-            bool prev = cv.Chart.State.IntraDay;
+            bool prev = cv.Chart.Intraday;
             // Periods under a full day of seconds (86400) need intraday data; a day or more uses
             // daily bars.
             bool curr = (n < 86400);
@@ -78,7 +77,7 @@ namespace FlipChart
             if (prev == curr)
             {
                 // Same data source, so the loaded bars are only re-aggregated; no reload.
-                cv.Chart.State.Period = n;
+                cv.Chart.Period = n; cv.Chart.Intraday = curr;
                 SetDataCompare();
                 SetData(sym);
             }
@@ -86,7 +85,7 @@ namespace FlipChart
             else
             {
                 // Period has to be set before the reloads so they read the new intraday state.
-                cv.Chart.State.Period = n;
+                cv.Chart.Period = n; cv.Chart.Intraday = curr;
                 SetSymbolCompare();
                 // Show the dummy data while the real data reloads for the new source.
                 SetData(dummy);
@@ -96,7 +95,7 @@ namespace FlipChart
         }
 
         // Add series to main (First) plot (In case we have many charts with many plots).
-        public void addOverlay(Plots.Plot p)
+        public void addOverlay(Plot p)
         {
             cv.addOverlay(p);
         }
@@ -107,12 +106,12 @@ namespace FlipChart
         }
 
         // Plot an indicator inside the chart.
-        public void addIndicator(Plots.Plot p)
+        public void addIndicator(Plot p)
         {
             cv.addIndicator(p);
         }
 
-        public void addIndicator2(Plots.Indicator2 p)
+        public void addIndicator2(Indicator2 p)
         {
             cv.addIndicator2(p);
         }

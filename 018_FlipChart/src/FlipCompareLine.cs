@@ -1,6 +1,5 @@
 using Charts;
 using ChartControls;
-using Plots;
 
 namespace FlipChart
 {

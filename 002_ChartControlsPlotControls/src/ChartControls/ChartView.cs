@@ -2,8 +2,6 @@ using System;
 using System.Windows.Forms;
 
 using Charts;
-using Plots;
-using Charts.Controls;
 
 namespace ChartControls
 {
@@ -56,7 +54,7 @@ namespace ChartControls
 
 		public bool Intraday
 		{
-			get { return chart.State.IntraDay; }
+			get { return chart.Intraday; }
 		}
 
 		/// <summary>
@@ -65,7 +63,7 @@ namespace ChartControls
 		/// </summary>
 		public void SetData(ChartData data)
 		{
-			data.Aggregate(chart.State.Period);
+			data.Aggregate(chart.Period);
 			chart.Data = data;
 		}
 
@@ -75,22 +73,23 @@ namespace ChartControls
 		public void DrawChart()
 		{
 			TimeScale scale = new TimeScale();
-			int period = chart.State.Period;
+			int period = chart.Period;
 			chart.ComputeTimeScale(scale);
-			scale.mk(period);
-			chart.ComputePoints(scale);
-			zoom.ComputeRange(scale.Scale, period);
+			chart.TimeScale = scale.mk(chart.XMargin);
+			chart.ComputePoints();
+			zoom.ComputeRange(chart.TimeScale, period);
 			DrawChartRange();
 		}
 
 		public void DrawChartRange()
 		{
-			chart.Redraw(zoom.Start, zoom.End);
+			chart.Start = zoom.Start; chart.End = zoom.End + 1;
+			chart.DrawRange();
 		}
 
 		public void addCompare(Plot p)
 		{
-			chart.addOverlay(p);
+			chart.AddCompare((ComparePlot)p);
 		}
 
 		/// <summary>
@@ -100,45 +99,43 @@ namespace ChartControls
 		public void addOverlay(Plot p)
 		{
 			Form form = FindForm();
-			ChartDialog d = new ChartDialog(form);
-			if (p.Edit(d))
+			Editor d = new Editor(form);
+			p.SetChart(chart);
+			if (p.Edit(d, 0) >= 0)
 			{
 				p.Compute();
-				p.ComputePoints(chart.State.TimeScale);
 
-				chart.addOverlay(p);
+				chart.AddOverlay(p);
 			}
 		}
 
 		public void addIndicator(Plot p)
 		{
 			Form form = FindForm();
-			ChartDialog d = new ChartDialog(form);
-			if (p.Edit(d))
+			Editor d = new Editor(form);
+			p.SetChart(chart);
+			if (p.Edit(d, 0) >= 0)
 			{
 				p.Compute();
-				p.ComputePoints(chart.State.TimeScale);
 
-				chart.addIndicator(p);
+				chart.AddIndicator(p);
 			}
 		}
 
 		/// <summary>
-		/// The average line has its own points, so it is computed after the main series, on the
+		/// The average line is computed with the main series, by the plot's own Compute, on the
 		/// same time scale.
 		/// </summary>
 		public void addIndicator2(Indicator2 p)
 		{
 			Form form = FindForm();
-			ChartDialog d = new ChartDialog(form);
-			if (p.Edit(d))
+			Editor d = new Editor(form);
+			p.SetChart(chart);
+			if (p.Edit(d, 0) >= 0)
 			{
 				p.Compute();
-				p.ComputePoints(chart.State.TimeScale);
-				p.Average.Compute();
-				p.Average.ComputePoints(chart.State.TimeScale);
 
-				chart.addIndicator2(p);
+				chart.AddIndicator(p);
 			}
 		}
 

@@ -1,5 +1,4 @@
 using Charts;
-using ChartControls.Plots;
 using System.Windows.Forms;
 
 namespace ChartControls
@@ -14,6 +13,6 @@ namespace ChartControls
         void ChangePeriod(int n);
         void addOverlay(Plot p);
         void addIndicator(Plot p);
-        void addIndicator2(Plots.Indicator2 p);
+        void addIndicator2(Indicator2 p);
     }
 }
