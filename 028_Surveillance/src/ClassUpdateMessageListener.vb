@@ -45,7 +45,7 @@ Public Class UpdateMessageListener
     ''' <summary>
     ''' Only one square-off form is held, so registering another replaces the previous one.
     ''' </summary>
-    Public Sub RegisterSquareOff(ByVal objFrm As frmSqureoffMessages) Implements SubscribSymbols.gclass.UpdateMessage.RegisterSquareOff
+    Public Sub RegisterSquareOff(ByVal objFrm As frmSqureoffMessages)
         EventHandler.objfrmSqureoffMessages = objFrm
     End Sub
 
@@ -53,7 +53,7 @@ Public Class UpdateMessageListener
     ''' Only one rejected-pool form is held, so registering another replaces the previous one as
     ''' the target of updates.
     ''' </summary>
-    Public Sub Register(ByVal objFrm As frmRejectedPoolSellOrder) Implements SubscribSymbols.gclass.UpdateMessage.Register
+    Public Sub Register(ByVal objFrm As frmRejectedPoolSellOrder)
         EventHandler.objfrmRejectedPoolSellOrder = objFrm
     End Sub
 

@@ -5,7 +5,7 @@ Public Class DbTransactionListner
     Implements DBTransactionFrameWork.IRequest
     Private objHostConfiguration As HostConfiguration
 
-    Public Function getData(ByVal QuearyString As String) As DataSet
+    Public Function getData(ByVal QuearyString As String) As DataSet Implements DBTransactionFrameWork.IRequest.getData
         objHostConfiguration = HostConfiguration.getInstance()
         Dim objRequest As New RequestMap
         objRequest.SetGetDtoName = "OMSGeneralReportRequestDTO"

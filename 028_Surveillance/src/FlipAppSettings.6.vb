@@ -172,14 +172,14 @@ Partial Public Class FlipAppSettings
                     End If
                 ElseIf TabControlRMS.SelectedTab.Name = "tpgformula" Then
                     If lblMTM.Text = "" Then
-                        Message.Message.MsgRequired("", gCommModule.gsTitle)
+                        Global.Message.Message.MsgRequired("", gCommModule.gsTitle)
                         txtMTMNumerator.Focus()
                         Exit Sub
                     End If
                     ' The denominator text is the formula source for saveformula. Saving stops
                     ' while it is empty.
                     If txtMTMDenomenator.Text = "" Then
-                        Message.Message.MsgRequired("formula", gCommModule.gsTitle)
+                        Global.Message.Message.MsgRequired("formula", gCommModule.gsTitle)
                         txtMTMDenomenator.Focus()
                         Exit Sub
                     End If

@@ -30,7 +30,7 @@ Partial Public Class frmAdminModule
     '-- Local variables
 #End Region
 #Region "Form Handler Codes"
-    Private WithEvents Handler As FormHandler.Handler
+    Private WithEvents Handler As FormHandler.Handler = New FormHandler.Handler
     Private Sub Handler_Cancel(ByVal sender As System.Object, ByVal e As FormHandler.EventArgs)
         FormBorderStyle = FormBorderStyle.Sizable
         cmbApplicationCatagory.SelectedIndex = 0

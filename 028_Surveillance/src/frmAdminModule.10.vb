@@ -182,7 +182,7 @@ Partial Public Class frmAdminModule
     ''' example: {MessageType=''CLRCACHE'' TableName=''USERS'' }. Strings come first, then ints,
     ''' bools (True/False) and doubles. Values are appended as they are.
     ''' </summary>
-    Public Function GetMessage(ByVal objRequestMap As General.RequestMap) As String
+    Public Shared Function GetMessage(ByVal objRequestMap As General.RequestMap) As String
         Dim objMessage As New System.Text.StringBuilder("{")
         For Each objKey As KeyValuePair(Of String, String) In objRequestMap.stringMap
             objMessage.Append(objKey.Key + "=")

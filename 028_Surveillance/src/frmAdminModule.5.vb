@@ -149,7 +149,7 @@ Partial Public Class frmAdminModule
 
                         ' An empty Role means no higher role level exists, so nothing can be added
                         ' beneath this node.
-                        If lobjUserGroup.Role.Trim <> "" Then
+                        If lobjUserGroup.UserGroup.Trim <> "" Then
                             Me.mnuAdd.Text = "Add " + StrConv(lobjUserGroup.UserGroupName, VbStrConv.Uppercase).Trim
                             Me.mnuAdd.Visible = True
                         Else

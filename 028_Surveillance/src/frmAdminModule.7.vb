@@ -71,7 +71,7 @@ Partial Public Class frmAdminModule
                 If intRoleID = 60 Then
                     ' Modify is enabled only when the logged-in role id is below 20.
                     If gCommModule.giRoleID < 20 Then
-                        cmdModify.Enabled = True
+                        Handler.DisableModify = False
                         btnModifyStatus = True
                     End If
                 Else
@@ -79,7 +79,7 @@ Partial Public Class frmAdminModule
                         ' UserCode is set only for roles other than 60. For role 60 it keeps the
                         ' empty value from the start of the method.
                         UserCode = txtUserCode.Text.Trim()
-                        cmdModify.Enabled = True
+                        Handler.DisableModify = False
                         btnModifyStatus = True
                     End If
                 End If
@@ -243,7 +243,7 @@ Partial Public Class frmAdminModule
                 txtFixedMargin.Enabled = True
                 ' Outside view mode, an existing collateral setting is locked, so it cannot be
                 ' changed in that mode.
-                If ButtonStatus <> FormHandler.Handler.CurrentEvent.eView Then
+                If Handler.ButtonStatus <> FormHandler.Handler.CurrentEvent.Load Then
                     chkCollateralFactor.Enabled = False
                     txtFixedMargin.Enabled = False
                 End If
@@ -259,7 +259,7 @@ Partial Public Class frmAdminModule
         If Not String.IsNullOrEmpty(UserRow("COLLATERALTYPE").ToString().Trim()) Then
             If UserRow("COLLATERALTYPE") = 1 Then
                 radScripwise.Checked = True
-                If ButtonStatus <> FormHandler.Handler.CurrentEvent.eView Then
+                If Handler.ButtonStatus <> FormHandler.Handler.CurrentEvent.Load Then
                     radScripwise.Enabled = False
                 End If
             Else
@@ -283,7 +283,7 @@ Partial Public Class frmAdminModule
                     chkUnSettled.Checked = False
                 End If
 
-                If ButtonStatus <> FormHandler.Handler.CurrentEvent.eView Then
+                If Handler.ButtonStatus <> FormHandler.Handler.CurrentEvent.Load Then
                     radFlat.Enabled = False
                     txtRecovery.Enabled = False
                     txtFlat.Enabled = False

@@ -1,9 +1,9 @@
 Public Class UserGroup
-    Public a As String
+    Public UserGroup As String
     Public UserGroupName As String
     Public UserLevel As Integer
     Public Sub New(ByVal UserGroup As String, ByVal UserGroupName As String, ByVal Userlevel As Integer)
-        Me.a = UserGroup
+        Me.UserGroup = UserGroup
         Me.UserGroupName = UserGroupName
         Me.UserLevel = Userlevel
     End Sub
@@ -11,7 +11,7 @@ Public Class UserGroup
     ''' UserGroupName stays Nothing with this overload.
     ''' </summary>
     Public Sub New(ByVal UserGroup As String, ByVal UserLevel As Integer)
-        Me.a = UserGroup
+        Me.UserGroup = UserGroup
         Me.UserLevel = UserLevel
     End Sub
     ''' <summary>

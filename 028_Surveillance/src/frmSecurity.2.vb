@@ -94,7 +94,7 @@ Partial Class frmSecurity
                 Dim AorE As String
                 ' Only a new record inserts; every other save status updates the existing
                 ' security.
-                If e.FormEvent = FormHandler.Handler.SaveStatus.NewRecord Then
+                If e.FormEvent = FormHandler.Handler.SaveStatus.Add Then
                     AorE = "I"
                 Else
                     AorE = "U"
@@ -188,7 +188,7 @@ Partial Class frmSecurity
             ElseIf tabSecurity.SelectedTab.Name = "tpgMarginUpdation" Then
                 If MessageBox.Show("This may take few minutes for the updation. Do you want to continue?", "Flip", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
-                    ProcessAndSendAmqMessage()
+                    ProcessAndSendAmqMessage(e)
                     ' Cancel is set after the update is sent, so the handler takes no further save
                     ' step for this tab.
                     e.Cancel = True

@@ -181,7 +181,7 @@ Partial Public Class frmSecurity
                     End If
 
 
-                    StringMessage = GetMessage(objRequestMap)
+                    StringMessage = frmAdminModule.GetMessage(objRequestMap)
                     objRequestMap.SetOmsTopc = objMySetting.OMSTopic
                     Dim resp As PluginInterface.General.ResponceDto = Nothing
                     ' Each ticked row gets its own blocking request, so the form waits for every

@@ -166,7 +166,7 @@ Partial Public Class frmSecurity
                 End If
             End If
         Catch ex As Exception
-            pLogger.WriteLine(LogType.Error, ex.Message)
+            pLogger.WriteLine(Logging.LogType.Error, ex.Message)
         End Try
     End Sub
 

@@ -38,24 +38,24 @@ Partial Public Class frmSecurity
                 ' Only the first empty field is reported and focused, so the user fixes one field
                 ' at a time. Trim makes whitespace-only input count as empty.
                 If Trim(txtVenue.Text) = "" Then
-                    Message.MsgRequired("Venue ")
+                    Message.Message.MsgRequired("Venue ")
                     txtVenue.Focus()
 
                     Exit Sub
                 ElseIf Trim(txtVenue.Text) = "" Then
-                    Message.MsgRequired("Venue ")
+                    Message.Message.MsgRequired("Venue ")
                     txtVenue.Focus()
                     Exit Sub
                 ElseIf Trim(txtVenueScripCode.Text) = "" Then
-                    Message.MsgRequired("Venue ScripCode")
+                    Message.Message.MsgRequired("Venue ScripCode")
                     txtVenueScripCode.Focus()
                     Exit Sub
                 ElseIf Trim(txtSecCode.Text) = "" Then
-                    Message.MsgRequired("Security Code ")
+                    Message.Message.MsgRequired("Security Code ")
                     txtSecCode.Focus()
                     Exit Sub
                 ElseIf Trim(txtCollatteralPercentage.Text) = "" Then
-                    Message.MsgRequired("Collatteral Percentage ")
+                    Message.Message.MsgRequired("Collatteral Percentage ")
                     txtCollatteralPercentage.Focus()
                     Exit Sub
 
@@ -82,7 +82,7 @@ Partial Public Class frmSecurity
                     ' company, so the save stays cancelled.
                     If liSecCode > 0 Then
 
-                        Message.MsgExists("Security Code ")
+                        Message.Message.MsgExists("Security Code ")
                         txtSecCode.Focus()
                         Exit Sub
 
@@ -107,7 +107,7 @@ Partial Public Class frmSecurity
 
 
                 If chk = False Then
-                    Message.Msg("Please Tick Atleast One Checkbox", "Data Required")
+                    Message.Message.Msg("Please Tick Atleast One Checkbox", "Data Required")
                     Exit Sub
                 End If
 
@@ -125,7 +125,7 @@ Partial Public Class frmSecurity
 
 
                 If chk = False Then
-                    Message.Msg("Please Tick Atleast One Checkbox", "Data Required")
+                    Message.Message.Msg("Please Tick Atleast One Checkbox", "Data Required")
                     Exit Sub
                 End If
 
@@ -136,7 +136,7 @@ Partial Public Class frmSecurity
             End If
 
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
         End Try
     End Sub
 
@@ -267,7 +267,7 @@ Partial Public Class frmSecurity
 
             End If
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
         Finally
             ' These steps run even if loading failed, so the handler is always attached and Chk is
             ' always shown as the first column.
@@ -458,7 +458,7 @@ Partial Public Class frmSecurity
             ' EndOfDerivatives
 
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
             e.Cancel = True
         End Try
     End Sub
@@ -503,7 +503,7 @@ Partial Public Class frmSecurity
                 Next
             End If
         Catch ex As Exception
-            Message.HandleError(ex)
+            Message.Message.HandleError(ex)
             e.Cancel = True
 
         End Try

@@ -30,6 +30,7 @@ Namespace C1.Win.C1FlexGrid
     Public Enum AggregateEnum : None : Clear : Sum : Count : Average : Max : Min : End Enum
     Public Enum CellStyleEnum : Normal : Alternate : Fixed : Highlight : Focus : Search : Frozen : EmptyArea : End Enum
     Public Enum GridChangedTypeEnum : GridChanged : CellChanged : RowAdded : RowRemoved : RowMoved : ColAdded : ColRemoved : ColMoved : Sorted : End Enum
+    <Flags()> Public Enum StyleElementFlags : None = 0 : BackColor = 1 : ForeColor = 2 : Font = 4 : End Enum
     <Flags()> Public Enum SortFlags : None = 0 : Ascending = 1 : Descending = 2 : End Enum
 
     '--- event arguments and delegates --------------------------------------------------------
@@ -207,6 +208,14 @@ Namespace C1.Win.C1FlexGrid
         Public Sub Clear()
             BackColorValue = Color.Empty : ForeColorValue = Color.Empty : _font = Nothing
             _align = Nothing : _imageAlign = Nothing : _display = Nothing : _wordWrap = Nothing
+            Changed()
+        End Sub
+
+        ''' <summary>Drops the settings named by flags.</summary>
+        Public Sub Clear(ByVal flags As StyleElementFlags)
+            If (flags And StyleElementFlags.BackColor) <> 0 Then BackColorValue = Color.Empty
+            If (flags And StyleElementFlags.ForeColor) <> 0 Then ForeColorValue = Color.Empty
+            If (flags And StyleElementFlags.Font) <> 0 Then _font = Nothing
             Changed()
         End Sub
 

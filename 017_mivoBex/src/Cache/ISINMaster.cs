@@ -4,11 +4,9 @@ using System.Data;
 using System.Data.OleDb;
 using System.Text;
 
-using mivoBex.InOut;
 using mivoBex.DataBase;
 using mivoBex.FBLogging;
 using mivoBex.Cache;
-using mivoBex.Utilities;
 
 namespace mivoBex.Cache
 {

@@ -2,7 +2,8 @@ using System;
 using System.Text;
 using System.Data.OleDb;
 using System.Data;
-using Trading;
+using SubscribSymbols.gclass;
+using SubscribSymbols.MarketWatch;
 using System.Threading;
 using System.Collections.Generic;
 using System.Collections;
@@ -763,7 +764,7 @@ namespace mivoBex.Cache
                 // dates are stored as ddMMMyy in upper case.
                 if (m_orderinfo.SetGetExpDate.ToString() != DateTime.MinValue.ToString())
                 {
-                    cmd.Parameters.AddWithValue("@EXPIRATIONDATE", (m_orderinfo.SetGetExpDate).ToString("ddMMMyy").ToUpper());
+                    cmd.Parameters.AddWithValue("@EXPIRATIONDATE", Convert.ToDateTime(m_orderinfo.SetGetExpDate).ToString("ddMMMyy").ToUpper());
                 }
                 else
                 {

@@ -5,20 +5,13 @@ using System.Threading;
 using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.Messages.Order.Response;
 using OMSMessagingAPI.Messages.Order.request;
-using Trading;
+using SubscribSymbols.gclass;
+using SubscribSymbols.Order;
 using mivoBex.DataBase;
-using mivoBex.Messaging;
 using OMSMessagingAPI.Messages.FieldType;
 using OMSMessagingAPI.Messages.Order.response;
-using OMSMessagingAPI.Messages.DirectTransaction.response;
-using OMSMessagingAPI.Messages.FileTransaction.response;
 using System.Windows.Forms;
-using Trading.Data;
 using System.Data;
-using Trading.UI;
-using Trading.OrdBook;
-using FBUtils;
-using OMSMessagingAPI.CTCL.Response;
 using System.Linq;
 
 
@@ -328,7 +321,7 @@ namespace mivoBex.Cache
                     command = new OleDbCommand("INSERT INTO ORDLOG(TRANSID,ORDERTYPE,QUANTITY,PRICE,PRICECONDITION,TRIGGERPRICE,DISCLOSEDQUANTITY,ENTERINGUSERCODE,LASTUPDATEDON) VALUES "
                                                 + "(@TRANSID,@ORDERTYPE,@QUANTITY,@PRICE,@PRICECONDITION,@TRIGGERPRICE,@DISCLOSEDQUANTITY,@ENTERINGUSERCODE,@LASTUPDATEDON)");
                     command.Parameters.AddWithValue("@TRANSID", response.getTransID());
-                    command.Parameters.AddWithValue("@ORDERTYPE", OrderTypeValue.Modify);
+                    command.Parameters.AddWithValue("@ORDERTYPE", OrderTypeValue.MODIFY_ORDER);
                     command.Parameters.AddWithValue("@QUANTITY", response.getQty());
                     // Price is rounded to four decimals before storing, matching the rounding
                     // applied to ORD.PRICE.
@@ -369,7 +362,7 @@ namespace mivoBex.Cache
                     command = new OleDbCommand("INSERT INTO ORDLOG(TRANSID,ORDERTYPE,ENTERINGUSERCODE,LASTUPDATEDON) VALUES "
                                                 + "(@TRANSID,@ORDERTYPE,@ENTERINGUSERCODE,@LASTUPDATEDON)");
                     command.Parameters.AddWithValue("@TRANSID", response.getTransID());
-                    command.Parameters.AddWithValue("@ORDERTYPE", OrderTypeValue.Cancel);
+                    command.Parameters.AddWithValue("@ORDERTYPE", OrderTypeValue.CANCEL_ORDER);
                     command.Parameters.AddWithValue("@ENTERINGUSERCODE", response.getEnteringUserCode());
                     command.Parameters.AddWithValue("@LASTUPDATEDON", System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff"));
                     cmndlist.Add(command);
@@ -764,13 +757,13 @@ namespace mivoBex.Cache
                 // fails.
                 if (OrderStatus.getOrderSubType() == 26 && OrderStatus.getOrderStatus() > 2)
                 {
-                    Trading.FileOrderInfo order = new Trading.FileOrderInfo();
+                    FileOrderInfo order = new FileOrderInfo();
                     order.isExgUpdation = true;
                     order.SetGetFileOrderInfo.SetGetInternalId = OrderStatus.getMisc3();
                     order.SetGetFileOrderInfo.SetGetExgErrorCode = OrderStatus.getVenueErrorCode();
                     order.SetGetFileOrderInfo.SetGetOMSTransId = OrderStatus.getTransID();
                     order.SetGetFileOrderInfo.SetGetExgTransId = OrderStatus.getOrderID();
-                    Trading.BatchOrder.SetCount(order);
+                    BatchOrder.SetCount(order);
                 }
 
                 // All queued commands run in one batch and succeed or fail together, as reported

@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using Trading;
+using SubscribSymbols.gclass;
 using System.Data;
 using System.Data.OleDb;
 using mivoBex.Cache;

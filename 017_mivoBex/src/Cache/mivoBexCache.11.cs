@@ -4,7 +4,6 @@ using System.Data;
 using System.Data.OleDb;
 
 using mivoBex.DataBase;
-using mivoBex.Constants;
 using mivoBex.FBLogging;
 using mivoBex.Cache;
 

@@ -10,6 +10,7 @@ namespace mivoBex.Cache
     using System.Collections.Generic;
     using System.Data;
     using System.Data.OleDb;
+    using OleDbCommand = OleDbStandIn.OleDbCommand;
     using System.Text;
 
     public partial class mivoBexCache

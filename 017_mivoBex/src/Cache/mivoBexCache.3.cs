@@ -1,13 +1,9 @@
 using System;
 using System.Data;
 using System.Data.OleDb;
-using Trading;
+using SubscribSymbols.gclass;
 using mivoBex.DataBase;
 using OMSMessagingAPI.Messages;
-using OMSMessagingAPI.Messages.Derivatives;
-using OMSMessagingAPI.Messages.Market.Request;
-using OMSMessagingAPI.Messages.Market.Response.Venue;
-using OMSMessagingAPI.Messages.Market.Response.History;
 
 using OMSMessagingAPI.Messages.Report.Request;
 using OMSMessagingAPI.Messages.Report.Response;
@@ -117,7 +113,7 @@ namespace mivoBex.Cache
                     if (orderBookRequest.getExpirationDate() != DateTime.MinValue)
                     {
                         DateTime dtExpDt = (DateTime)orderBookRequest.getExpirationDate();
-                        strExpDt = dtExpDt.Day.ToString() + ((Trading.MonthType)dtExpDt.Month).ToString() + dtExpDt.Year.ToString().Substring(2, 2);
+                        strExpDt = dtExpDt.Day.ToString() + ((SubscribSymbols.Order.MonthType)dtExpDt.Month).ToString() + dtExpDt.Year.ToString().Substring(2, 2);
                         selcmd.CommandText = selcmd.CommandText + " AND O.EXPIRATIONDATE=@EXPIRATIONDATE ";
                         selcmd.Parameters.AddWithValue("@EXPIRATIONDATE", strExpDt);
                     }
@@ -275,7 +271,7 @@ namespace mivoBex.Cache
                     if (TradeSummaryRequest.getExpirationDate() != DateTime.MinValue)
                     {
                         DateTime dtExpDt = (DateTime)TradeSummaryRequest.getExpirationDate();
-                        strExpDt = dtExpDt.Day.ToString() + ((Trading.MonthType)dtExpDt.Month).ToString() + dtExpDt.Year.ToString().Substring(2, 2);
+                        strExpDt = dtExpDt.Day.ToString() + ((SubscribSymbols.Order.MonthType)dtExpDt.Month).ToString() + dtExpDt.Year.ToString().Substring(2, 2);
                         selcmd.CommandText = selcmd.CommandText + " AND ORD_ORDLOG.EXPIRATIONDATE=@EXPIRATIONDATE ";
                         selcmd.Parameters.AddWithValue("@EXPIRATIONDATE", strExpDt);
                     }
@@ -402,7 +398,7 @@ namespace mivoBex.Cache
                     if (TradeSummaryRequest.getExpirationDate() != DateTime.MinValue)
                     {
                         DateTime dtExpDt = (DateTime)TradeSummaryRequest.getExpirationDate();
-                        strExpDt = dtExpDt.Day.ToString() + ((Trading.MonthType)dtExpDt.Month).ToString() + dtExpDt.Year.ToString().Substring(2, 2);
+                        strExpDt = dtExpDt.Day.ToString() + ((SubscribSymbols.Order.MonthType)dtExpDt.Month).ToString() + dtExpDt.Year.ToString().Substring(2, 2);
                         selcmd.CommandText = selcmd.CommandText + " AND O.EXPIRATIONDATE=@EXPIRATIONDATE ";
                         selcmd.Parameters.AddWithValue("@EXPIRATIONDATE", strExpDt);
                     }

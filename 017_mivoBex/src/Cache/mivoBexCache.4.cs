@@ -87,7 +87,7 @@ namespace mivoBex.Cache
                         // month as its Trading.MonthType name, and the last two year digits.
                         // Example: 5 March 2024 gives "5" + the MonthType name for 3 + "24".
                         // Four-digit years are assumed by Substring(2, 2).
-                        strDate = dtExpiration.Day.ToString() + (Trading.MonthType)dtExpiration.Month + dtExpiration.Year.ToString().Substring(2, 2);
+                        strDate = dtExpiration.Day.ToString() + (SubscribSymbols.Order.MonthType)dtExpiration.Month + dtExpiration.Year.ToString().Substring(2, 2);
                         cmdIntraDay.CommandText += " AND ORD.EXPIRATIONDATE=@EXPIRATIONDATE ";
                         cmdIntraDay.Parameters.AddWithValue("@EXPIRATIONDATE", strDate);
                         cmdOpening.CommandText += " AND EXPIRATIONDATE=@EXPIRATIONDATE ";
@@ -121,9 +121,9 @@ namespace mivoBex.Cache
                 // Always applied: rows are limited to orders the logged-in user entered or placed,
                 // whatever other filters were given.
                 cmdIntraDay.CommandText += " AND (ORD.ENTERINGUSERCODE=@ENTERINGUSERCODE OR ORD.ORDERINGUSERCODE = @ENTERINGUSERCODE)";
-                cmdIntraDay.Parameters.AddWithValue("@ENTERINGUSERCODE", Trading.MdiTrading.loginID);
+                cmdIntraDay.Parameters.AddWithValue("@ENTERINGUSERCODE", SubscribSymbols.gclass.MdiTrading.loginID);
                 cmdOpening.CommandText += " AND (ENTERINGUSERCODE=@ENTERINGUSERCODE OR ORDERINGUSERCODE = @ENTERINGUSERCODE)";
-                cmdOpening.Parameters.AddWithValue("@ENTERINGUSERCODE", Trading.MdiTrading.loginID);
+                cmdOpening.Parameters.AddWithValue("@ENTERINGUSERCODE", SubscribSymbols.gclass.MdiTrading.loginID);
                 // The PORTFOLIO half adds opening, converted and received quantities with zero
                 // traded values, so the outer SUM merges carried positions with today's orders per
                 // key.

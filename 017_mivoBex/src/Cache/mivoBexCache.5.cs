@@ -2,10 +2,8 @@ using System;
 using System.Data;
 using System.Data.OleDb;
 using OMSMessagingAPI.Messages.Order.Response;
-using Trading;
+using SubscribSymbols.gclass;
 using OMSMessagingAPI.Messages.Report.Response;
-using mivoBex.Session;
-using OMSMessagingAPI.Messages.Impl;
 
 namespace mivoBex.Cache
 {
@@ -367,7 +365,7 @@ namespace mivoBex.Cache
                     dbcmd.Parameters.AddWithValue("@BUYORSELL","");
                 }
                 // A trading session of 0 or less is stored as market phase 1.
-                if (a_OrdInfo.SetGetTradingSession > 0)
+                if (Convert.ToInt32(a_OrdInfo.SetGetTradingSession) > 0)
                 {
                     dbcmd.Parameters.AddWithValue("@MARKETPHASE", a_OrdInfo.SetGetTradingSession);
                 }
@@ -504,7 +502,7 @@ namespace mivoBex.Cache
                 }
                 // A trading session of 0 or less defaults to market phase 1, the same as in
                 // EditOrder.
-                if (a_OrdInfo.SetGetTradingSession > 0)
+                if (Convert.ToInt32(a_OrdInfo.SetGetTradingSession) > 0)
                 {
                     dbcmd.Parameters.AddWithValue("@MARKETPHASE",a_OrdInfo.SetGetTradingSession );
                 }

@@ -5,18 +5,10 @@ using mivoBex.DataBase;
 using mivoBex.FBLogging;
 
 using OMSMessagingAPI;
-using OMSMessagingAPI.EnumUtils;
 using OMSMessagingAPI.Messages;
-using OMSMessagingAPI.Messages.Common.Response;
 using OMSMessagingAPI.Messages.Report.Request;
 using OMSMessagingAPI.Messages.Report.Response;
-using OMSMessagingAPI.Messages.AlertNotification.Request;
-using OMSMessagingAPI.Messages.AlertNotification.Response;
-using OMSMessagingAPI.Messages.Broadcast;
-using OMSMessagingAPI.Messages.Settlements;
 using OMSMessagingAPI.Messages.RMS.Request;
-using OMSMessagingAPI.Messages.RMS.Response;
-using OMSMessagingAPI.RomsEnums;
 
 namespace mivoBex.Cache
 {

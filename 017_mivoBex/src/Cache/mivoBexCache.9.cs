@@ -4,14 +4,10 @@ using System.Security.Cryptography;
 using OMSMessagingAPI.Messages;
 using System.Data.OleDb;
 
-using Flip;
 
 
-using mivoBex.FBSockets;
 using mivoBex.FBLogging;
-using mivoBex.FBMessaging;
-using Trading;
-using mivoBex.Messages;
+using SubscribSymbols.gclass;
 using mivoBex.DataBase;
 
 namespace mivoBex.Cache
@@ -85,7 +81,7 @@ namespace mivoBex.Cache
                             {
                                 // Stored as two-digit day, abbreviated month and two-digit year.
                                 // The month text follows the current culture.
-                                ncomment.Parameters.AddWithValue("@EXPIRATIONDATE", m_orderinfo.SetGetExpDate.ToString("ddMMMyy"));
+                                ncomment.Parameters.AddWithValue("@EXPIRATIONDATE", Convert.ToDateTime(m_orderinfo.SetGetExpDate).ToString("ddMMMyy"));
                             }
 
                             ncomment.Parameters.AddWithValue("@STRIKEPRICE", m_orderinfo.SetGetStrikePrice);

@@ -19,7 +19,7 @@ namespace SubscribSymbols.MarketWatch
         public static GeneralMsg m_GeneralMsg;
         private ArrayList p_arAnnsForms = new ArrayList();
         ArrayList m_arDispRecs = new ArrayList();
-        FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(SubscriptionReqType.Application);
+        FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(SubscriptionReqType.BatchSubscribe);
 
         public Dictionary<string, List<MsgStruct>> m_msgDictionary = new Dictionary<string, List<MsgStruct>>();
       

@@ -320,7 +320,7 @@ namespace SubscribSymbols.MarketWatch
             if (!SubscribeStarted)
             {
                 SubscribSymbols.gclass.CiRecord pRec;
-                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.Subscribe);
+                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.BatchSubscribe);
                 SubscribSymbols.gclass.RecordUpdater pUpdate;
                 foreach (SubscribSymbols.gclass.CiRecord rec in m_arDispRecords.Values)
                 {
@@ -378,7 +378,7 @@ namespace SubscribSymbols.MarketWatch
             SubscribeStarted = false;
             try
             {               
-                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.UnSubscribe);
+                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.BatchUnsubscribe);
                 // Walks keys 1..Count, which relies on keys having no gaps.
                 for (int cnt = 1; cnt <= m_arDispRecords.Count; cnt++)
                 {
@@ -527,6 +527,8 @@ namespace SubscribSymbols.MarketWatch
                 pfield = arrFidKeys[cnt];
                 if (pfield.p_State == (int)Enums.marketFidState.Modified || a_rec.isInitial == true)
                 {
+                    if (SubscribSymbols.gclass.MdiTrading.FieldUpdate != null)
+                        SubscribSymbols.gclass.MdiTrading.FieldUpdate(a_rec, pfield);
                     colNo = fgcMarketAll.ColumnCollection.IndexOf(pfield.p_Fid.ToString());
                     // Columns are named by field number. IndexOf gives -1 for a field with no
                     // column, and column 0 is never written, so only indexes from 1 up are
@@ -535,7 +537,7 @@ namespace SubscribSymbols.MarketWatch
                     {
                         // Numeric fields are formatted with their own precision string. Other data
                         // is written as is.
-                        if (pfield.setGetCheckNumeric == 1)
+                        if ((int)pfield.setGetCheckNumeric == 1)
                         {
                             fgcMarketAll.SetData(rowNo, colNo, ((double)pfield.p_Data).ToString(pfield.SetGetPrecision));
                         }
@@ -888,7 +890,7 @@ namespace SubscribSymbols.MarketWatch
             {
                 // All removed symbols go out in one unsubscribe request before any record or
                 // updater is dropped, because the request needs the updaters still in m_arUpdate.
-                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.UnSubscribe);
+                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.BatchUnsubscribe);
                 foreach (int key in a_deletedSymbol)
                 {
                     SubscribSymbols.gclass.RecordUpdater pUpdate = m_arUpdate[key - 1];
@@ -931,7 +933,7 @@ namespace SubscribSymbols.MarketWatch
             }
             SubscribSymbols.gclass.RecordUpdater pUpdate1;
             {
-                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.Subscribe);
+                FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.BatchSubscribe);
                 foreach (SubscribSymbols.gclass.SelectedSymbol Symbol in List_arSymbols)
                 {
                     // Exchange names are trimmed and upper-cased before lookup, and the record

@@ -162,7 +162,7 @@ namespace SubscribSymbols.MarketWatch
         {
             switch (this.m_wrkSpcStyle)
             {
-                case WorkSpaceStyle.Embedded:
+                case WorkSpaceStyle.STYLE_SPLITTER:
                     this.SetSplitter();
                     break;
                 default:

@@ -3,6 +3,7 @@ using OMSMessagingAPI;
 using OMSMessagingAPI.Exceptions;
 using OMSMessagingAPI.Transport;
 using OMSMessagingAPI.Messages;
+using FieldType = OMSMessagingAPI.Messages.FieldType;
 using OMSMessagingAPI.Messages.RMS;
 using OMSMessagingAPI.Messages.RMS.Request;
 using OMSMessagingAPI.Messages.Order;
@@ -354,14 +355,14 @@ namespace SubscribSymbols.Order
                 // A kill-switch square-off that got a transID back from the OMS is reported with
                 // that transID. Both this block and the next one run when the remarks are
                 // "SquareOff".
-                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && n_OrderInfoAll.SetGetRMSRemarks == "SquareOff" && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceTypeValue.KILLSWITCH) && transID != 0)
+                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && n_OrderInfoAll.SetGetRMSRemarks == "SquareOff" && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceValue.KILLSWITCH) && transID != 0)
                 {
                     n_OrderInfoAll.SetGetTransID = transID;
                     frmMditrading.updateMessageListener.UpdateForSquareOffOrderFromWrapperClass(n_OrderInfoAll);
                 }
                 // This runs for any kill-switch order with an internal ID and a non-zero transID,
                 // whether or not it is a square-off.
-                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceTypeValue.KILLSWITCH) && transID != 0)
+                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceValue.KILLSWITCH) && transID != 0)
                 {
                     n_OrderInfoAll.SetGetTransID = transID;
                     frmMditrading.updateMessageListener.UpdateForRejectedPoolSellOrderFromWrapperClass(n_OrderInfoAll);
@@ -475,12 +476,12 @@ namespace SubscribSymbols.Order
             }
             finally
             {
-                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && n_OrderInfoAll.SetGetRMSRemarks == "SquareOff" && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceTypeValue.KILLSWITCH) && transID != 0)
+                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && n_OrderInfoAll.SetGetRMSRemarks == "SquareOff" && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceValue.KILLSWITCH) && transID != 0)
                 {
                     n_OrderInfoAll.SetGetTransID = transID;
                     frmMditrading.updateMessageListener.UpdateForSquareOffOrderFromWrapperClass(n_OrderInfoAll);
                 }
-                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceTypeValue.KILLSWITCH) && transID != 0)
+                if (!String.IsNullOrEmpty(n_OrderInfoAll.SetGetInternalTransID) && (int)n_OrderInfoAll.SetGetorder_source == (int)(FieldType.OrderSourceValue.KILLSWITCH) && transID != 0)
                 {
                     n_OrderInfoAll.SetGetTransID = transID;
                     frmMditrading.updateMessageListener.UpdateForRejectedPoolSellOrderFromWrapperClass(n_OrderInfoAll);

@@ -3,10 +3,7 @@ using C1.Win.C1FlexGrid.Util;
 using System.Windows.Forms;
 using System.Drawing.Design;
 using SubscribSymbols.Reports;
-using SubscribSymbols.Summary;
-using SubscribSymbols.Snap;
 using SubscribSymbols.gclass;
-using SubscribSymbols.forms;
 
 
 namespace SubscribSymbols.Reports

@@ -35,8 +35,8 @@ namespace SubscribSymbols.Reports
         /// m_subscriptionRequest takes the first row for each RIC and m_DupsubscriptionRequest the
         /// second; see GetMarketRatefrmMDS.
         /// </summary>
-        SubscriptionRequest m_subscriptionRequest = new SubscriptionRequest(SubscriptionReqType.Snapshot);
-        SubscriptionRequest m_DupsubscriptionRequest = new SubscriptionRequest(SubscriptionReqType.Snapshot);
+        SubscriptionRequest m_subscriptionRequest = new SubscriptionRequest(SubscriptionReqType.BatchSubscribe);
+        SubscriptionRequest m_DupsubscriptionRequest = new SubscriptionRequest(SubscriptionReqType.BatchSubscribe);
         /// <summary>
         /// Keyed by p_Key, the grid row number given at load. The record and MTM dictionaries of
         /// the same grid always share keys.
@@ -234,7 +234,7 @@ namespace SubscribSymbols.Reports
                 a_dtoUserPosRequest.setRowNo(0);
                 a_dtoUserPosRequest.setDirection(0);
                 a_dtoUserPosRequest.getDTOHeader().setSessionKey(MdiTrading.OmsSesssionKey);
-                userPosResponse = MdiTrading.ltOMSService.getUserPosition(a_dtoUserPosRequest);
+                userPosResponse = (OMSMessagingAPI.Messages.Report.Response.ReportResponse)MdiTrading.ltOMSService.getUserPosition(a_dtoUserPosRequest);
                 // Error code 0 means success. Any other code shows its text from ErrCodes, or
                 // message45 when the code is not listed there.
                 if ((userPosResponse).getErrorCode() == 0)
@@ -1039,7 +1039,7 @@ namespace SubscribSymbols.Reports
                 {
                     // StopSubscribe leaves RequestType at Unsubscribe, so it is set back to
                     // Snapshot before any updater is added for the next load.
-                    m_subscriptionRequest.RequestType = SubscriptionReqType.Snapshot;
+                    m_subscriptionRequest.RequestType = SubscriptionReqType.BatchSubscribe;
                     recUpdate.ListenSubject = rec.p_RIC;
                     recUpdate.RemoveSubject = rec.p_RIC;
                     m_subscriptionRequest.Add((IRecordUpdateClient)recUpdate);
@@ -1048,7 +1048,7 @@ namespace SubscribSymbols.Reports
                 {
                     if (!m_DupsubscriptionRequest.ContainsKey(rec.p_RIC))
                     {
-                        m_DupsubscriptionRequest.RequestType = SubscriptionReqType.Snapshot;
+                        m_DupsubscriptionRequest.RequestType = SubscriptionReqType.BatchSubscribe;
                         recUpdate.ListenSubject = rec.p_RIC;
                         recUpdate.RemoveSubject = rec.p_RIC;
                         m_DupsubscriptionRequest.Add(recUpdate);
@@ -1150,12 +1150,12 @@ namespace SubscribSymbols.Reports
             {
                 if (m_subscriptionRequest.Count() > 0)
                 {
-                    m_subscriptionRequest.RequestType = SubscriptionReqType.Unsubscribe;
+                    m_subscriptionRequest.RequestType = SubscriptionReqType.BatchUnsubscribe;
                     MdsRequests.Subscribe(m_subscriptionRequest);
                 }
                 if (m_DupsubscriptionRequest.Count() > 0)
                 {
-                    m_DupsubscriptionRequest.RequestType = SubscriptionReqType.Unsubscribe;
+                    m_DupsubscriptionRequest.RequestType = SubscriptionReqType.BatchUnsubscribe;
                     MdsRequests.Subscribe(m_DupsubscriptionRequest);
                 }
                 if (m_arUpdate.Count > 0)

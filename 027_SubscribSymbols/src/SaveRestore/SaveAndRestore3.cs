@@ -320,6 +320,15 @@ namespace SubscribSymbols.SaveRestore
 
         }//end of LoadCols
 
+        /// <summary>
+        /// The same for a form that may sit in a workspace (OneTouchOrder). Layouts are saved per
+        /// form only, so the workspace name and path select nothing here.
+        /// </summary>
+        public void LoadCols(String FormName, C1FlexGridClassic cFlex, C1FlexGridClassic cFlex1, ref Dictionary<string, bool> Columns, ref List<int> width, ref List<string> colorFont, bool isLoadMBP, ref string pWrkSpcPath, string wrkSpcName)
+        {
+            LoadCols(FormName, cFlex, cFlex1, ref Columns, ref width, ref colorFont, isLoadMBP);
+        }
+
         public void LoadFormPosition(Form frmPos, ref string xVal, ref string yVal, ref bool isItalic, ref bool isBold)
         {
             XmlNode frmPosDetails;

@@ -26,7 +26,7 @@ namespace SubscribSymbols.gclass
                 String fileInLine;
                 String[] fileLineList;
 
-                StreamReader ssymbols = new StreamReader(appPath + @"\config\SecuritySector_Subsector.txt");
+                StreamReader ssymbols = new StreamReader(appPath + @"/Config/SecuritySector_Subsector.txt");
                 m_SectorList = new SortedList<int, string>();
 
                 while (!ssymbols.EndOfStream)
@@ -170,7 +170,7 @@ namespace SubscribSymbols.gclass
                 String fileInLine;
                 String[] fileLineList;
 
-                StreamReader ssymbols = new StreamReader(appPath + @"\config\symbol_list_" + lexch + MdiTrading.csvname);
+                StreamReader ssymbols = new StreamReader(appPath + @"/Config/symbol_list_" + lexch + MdiTrading.csvname);
                 m_SymbolDictionary = new Dictionary<string, Symbol>();
 
                 MdiTrading.pLogger.WriteLine(LogType.Info, lexch + "- ParseSymbolFiles starts..");

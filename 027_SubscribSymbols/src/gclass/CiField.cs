@@ -1,9 +1,7 @@
 using System;
 using SubscribSymbols;
-using SubscribSymbols.forms;
 using System.Windows.Forms;
 using C1.Win.C1FlexGrid;
-using SubscribSymbols.Snap;
 
 namespace SubscribSymbols.gclass
 {
@@ -248,6 +246,15 @@ namespace SubscribSymbols.gclass
         public enum FIELD_STATE
         {
             INACTIVE = 0, ACTIVE = 1, ACTIVE_UPDATE = 2, STALE = -1
+        }
+
+        /// <summary>
+        /// Fids of the chart records (019's Graph): traded price and cumulative volume, numbered as
+        /// the feed's field dictionary (Config/FIELDS.DEF: LAST_TRADED_PRICE, VOLUME).
+        /// </summary>
+        public enum CiFieldNameType
+        {
+            FID_TROTPRICE = 10, FID_ACVOL = 19
         }
 
         /// <summary>

@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Text;
-using MdiTrading;
 using System.Resources;
 using System.Windows.Forms;
 using FEAPI.Common;

@@ -41,7 +41,7 @@ namespace SubscribSymbols.gclass
 				config.Protocol = (ConnectionProtocol)Enum.Parse(typeof(ConnectionProtocol), protocol.Trim(),true);
                 // Rendezvous uses the remote port argument with UDP as the helper protocol. Every
                 // other protocol uses the plain port.
-                if (config.Protocol == ConnectionProtocol.RV)
+                if (config.Protocol == ConnectionProtocol.TIBCO_Rv)
                 {
                     config.RemoteEndPort = remPort;
                     config.NetworkCacheScavengePercentage = 10;
@@ -74,8 +74,8 @@ namespace SubscribSymbols.gclass
 				config.ErrorLogLevel = LogLevel.INFO;
                 // One log file per day, named with the date in dd-MM-yyyy form, under the log
                 // folder of the application path.
-                config.LogFile = @MdiTrading.AppPath + @"\log\MDSAPI-"+ DateTime.Now.ToString("dd-MM-yyyy") + ".LOG";
-                config.DefinitionFile = @MdiTrading.AppPath + @"\config\FIELDS.DEF";
+                config.LogFile = @MdiTrading.AppPath + @"/log/MDSAPI-"+ DateTime.Now.ToString("dd-MM-yyyy") + ".LOG";
+                config.DefinitionFile = @MdiTrading.AppPath + @"/Config/FIELDS.DEF";
 				config.SessionName = "DRABEVO";
                 config.UserCode = MdiTrading.loginID;
 				config.InActivityPollInterval=10;

@@ -54,7 +54,7 @@ namespace SubscribSymbols.gclass
             MdiTrading.pLogger.WriteLine(LogType.Info, " Attempting Connection...");
 
 
-            Common.MDSMsg serverResponse;
+            FEAPI.Common.MDSMsg serverResponse;
             string msg = "";
 
             //Retry the connection for 3 times before giving success or error message to user.

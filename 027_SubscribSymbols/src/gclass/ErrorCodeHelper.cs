@@ -27,7 +27,7 @@ namespace SubscribSymbols.gclass
             string appPath = MdiTrading.AppPath.ToString();
             try
             {
-                StreamReader sr = new StreamReader(appPath + "\\config\\ErrorCodes.txt");
+                StreamReader sr = new StreamReader(appPath + "/Config/ErrorCodes.txt");
                 m_Errorcode = new Dictionary<int, string>();
                 while (!sr.EndOfStream)
                 {

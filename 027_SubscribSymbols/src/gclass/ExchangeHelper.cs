@@ -20,6 +20,8 @@ namespace SubscribSymbols.gclass
         /// index it directly, so a missing exchange or name throws KeyNotFoundException there.
         /// </summary>
         public static Dictionary<string, IndexHelper> IndexHelpDictionary = new Dictionary<string, IndexHelper>();
+        /// <summary>Exchange types (SetGetExgType) of cash and derivative exchanges.</summary>
+        public const string CM = "CM", FO = "FO";
         #region Declaration
 
         private string strVenue;
@@ -268,7 +270,7 @@ namespace SubscribSymbols.gclass
                 {
                     string sVar;
                     StreamReader sr =
-                        new StreamReader(MdiTrading.AppPath + "\\config\\symbol_list_" + strExg.ToLower() + MdiTrading.csvname);
+                        new StreamReader(MdiTrading.AppPath + "/Config/symbol_list_" + strExg.ToLower() + MdiTrading.csvname);
                     while (!sr.EndOfStream)
                     {
                         sVar = sr.ReadLine();
@@ -336,7 +338,7 @@ namespace SubscribSymbols.gclass
                     string sVar;
                     string[] sVars;
 
-                    StreamReader sr = new StreamReader(MdiTrading.AppPath + "\\config\\isinmaster.csv");
+                    StreamReader sr = new StreamReader(MdiTrading.AppPath + "/Config/isinmaster.csv");
                     string[] arrTableSymbol = sr.ReadLine().Split(',');
 
                     // The first line supplies the column names. '#', quote, '&' and '+' are
@@ -493,7 +495,7 @@ namespace SubscribSymbols.gclass
             DtSymbol = new DataTable();
             try
             {
-                StreamReader sr = new StreamReader(MdiTrading.AppPath + "\\config\\symbol_list_" + strExg1 + MdiTrading.csvname);
+                StreamReader sr = new StreamReader(MdiTrading.AppPath + "/Config/symbol_list_" + strExg1 + MdiTrading.csvname);
                 string[] arrTableSymbol = sr.ReadLine().Split(',');
                 foreach (string s in arrTableSymbol)
                 {

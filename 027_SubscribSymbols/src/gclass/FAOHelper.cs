@@ -106,7 +106,7 @@ namespace SubscribSymbols.gclass
             // not closed.
             try
             {
-                StreamReader FAOFile = new StreamReader(MdiTrading.AppPath + "\\config\\symbol_list_" + exchange + MdiTrading.csvname);
+                StreamReader FAOFile = new StreamReader(MdiTrading.AppPath + "/Config/symbol_list_" + exchange + MdiTrading.csvname);
                
                 m_SymbolDictionary = new Dictionary<string, FAOSymbol>();
                 m_FUTIDXSymbols = new List<string>();

@@ -1,7 +1,6 @@
 namespace SubscribSymbols.gclass
 {
     using FEAPI.Common;
-    using FieldIDInfo;
     using System;
     using System.Collections;
     using System.Collections.Generic;

@@ -45,7 +45,7 @@ namespace SubscribSymbols.gclass
             if ((ric != "") && (ric != null))
             {
                 SubscriptionRequest reqToFeApi = new SubscriptionRequest
-                    (SubscriptionReqType.SUBSCRIBE);
+                    (SubscriptionReqType.BatchSubscribe);
                 // For a new subscription, both the listen and remove subjects are the same RIC.
                 ListenSubject = ric;
                 RemoveSubject = ric;
@@ -65,7 +65,7 @@ namespace SubscribSymbols.gclass
             if ((ric != "") && (ric != null))
             {
                 SubscriptionRequest reqToFeApi = new SubscriptionRequest
-                    (SubscriptionReqType.UNSUBSCRIBE);
+                    (SubscriptionReqType.BatchUnsubscribe);
                 RemoveSubject = ric;
                 reqToFeApi.Add((IRecordUpdateClient)this);
                 MdsRequests.Subscribe(reqToFeApi);
@@ -87,7 +87,7 @@ namespace SubscribSymbols.gclass
             {
 
                 SubscriptionRequest reqToFeApi = new
-                    SubscriptionRequest(SubscriptionReqType.REQUEST_REPLY);
+                    SubscriptionRequest(SubscriptionReqType.RequestReply);
                 ListenSubject = ric;
                 RemoveSubject = OldRIC;
                 reqToFeApi.Add((IRecordUpdateClient)this);
@@ -106,7 +106,7 @@ namespace SubscribSymbols.gclass
             {
 
                 SubscriptionRequest reqToFeApi = new
-                    SubscriptionRequest(SubscriptionReqType.ON_SUBSCRIBE_UNSUBSCRIBE);
+                    SubscriptionRequest(SubscriptionReqType.SubcribeUnsubscribe);
                 ListenSubject = ric;
                 RemoveSubject = szOldRIC;
                 reqToFeApi.Add((IRecordUpdateClient)this);

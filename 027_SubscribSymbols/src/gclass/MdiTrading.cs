@@ -20,6 +20,7 @@ namespace SubscribSymbols.gclass
     {
         public static string AppName;
         public static string AppPath;
+        public static bool b_console = false;
         public static Logger pLogger = new Logger();
 
         public static ResourceManager resources;
@@ -61,6 +62,20 @@ namespace SubscribSymbols.gclass
         public static int m_MBPYPos = 0;
 
         public static SubscribSymbols.SurvForms.DBOperations DBopera;
+        /// <summary>
+        /// Names of the Notifications settings that are on ("Alert", "OrderConfirm", ...): the
+        /// settings reader's list, shared by reference once the connection settings are read.
+        /// </summary>
+        public static List<string> PopupStyle = new List<string>();
+        /// <summary>
+        /// Time an alert is stamped with. No server clock reaches this module, so it is this machine's.
+        /// </summary>
+        public static DateTime M_ServerTime { get { return DateTime.Now; } }
+        /// <summary>
+        /// Called by the watch for each changed field of a record it repaints, on the form's thread
+        /// (the price alerts of 016 join here).
+        /// </summary>
+        public static Action<CiRecord, CiField> FieldUpdate;
 
         public struct MdiConnectionStrutHelper
         {
@@ -112,6 +127,7 @@ namespace SubscribSymbols.gclass
             updateMessageListener = MdiConnection.updateMessageListener;
             ErrCodes = new ErrorCodeHelper();
             m_ConnSettingsReader = new Connection();
+            m_ConnSettingsReader.ReadPopUps(ref PopupStyle);
             mdimsg = new SubscribSymbols.MarketWatch.MdiMsgArea(this);
             m_saveRestore = new SubscribSymbols.SaveRestore.SaveAndRestore2(this);
         }
@@ -141,6 +157,7 @@ namespace SubscribSymbols.gclass
         public MdiTrading()
         {
             m_ConnSettingsReader = new Connection();
+            m_ConnSettingsReader.ReadPopUps(ref PopupStyle);
 
         }
 
@@ -225,7 +242,7 @@ namespace SubscribSymbols.gclass
                 // Builds a path like AppPath\config\symbol_list_<exchange lowercased>_1.csv. The
                 // name must match what SymbolsDownload writes, or the exchange is dropped as not
                 // downloaded.
-                string path = AppPath + @"\config\symbol_list_" + exchange.ToLower() + csvname;
+                string path = AppPath + @"/Config/symbol_list_" + exchange.ToLower() + csvname;
                 if (!File.Exists(path))
                 {
 
@@ -432,17 +449,17 @@ namespace SubscribSymbols.gclass
             FlixFid = new FIDHelper();
             TSFid = new FIDHelper();
             WatchFid.SetGetHelperName = "WatchFid";
-            WatchFid.SetFID(AppPath + @"\config\WatchFid.txt");
+            WatchFid.SetFID(AppPath + @"/Config/WatchFid.txt");
             MBPFid.SetGetHelperName = "MBPFid";
-            MBPFid.SetFID(AppPath + @"\config\MBPFid.txt");
+            MBPFid.SetFID(AppPath + @"/Config/MBPFid.txt");
             TopRanksFid.SetGetHelperName = "TopRanksFid";
-            TopRanksFid.SetFID(AppPath + @"\config\TopRankingsFid.txt");
+            TopRanksFid.SetFID(AppPath + @"/Config/TopRankingsFid.txt");
             IndexFid.SetGetHelperName = "IndexFid";
-            IndexFid.SetFID(AppPath + @"\config\IndexFid.txt");
+            IndexFid.SetFID(AppPath + @"/Config/IndexFid.txt");
             FlixFid.SetGetHelperName = "FlixFid";
-            FlixFid.SetFID(AppPath + @"\config\FlixFid.txt");
+            FlixFid.SetFID(AppPath + @"/Config/FlixFid.txt");
             TSFid.SetGetHelperName = "TSFid";
-            TSFid.SetFID(AppPath + @"\config\TSFid.txt");
+            TSFid.SetFID(AppPath + @"/Config/TSFid.txt");
             
         }
     }

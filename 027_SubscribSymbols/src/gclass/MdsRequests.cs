@@ -21,14 +21,14 @@ namespace SubscribSymbols.gclass
         }
 
         /// <summary>
-        /// Returns null when no session is set. For multi-snapshot quotes it overwrites the
+        /// Returns null when no session is set. For request-reply (multi-snapshot) quotes it overwrites the
         /// caller's timeout with 100 on the request object itself.
         /// </summary>
         public static FEAPI.Common.MDSMsg Subscribe(FEAPI.SubscriptionRequest s_Request)
         {
             if(staticSessionObj != null)
             {                
-                if (s_Request.RequestType == FEAPI.SubscriptionReqType.MULTISNAPQUOTE)
+                if (s_Request.RequestType == FEAPI.SubscriptionReqType.RequestReply)
                 {
                     s_Request.MessageTimeOut = 100;
                 }

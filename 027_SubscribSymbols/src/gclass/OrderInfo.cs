@@ -3,14 +3,9 @@ using System.Xml.Serialization;
 using System.Windows.Forms;
 
 using FEAPI;
-using FEAPI.Connector;
-using FEAPI.IO;
-using DbgFramework;
-using OmsTransKeyAccess;
 using OMSMessagingAPI.Messages;
+using FieldType = OMSMessagingAPI.Messages.FieldType;
 
-using OMSTransKeyAccess.FieldsAccess;
-using OMSTransKeyAccess.UtilClasses;
 
 namespace SubscribSymbols.gclass
 {
@@ -1388,6 +1383,101 @@ namespace SubscribSymbols.gclass
         /// Every field starts at its default value: 0, null, false or DateTime.MinValue.
         /// </summary>
         public OrderInfo() { }
+        #endregion
+        #region Local cache (017) fields
+        // Read by the local cache (017 mivoBex) when it stores positions, user details and
+        // messages: quantities and amounts of a net position, ledgers, margins and P&L of a user,
+        // and the message-log keys.
+        public double SetGetABP { get; set; }
+        public double SetGetACTUALHOLDINGVALUE { get; set; }
+        public double SetGetADDMARGINBSEFO { get; set; }
+        public double SetGetADDMARGINBSEFOINTRADAY { get; set; }
+        public double SetGetADDMARGINDGCX { get; set; }
+        public double SetGetADDMARGINDGCXINTRADAY { get; set; }
+        public double SetGetADDMARGINMCX { get; set; }
+        public double SetGetADDMARGINMCXINTRADAY { get; set; }
+        public double SetGetADDMARGINMCXSX { get; set; }
+        public double SetGetADDMARGINNCDEX { get; set; }
+        public double SetGetADDMARGINNCDEXINTRADAY { get; set; }
+        public double SetGetADDMARGINNMCE { get; set; }
+        public double SetGetADDMARGINNMCEINTRADAY { get; set; }
+        public double SetGetADDMARGINNSECD { get; set; }
+        public double SetGetADDMARGINNSECDINTRADAY { get; set; }
+        public double SetGetADDMARGINNSEFO { get; set; }
+        public double SetGetADDMARGINNSEFOINTRADAY { get; set; }
+        public double SetGetADMINDEPOSIT { get; set; }
+        public double SetGetAddmgnMcxsxIntraday { get; set; }
+        public double SetGetAddmgnmcxsxfo { get; set; }
+        public double SetGetAddmgnmcxsxfoIntraday { get; set; }
+        public double SetGetBANKCASHDEPOSIT { get; set; }
+        public double SetGetBANKCASHWITHRAW { get; set; }
+        public double SetGetBANKCOMDEPOSIT { get; set; }
+        public double SetGetBANKCOMWITHDRAW { get; set; }
+        public double SetGetBANKFAODEPOSIT { get; set; }
+        public double SetGetBANKFAOWITHDRAW { get; set; }
+        public string SetGetBOCLIENTTYPE { get; set; }
+        public double SetGetBookedPandL { get; set; }
+        public double SetGetBoughtQty { get; set; }
+        public double SetGetBuyVal { get; set; }
+        public double SetGetCASHLEDGER { get; set; }
+        public double SetGetCOMLedger { get; set; }
+        public string SetGetCOMPANYID { get; set; }
+        public double SetGetCdLedger { get; set; }
+        public double SetGetConvertedBuyQty { get; set; }
+        public double SetGetConvertedBuyVal { get; set; }
+        public double SetGetConvertedSellQty { get; set; }
+        public double SetGetConvertedSellVal { get; set; }
+        public string SetGetEXCLUDERMSMESSAGEPOPUP { get; set; }
+        public string SetGetEXCLUDERMSUSERS { get; set; }
+        public string SetGetErrorMessage { get; set; }
+        public double SetGetFAOLEDGER { get; set; }
+        public object SetGetGeneralDenominator { get; set; }
+        public object SetGetGeneralNumerator { get; set; }
+        public string SetGetLOCATION { get; set; }
+        public object SetGetLotSize { get; set; }
+        public double SetGetMTMvoilation { get; set; }
+        public double SetGetMarginvoilation { get; set; }
+        public string SetGetPENDINGCHECK { get; set; }
+        public double SetGetPLEDGEVALUE { get; set; }
+        public double SetGetPREMIUMRELESED { get; set; }
+        public double SetGetPendingBoughtQty { get; set; }
+        public double SetGetPendingSoldQty { get; set; }
+        public object SetGetPriceDenominator { get; set; }
+        public object SetGetPriceNumerator { get; set; }
+        public string SetGetREGION { get; set; }
+        public double SetGetReceivedBuyQty { get; set; }
+        public double SetGetReceivedBuyVal { get; set; }
+        public double SetGetReceivedSellQty { get; set; }
+        public double SetGetReceivedSellVal { get; set; }
+        public long SetGetReqId { get; set; }
+        public double SetGetSPANMARGINBSEFO { get; set; }
+        public double SetGetSPANMARGINDGCX { get; set; }
+        public double SetGetSPANMARGINMCX { get; set; }
+        public double SetGetSPANMARGINMCXSX { get; set; }
+        public double SetGetSPANMARGINNCDEX { get; set; }
+        public double SetGetSPANMARGINNMCE { get; set; }
+        public double SetGetSPANMARGINNSECD { get; set; }
+        public double SetGetSPANMARGINNSEFO { get; set; }
+        public double SetGetSellVal { get; set; }
+        public long SetGetSerialNo { get; set; }
+        public double SetGetSoldQty { get; set; }
+        public double SetGetSpanmarginmcxsxfo { get; set; }
+        public string SetGetType { get; set; }
+        public double SetGetbtstMarginBooked { get; set; }
+        public double SetGetbtstMarginReleased { get; set; }
+        public double SetGetbtstPandL { get; set; }
+        public double SetGetcashPandL { get; set; }
+        public double SetGetcashPurchase { get; set; }
+        public double SetGetcashSales { get; set; }
+        public double SetGetcomPandL { get; set; }
+        public double SetGetfaoPandL { get; set; }
+        public double SetGetmarginPandL { get; set; }
+        public double SetGetmarginPurchase { get; set; }
+        public double SetGetmarginSales { get; set; }
+        public double SetGetmtfMarginBooked { get; set; }
+        public double SetGetmtfMarginReleased { get; set; }
+        public double SetGetmtfPandL { get; set; }
+        public double SetGetpremiumBooked { get; set; }
         #endregion
     }
 }

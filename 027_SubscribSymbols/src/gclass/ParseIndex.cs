@@ -30,7 +30,7 @@ namespace SubscribSymbols.gclass
             {
                 string mstrLine;
                 string[] arrMarketData;
-                StreamReader m_StreamReader = new StreamReader(mPath + @"\config\Index_File.txt");
+                StreamReader m_StreamReader = new StreamReader(mPath + @"/Config/Index_File.txt");
 
                 while (!m_StreamReader.EndOfStream)
                 {

@@ -26,7 +26,7 @@ namespace SubscribSymbols.gclass
         Error
     };
 
-    public enum FieldType
+    public enum MsgFieldType
     {
         FNUMERIC = 1,
         FSIGNEDNUMERIC = 2,

@@ -44,7 +44,7 @@ namespace SubscribSymbols.gclass
             if ((ric != "") && (ric != null))
             {
                 SubscriptionRequest reqToFeApi = new SubscriptionRequest
-                    (SubscriptionReqType.SUBSCRIBE);
+                    (SubscriptionReqType.BatchSubscribe);
                 // For a new subscription, both the listen and remove subjects are the same RIC.
                 ListenSubject = ric;
                 RemoveSubject = ric;
@@ -64,7 +64,7 @@ namespace SubscribSymbols.gclass
             if ((ric != "") && (ric != null))
             {
                 SubscriptionRequest reqToFeApi = new SubscriptionRequest
-                    (SubscriptionReqType.UNSUBSCRIBE);
+                    (SubscriptionReqType.BatchUnsubscribe);
                 RemoveSubject = ric;
                 reqToFeApi.Add((IRecordUpdateClient)this);
                 MdsRequests.Subscribe(reqToFeApi);
@@ -88,7 +88,7 @@ namespace SubscribSymbols.gclass
             {
 
                 SubscriptionRequest reqToFeApi = new
-                    SubscriptionRequest(SubscriptionReqType.REQUEST_REPLY);
+                    SubscriptionRequest(SubscriptionReqType.RequestReply);
                 ListenSubject = ric;
                 RemoveSubject = OldRIC;
                 reqToFeApi.Add((IRecordUpdateClient)this);
@@ -107,7 +107,7 @@ namespace SubscribSymbols.gclass
             {
 
                 SubscriptionRequest reqToFeApi = new
-                    SubscriptionRequest(SubscriptionReqType.ON_SUBSCRIBE_UNSUBSCRIBE);
+                    SubscriptionRequest(SubscriptionReqType.SubcribeUnsubscribe);
                 ListenSubject = ric;
                 RemoveSubject = szOldRIC;
                 reqToFeApi.Add((IRecordUpdateClient)this);

@@ -36,7 +36,7 @@ namespace SubscribSymbols.gclass
                     
                     try
                     {
-                        string  TmpExg = MdiTrading.AppPath + "\\config" + "\\symbol_list_" + strLineReadExg + MdiTrading.csvname;
+                        string  TmpExg = MdiTrading.AppPath + "/Config" + "/symbol_list_" + strLineReadExg + MdiTrading.csvname;
                         
                         if (File.Exists(TmpExg) == true)
                         {
@@ -172,7 +172,7 @@ namespace SubscribSymbols.gclass
             {
                 TmpExgl = strExg.ToLower();
                 sExgl = "symbol_list_" + TmpExgl + "_1.rar";
-                localZipFilename = MdiTrading.AppPath + "\\config" + "\\" + sExgl;
+                localZipFilename = MdiTrading.AppPath + "/Config" + "/" + sExgl;
                 remoteFilename = localDownloadpath + "/" + sExgl;
               
                 if (localDownloadpath.StartsWith("ftp"))
@@ -189,8 +189,8 @@ namespace SubscribSymbols.gclass
             {
                 TmpExgl1 = strExg.ToLower();
                 sExgl1 = "symbol_list_" + TmpExgl1 + "_1.rar";
-                localZipFilename1 = MdiTrading.AppPath + "\\config" + "\\" + sExgl1;
-                NewsymbolList = MdiTrading.AppPath + "\\config" + "\\symbol_list_" + TmpExgl1 + MdiTrading.csvname;
+                localZipFilename1 = MdiTrading.AppPath + "/Config" + "/" + sExgl1;
+                NewsymbolList = MdiTrading.AppPath + "/Config" + "/symbol_list_" + TmpExgl1 + MdiTrading.csvname;
                  ExtractSymbolZip(localZipFilename1, NewsymbolList);
             }
         }
@@ -199,23 +199,23 @@ namespace SubscribSymbols.gclass
         {
             try
             {
-                DirectoryInfo oldDir = new DirectoryInfo(MdiTrading.AppPath + "\\config" + "\\PrevSymbols");
+                DirectoryInfo oldDir = new DirectoryInfo(MdiTrading.AppPath + "/Config" + "/PrevSymbols");
 
                 if (!oldDir.Exists)
                 {
-                    oldDir = Directory.CreateDirectory(MdiTrading.AppPath + "\\config" + "\\PrevSymbols");
+                    oldDir = Directory.CreateDirectory(MdiTrading.AppPath + "/Config" + "/PrevSymbols");
                 }
 
                 string _exgName = Exange.ToLower();
 
                 string _strFileName = "symbol_list_" + _exgName + "_1.rar";
-                DirectoryInfo diMove = new DirectoryInfo(MdiTrading.AppPath + "\\config");
+                DirectoryInfo diMove = new DirectoryInfo(MdiTrading.AppPath + "/Config");
                 foreach (string file in Directory.GetFiles(diMove.FullName))
                 {
                     FileInfo fi = new FileInfo(file);
                     if (fi.Exists && fi.Name.Equals(_strFileName))
                     {
-                        File.Copy(@file, @oldDir.FullName + "\\" + _strFileName, true);
+                        File.Copy(@file, @oldDir.FullName + "/" + _strFileName, true);
                     }
                 }
 
@@ -232,11 +232,11 @@ namespace SubscribSymbols.gclass
             
             try
             {
-                DirectoryInfo oldDir = new DirectoryInfo(MdiTrading.AppPath + "\\config" + "\\PrevSymbols");
+                DirectoryInfo oldDir = new DirectoryInfo(MdiTrading.AppPath + "/Config" + "/PrevSymbols");
 
                 if (!oldDir.Exists)
                 {
-                    oldDir = Directory.CreateDirectory(MdiTrading.AppPath + "\\config" + "\\PrevSymbols");
+                    oldDir = Directory.CreateDirectory(MdiTrading.AppPath + "/Config" + "/PrevSymbols");
                 }
 
                 string _exgName = Exange.ToLower();
@@ -247,7 +247,7 @@ namespace SubscribSymbols.gclass
                     FileInfo fi = new FileInfo(file);
                     if (fi.Exists && fi.Name.Equals(_strFileName))
                     {
-                        File.Copy(@file, @MdiTrading.AppPath + "\\config\\"+ _strFileName, true);
+                        File.Copy(@file, @MdiTrading.AppPath + "/Config/"+ _strFileName, true);
                         LstExg.Add(Exange);
                     }
                 }
@@ -399,14 +399,14 @@ namespace SubscribSymbols.gclass
         }
         public void DownloadIndex_File()
         {
-            string localZipFilename = MdiTrading.AppPath + "\\config" + "\\Index_File.rar";
+            string localZipFilename = MdiTrading.AppPath + "/Config" + "/Index_File.rar";
             String localDownloadpath = "http://www.symbols-download.example/Downloads";
             string remoteFilename = localDownloadpath + "/Symbols/Index_File.rar";
             
             DownloadFile(remoteFilename, localZipFilename);
 
-            string zipFileName = MdiTrading.AppPath + "\\config" + "\\Index_File.rar";
-            string NewsymbolList = MdiTrading.AppPath + "\\config" + "\\Index_File.txt";
+            string zipFileName = MdiTrading.AppPath + "/Config" + "/Index_File.rar";
+            string NewsymbolList = MdiTrading.AppPath + "/Config" + "/Index_File.txt";
             ExtractSymbolZip(zipFileName, NewsymbolList);           
             
         }
