@@ -5,6 +5,9 @@ cd "$(dirname "$0")/.."
 set -e
 bash db/setup.sh
 bash stubs/activemq/start.sh
+bash stubs/oms-server/start.sh
+bash stubs/symbol-download/start.sh
+mkdir -p bin/log
 bash stubs/Excel/register.sh
 bash stubs/sms-gateway/start.sh
 bash stubs/chart-server/start.sh

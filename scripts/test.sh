@@ -1,6 +1,9 @@
 #!/bin/bash
 # Builds every project of Trading.slnx and runs both test assemblies under Mono and Xvfb.
 # Prints the totals as one line "N passed, N failed"; exits non-zero on a build error or a failed test.
+# The runner is run verbose and counted from its lines: under Mono, unloading the test domain can wait
+# forever on socket reads left by the broker clients, so a runner that has finished its tests is
+# stopped after a grace period.
 set -u
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
@@ -8,16 +11,21 @@ dotnet build Trading.slnx -nologo -v:q -clp:ErrorsOnly || exit 1
 bash scripts/services.sh || exit 1
 RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0; failed=0; rc=0
-for t in bin/Tests.CSharp.dll bin/Tests.VB.dll; do
-  [ -f "$t" ] || continue
-  xvfb-run -a mono "$RUNNER" "$t" -noshadow -xml "bin/$(basename "$t" .dll).results.xml" > "bin/$(basename "$t" .dll).log" 2>&1 || rc=1
-  tail -n 25 "bin/$(basename "$t" .dll).log"
-  line=$(grep -E "Total: [0-9]+" "bin/$(basename "$t" .dll).log" | tail -1)
-  [ -n "$line" ] || { failed=$((failed+1)); rc=1; continue; }
-  tot=$(grep -oE "Total: [0-9]+" <<<"$line" | grep -oE "[0-9]+")
-  f=$(grep -oE "Failed: [0-9]+" <<<"$line" | grep -oE "[0-9]+" || echo 0)
-  s=$(grep -oE "Skipped: [0-9]+" <<<"$line" | grep -oE "[0-9]+" || echo 0)
-  passed=$((passed+tot-${f:-0}-${s:-0})); failed=$((failed+${f:-0}))
+for t in Tests.CSharp Tests.VB; do
+  log=bin/$t.log
+  xvfb-run -a mono "$RUNNER" bin/$t.dll -noshadow -verbose > "$log" 2>&1 &
+  pid=$!
+  for i in $(seq 1 1800); do
+    kill -0 $pid 2>/dev/null || break
+    grep -q "^  Finished:    $t" "$log" && { sleep 60; break; }
+    sleep 1
+  done
+  pkill -P $pid 2>/dev/null; kill $pid 2>/dev/null; pkill -f "xunit.console.exe bin/$t.dll" 2>/dev/null
+  grep -E "\[FAIL\]" -A12 "$log" | grep -v "^\s*at (wrapper\|^\s*at System.Reflection" | head -60
+  grep -q "^  Finished:    $t" "$log" || { echo "$t did not finish"; rc=1; }
+  tot=$(grep -c "\[FINISHED\]" "$log"); f=$(grep -c "\[FAIL\]" "$log")
+  echo "$t: $tot run, $f failed"
+  passed=$((passed+tot-f)); failed=$((failed+f))
 done
 echo "$passed passed, $failed failed"
 [ $failed -eq 0 ] && exit $rc || exit 1

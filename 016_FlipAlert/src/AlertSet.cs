@@ -4,7 +4,10 @@ using System.Text;
 // Library namespaces.
 using Logging;
 using C1.Win.C1FlexGrid;
-using Trading;
+using SubscribSymbols.gclass;
+using SubscribSymbols.MarketWatch;
+using SubscribSymbols.Order;
+using LogType = Logging.LogType;
 namespace Flip_Alert
 {
     /// <summary>
@@ -156,8 +159,8 @@ namespace Flip_Alert
             get { return m_Watch; }
             set { m_Watch = value; }
         } 
-        Index m_Index;
-        public Index SetGetIndex
+        IndexMdi m_Index;
+        public IndexMdi SetGetIndex
         {
             get { return m_Index; }
             set { m_Index = value; }

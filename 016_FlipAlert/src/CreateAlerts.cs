@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Text;
-using Trading;
+using SubscribSymbols.gclass;
 using System.Windows.Forms;
 
 namespace Flip_Alert

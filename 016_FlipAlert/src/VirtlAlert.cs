@@ -1,5 +1,6 @@
 using System;
-using OMS_Messages;
+using SubscribSymbols.gclass;
+using SubscribSymbols.MarketWatch;
 
 namespace Flip_Alert
 {
@@ -11,7 +12,7 @@ namespace Flip_Alert
     {
      
 
-        public virtual int SendAlertOrder(Trading.OrderInfo m_OrdInfo)
+        public virtual int SendAlertOrder(OrderInfo m_OrdInfo)
         {
             throw new System.Exception("The method is not implemented.");
         }
@@ -19,26 +20,26 @@ namespace Flip_Alert
         /// <summary>
         /// Returns whatever int the override returns.
         /// </summary>
-        public int SendNewAlertOrder(Trading.OrderInfo m_OrdInfo)
+        public int SendNewAlertOrder(OrderInfo m_OrdInfo)
         {
             return SendAlertOrder(m_OrdInfo);
 
         }
-        public virtual void ShowAlertMessage(Trading.MsgStruct Message)
+        public virtual void ShowAlertMessage(MsgStruct Message)
         {
             throw new System.Exception("The method is not implemented.");
         }
-        public void ShowNewAlertMessage(Trading.MsgStruct Message)
+        public void ShowNewAlertMessage(MsgStruct Message)
         {
             ShowAlertMessage(Message);
         }
 
-        public virtual int ModifyAlertOrder(Trading.OrderInfo m_OrdInfo)
+        public virtual int ModifyAlertOrder(OrderInfo m_OrdInfo)
         {
             throw new System.Exception("The method is not implemented.");
         }
 
-        public int AlertModifyOrder(Trading.OrderInfo m_OrdInfo)
+        public int AlertModifyOrder(OrderInfo m_OrdInfo)
         {
             return ModifyAlertOrder(m_OrdInfo);
         }

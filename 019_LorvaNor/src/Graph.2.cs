@@ -3,16 +3,8 @@ using System.Data;
 using System.Drawing;
 using System.Text;
 using System.Windows.Forms;
-using Trading;
-using Dataupdator;
-using FEWEB_Client;
-using Domain;
-using Subscribers;
-using Depository;
-using Licence;
-using Flip;
+using SubscribSymbols.gclass;
 using Logging;
-using FEAPI.DefaultInputsTableAdapters;
 using System.Collections.Generic;
 using System.Security.Cryptography;
 
@@ -285,7 +277,7 @@ namespace LorvaNor
 
                 // call the webservice
                 websum.getScripEODAsync(m_Exchange, from, to, m_scripcode, "");
-                Trading.MdiTrading.pLogger.WriteLine(LogType.FILE, "Web service url:" + websum.Url);
+                MdiTrading.pLogger.WriteLine(Logging.LogType.FILE, "Web service url:" + websum.Url);
 
                 technicalAnalysisToolStripMenuItem.Visible = true;
                 technicalAnalysisToolStripMenuItem1.Visible = true;

@@ -2,10 +2,8 @@ using System;
 using System.Timers;
 using System.Windows.Forms;
 using STOCKCHARTXLib;
-using Trading;
-using Flip;
+using SubscribSymbols.gclass;
 
-using FlipPipes;
 
 namespace LorvaNor
 {

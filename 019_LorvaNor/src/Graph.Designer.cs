@@ -1,6 +1,6 @@
 namespace LorvaNor
 {
-    public partial class Graph : Trading.MagicForm
+    public partial class Graph : SubscribSymbols.gclass.MagicForm
     {
         private void InitializeComponent()
         {

@@ -5,10 +5,10 @@ using System.Data;
 using System.Text;
 using System.Windows.Forms;
 using System.Resources;
-using Trading;
+using SubscribSymbols.gclass;
 using System.Threading;
 using System.Collections;
-using FEV10;
+using SubscribSymbols.MarketWatch;
 using System.IO;
 using Trading.WebRefSummary;
 
@@ -59,7 +59,6 @@ namespace LorvaNor
         InputBox f;
         int lineitems;
         STOCKCHARTXLib.ObjectType m_objectType;
-        int priceStyle;
         bool b_InitialData;
 
         System.Windows.Forms.Timer myTimer;

@@ -5,9 +5,8 @@ using System.Drawing;
 using System.IO;
 using System.Windows.Forms;
 using System.Xml;
-using FEAPI.FEInterface;
 using STOCKCHARTXLib;
-using Trading;
+using SubscribSymbols.gclass;
 using ContextMenuStrip = System.Windows.Forms.ContextMenuStrip;
 
 namespace LorvaNor

@@ -2,11 +2,10 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
-using fin;
 using STOCKCHARTXLib;
 using System.Drawing.Printing;
 using System.Xml.Schema;
-using Trading;
+using SubscribSymbols.gclass;
 using AxMSComDlg;
 using AxSTOCKCHARTXLib;
 

@@ -4,7 +4,7 @@ using System.Xml;
 using System.Windows.Forms;
 using Logging;
 using System.IO;
-using Trading;
+using SubscribSymbols.gclass; using LogType = Logging.LogType;
 
 namespace FlipMessenger
 {
@@ -19,7 +19,7 @@ namespace FlipMessenger
         
         
        #region Declaration for settings XML file
-        public static string m_FileName = Application.StartupPath + @"\config\MessengerSettings.xml";        
+        public static string m_FileName = Application.StartupPath + @"\Config\MessengerSettings.xml";        
         #endregion
 
         /// <summary>
@@ -43,7 +43,7 @@ namespace FlipMessenger
         private XmlNode m_xmlRoot = null;
         
         #region Declaration for Exchanges XML file
-        public string m_Exchanges = Application.StartupPath + @"\config\Exchanges.xml";
+        public string m_Exchanges = Application.StartupPath + @"\Config\Exchanges.xml";
         
         private XmlDocument m_xmlDocExg;
         private XmlNode m_ExgxmlRoot = null;

@@ -8,7 +8,7 @@ using System.Net;
 using System.IO;
 using Logging;
 using SevenZip;
-using Trading;
+using SubscribSymbols.gclass; using LogType = Logging.LogType;
 
 namespace FlipMessenger
 {
@@ -49,7 +49,7 @@ namespace FlipMessenger
 
                 try
                 {
-                    path = Application.StartupPath + @"\config\symbol_list_" + lowerString + "_1.csv";
+                    path = Application.StartupPath + @"\Config\symbol_list_" + lowerString + "_1.csv";
                     if (!System.IO.File.Exists(path)) {
 
                         MdiMain.CurrentExchanges[Exg].SetGetSymbolMajorVersion = "0";
@@ -164,6 +164,7 @@ namespace FlipMessenger
         public void downloadSymbolList(Dictionary<string, List<string>> a_strExgVer)
         {
             string remoteHost = "http://www.geojittechnologies.com/Downloads";
+            remoteHost = MdiMain.m_ConnSettingsReader.SetGetDownloadcenter+"/";
             ReadCurrentSymbolVersion();
             CreateDowloadFileList(a_strExgVer);
             if (LstExg.Count > 0)
@@ -219,7 +220,7 @@ namespace FlipMessenger
                 {
                     string DCName = Exg.ToLower();
                     string rarFileName = @"symbol_list_" + DCName + @"_1.rar";
-                    string localZipFilename = Application.StartupPath + @"\config\" + rarFileName;
+                    string localZipFilename = Application.StartupPath + @"\Config\" + rarFileName;
                     string remoteFilename = remoteHost + "Symbols/" + rarFileName + "?i=1";
 
                     CommonModule.pLogger.WriteLine(LogType.Information, "Downloading Symbol :" + DCName);
@@ -292,12 +293,12 @@ namespace FlipMessenger
                         CommonModule.pLogger.WriteLine(LogType.Information, "Processing Symbol :" + Exg);
                         string DCName = Exg.ToLower();
 
-                        string rarFileName = @"symbol_list_" + Exg + @"_1.rar";
-                        string localZipFilename = Application.StartupPath + @"\config\" + rarFileName;
+                        string rarFileName = @"symbol_list_" + DCName + @"_1.rar";
+                        string localZipFilename = Application.StartupPath + @"\Config\" + rarFileName;
 
-                        string NewsymbolList1 = Application.StartupPath + @"\config\symbol_list_" + Exg + MdiMain.csvname;
+                        string NewsymbolList1 = Application.StartupPath + @"\Config\symbol_list_" + DCName + MdiMain.csvname;
                         ExtractSymbolZip(localZipFilename, NewsymbolList1);
-                        string FilePath = Application.StartupPath + @"\config\symbol_list_" + Exg.ToLower() + MdiMain.csvname;
+                        string FilePath = Application.StartupPath + @"\Config\symbol_list_" + Exg.ToLower() + MdiMain.csvname;
                         if (!File.Exists(FilePath))
                         {
                             MdiMain.CurrentExchanges.Remove(Exg);
@@ -356,6 +357,7 @@ namespace FlipMessenger
 			request.Timeout =  20000;
 			try{
 			 WebResponse response=request.GetResponse();
+			 response.Close();
 			   return true;
 				
 			}catch (Exception)

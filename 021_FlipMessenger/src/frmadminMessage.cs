@@ -5,7 +5,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using Apache.NMS;
 using OMSMessagingAPI.Messages.Report.Request;
-using Trading;
+using SubscribSymbols.gclass; using Trading = SubscribSymbols.gclass;
 using OMSMessagingAPI.Messages.Report.Response;
 using OMSMessagingAPI.Messages;
 

@@ -12,7 +12,7 @@ Partial Public Class FlipAppSettings
     Public WithEvents cgdneadedprocess As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 
 
-    Private Sub btndelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btndelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btndelete.Click
         Try
             Dim strchkresult As Integer
             Dim SelectedBasket As String
@@ -112,7 +112,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub chkavailableprocess_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkavailableprocess_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkavailableprocess.CheckedChanged
         Try
             ' Row 0 is the header, so row ticks start at 1.
             For i As Integer = 1 To cgdavailableprocess.Rows - 1
@@ -128,7 +128,7 @@ Partial Public Class FlipAppSettings
 
     End Sub
 
-    Private Sub chkneadedprocess_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkneadedprocess_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkneadedprocess.CheckedChanged
         Try
             For i As Integer = 1 To cgdneadedprocess.Rows - 1
                 If chkneadedprocess.Checked Then
@@ -144,7 +144,7 @@ Partial Public Class FlipAppSettings
     End Sub
 
 
-    Private Sub btnProcessadd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnProcessadd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProcessadd.Click
         If chkModifyprocess.Checked Then
             Try
                 Dim processId As String
@@ -214,7 +214,7 @@ Partial Public Class FlipAppSettings
 
     End Sub
 
-    Private Sub btnprocessremove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnprocessremove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnprocessremove.Click
         If chkModifyprocess.Checked Then
             Try
                 Dim found As Boolean = False
@@ -247,7 +247,7 @@ Partial Public Class FlipAppSettings
 
     End Sub
 
-    Private Sub chk_basketmap_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chk_basketmap_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_basketmap.CheckedChanged
         Try
 
             Try
@@ -268,7 +268,7 @@ Partial Public Class FlipAppSettings
     End Sub
 
 
-    Private Sub btndltbasket_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btndltbasket_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btndltbasket.Click
         Try
             Dim found As Boolean = False
             For i As Integer = 1 To cgd_basketmapping.Rows - 1
@@ -295,7 +295,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub chkModifyprocess_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkModifyprocess_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkModifyprocess.CheckedChanged
         Call modifychechekchanged()
     End Sub
 
@@ -326,7 +326,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub btnrefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnrefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnrefresh.Click
         ' Clearing runs first so the refresh starts with the boxes unticked and the brokerage
         ' combo hidden.
         clearbasketmapping()

@@ -120,7 +120,7 @@ Partial Public Class FlipAppSettings
     End Sub
 
     ' Function to check all the grid checkboxes
-    Private Sub CheckToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckToolStripMenuItem.Click
         Try
             Dim i As Integer
             For i = 1 To cgdseclist.Rows - 1
@@ -133,7 +133,7 @@ Partial Public Class FlipAppSettings
     End Sub
 
     'Function to uncheck all the grid checkboxes
-    Private Sub uncheckToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub uncheckToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uncheckToolStripMenuItem.Click
         Try
             Dim i As Integer
             For i = 1 To cgdseclist.Rows - 1
@@ -146,7 +146,7 @@ Partial Public Class FlipAppSettings
 
 
     'Function to check all the grid checkboxes
-    Private Sub toolstripcheckall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolstripcheckall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolstripcheckall.Click
         Dim i As Integer
         For i = 1 To cgdbasketsecuritylst.Rows - 1
             cgdbasketsecuritylst.Item(i, "Chk") = True
@@ -154,7 +154,7 @@ Partial Public Class FlipAppSettings
     End Sub
 
     'Function to uncheck all the grid checkboxes
-    Private Sub ToolStripuncheckall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripuncheckall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripuncheckall.Click
         Dim i As Integer
         For i = 1 To cgdbasketsecuritylst.Rows - 1
             cgdbasketsecuritylst.Item(i, "Chk") = False
@@ -201,7 +201,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub btnRemoveregionLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRemoveregionLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveregionLocation.Click
         If rdbUsers.Checked Then
             ' After the delete, the list for the same option is reloaded so the grid matches the
             ' database.
@@ -219,13 +219,13 @@ Partial Public Class FlipAppSettings
     End Sub
 
     ''This button will trigger the intraday square off for the specified entered client code
-    Private Sub btnInsertclient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnInsertclient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInsertclient.Click
         ' 1 blocks the entered user from intraday square-off; the daily list is then reloaded.
         ToRMSUpdation(1)
         GetData("DailyUserCode")
     End Sub
 
-    Private Sub btnDeleteClient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDeleteClient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteClient.Click
         ' 0 unblocks the entered user; the daily list is then reloaded.
         ToRMSUpdation(0)
         GetData("DailyUserCode")
@@ -336,7 +336,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub cmb_clienttype_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cmb_clienttype_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmb_clienttype.KeyDown
         Try
             If e.KeyData = Keys.Enter Then
                 basketmappingrefresh()
@@ -345,7 +345,7 @@ Partial Public Class FlipAppSettings
             HandleExecption(ex.Message)
         End Try
     End Sub
-    Private Sub cmbBaskets_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cmbBaskets_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmbBaskets.KeyDown
         Try
             If e.KeyData = Keys.Enter Then
                 basketadd()
@@ -395,7 +395,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub cmb_clienttype_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmb_clienttype_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmb_clienttype.SelectedIndexChanged
         ' Same rule as the product type: clear only when the index changes, then remember it.
         If cmb_clienttype.SelectedIndex <> clientindex Then
             basketmapclearing()
@@ -436,7 +436,7 @@ Partial Public Class FlipAppSettings
         cmbstatus.SelectedIndex = 1
     End Sub
 
-    Private Sub cgd_basketmapping_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub cgd_basketmapping_DoubleClick(sender As Object, e As EventArgs) Handles cgd_basketmapping.DoubleClick
         Try
             TabControlOMS.SelectedIndex = 1
             tpg_BasketCreation.Focus()
@@ -473,7 +473,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub cgdavailableprocess_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub cgdavailableprocess_DoubleClick(sender As Object, e As EventArgs) Handles cgdavailableprocess.DoubleClick
         Try
             ' The remarks tooltip is set only when the double-click is on the ProcessName column.
             If cgdavailableprocess.ColumnCollection.IndexOf("ProcessName") = cgdavailableprocess.Col Then
@@ -505,7 +505,7 @@ Partial Public Class FlipAppSettings
         tooltipinfo.SetToolTip(lblstatus, strinfo)
     End Sub
 
-    Private Sub cgdneadedprocess_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub cgdneadedprocess_DoubleClick(sender As Object, e As EventArgs) Handles cgdneadedprocess.DoubleClick
         Try
             ' Same rule as the available process grid: remarks show only from the ProcessName
             ' column.

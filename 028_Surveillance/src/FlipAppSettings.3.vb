@@ -50,10 +50,7 @@ Partial Public Class FlipAppSettings
     Dim BPBrokerage_List As New List(Of String)
     Dim Userfields_List As New List(Of String)
     Dim dictkeyvalue As New Dictionary(Of String, String)
-    ''' <summary>
-    ''' There is no Handles clause, so this runs only if it is attached with AddHandler.
-    ''' </summary>
-    Private Sub tvitems_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tvitems_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvitems.AfterSelect
         ' Save is shown first so that only the RMS page with the blocking tab hides it. Selecting
         ' any other node, or another RMS tab, brings Save back.
         btnSave.Visible = True

@@ -477,7 +477,7 @@ Partial Public Class FlipAppSettings
     ''' and at five characters every key but Backspace is blocked. For example, "09" then ':' gives
     ''' "09:".
     ''' </summary>
-    Private Sub cgdAutoSquareofftimings_KeyPressEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyPressEditEventArgs)
+    Private Sub cgdAutoSquareofftimings_KeyPressEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyPressEditEventArgs) Handles cgdAutoSquareofftimings.KeyPressEdit
         If e.Col = cgdAutoSquareofftimings.ColumnCollection.IndexOf("time") Then
             If e.KeyChar = Chr(Keys.Back) Then
                 If timestring.Length > 0 Then

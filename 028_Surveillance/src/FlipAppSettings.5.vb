@@ -65,7 +65,7 @@ Partial Public Class FlipAppSettings
 
     End Sub
 
-    Private Sub cgdAutoSquareofftimings_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdAutoSquareofftimings_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdAutoSquareofftimings.AfterEdit
         If cgdAutoSquareofftimings.ColumnCollection.IndexOf("Exchange") = e.Col Then
 
 

@@ -12,7 +12,7 @@ Partial Public Class FlipAppSettings
     ''' selected tab picks what is written. Any exception that no inner handler catches ends here as
     ''' an information box.
     ''' </summary>
-    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
             Dim strmsayId As String
             Dim strMessage As String

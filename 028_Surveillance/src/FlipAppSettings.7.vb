@@ -363,7 +363,7 @@ Partial Public Class FlipAppSettings
     ''' drop-down lists are cleared. ComboList is a column setting, so this affects every row, not
     ''' just the new one.
     ''' </summary>
-    Private Sub cgdAutoSquareofftimings_AfterAddRow(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdAutoSquareofftimings_AfterAddRow(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdAutoSquareofftimings.AfterAddRow
         If Not cgdAutoSquareofftimings.GetData(e.Row, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Exchange")) = Nothing Then
             If (cgdAutoSquareofftimings.GetData(e.Row, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Exchange")) = "") Then
                 cgdAutoSquareofftimings.ColumnCollection(cgdAutoSquareofftimings.ColumnCollection.IndexOf("Product")).ComboList = ""
@@ -381,7 +381,7 @@ Partial Public Class FlipAppSettings
     ''' Uppercases the text while typing. Assigning Text moves the caret, so the saved
     ''' SelectionStart is put back afterwards.
     ''' </summary>
-    Private Sub cmbAgrigropus_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbAgrigropus_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbAgrigropus.TextChanged
         Dim L_Rdbtn As ComboBox = DirectCast(sender, ComboBox)
         Dim L_int As Integer = L_Rdbtn.SelectionStart
         L_Rdbtn.Text = L_Rdbtn.Text.ToUpper()
@@ -391,7 +391,7 @@ Partial Public Class FlipAppSettings
     ''' Selects the matching item only when the typed text equals an item exactly. Since the text
     ''' has been uppercased, items must be uppercase to match.
     ''' </summary>
-    Private Sub cmbAgrigropus_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbAgrigropus_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbAgrigropus.Leave
         Dim cmbAgrigropus As ComboBox = DirectCast(sender, ComboBox)
         If cmbAgrigropus.Items.Contains(cmbAgrigropus.Text) Then
             cmbAgrigropus.SelectedItem = cmbAgrigropus.Text
@@ -403,7 +403,7 @@ Partial Public Class FlipAppSettings
     ''' current instead. The loop starts at 1 because row 0 is the header, and both sides are
     ''' trimmed before comparing.
     ''' </summary>
-    Private Sub btnadd_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnadd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnadd.Click
         Dim L_blnFound As Boolean = False
         For L_i As Integer = 1 To cgdagricommgroups.Rows - 1
             If cmbAgrigropus.SelectedItem.ToString.Trim = cgdagricommgroups.GetData(L_i, "agricommoditygroups").ToString.Trim Then
@@ -418,14 +418,14 @@ Partial Public Class FlipAppSettings
             
         End If
     End Sub
-    Private Sub lblinfo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblinfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblinfo.Click
 
     End Sub
 
     ''' <summary>
     ''' The info label shows only on the two grid tabs, and Save is hidden only on the blocking tab.
     ''' </summary>
-    Private Sub TabControlRMS_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabControlRMS_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControlRMS.SelectedIndexChanged
         If TabControlRMS.SelectedTab.Name = "tpgAutoSquareOffTimings" Or TabControlRMS.SelectedTab.Name = "tpgcommoditygroups" Then
             lblinfo.Visible = True
         Else
@@ -442,7 +442,7 @@ Partial Public Class FlipAppSettings
     ''' Setting Rows to 1 keeps only the header row before the refill. The GET call passes blank and
     ''' zero filters.
     ''' </summary>
-    Private Sub BtFillAutoSquareoff_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BtFillAutoSquareoff_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtFillAutoSquareoff.Click
 
         cgdAutoSquareoff.Rows = 1
         Dim DtAutoSqroffPrdcts As DataTable = New DataTable
@@ -487,17 +487,17 @@ Partial Public Class FlipAppSettings
         End If
     End Sub
 
-    Private Sub rdbRegion_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rdbRegion_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbRegion.CheckedChanged
         If rdbRegion.Checked = True Then
             lblRegionLocationUsers.Text = "Region Code"
         End If
     End Sub
-    Private Sub rdbLocation_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rdbLocation_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbLocation.CheckedChanged
         If rdbLocation.Checked = True Then
             lblRegionLocationUsers.Text = "Location Code"
         End If
     End Sub
-    Private Sub rdbUsers_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rdbUsers_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdbUsers.CheckedChanged
         If rdbUsers.Checked = True Then
             lblRegionLocationUsers.Text = "User Code"
         End If

@@ -157,7 +157,7 @@ Partial Public Class FlipAppSettings
     ''' refreshed. Users are added with client True and Block 1, so they go through the
     ''' permanent-block step.
     ''' </summary>
-    Private Sub btnAddRegionLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAddRegionLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddRegionLocation.Click
         If rdbUsers.Checked = True Then
             UpdateDB("I", 0, True, 1, "UserCode")
             GetData("PermanantUserCode")
@@ -171,7 +171,7 @@ Partial Public Class FlipAppSettings
             GetData("Location")
         End If
     End Sub
-    Private Sub txtRMSStartTime_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtRMSStartTime_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRMSStartTime.KeyPress
         ' 8 is backspace and 48 to 57 are the digits 0 to 9. Time boxes also let ":" through, so
         ' "09:15" can be typed.
         If Asc(e.KeyChar) <> 8 Then

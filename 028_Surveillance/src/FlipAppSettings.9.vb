@@ -396,7 +396,7 @@ Partial Public Class FlipAppSettings
 
     End Sub
 
-    Private Sub btn_basketadd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btn_basketadd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_basketadd.Click
         basketadd()
     End Sub
     ''' <summary>
@@ -428,7 +428,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         TabControlOMS.SelectedIndex = 0
         tpg_BasketCreation.Focus()
     End Sub

@@ -31,7 +31,7 @@ Partial Public Class frmAdminModule
 #End Region
 #Region "Form Handler Codes"
     Private WithEvents Handler As FormHandler.Handler = New FormHandler.Handler
-    Private Sub Handler_Cancel(ByVal sender As System.Object, ByVal e As FormHandler.EventArgs)
+    Private Sub Handler_Cancel(ByVal sender As System.Object, ByVal e As FormHandler.EventArgs) Handles Handler.Cancel
         FormBorderStyle = FormBorderStyle.Sizable
         cmbApplicationCatagory.SelectedIndex = 0
         cgdTradableExchanges.AllowMerging = C1.Win.C1FlexGrid.AllowMergingEnum.RestrictAll
@@ -102,7 +102,7 @@ Partial Public Class frmAdminModule
         End If
     End Sub
 
-    Private Sub txtAddress_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtAddress_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAddress.KeyPress
         Dim lbln As Boolean
         lbln = CharacterAndNumberEntry(e.KeyChar)
         If lbln = True Then
@@ -110,7 +110,7 @@ Partial Public Class frmAdminModule
         End If
     End Sub
 
-    Private Sub txtAddress2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtAddress2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAddress2.KeyPress
         Dim lbln As Boolean
         lbln = CharacterAndNumberEntry(e.KeyChar)
         If lbln = True Then
@@ -118,7 +118,7 @@ Partial Public Class frmAdminModule
         End If
     End Sub
 
-    Private Sub txtState_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtState_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtState.KeyPress
         Dim lbln As Boolean
         lbln = CharacterEntry(e.KeyChar)
         If lbln = True Then
@@ -126,7 +126,7 @@ Partial Public Class frmAdminModule
         End If
     End Sub
 
-    Private Sub txtCity_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtCity_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCity.KeyPress
         Dim lbln As Boolean
         lbln = CharacterEntry(e.KeyChar)
         If lbln = True Then
@@ -144,7 +144,7 @@ Partial Public Class frmAdminModule
         End If
     End Sub
 
-    Private Sub txtPinCode_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtPinCode_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPinCode.KeyPress
         Dim lbln As Boolean
         lbln = NumericNumber(e.KeyChar, False)
         If lbln = False Then
@@ -173,7 +173,7 @@ Partial Public Class frmAdminModule
 
     End Sub
 
-    Private Sub cmdGeoCountry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdGeoCountry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGeoCountry.Click
         Try
             SearchCall(Me, "COUNTRY", "", True, "")
             ' A cancelled or failed search leaves the country text as it was.
@@ -186,7 +186,7 @@ Partial Public Class frmAdminModule
         End Try
     End Sub
     
-    Private Sub chkActive_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkActive_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkActive.CheckedChanged
     End Sub
 
     Private Sub cmdPhoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -235,7 +235,7 @@ Partial Public Class frmAdminModule
     Private Sub txtMaximumOrderValue_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
     End Sub
 
-    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click
         Dim objDS As New DataSet
         ' An empty profile name shows a prompt and makes no database call.
         If cmbProfile.Text <> "" Then

@@ -14,7 +14,7 @@ Partial Public Class frmAdminModule
     ''' copied to every row whose MemCheck is true. The scan starts at row 2, so rows 0 and 1 are
     ''' never overwritten. The column and row come from ColSel/RowSel, not from e.
     ''' </summary>
-    Private Sub cgdTradableExchanges_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdTradableExchanges_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdTradableExchanges.AfterEdit
         Dim lintCounter As Integer
         Dim lintCounter1 As Integer
         Dim lintCounter2 As Integer
@@ -55,7 +55,7 @@ Partial Public Class frmAdminModule
     ''' The checkboxes follow their column's Left so they stay over the header. The y position stays
     ''' 78.
     ''' </summary>
-    Private Sub cgdTradableExchanges_AfterResizeColumn(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdTradableExchanges_AfterResizeColumn(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdTradableExchanges.AfterResizeColumn
         chkMinOrdVal.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MinOrdVal").Left + 91, 78)
         chkMaxOrdVal.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdVal").Left + 94, 78)
         chkMaxOrderQty.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdQty").Left + 70, 78)
@@ -65,7 +65,7 @@ Partial Public Class frmAdminModule
     ''' <summary>
     ''' Scrolling moves the column Left, so the header checkboxes are repositioned here as well.
     ''' </summary>
-    Private Sub cgdTradableExchanges_AfterScroll(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RangeEventArgs)
+    Private Sub cgdTradableExchanges_AfterScroll(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RangeEventArgs) Handles cgdTradableExchanges.AfterScroll
         chkMinOrdVal.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MinOrdVal").Left + 91, 78)
         chkMaxOrdVal.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdVal").Left + 90, 78)
         chkMaxOrderQty.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdQty").Left + 60, 78)
@@ -274,10 +274,10 @@ Partial Public Class frmAdminModule
         Return OrderPermission
     End Function
 
-    Private Sub txtUserName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtUserName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUserName.TextChanged
     End Sub
 
-    Private Sub tabUserDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tabUserDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabUserDetails.Click
     End Sub
 
     ''' <summary>
@@ -339,7 +339,7 @@ Partial Public Class frmAdminModule
     ''' Truncates, without rounding, to two decimals, e.g. "12.3456" becomes "12.34", and moves the
     ''' caret to the end.
     ''' </summary>
-    Private Sub txtMultiplier_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtMultiplier_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtMultiplier.KeyUp
         Dim larrText() As String
         Dim ltxtmultiplier As TextBox
         ltxtmultiplier = CType(sender, TextBox)
@@ -359,7 +359,7 @@ Partial Public Class frmAdminModule
     ''' is blocked once the text is 7 characters long, so the integer part tops out at 7 digits. The
     ''' dot is still accepted. The check looks at the text before the key lands, not at the caret.
     ''' </summary>
-    Private Sub txtMultiplier_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtMultiplier_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMultiplier.KeyPress
         Dim ltxtMulti As TextBox
         ltxtMulti = CType(sender, TextBox)
         If Not Char.IsDigit(e.KeyChar) Then
@@ -396,7 +396,7 @@ Partial Public Class frmAdminModule
     ''' Ticking enables the options and defaults to scripwise. Unticking resets margin and recovery
     ''' to "0" and disables the group.
     ''' </summary>
-    Private Sub chkCollateralFactor_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkCollateralFactor_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCollateralFactor.CheckedChanged
         If chkCollateralFactor.Checked = True Then
             radScripwise.Enabled = True
             radFlat.Enabled = True
@@ -423,7 +423,7 @@ Partial Public Class frmAdminModule
     ''' when recovery is blank and flat is non-zero. Both sides of Or are always evaluated. 6 is the
     ''' Yes result.
     ''' </summary>
-    Private Sub txtFlat_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtFlat_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFlat.Leave
         Dim intDialogResult As Int32
         If txtFlat.Text <> "" Then
             If txtRecovery.Text = "0" Or txtRecovery.Text.Trim = "" And CDbl(txtFlat.Text) <> 0 Then
@@ -441,7 +441,7 @@ Partial Public Class frmAdminModule
     ''' do not step it. Up acts only below 100 and Down only above 0. Double.Parse follows the
     ''' current culture.
     ''' </summary>
-    Private Sub txtFlat_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtFlat_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFlat.KeyDown
         Dim StrValue As Double
         Dim txtValue As TextBox
         txtValue = CType(sender, TextBox)
@@ -465,7 +465,7 @@ Partial Public Class frmAdminModule
 
     End Sub
 
-    Private Sub txtFlat_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtFlat_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFlat.KeyPress
         Dim larrText() As String
         Dim ltxtmultiplier As TextBox
         ltxtmultiplier = CType(sender, TextBox)
@@ -492,7 +492,7 @@ Partial Public Class frmAdminModule
     ''' <summary>
     ''' Leaving flat mode resets both boxes to "0", so stale values are not kept.
     ''' </summary>
-    Private Sub radFlat_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub radFlat_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radFlat.CheckedChanged
         If radFlat.Checked = True Then
             txtFlat.Enabled = True
             txtRecovery.Enabled = True
@@ -510,7 +510,7 @@ Partial Public Class frmAdminModule
     ''' An integer part above 100 loses its last character on each key up, e.g. "1005" becomes "100"
     ''' and "101" becomes "10". "100" itself is kept.
     ''' </summary>
-    Private Sub txtFlat_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtFlat_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFlat.KeyUp
         Dim larrText() As String
         Dim ltxtflat As TextBox
         ltxtflat = CType(sender, TextBox)
@@ -544,7 +544,7 @@ Partial Public Class frmAdminModule
     ''' <summary>
     ''' Same as the flat handler, with an upper bound of 99999999.99 instead of 100.
     ''' </summary>
-    Private Sub txtFixedMargin_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtFixedMargin_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFixedMargin.KeyDown
         Dim StrValue As Double
         Dim txtValue As TextBox
         txtValue = CType(sender, TextBox)
@@ -573,7 +573,7 @@ Partial Public Class frmAdminModule
     ''' integer part stays within 9 digits. The trim below acts on the text before this key is
     ''' inserted.
     ''' </summary>
-    Private Sub txtFixedMargin_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtFixedMargin_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFixedMargin.KeyPress
         Dim larrText() As String
         Dim ltxtmultiplier As TextBox
         ltxtmultiplier = CType(sender, TextBox)
@@ -627,7 +627,7 @@ Partial Public Class frmAdminModule
     ''' Each key up removes one character from an integer part longer than 9 digits. A pasted
     ''' "12345678901" needs two key ups to reach "123456789". Decimals are truncated to two.
     ''' </summary>
-    Private Sub txtFixedMargin_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtFixedMargin_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFixedMargin.KeyUp
         Dim larrText() As String
         Dim ltxtntxtFixedMargin As TextBox
         ltxtntxtFixedMargin = CType(sender, TextBox)

@@ -95,7 +95,7 @@ Partial Public Class frmAdminModule
             End If
         End If
     End Function
-    Private Sub txtUserCode_KeyPress_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtUserCode_KeyPress_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUserCode.KeyPress
 
         ' Letters, digits and control keys such as Backspace are allowed. Everything else is
         ' dropped.
@@ -103,7 +103,7 @@ Partial Public Class frmAdminModule
             e.Handled = True
         End If
     End Sub
-    Private Sub txtUserName_KeyPress_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtUserName_KeyPress_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUserName.KeyPress
 
         ' Names allow letters, spaces and parentheses, plus control keys.
         If Not Char.IsLetter(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) AndAlso Not Char.IsWhiteSpace(e.KeyChar) Then
@@ -115,7 +115,7 @@ Partial Public Class frmAdminModule
             End Select
         End If
     End Sub
-    Private Sub cgdBankDetails_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdBankDetails_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdBankDetails.CellButtonClick
         Try
 
             Dim llngcurTradeSeqno As Long = 0
@@ -162,7 +162,7 @@ Partial Public Class frmAdminModule
             gCommModule.HandleExecption(ex.Message + " :: " + ex.Source + " ::Sub FillUserDetails... ")
         End Try
     End Sub
-    Private Sub cgdBankDetails_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cgdBankDetails_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cgdBankDetails.KeyDown
         Select Case e.KeyCode
             Case Keys.Delete
                 If cgdBankDetails.Row.ToString IsNot Nothing And cgdBankDetails.Row >= 1 Then
@@ -246,7 +246,7 @@ Partial Public Class frmAdminModule
         Next
     End Sub
 
-    Private Sub chkITClient_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkITClient_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkITClient.CheckedChanged
         Dim lintcntr As Integer
         For lintcntr = 1 To cgdTradableExchanges.Rows
             Try
@@ -271,7 +271,7 @@ Partial Public Class frmAdminModule
         Next
     End Sub
 
-    Private Sub txtPhoneno_KeyPress_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtPhoneno_KeyPress_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPhoneno.KeyPress
         ' Phone numbers allow digits and hyphens, plus control keys.
         If Not Char.IsDigit(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) Then
             Select Case e.KeyChar

@@ -488,7 +488,7 @@ Partial Public Class frmAdminModule
         End Try
     End Sub
 
-    Private Sub tvwUsers_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
+    Private Sub tvwUsers_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvwUsers.BeforeSelect
         ' This keeps the node that was active before the selection changes.
         lobjPrevActive = lobjActive
     End Sub
@@ -496,7 +496,7 @@ Partial Public Class frmAdminModule
     ''' <summary>
     ''' Exceptions in this handler are caught and dropped with no message.
     ''' </summary>
-    Private Sub tvwUsers_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub tvwUsers_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tvwUsers.MouseDown
         Try
             ' The popup opens only on right-click, for logins below role 20. It does not open
             ' while psButtonFlag is "E" or access rights are NOACCESS.

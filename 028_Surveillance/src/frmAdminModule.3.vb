@@ -18,7 +18,7 @@ Partial Public Class frmAdminModule
     ' Handler is declared once, WithEvents, in FrmAdminModule.6.vb: Private Property Handler() As FormHandler.Handler
 
 
-    Private Sub tvwUsers_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs)
+    Private Sub tvwUsers_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvwUsers.AfterLabelEdit
         Try
             ' WinForms passes a Nothing label when the edit is cancelled or the text is left
             ' unchanged, so the node keeps its old text and nothing is sent to the database.
@@ -29,13 +29,13 @@ Partial Public Class frmAdminModule
                     ' The new name is trimmed and upper-cased both for the uniqueness check and
                     ' for the rename, so the stored name matches what was checked. The current
                     ' user's own code is passed so its existing row is excluded from the check.
-                    If pobjDB.UniqueString("UserName", "Users", UCase(e.Label.Trim), "UserCode", CStr(e.Node.Tag.UserCode)) Then
+                    If UniqueString("UserName", "Users", UCase(e.Label.Trim), "UserCode", CStr(e.Node.Tag.UserCode)) Then
                         Dim objDs As New DataTable
                         ' Single quotes are doubled so the values stay inside their SQL literals;
                         ' for example, O'NEIL is sent as 'O''NEIL'.
                         psExecuteDML = "SpRenameUser '" + Replace(CStr(lobjActive.Tag.Usercode), "'", "''") + "','" + UCase(e.Label.Trim).Replace("'", "''") + "'"
                         pobjDB.InsertSQLToDT(psExecuteDML, "Query", "")
-                        psQueryExecuteResult = pobjDB.ExecuteSQLFromDT()
+                        psQueryExecuteResult = GetSingleFieldString("SpRenameUser", "p_UserCode", CStr(lobjActive.Tag.Usercode), "p_UserName", UCase(e.Label.Trim))
                         ' The confirmation appears only when the result text contains SUCCESS; any
                         ' other result gives no message and leaves the edited label in place.
                         If InStr(psQueryExecuteResult, "SUCCESS") > 0 Then
@@ -48,11 +48,11 @@ Partial Public Class frmAdminModule
                 ElseIf tabUserRights.SelectedTab.Name = "tabUserRoles" Then
                     ' The role's current name is passed so the role is not counted as a duplicate
                     ' of itself.
-                    If pobjDB.UniqueString("RoleName", "UserRoles", UCase(e.Label.Trim), "RoleName", CStr(e.Node.Tag.UserGroupName)) Then
+                    If UniqueString("RoleName", "UserRoles", UCase(e.Label.Trim), "RoleName", CStr(e.Node.Tag.UserGroupName)) Then
                         Dim objDs As New DataTable
                         psExecuteDML = "SpRenameRole '" & Replace(CStr(lobjActive.Tag.UserGroup), "'", "''") & "'," & "'" & UCase(e.Label.Trim).Replace("'", "''") & "'"
                         pobjDB.InsertSQLToDT(psExecuteDML, "Query", "")
-                        psQueryExecuteResult = pobjDB.ExecuteSQLFromDT()
+                        psQueryExecuteResult = GetSingleFieldString("SpRenameRole", "p_Role", CStr(lobjActive.Tag.UserGroup), "p_RoleName", UCase(e.Label.Trim))
                         If InStr(psQueryExecuteResult, "SUCCESS") > 0 Then
                             MsgBox("Renamed Successfully..", MsgBoxStyle.Information)
                         End If
@@ -119,7 +119,7 @@ Partial Public Class frmAdminModule
     End Function
 
 
-    Private Sub tvwUsers_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub tvwUsers_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvwUsers.AfterSelect
         cmCreate.Hide()
         Try
             ' Or does not short-circuit, so every group comparison is evaluated. Outside the

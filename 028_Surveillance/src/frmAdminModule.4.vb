@@ -13,7 +13,7 @@ Partial Public Class frmAdminModule
     ''' Rebuilds the children of the node being expanded from SpGetUsers on every expansion. Level 0
     ''' nodes are skipped, and any error is reported instead of cancelling the expansion.
     ''' </summary>
-    Private Sub tvwUsers_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
+    Private Sub tvwUsers_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvwUsers.BeforeExpand
         Try
             Me.Cursor = Cursors.WaitCursor
             tvwUsers.Enabled = False
@@ -294,7 +294,8 @@ Partial Public Class frmAdminModule
         tvwUsers.Enabled = True
     End Sub
 
-    Private Sub tvwUsers_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub tvwUsers_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvwUsers.DragDrop
+        MoveUser(CType(e.Data.GetData(GetType(TreeNode)), TreeNode), tvwUsers.GetNodeAt(tvwUsers.PointToClient(New Point(e.X, e.Y))))
 
     End Sub
 
@@ -304,19 +305,19 @@ Partial Public Class frmAdminModule
 
 #Region "------- 26-10-2007 --------------"
 
-    Private Sub tvwUsers_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+    Private Sub tvwUsers_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvwUsers.ItemDrag
 
         ' The dragged node itself is the drag data, and only a move is offered.
         Me.DoDragDrop(e.Item, DragDropEffects.Move)
     End Sub
 
-    Private Sub tvwUsers_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub tvwUsers_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvwUsers.DragEnter
         ' Every drag entering the tree is accepted as a move, whatever its data.
         e.Effect = DragDropEffects.Move
 
     End Sub
 
-    Private Sub tvwUsers_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub tvwUsers_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tvwUsers.KeyPress
         ' Character code 13 is Enter.
         If Asc(e.KeyChar) = 13 Then
             ' SelectedNode is Nothing when no node is selected, and that value is stored as well.

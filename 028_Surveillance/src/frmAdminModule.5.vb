@@ -365,7 +365,7 @@ Partial Public Class frmAdminModule
     Private Function UserMoveValidate(ByVal lobjMoveNode As TreeNode, ByVal lobjDestinationNode As TreeNode) As Boolean
 
         ' Only an exact Y result allows the move; anything else is treated as refused.
-        Return IIf(pobjDB.GetSingleFieldString("SpUserMoveValidate " + ToSqlLiteral(lobjMoveNode.Tag.Usercode) + "," + ToSqlLiteral(lobjDestinationNode.Tag.Usercode)) = "Y", True, False)
+        Return IIf(GetSingleFieldString("SpUserMoveValidate", "p_UserCode", lobjMoveNode.Tag.Usercode, "p_DestUserCode", lobjDestinationNode.Tag.Usercode) = "Y", True, False)
     End Function
 
     Private Function ToSqlLiteral(ByVal lobjValue As Object) As String
@@ -396,7 +396,7 @@ Partial Public Class frmAdminModule
 #Region "Tree Popup"
 
 
-    Private Sub mnuRename_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuRename_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRename.Click
         Try
             If IsNothing(lobjActive.Tag) Then
 
@@ -413,7 +413,7 @@ Partial Public Class frmAdminModule
 #End Region
 
 #Region "Tabcontrol"
-    Private Sub tabUserRights_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tabUserRights_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabUserRights.SelectedIndexChanged
 
         Select Case tabUserRights.SelectedIndex
             Case 0
@@ -428,7 +428,7 @@ Partial Public Class frmAdminModule
 
 #End Region
 
-    Private Sub tmrWait_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrWait_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrWait.Tick
         ' Replays selection of the active node as though clicked, then stops so it runs once per
         ' Start.
         Dim arg As New TreeViewEventArgs(Me.lobjActive, TreeViewAction.ByMouse)

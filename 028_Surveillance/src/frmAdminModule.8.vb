@@ -75,7 +75,7 @@ Partial Public Class frmAdminModule
             HandleExecption(ex.Message & " :: " & ex.Source & " ::Sub FillUserDetails... ")
         End Try
     End Sub
-    Private Sub cmdLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLocation.Click
         Dim loLoadArgs As SubSearchArgs = New SubSearchArgs
         Try
             Dim cmd As New DBCommand

@@ -29,7 +29,7 @@ Partial Public Class frmAdminModule
     Dim LsUserexchanges As List(Of String) = New List(Of String)
     Dim Occupationlist As Dictionary(Of Integer, String) = New Dictionary(Of Integer, String)
 
-    Private Sub cgdTradableExchanges_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdTradableExchanges_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdTradableExchanges.CellButtonClick
         Try
             Dim trn As DBCommand = New DBCommand
             Dim objFormHandlerSubSearchArgs = New SubSearchArgs
@@ -58,7 +58,7 @@ Partial Public Class frmAdminModule
         End Try
     End Sub
 
-    Private Sub btnProfileSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnProfileSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProfileSave.Click
         If txtProfileName.Text.Trim = "" Then
             Call MsgRequired("Profile Name", "")
             txtProfileName.Focus()
@@ -142,7 +142,7 @@ Partial Public Class frmAdminModule
         Return count
     End Function
 
-    Private Sub cmbUsers_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbUsers_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbUsers.SelectedValueChanged
 
     End Sub
 
@@ -201,32 +201,32 @@ Partial Public Class frmAdminModule
         Return parentUserList
     End Function
 
-    Private Sub cmbUsers_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cmbUsers_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmbUsers.KeyDown
         If e.KeyCode = Keys.Enter Then
             OtherUsers()
         End If
     End Sub
 
-    Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         OtherUsers()
 
     End Sub
 
-    Private Sub listparentUsers_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub listparentUsers_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles listparentUsers.KeyPress
     End Sub
 
-    Private Sub listparentUsers_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub listparentUsers_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listparentUsers.MouseClick
         Dim count As Integer = 0
         Dim user As String
         user = listparentUsers.SelectedItem
     End Sub
 
-    Private Sub DeleteOtherParentUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DeleteOtherParentUser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteOtherParentUser.Click
         DeleteParentUser()
 
     End Sub
 
-    Private Sub listparentUsers_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub listparentUsers_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles listparentUsers.DoubleClick
         DeleteParentUser()
 
     End Sub
@@ -235,7 +235,7 @@ Partial Public Class frmAdminModule
         listparentUsers.Items.Remove(listparentUsers.SelectedItem)
     End Function
 
-    Private Sub listparentUsers_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub listparentUsers_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles listparentUsers.KeyDown
         If e.KeyCode = Keys.Delete Then
             DeleteParentUser()
         End If
@@ -312,11 +312,11 @@ Partial Public Class frmAdminModule
         End Try
     End Function
 
-    Private Sub cmbClientType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbClientType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbClientType.SelectedIndexChanged
         SetClientType()
     End Sub
 
-    Private Sub cgdTradableExchanges_CellChanged(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdTradableExchanges_CellChanged(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdTradableExchanges.CellChanged
         Try
             If cgdTradableExchanges.ColumnCollection(e.Col).Name.Equals("MemCheck") Then
 
@@ -418,7 +418,7 @@ Partial Public Class frmAdminModule
         End Try
     End Sub
 
-    Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
         DeleteParentUser()
 
     End Sub
@@ -435,7 +435,7 @@ Partial Public Class frmAdminModule
 
         ' A missing or unparsable EnableOptBuySell setting leaves EnableOption False, because
         ' TryParse writes False when it fails. For example, "yes" gives False.
-        If gCommModule.Initialsettings.ContainsKey("EnableOptBuySell") AndAlso gCommModule.Initialsettings("EnableOptBuySell") <> "" And gCommModule.Initialsettings("EnableOptBuySell") IsNot Nothing Then
+        If gCommModule.Initialsettings.ContainsKey("EnableOptBuySell") AndAlso gCommModule.Initialsettings("EnableOptBuySell") <> "" AndAlso gCommModule.Initialsettings("EnableOptBuySell") IsNot Nothing Then
             Boolean.TryParse(gCommModule.Initialsettings("EnableOptBuySell"), EnableOption)
         End If
         ' Add any initialization after the InitializeComponent() call.
@@ -446,7 +446,7 @@ Partial Public Class frmAdminModule
         ShowCompanyStructure()
     End Sub
 
-    Private Sub txtUserCode_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtUserCode_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtUserCode.Leave
 
         For rowindex As Integer = 2 To Me.cgdTradableExchanges.Rows - 1
             If cgdTradableExchanges.Item(rowindex, "MemCheck") = True Then

@@ -25,7 +25,7 @@ Partial Public Class frmCreditRqstApproval
     ''' Loads credit requests for the chosen statuses, regions and date range, then merges them into
     ''' dtCrRequest by ReqId.
     ''' </summary>
-    Private Sub cmdRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRefresh.Click
         Try
             Dim lcDBCmd As New DBCommand
             Dim lcApprovalStatus As String = ""
@@ -326,7 +326,7 @@ Partial Public Class frmCreditRqstApproval
     ''' Sends every pending "A" row to creditRqstApproval and reloads the grid. In bulk mode the
     ''' row's BulkUpdate decides between approve and reject.
     ''' </summary>
-    Private Sub cmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpdate.Click
         Try
 
             Dim lcModified As Boolean = False

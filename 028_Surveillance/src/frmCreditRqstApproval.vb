@@ -34,14 +34,14 @@ Partial Public Class frmCreditRqstApproval
     Private m_WidthDict As Dictionary(Of String, Integer)
     Private colDetails As Dictionary(Of String, Boolean)
 
-    Private Sub frmCreditRqstApproval_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmCreditRqstApproval_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Without a stored region selection in the tag, the previously saved regions are left
         ' unchanged.
         If lstRegion.Tag Is Nothing Then Exit Sub
         objMySetting.CreditRqstRegions = CStr(lstRegion.Tag)
     End Sub
 
-    Private Sub frmCreditRqstApproval_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmCreditRqstApproval_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim lstCol As New List(Of Integer)
             Dim gridd As New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
@@ -130,7 +130,7 @@ Partial Public Class frmCreditRqstApproval
         End If
     End Sub
 
-    Private Sub radBulk_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub radBulk_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radBulk.CheckedChanged
         Try
             If Me.radBulk.Checked Then
                 ' Bulk mode works only on pending requests, so the status filter is fixed and

@@ -57,7 +57,7 @@ Partial Class frmSecurity
 
     Private WithEvents Handler As FormHandler.Handler
 
-    Private Sub Handler_PrepareMainSearch(ByVal sender As Object, ByVal e As FormHandler.SearchArgs)
+    Private Sub Handler_PrepareMainSearch(ByVal sender As Object, ByVal e As FormHandler.SearchArgs) Handles Handler.PrepareMainSearch
         'add the security conditions required to narrow down your search
         Try
             Dim SCom As New DBTransactionFrameWork.DBCommand
@@ -77,7 +77,7 @@ Partial Class frmSecurity
         End Try
     End Sub
 
-    Private Sub Handler_Save(ByVal sender As Object, ByVal e As FormHandler.SaveEventArgs)
+    Private Sub Handler_Save(ByVal sender As Object, ByVal e As FormHandler.SaveEventArgs) Handles Handler.Save
         'Here we are going to insert a Master record
         Try
             ' Dispatch goes by the tab page's Name string, so renaming a tab page in the designer
@@ -188,7 +188,7 @@ Partial Class frmSecurity
             ElseIf tabSecurity.SelectedTab.Name = "tpgMarginUpdation" Then
                 If MessageBox.Show("This may take few minutes for the updation. Do you want to continue?", "Flip", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
-                    ProcessAndSendAmqMessage(e)
+                    ProcessAndSendAmqMessage()
                     ' Cancel is set after the update is sent, so the handler takes no further save
                     ' step for this tab.
                     e.Cancel = True

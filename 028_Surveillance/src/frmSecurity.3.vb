@@ -221,7 +221,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub cmdSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSecurity.Click
         Dim objArg As New Global.FormHandler.SubSearchArgs
         Try
             ' The lookup is limited to one venue, so one must be chosen first.
@@ -256,7 +256,7 @@ Partial Public Class frmSecurity
     End Sub
 
 
-    Private Sub cmdView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdView.Click
         Try
 
             chkAll.Checked = False
@@ -380,7 +380,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub chkAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAll.CheckedChanged
 
         Dim tmp As Integer
 

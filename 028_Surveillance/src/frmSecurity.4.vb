@@ -35,7 +35,7 @@ Partial Public Class frmSecurity
 
 #Region "Variables Margin"
 
-    Private Sub tabSecurity_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabSecurity_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabSecurity.SelectedIndexChanged
         Try
             If tabSecurity.SelectedTab.Name = "tpgSecurity" Then
                 Handler.RaiseCancel()
@@ -53,7 +53,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub txtMSecCode_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtMSecCode_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMSecCode.KeyPress
         ' Enter runs the view only while cmdView is enabled.
         If Asc(e.KeyChar) = Keys.Enter AndAlso cmdView.Enabled Then Call cmdView_Click(sender, e)
     End Sub
@@ -62,7 +62,7 @@ Partial Public Class frmSecurity
     ''' Digits after the decimal point are cut to two, not rounded, so "12.3456" becomes "12.34".
     ''' Text without a "." is left alone.
     ''' </summary>
-    Private Sub cgdSecurity_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdSecurity_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdSecurity.AfterEdit
         Try
             Try
                 Dim parts() As String
@@ -134,7 +134,7 @@ Partial Public Class frmSecurity
     ''' happens only when the last edited column was SessionEndTime or SecStat; numeric columns are
     ''' not copied again here.
     ''' </summary>
-    Private Sub chkApply_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkApply_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkApply.CheckedChanged
         Try
             If chkApply.Checked Then
                 Dim i As Integer
@@ -156,7 +156,7 @@ Partial Public Class frmSecurity
     ''' <summary>
     ''' Errors here are only logged, not shown, so a failed total never interrupts editing.
     ''' </summary>
-    Private Sub cgdSecurity_CellChanged(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub cgdSecurity_CellChanged(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdSecurity.CellChanged
         Try
             If e.Col <> 0 Then
                 ' Only VarMargin and AddBrokerMgn trigger a recount. Writing TotalMargin raises
@@ -408,7 +408,7 @@ Partial Public Class frmSecurity
     End Sub
 #End Region
 
-    Private Sub btnSubmit_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnSubmit_Click(sender As System.Object, e As System.EventArgs) Handles btnSubmit.Click
         ' An empty exchange stops the load before any query is made.
         If obj.cmbExchange.SelectedItem = "" Then
             MsgBox("Please select Exchange.", MsgBoxStyle.Information)

@@ -7,7 +7,7 @@ Imports Surveillance.Logging
 Partial Public Class frmSecurity
     Inherits System.Windows.Forms.Form
 
-    Private dicsymbolinfo As Dictionary(Of String, SymbolInfo)
+    Private dicsymbolinfo As New Dictionary(Of String, SymbolInfo)
 
     Friend WithEvents txtUsercode As System.Windows.Forms.TextBox
     Friend WithEvents cmbVenue1 As System.Windows.Forms.ComboBox
@@ -24,7 +24,7 @@ Partial Public Class frmSecurity
     Friend WithEvents lstSecurity As System.Windows.Forms.ListBox
     Friend WithEvents cgdTradableExchanges As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 
-    Private Sub mnuCopyToExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuCopyToExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCopyToExcel.Click
         ' Copies whichever grid belongs to the active tab.
         If tabSecurity.SelectedTab.Name = "tpgMultiSecurityUpdation" Then
             Call CopyToExcel(cgdSecurity)
@@ -36,7 +36,7 @@ Partial Public Class frmSecurity
     ''' <summary>
     ''' Only digits, control keys and "." get through.
     ''' </summary>
-    Private Sub txtmStrikePrice_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+    Private Sub txtmStrikePrice_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtmStrikePrice.KeyPress
         If Char.IsDigit(e.KeyChar) = False AndAlso Char.IsControl(e.KeyChar) = False Then
             If e.KeyChar.Equals("."c) = False Then
                 e.Handled = True
@@ -61,7 +61,7 @@ Partial Public Class frmSecurity
         End If
     End Sub
 
-    Private Sub cmbInstType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbInstType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbInstType.SelectedIndexChanged
         ' Strike, call/put and style apply only to option instruments. Both branches reset strike
         ' and call/put so no option values carry over.
         If cmbInstType.Text.Contains("OPT") Then
@@ -83,7 +83,7 @@ Partial Public Class frmSecurity
     ''' held to 5 digits by dropping the last character. With a dot the decimals are cut to 2, so
     ''' "123.456" becomes "123.45". The caret is then moved to the end.
     ''' </summary>
-    Private Sub txtmStrikePrice_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtmStrikePrice_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtmStrikePrice.KeyUp
         Dim txtsprice As TextBox = CType(sender, TextBox)
         Dim num As String()
         num = txtsprice.Text.Split(".")
@@ -105,30 +105,30 @@ Partial Public Class frmSecurity
     ''' Round-trips through Decimal to normalise the text, so "007.50" becomes "7.50". Text that
     ''' does not parse throws here.
     ''' </summary>
-    Private Sub txtmStrikePrice_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtmStrikePrice_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtmStrikePrice.Leave
         If txtmStrikePrice.Text.Trim <> "" Then
             txtmStrikePrice.Text = Convert.ToDecimal(txtmStrikePrice.Text.Trim)
         End If
     End Sub
 
 
-    Private Sub Label11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label11.Click
 
     End Sub
 
-    Private Sub cgdSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cgdSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cgdSecurity.Click
 
     End Sub
 
-    Private Sub Label30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label30.Click
 
     End Sub
 
-    Private Sub txtMSecCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtMSecCode_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMSecCode.TextChanged
 
     End Sub
 
-    Private Sub cmbVenue_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbVenue_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbVenue1.SelectedIndexChanged
         Try
             lstSecurity.Items.Clear()
             ' Setting Rows to 1 keeps only the header row, so securities picked for the previous
@@ -200,7 +200,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         Try
             If lstSecurity.SelectedItems.Count > 0 Then
                 For Each sc As String In lstSecurity.SelectedItems
@@ -239,13 +239,13 @@ Partial Public Class frmSecurity
             pLogger.WriteLine(LogType.Error, "Error in frmAllowTrading in btnAdd_Click():" + ex.Message)
         End Try
     End Sub
-    Private Sub cgdTradableExchanges_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cgdTradableExchanges_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cgdTradableExchanges.KeyDown
         ' RowSel > 0 keeps the header row from being removed.
         If e.KeyCode = Keys.Delete AndAlso (cgdTradableExchanges.Rows > 0 And cgdTradableExchanges.RowSel > 0) Then
             cgdTradableExchanges.RemoveItem(cgdTradableExchanges.RowSel)
         End If
     End Sub
-    Private Sub radClient_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub radClient_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radClient.CheckedChanged
         ListBox2.Items.Clear()
         ListBox1.Items.Clear()
     End Sub
@@ -253,7 +253,7 @@ Partial Public Class frmSecurity
     ''' <summary>
     ''' Switching to location clears both lists and the user code, then reloads the locations.
     ''' </summary>
-    Private Sub radLocation_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub radLocation_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radLocation.CheckedChanged
         Try
             ListBox1.Items.Clear()
             ListBox2.Items.Clear()
@@ -276,7 +276,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub radRegion_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub radRegion_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radRegion.CheckedChanged
         txtUsercode.Text = ""
         ListBox2.Items.Clear()
         ListBox1.Items.Clear()
@@ -286,7 +286,7 @@ Partial Public Class frmSecurity
     ''' <summary>
     ''' Copies the selected items to the chosen list and skips ones already there.
     ''' </summary>
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         If ListBox1.SelectedItems.Count > 0 Then
             For Each str As String In ListBox1.SelectedItems
                 If Not ListBox2.Items.Contains(str) Then
@@ -296,18 +296,18 @@ Partial Public Class frmSecurity
         End If
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ListBox2.Items.Remove(ListBox2.SelectedItem)
     End Sub
 
-    Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click
         ' Row 0 is the header, so it is never removed.
         If cgdTradableExchanges.RowSel > 0 Then
             cgdTradableExchanges.RemoveItem(cgdTradableExchanges.RowSel)
         End If
     End Sub
 
-    Private Sub AddAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddAll.Click
         Try
             If lstSecurity.Items.Count > 0 Then
                 For Each sc As String In lstSecurity.Items
@@ -345,7 +345,7 @@ Partial Public Class frmSecurity
     ''' <summary>
     ''' Copies every available item and skips ones already in the chosen list.
     ''' </summary>
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If ListBox1.Items.Count > 0 Then
             For Each str As String In ListBox1.Items
                 If Not ListBox2.Items.Contains(str) Then
@@ -355,11 +355,11 @@ Partial Public Class frmSecurity
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ListBox2.Items.Clear()
     End Sub
 
-    Private Sub btnRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveAll.Click
         ' Drops every data row and keeps the header.
         cgdTradableExchanges.Rows = 1
     End Sub
@@ -388,7 +388,7 @@ Partial Public Class frmSecurity
     ''' Loading a new selection replaces the grid. Answering No leaves the grid as it is and loads
     ''' nothing.
     ''' </summary>
-    Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox2.SelectedIndexChanged
         Try
             If cgdTradableExchanges.Rows > 1 Then
                 If MessageBox.Show("Do you want to clear selected security?", "Info", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then

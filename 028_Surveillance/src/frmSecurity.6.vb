@@ -157,7 +157,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         Try
 
             Dim l As String
@@ -234,7 +234,7 @@ Partial Public Class frmSecurity
 
     End Sub
 
-    Private Sub cmbInstrument_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbInstrument_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbInstrument1.Leave
         ' Call/put and style only apply to instruments whose code starts with OPT.
         If cmbInstrument1.Text.StartsWith("OPT") Then
             cmbCallPut1.Enabled = True
@@ -245,7 +245,7 @@ Partial Public Class frmSecurity
         End If
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkEnableFilter.CheckedChanged
         ' The filters are cleared both when the panel is shown and when it is hidden, so hidden
         ' values never narrow a search.
         cmbInstrument1.Text = ""
@@ -261,7 +261,7 @@ Partial Public Class frmSecurity
     End Sub
 
 
-    Private Sub cmbInstrument_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbInstrument_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbInstrument1.TextChanged
         Dim textBoxSender As ComboBox = DirectCast(sender, ComboBox)
 
         Dim iPos As Integer = textBoxSender.SelectionStart
@@ -271,7 +271,7 @@ Partial Public Class frmSecurity
         textBoxSender.SelectionStart = iPos
     End Sub
 
-    Private Sub cmbSecurity_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbSecurity_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSecurity1.TextChanged
         Dim textBoxSender As ComboBox = DirectCast(sender, ComboBox)
 
         Dim iPos As Integer = textBoxSender.SelectionStart
@@ -279,7 +279,7 @@ Partial Public Class frmSecurity
         textBoxSender.SelectionStart = iPos
     End Sub
 
-    Private Sub cmbCallPut_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbCallPut_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCallPut1.TextChanged
         Dim textBoxSender As ComboBox = DirectCast(sender, ComboBox)
 
         Dim iPos As Integer = textBoxSender.SelectionStart
@@ -287,7 +287,7 @@ Partial Public Class frmSecurity
         textBoxSender.SelectionStart = iPos
     End Sub
 
-    Private Sub cmbStyle_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbStyle_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbStyle1.TextChanged
         Dim textBoxSender As ComboBox = DirectCast(sender, ComboBox)
 
         Dim iPos As Integer = textBoxSender.SelectionStart
@@ -295,7 +295,7 @@ Partial Public Class frmSecurity
         textBoxSender.SelectionStart = iPos
     End Sub
 
-    Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Try
 
             Dim cmd As DBTransactionFrameWork.DBCommand
@@ -364,20 +364,20 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub frmAllowTrading_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmAllowTrading_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If
     End Sub
 
-    Private Sub txtUsercode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtUsercode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtUsercode.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' The search handler does not use its arguments, so Nothing is passed.
             btnSearch_Click(Nothing, Nothing)
         End If
     End Sub
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim cmd = New DBTransactionFrameWork.DBCommand
         Dim frmall As frmAllenabledSecurity = New frmAllenabledSecurity
         Dim du As DataTable
@@ -404,7 +404,7 @@ Partial Public Class frmSecurity
 
     End Sub
 
-    Private Sub btnGetData_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnGetData_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetData.Click
         Try
             Dim nRows As Integer = 1
             Dim cmd = New DBTransactionFrameWork.DBCommand

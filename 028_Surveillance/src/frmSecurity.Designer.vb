@@ -749,6 +749,7 @@ Partial Class frmSecurity
         Me.cgdSelectFiler.Location = New System.Drawing.Point(860, 5)
         Me.cgdSelectFiler.Size = New System.Drawing.Size(120, 60)
         Me.cgdSelectFiler.ColumnInfo = resources.GetString("cgdSelectFiler.ColumnInfo")
+        Me.cgdSelectFiler.Rows = 1
         Me.cgdSelectFiler.Visible = False
         '
         'chkAll
@@ -774,6 +775,7 @@ Partial Class frmSecurity
         Me.cgdSecurity.Location = New System.Drawing.Point(10, 125)
         Me.cgdSecurity.Size = New System.Drawing.Size(970, 395)
         Me.cgdSecurity.ColumnInfo = resources.GetString("cgdSecurity.ColumnInfo")
+        Me.cgdSecurity.Rows = 1
         Me.cgdSecurity.ContextMenuStrip = Me.mnuExport
         '
         'pnltop
@@ -857,6 +859,7 @@ Partial Class frmSecurity
         Me.cgdBrokerageUpdation.Location = New System.Drawing.Point(5, 100)
         Me.cgdBrokerageUpdation.Size = New System.Drawing.Size(980, 420)
         Me.cgdBrokerageUpdation.ColumnInfo = resources.GetString("cgdBrokerageUpdation.ColumnInfo")
+        Me.cgdBrokerageUpdation.Rows = 1
         Me.cgdBrokerageUpdation.ContextMenuStrip = Me.mnuExport
         '
         'Label36
@@ -1118,6 +1121,7 @@ Partial Class frmSecurity
         Me.cgdTradableExchanges.Location = New System.Drawing.Point(410, 200)
         Me.cgdTradableExchanges.Size = New System.Drawing.Size(575, 320)
         Me.cgdTradableExchanges.ColumnInfo = resources.GetString("cgdTradableExchanges.ColumnInfo")
+        Me.cgdTradableExchanges.Rows = 1
         '
         'Label42
         '
@@ -1164,6 +1168,7 @@ Partial Class frmSecurity
         Me.cgdcurrencyopenposition.Location = New System.Drawing.Point(10, 40)
         Me.cgdcurrencyopenposition.Size = New System.Drawing.Size(975, 480)
         Me.cgdcurrencyopenposition.ColumnInfo = resources.GetString("cgdcurrencyopenposition.ColumnInfo")
+        Me.cgdcurrencyopenposition.Rows = 1
         '
         'obj
         '

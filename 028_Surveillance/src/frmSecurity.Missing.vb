@@ -34,22 +34,69 @@ Partial Class frmSecurity
     Private liCompanyId As Long
 #End Region
 
-    ''' <summary>The F&amp;O columns of the security grid (expiry, strike, instrument type, F&amp;O intraday margin).</summary>
-    Private ReadOnly FAOColumns() As String = {"expirationdate", "StrikePrice", "INSTRUMENTTYPE", "faointramgn"}
+    ''' <summary>The F&amp;O margin columns of the margin grid.</summary>
+    Private ReadOnly FAOColumns() As String = {"faointradayonline", "FAOINTRADAYOFFLINE", "FAOINTRADAYONLINEMGN", "FAOINTRADAYOFFLINEMGN", "FAOBanned"}
 
-    ''' <summary>Shows or hides the F&amp;O filter fields (instrument type, expiry, strike, call/put, style).</summary>
+    ''' <summary>Shows or hides the derivative columns of the margin grid (strike, expiry, segment, call/put, style).</summary>
     Private Sub ShowColumns(ByVal Show As Boolean)
-        For Each ctl As Control In New Control() {lblInstumentType, cmbInstType, Label31, dtpMExpirationDate, Label32, txtmStrikePrice, Label33, cmbmCallPut, cmbMStyle}
-            If ctl IsNot Nothing Then ctl.Visible = Show
+        GridColumnStatus(Show)
+    End Sub
+
+    ''' <summary>Hides (Hide True) or shows the F&amp;O margin columns of the margin grid.</summary>
+    Private Sub ShowFAOColumns(ByVal Hide As Boolean)
+        For Each name As String In FAOColumns
+            cgdBrokerageUpdation.ColumnCollection(name).Visible = Not Hide
         Next
     End Sub
 
-    ''' <summary>Hides (Hide True) or shows the F&amp;O columns of the security grid.</summary>
-    Private Sub ShowFAOColumns(ByVal Hide As Boolean)
-        For Each name As String In FAOColumns
-            Dim li As Integer = cgdSecurity.ColIndex(name)
-            If li >= 0 Then cgdSecurity.ColHidden(li) = Hide
-        Next
+    ''' <summary>
+    ''' Margin update: one SECUPD request per ticked row of the margin grid (product, security status,
+    ''' the intraday, BTST, margin-funding and F&amp;O flags and margins, percentages sent as
+    ''' fractions) to the OMS topic; the outcome goes to the row's Status cell and to the log.
+    ''' </summary>
+    Private Sub ProcessAndSendAmqMessage()
+        Dim flags() As String = {"IntradayONLINE", "IntradayOFFLINE", "BTSTONLINE", "BTSTOFFLINE", "mgnfundingonline", "MGNFUNDINGOFFLINE", "faointradayonline", "FAOINTRADAYOFFLINE", "FAOBanned"}
+        Dim margins() As String = {"IntradayMargin", "BTSTONLINEMGN", "BTSTOFFLINEMGN", "MGNFUNDINGONLINEMGN", "MGNFUNDINGOFFLINEMGN", "FAOINTRADAYONLINEMGN", "FAOINTRADAYOFFLINEMGN", "InitialBuyMargin", "InitialSellMargin", "OtherBuyMargin", "OtherSellMargin", "DeliveryMargin"}
+        Try
+            For r As Integer = 1 To cgdBrokerageUpdation.Rows - 1
+                If cgdBrokerageUpdation(r, "Chk") = True Then
+                    Dim map As New PluginInterface.General.RequestMap
+                    map.SetGetDtoName = "LIVEUPDATION"
+                    map.SetGetDtoReply = True
+                    map.SetString("MessageType", "SECUPD")
+                    map.SetString("TableName", "Security")
+                    map.SetString("VenueCode", (cgdBrokerageUpdation(r, "Venue") & "").Trim)
+                    map.SetString("VenueScripCode", (cgdBrokerageUpdation(r, "VENUESCRIPCODE") & "").Trim)
+                    map.SetString("ProductType", cmbProductType.Text.Trim)
+                    map.SetString("EUser", gsUser)
+                    map.SetInt("Channel", 4)
+                    If (cgdBrokerageUpdation(r, "SecurityStatus") & "").Trim <> "" Then map.SetString("Status", (cgdBrokerageUpdation(r, "SecurityStatus") & "").Trim)
+                    For Each col As String In flags
+                        If (cgdBrokerageUpdation(r, col) & "").Trim <> "" Then map.SetString(col.ToUpper, (cgdBrokerageUpdation(r, col) & "").Trim)
+                    Next
+                    For Each col As String In margins
+                        If (cgdBrokerageUpdation(r, col) & "").Trim <> "" Then map.SetString(col.ToUpper, Val(cgdBrokerageUpdation(r, col) & "") / 100)
+                    Next
+                    Dim StringMessage As String = frmAdminModule.GetMessage(map)
+                    map.SetOmsTopc = objMySetting.OMSTopic
+                    Dim resp As PluginInterface.General.ResponceDto = objHostConfiguration.Host.getReport(map)
+                    If resp Is Nothing Then
+                        cgdBrokerageUpdation(r, "Status") = "Not Updated : Server Not Responding "
+                        InsertLog("SECUPD", StringMessage, "Failed ", cgdBrokerageUpdation(r, "Status"))
+                        Exit Sub
+                    ElseIf resp.ErrorCode <> 0 Then
+                        cgdBrokerageUpdation(r, "Status") = "Not Updated : ErrorCode: " & resp.ErrorCode & "Error : " & resp.Message
+                        InsertLog("SECUPD", StringMessage, "Failed ", cgdBrokerageUpdation(r, "Status"))
+                    Else
+                        cgdBrokerageUpdation(r, "Status") = "Updated"
+                        cgdBrokerageUpdation(r, "Chk") = False
+                        InsertLog("SECUPD", StringMessage, "Success ", cgdBrokerageUpdation(r, "Status"))
+                    End If
+                End If
+            Next
+        Catch ex As Exception
+            Message.Message.HandleError(ex)
+        End Try
     End Sub
 
     ''' <summary>One filter row per column of the security grid (the Chk column aside).</summary>

@@ -19,7 +19,7 @@ Imports fwSearch
 Partial Public Class frmSecurity
     Inherits System.Windows.Forms.Form
 
-    Private Sub Handler_BeforeSave(ByVal sender As Object, ByVal e As FormHandler.SaveEventArgs)
+    Private Sub Handler_BeforeSave(ByVal sender As Object, ByVal e As FormHandler.SaveEventArgs) Handles Handler.BeforeSave
         Try
 
 
@@ -140,7 +140,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub frmSecurity_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmSecurity_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             IstabSecurity = True
 
@@ -193,6 +193,7 @@ Partial Public Class frmSecurity
             ShowFAOColumns(True)
 
             FillVenue(Me.cmbVenue)
+            FillVenue(Me.cmbVenue1)
 
             ' The blank first entry lets the venue stay unselected. The Finally block disables
             ' instrument type while that blank is selected.
@@ -299,7 +300,7 @@ Partial Public Class frmSecurity
     ''' to clear its cached USERVENUEMEMBERSHIP data. Nothing is touched unless the user answers
     ''' Yes.
     ''' </summary>
-    Private Sub Handler_Delete(ByVal sender As Object, ByVal e As FormHandler.EventArgs)
+    Private Sub Handler_Delete(ByVal sender As Object, ByVal e As FormHandler.EventArgs) Handles Handler.Delete
         Try
             Dim sDesc As String = ""
             Dim sMsg As String = "Are you sure to remove all mapped security for clients"
@@ -371,7 +372,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub Handler_MainSearchResult(ByVal sender As Object, ByVal e As FormHandler.SearchResultArgs)
+    Private Sub Handler_MainSearchResult(ByVal sender As Object, ByVal e As FormHandler.SearchResultArgs) Handles Handler.MainSearchResult
         Try
             ' The pt-BR culture makes the expiration date text parse day before month.
             Dim cul As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CreateSpecificCulture("pt-BR")
@@ -463,7 +464,7 @@ Partial Public Class frmSecurity
         End Try
     End Sub
 
-    Private Sub Handler_Modify(ByVal sender As Object, ByVal e As FormHandler.EventArgs)
+    Private Sub Handler_Modify(ByVal sender As Object, ByVal e As FormHandler.EventArgs) Handles Handler.Modify
         Try
             ' Derivative fields are editable only for segment 2 and are locked for every other
             ' segment.

@@ -719,6 +719,16 @@ namespace Apache.NMS.ActiveMQ
             StompFrame frame = new StompFrame { Command = "SUBSCRIBE" };
             frame.Headers["id"] = id;
             frame.Headers["destination"] = destination.StompName;
+            // Consumer options in the name (NMS's "QUEUE?consumer.exclusive=true") become the
+            // broker's STOMP headers (activemq.exclusive:true).
+            string name = destination.StompName;
+            if (name.IndexOf('?') >= 0)
+            {
+                frame.Headers["destination"] = name.Substring(0, name.IndexOf('?'));
+                foreach (string option in name.Substring(name.IndexOf('?') + 1).Split('&'))
+                    if (option.StartsWith("consumer.") && option.IndexOf('=') > 0)
+                        frame.Headers["activemq." + option.Substring(9, option.IndexOf('=') - 9)] = option.Substring(option.IndexOf('=') + 1);
+            }
             frame.Headers["ack"] = "auto";
             session.Connection.Send(frame, true);
         }

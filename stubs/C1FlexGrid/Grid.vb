@@ -20,7 +20,7 @@ Namespace C1.Win.C1FlexGrid.Util.BaseControls
         Private _bars As ScrollBars = ScrollBars.Both
 
         Public Sub New()
-            SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
+            SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.Selectable Or ControlStyles.SupportsTransparentBackColor, True)
             VBar.Visible = False : HBar.Visible = False
             VBar.Cursor = Cursors.Default : HBar.Cursor = Cursors.Default
             Controls.Add(VBar) : Controls.Add(HBar)

@@ -3,7 +3,7 @@
 //   /eod?sym=S&pos=N        daily CSV lines "DYYYYMMDD,open,high,low,close,volume" from line N, 100 a page
 //   /intraday?sym=S&seq=N   'G' + six big-endian ints (time, open, high, low, close x10000, volume) from record N, "#G" + next seq
 //   /history?date=D&token=T the same records for one past day
-//   /ticks?sym=S&seq=N      'T', one byte, time, price x100, quantity (big-endian ints) from trade N, "#T" + next seq
+//   /ticks?sym=S&seq=N      'T', one byte, time, price x10000, cumulative quantity (big-endian ints) from trade N, "#T" + next seq
 //   /ca /map /eqbe /times ?from=N   001's four files ("a|b|..." lines) from line N
 // Price file lines: symbol,token,YYYYMMDD,HHMMSS(empty for a daily bar),open,high,low,close,volume
 // Actions file (optional) lines: kind|line, kind being ca, map, eqbe or times.
@@ -14,7 +14,7 @@ using System.IO;
 using System.Net;
 using System.Text;
 
-class ChartServer
+partial class ChartServer
 {
 	class Bar { public string Sym; public int Token, Date, Time; public float O, H, L, C; public int V; }
 	static List<Bar> bars = new List<Bar>();
@@ -85,12 +85,15 @@ class ChartServer
 		}
 		else if (path == "ticks") {
 			List<Bar> d = bars.FindAll(b => b.Sym == sym && b.Time >= 0);
-			int i = QI(r, "seq");
+			int i = QI(r, "seq"), cum = 0;
+			for (int k = 0; k < i && k < d.Count; k++) cum += d[k].V;
 			for (int n = 0; i < d.Count && n < 2000; i++, n++) {
-				m.WriteByte((byte)'T'); m.WriteByte((byte)' '); Put(m, Secs(d[i])); Put(m, P(d[i].C, 100)); Put(m, d[i].V);
+				cum += d[i].V;
+				m.WriteByte((byte)'T'); m.WriteByte((byte)' '); Put(m, Secs(d[i])); Put(m, P(d[i].C, 10000)); Put(m, cum);
 			}
 			m.WriteByte((byte)'#'); m.WriteByte((byte)'T'); Put(m, i);
 		}
+		else if (path == "WsSummary.asmx") Soap(c, m);
 		else if (files.ContainsKey(path)) {
 			List<string> l = files[path];
 			StringBuilder sb = new StringBuilder();

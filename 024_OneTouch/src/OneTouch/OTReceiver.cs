@@ -5,7 +5,7 @@ using OMSMessagingAPI;
 using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.Messages.Report.Request;
 using OMSMessagingAPI.Messages.Report.Response;
-using OMSMessagingAPI.Messages.Control.Response;
+using SubscribSymbols.gclass;
 
 namespace OneTouch
 {
@@ -19,12 +19,12 @@ namespace OneTouch
         {
             throw new Exception("The method is not implemented.");
         }
-        public virtual int SendAcceptOTOrder(Trading.OrderInfo a_Trdinfo)
+        public virtual int SendAcceptOTOrder(OrderInfo a_Trdinfo)
         {
             throw new Exception("The method is not implemented.");
         }
 
-        public virtual int SendRejectOTOrder(Trading.OrderInfo a_Trdinfo)
+        public virtual int SendRejectOTOrder(OrderInfo a_Trdinfo)
         {
             throw new Exception("The method is not implemented.");
         }

@@ -6,17 +6,17 @@ using System.Diagnostics;
 using System.Drawing;
 using System.IO;
 using System.Windows.Forms;
-using OMSMessaging;
 using OMSMessagingAPI;
 using OMSMessagingAPI.Messages;
-using OMSMessagingAPI.Messages.Customer.Request;
-using OMSMessagingAPI.Messages.General;
 using OMSMessagingAPI.Messages.Report.Request;
 using OMSMessagingAPI.Messages.Report.Response;
 using OMSMessagingAPI.Messages.Order.Request;
 using OMSMessagingAPI.Messages.Order.Response;
 using OMSMessagingAPI.Exceptions;
-using Trading;
+using SubscribSymbols.gclass;
+using SubscribSymbols.MarketWatch;
+using SubscribSymbols.Order;
+using SubscribSymbols.SaveRestore;
 using OneTouchLogging;
 using System.Threading;
 
@@ -459,7 +459,7 @@ namespace OneTouch
                 {
                     OrderStatusDTO statusDto = (OrderStatusDTO)oms;
                     long nTransId = statusDto.getTransID();
-                    int nLeg_No = statusDto.getLegNo();
+                    int nLeg_No = statusDto.getLegNO();
                     // The dictionary key is the transaction ID text followed by the leg number
                     // text. For example, trans 12 and leg 3 give "123". RemoveRow and
                     // Accept/Reject rebuild the same key from the grid's transNO and legNo cells,
@@ -604,7 +604,7 @@ namespace OneTouch
         private bool UpdateOnetouchOrders(OrderStatusDTO StatusDTO) //On receipt of event
         {
             long nTransId = StatusDTO.getTransID();
-            int nLeg_No = StatusDTO.getLegNo();
+            int nLeg_No = StatusDTO.getLegNO();
             string b_TransNo = nTransId.ToString().Trim() + nLeg_No.ToString().Trim();
             // Messages are expected to arrive in serial order. A gap means some were missed, so
             // the range from the last handled serial to this one is fetched and merged without
@@ -751,6 +751,7 @@ namespace OneTouch
                 AppDomain CurrentDomain = AppDomain.CurrentDomain;
                 string DownloadPath = CurrentDomain.BaseDirectory + OTsettings.NotifyFileName;
                 m_SoundPlayer.SoundLocation = DownloadPath;
+                m_SoundPlayer.Load();
                 m_SoundPlayer.Play();
             }
             catch
@@ -830,16 +831,16 @@ namespace OneTouch
                     String orderType = "";
                     // Order types other than NEW, MODIFY and CANCEL leave the OrderType cell
                     // empty.
-                    switch ((GeneralEnumerations.OrderTypes)Ordinfo.SetGetOrder_type)
+                    switch ((OMSMessagingAPI.Messages.FieldType.OrderTypeValue)Ordinfo.SetGetOrder_type)
                     {
-                        case GeneralEnumerations.OrderTypes.NEW:
+                        case OMSMessagingAPI.Messages.FieldType.OrderTypeValue.NEW_ORDER:
                             orderType = "NEW";
                             break;
 
-                        case GeneralEnumerations.OrderTypes.MODIFY:
+                        case OMSMessagingAPI.Messages.FieldType.OrderTypeValue.MODIFY_ORDER:
                             orderType = "MODIFY";
                             break;
-                        case GeneralEnumerations.OrderTypes.CANCEL:
+                        case OMSMessagingAPI.Messages.FieldType.OrderTypeValue.CANCEL_ORDER:
                             orderType = "CANCEL";
                             break;
                     }

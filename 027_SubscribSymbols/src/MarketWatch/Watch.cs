@@ -117,6 +117,7 @@ namespace SubscribSymbols.MarketWatch
         public Watch(SubscribSymbols.gclass.MdiTrading frmParent)
         {
             InitializeComponent();
+            CompanyProfile.CreateMenu(contextMnuCompanyInfo);
             this.FormBorderStyle = FormBorderStyle.None;
             bool.TryParse(frmParent.m_ConnSettingsReader.BlinkTimer, out BlinkTimer);
             isSector = false;
@@ -2642,6 +2643,7 @@ namespace SubscribSymbols.MarketWatch
                     return;
                 }
                 string strName = pEx.GetCompanyCode(pRec.p_strName);
+                System.Diagnostics.Process.Start(CompanyProfile.GetReportUrl(((CompanyProfile.MenuItem)item.Tag).Report, strName));
                 contextMnuCompanyInfo.Tag = null;
             }
         }

@@ -271,6 +271,7 @@ namespace SubscribSymbols.gclass
             try
             {
                 WebResponse response = webReq.GetResponse();
+                response.Close();
                 return true;
             }
             catch (Exception)

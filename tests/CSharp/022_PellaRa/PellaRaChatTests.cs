@@ -31,7 +31,7 @@ namespace Tests
     {
       string dir = AppDomain.CurrentDomain.BaseDirectory;
       XmlDocument settings = new XmlDocument();
-      settings.Load( System.IO.Path.Combine( dir, "config", "ChatSettings.xml" ) );
+      settings.Load( System.IO.Path.Combine( dir, "Config", "ChatSettings.xml" ) );
       string network = settings.SelectSingleNode( "/ChatSettings/Network" ).InnerText;
       string a = "ua" + DateTime.Now.Ticks, b = "ub" + DateTime.Now.Ticks;
 

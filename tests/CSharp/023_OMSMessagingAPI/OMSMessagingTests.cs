@@ -32,7 +32,8 @@ namespace Tests
       IConnection conn = new ConnectionFactory( new Uri( Broker ) ).CreateConnection();
       conn.Start();
       ISession session = conn.CreateSession();
-      IMessageConsumer requests = session.CreateConsumer( session.GetQueue( "OMS.AS.REQ" ) );
+      // exclusive: while it listens, the broker hands it every login, not the OMS stand-in's share
+      IMessageConsumer requests = session.CreateConsumer( session.GetQueue( "OMS.AS.REQ?consumer.exclusive=true" ) );
       Thread t = new Thread( () =>
       {
         try

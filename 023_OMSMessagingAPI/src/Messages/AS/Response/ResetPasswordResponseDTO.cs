@@ -30,13 +30,13 @@ namespace OMSMessagingAPI.Messages.AS.Response
         }
 
 
-        public string getResetPasswdReqStatus()
+        public string getResetPasswordReqStatus()
         {
             return resetPasswdReqStatus;
         }
 
 
-        public void setResetPasswdReqStatus(string resetPasswdReqStatus)
+        public void setResetPasswordReqStatus(string resetPasswdReqStatus)
         {
             this.resetPasswdReqStatus = resetPasswdReqStatus;
         }

@@ -1,0 +1,619 @@
+// Stand-in for the order-management back-end (OMS) that 023_OMSMessagingAPI's client talks to; the real
+// server is not part of this project and there is no exchange behind this one. It connects to the local
+// broker through the Apache.NMS stand-in, takes the client's requests from their queues (the names of
+// OMSConfig.xml, or the client's defaults) and answers on the request's reply-to topic with its
+// correlation ID, reading and writing 023's own DTOs and serializer. It keeps what it is sent: users
+// from a file (login password role [e-mail]), sessions, orders (numbered here, their status pushed as bytes on
+// the user's login topic), general-report rows, admin messages; reports are built from those.
+// Run from bin/ (023's mapper loads OMSMessagingAPI.dll and OMSConfig.xml from the program folder):
+//   mono OmsServer.exe users.txt [extra request queue ...]
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.IO.Compression;
+using System.Reflection;
+using System.Text;
+using System.Threading;
+using Apache.NMS;
+using Apache.NMS.ActiveMQ;
+using OMSMessagingAPI;
+using OMSMessagingAPI.Messages;
+using OMSMessagingAPI.Messages.AS.Request;
+using OMSMessagingAPI.Messages.AS.Response;
+using OMSMessagingAPI.Messages.FieldType;
+using OMSMessagingAPI.Messages.Order.request;
+using OMSMessagingAPI.Messages.Order.response;
+using OMSMessagingAPI.Messages.Order.Response;
+using OMSMessagingAPI.Messages.Report.Response;
+using OMSMessagingAPI.Util;
+
+namespace OmsServer
+{
+    public class Program
+    {
+        // Error codes sent back (027's config/ErrorCodes.txt gives their texts).
+        public const int INVALID_QTY = 101, INVALID_PRICE = 102, ORDER_NOT_FOUND = 105,
+            INVALID_LOGIN = 106, NO_SESSION = 107, UNKNOWN_REQUEST = 901;
+
+        // Columns of the order reports, each read from the OrderStatusDTO getter of that name.
+        static readonly string[] OrderColumns = { "TransID", "OrderID", "VenueCode", "SecurityCode", "BuySell", "Qty",
+            "Price", "ExecQty", "RemainingQty", "OrderStatus", "OrderType", "ProductType", "OrderingUserCode", "EnteringUserCode" };
+
+        class User { public string Login, Password, Role, Email, Key, ChangeKey; }
+
+        class Order { public string Owner; public OrderStatusDTO Status; }
+
+        readonly OMSFEDictionary dict = OMSFEDictionary.getInstance();
+        readonly string usersFile;
+        Dictionary<string, User> users;
+        readonly Dictionary<string, string> sessions = new Dictionary<string, string>();
+        readonly List<Order> orders = new List<Order>();
+        // Every status pushed, as sent: the order details report decodes them again.
+        readonly List<KeyValuePair<long, byte[]>> history = new List<KeyValuePair<long, byte[]>>();
+        // Rows of the general report procedures (NAME#KEY=value|...), by the name's first part.
+        readonly List<KeyValuePair<string, Dictionary<string, string>>> generalRows = new List<KeyValuePair<string, Dictionary<string, string>>>();
+        readonly List<Dictionary<string, object>> adminMessages = new List<Dictionary<string, object>>();
+        long lastTransID = DateTime.Now.Ticks / 10000000 % 100000 * 1000;
+        ISession session;
+
+        public static int Main(string[] args)
+        {
+            OMSConfig config = OMSConfig.getInstance();
+            Program server = new Program(args.Length > 0 ? args[0] : "users.txt");
+            IConnection connection = new ConnectionFactory(new Uri("failover:(" + config.getProviderURL() + ")")).CreateConnection();
+            connection.Start();
+            server.session = connection.CreateSession();
+            List<string> queues = new List<string> {
+                config.getAsReqTopic() ?? "OMS.AS.REQ", config.getNewOrdTopic() ?? "OMS.ORD.NEW",
+                config.getModOrdTopic() ?? "OMS.ORD.MOD", config.getCancelOrdTopic() ?? "OMS.ORD.CNCL",
+                config.getOnLineOrderTopic() ?? "GP.ORDERS", config.getNewOfflineOrdTopic() ?? "OMS.ORD.OFFLINE",
+                config.getReportReqTopic() ?? "OMS.RPT.REQ", config.getOnLineQueryTopic() ?? "GP.QUERIES",
+                config.getOnGeneralQueryTopic() ?? "GP.GENERAL.QUERIES", config.getRmsRptReqTopic() ?? "RMS.RPT.REQ" };
+            for (int i = 1; i < args.Length; i++) queues.Add(args[i]);
+            foreach (string queue in new HashSet<string>(queues))
+                server.session.CreateConsumer(server.session.GetQueue(queue)).Listener += server.OnRequest;
+            // Admin messages of 028 (map messages): the cache and risk settings queues.
+            foreach (string queue in new[] { "OMS.CONFIG", "RMS.UPD.REQ" })
+                server.session.CreateConsumer(server.session.GetQueue(queue)).Listener += server.OnAdmin;
+            Console.WriteLine(DateTime.Now + " OMS stand-in ready: " + string.Join(" ", queues.ToArray()) + " OMS.CONFIG RMS.UPD.REQ");
+            Thread.Sleep(Timeout.Infinite);
+            return 0;
+        }
+
+        Program(string usersFile)
+        {
+            this.usersFile = usersFile;
+            LoadUsers();
+        }
+
+        // The password keys are the values a request carries once decoded here, so a login or change
+        // request is checked by comparing strings.
+        void LoadUsers()
+        {
+            Dictionary<string, User> loaded = new Dictionary<string, User>();
+            foreach (string line in File.ReadAllLines(usersFile))
+            {
+                string[] parts = line.Split(new[] { ' ', '\t' }, StringSplitOptions.RemoveEmptyEntries);
+                if (parts.Length < 2 || parts[0].StartsWith("#")) continue;
+                User user = new User { Login = parts[0], Password = parts[1], Role = parts.Length > 2 ? parts[2] : "", Email = parts.Length > 3 ? parts[3] : null };
+                user.Key = LoginKey(user.Password);
+                user.ChangeKey = ChangeKey(user.Password);
+                loaded[user.Login] = user;
+            }
+            users = loaded;
+        }
+
+        static string LoginKey(string password)
+        {
+            AuthenticationRequestDTO probe = new AuthenticationRequestDTO();
+            probe.setLoginPassword(password);
+            return ((AuthenticationRequestDTO)MessageTransformerHelper.decode(MessageTransformerHelper.encode(probe))).getLoginPassword();
+        }
+
+        static string ChangeKey(string password)
+        {
+            ChangePasswordRequestDTO probe = new ChangePasswordRequestDTO();
+            probe.setOldPassword(password);
+            return ((ChangePasswordRequestDTO)MessageTransformerHelper.decode(MessageTransformerHelper.encode(probe))).getOldPassword();
+        }
+
+        static string LoginTopic(string login)
+        {
+            return "OMS.UPD." + login;
+        }
+
+        void OnRequest(IMessage message)
+        {
+            try
+            {
+                IBytesMessage request = message as IBytesMessage;
+                if (request == null || request.NMSReplyTo == null) return;
+                byte[] body = new byte[request.BodyLength];
+                request.ReadBytes(body);
+                object[] map = new OMSSerializer().decodeToMap(body);
+                object[] header = (object[])map[dict.getFieldID("DTOHeader")];
+                int type = Convert.ToInt32(header[dict.getFieldID("MessageType")]);
+                string sessionKey = (string)header[dict.getFieldID("SessionKey")];
+                Console.WriteLine(DateTime.Now + " " + ((IQueue)request.NMSDestination).QueueName + " type " + type + " from " + header[dict.getFieldID("LoginID")]);
+                OMSDTO reply;
+                switch (type)
+                {
+                    case 2: reply = Login((AuthenticationRequestDTO)MessageTransformerHelper.decode(body)); break;
+                    case 4: reply = Logout((LogoutRequestDTO)MessageTransformerHelper.decode(body)); break;
+                    case 6: reply = ChangePassword((ChangePasswordRequestDTO)MessageTransformerHelper.decode(body)); break;
+                    case 8: reply = ResetPassword((ResetPasswordRequestDTO)MessageTransformerHelper.decode(body)); break;
+                    case 10: reply = NewOrder((NewOrderDTO)MessageTransformerHelper.decode(body), sessionKey); break;
+                    case 11: reply = ModifyOrder((ModifyOrderDTO)MessageTransformerHelper.decode(body), sessionKey); break;
+                    case 12: reply = CancelOrder((CancelOrderDTO)MessageTransformerHelper.decode(body), sessionKey); break;
+                    default:
+                        // Every report form (17, the general report 83 and what callers stamp
+                        // otherwise) carries a method number; 023's mapper knows only some of their
+                        // classes, so the fields are read from the decoded map.
+                        reply = Report(map, sessionKey);
+                        break;
+                }
+                IBytesMessage answer = session.CreateBytesMessage(MessageTransformerHelper.encode(reply));
+                answer.NMSCorrelationID = request.NMSCorrelationID;
+                Send(request.NMSReplyTo, answer);
+            }
+            catch (Exception e)
+            {
+                Console.WriteLine(DateTime.Now + " request dropped: " + e);
+            }
+        }
+
+        void Send(IDestination destination, IMessage message)
+        {
+            IMessageProducer producer = session.CreateProducer(destination);
+            producer.DeliveryMode = MsgDeliveryMode.NonPersistent;
+            producer.Send(message);
+            producer.Close();
+        }
+
+        static void SetError(OMSDTO dto, int code, string text)
+        {
+            dto.getDTOHeader().setErrorCode(code);
+            dto.getDTOHeader().setErrorMessage(text);
+        }
+
+        OMSDTO Login(AuthenticationRequestDTO request)
+        {
+            string login = request.getDTOHeader().getLoginID();
+            AuthenticationResponseDTO response = new AuthenticationResponseDTO();
+            response.getDTOHeader().setLoginID(login);
+            User user;
+            if (login == null || !users.TryGetValue(login, out user) || user.Key != request.getLoginPassword())
+            {
+                SetError(response, INVALID_LOGIN, "Invalid login ID or password");
+                return response;
+            }
+            string sessionKey = login + "-" + Guid.NewGuid().ToString("N");
+            sessions[sessionKey] = login;
+            response.getDTOHeader().setSessionKey(sessionKey);
+            response.setUserName(user.Login);
+            response.setUserCode(user.Login);
+            response.setRoleName(user.Role);
+            response.setRoleID(user.Role);
+            response.setChannel(request.getChannel());
+            response.setServerTime(DateTime.Now);
+            // The client subscribes to the first part: the topic this server pushes order status on.
+            response.setSubscribeTopics(LoginTopic(login) + "#OMS.FE.UPD");
+            return response;
+        }
+
+        OMSDTO Logout(LogoutRequestDTO request)
+        {
+            LogoutResponseDTO response = new LogoutResponseDTO();
+            string sessionKey = request.getDTOHeader().getSessionKey();
+            response.getDTOHeader().setLoginID(request.getDTOHeader().getLoginID());
+            response.setUserID(request.getDTOHeader().getLoginID());
+            response.setSessionKey(sessionKey);
+            if (sessionKey == null || !sessions.Remove(sessionKey))
+                SetError(response, NO_SESSION, "Not logged in");
+            return response;
+        }
+
+        OMSDTO ChangePassword(ChangePasswordRequestDTO request)
+        {
+            ChangePasswordResponseDTO response = new ChangePasswordResponseDTO();
+            string login = request.getDTOHeader().getLoginID();
+            response.getDTOHeader().setLoginID(login);
+            User user;
+            if (login == null || !users.TryGetValue(login, out user) || user.ChangeKey != request.getOldPassword())
+            {
+                SetError(response, INVALID_LOGIN, "Invalid login ID or password");
+                response.setChangePasswordStatus("FAILED");
+                return response;
+            }
+            // Only the new password's key arrives; with PassWordEncription on (OMSConfig.xml) a login
+            // carries the same key, so it serves for both checks.
+            user.Key = user.ChangeKey = request.getNewPassword();
+            response.setChangePasswordStatus("SUCCESS");
+            response.setPasswordExpiryDate(DateTime.Today.AddDays(90));
+            return response;
+        }
+
+        OMSDTO ResetPassword(ResetPasswordRequestDTO request)
+        {
+            ResetPasswordResponseDTO response = new ResetPasswordResponseDTO();
+            string login = request.getUserID() ?? request.getDTOHeader().getLoginID();
+            response.getDTOHeader().setLoginID(request.getDTOHeader().getLoginID());
+            response.setUserID(login);
+            User user;
+            // The answer the client sends (its e-mail ID) must be the one in the users file.
+            if (login == null || !users.TryGetValue(login, out user) || (user.Email != null && user.Email != request.getSecretQustionAnswer()))
+            {
+                SetError(response, INVALID_LOGIN, "Unknown login ID or e-mail ID");
+                response.setResetPasswordReqStatus("FAILED");
+                return response;
+            }
+            // Back to the password of the users file.
+            user.Key = LoginKey(user.Password);
+            user.ChangeKey = ChangeKey(user.Password);
+            response.setResetPasswordReqStatus("SUCCESS");
+            return response;
+        }
+
+        // Copies each value the source has a getter for to the target's setter of the same name and type.
+        static void CopyFields(object source, object target, params string[] skip)
+        {
+            List<string> skipped = new List<string>(skip) { "DTOHeader", "LmUniqueID", "ExecutionContext", "FilterPropertyMap" };
+            foreach (MethodInfo getter in source.GetType().GetMethods())
+            {
+                if (!getter.Name.StartsWith("get") || getter.GetParameters().Length != 0) continue;
+                string name = getter.Name.Substring(3);
+                Type type = getter.ReturnType;
+                if (skipped.Contains(name) || !(type.IsPrimitive || type == typeof(string) || type == typeof(DateTime))) continue;
+                MethodInfo setter = target.GetType().GetMethod("set" + name, new[] { type });
+                object value = getter.Invoke(source, null);
+                if (setter != null && value != null) setter.Invoke(target, new[] { value });
+            }
+        }
+
+        string SessionLogin(string sessionKey)
+        {
+            string login;
+            return sessionKey != null && sessions.TryGetValue(sessionKey, out login) ? login : null;
+        }
+
+        // The status goes, encoded as the client decodes it, to the owner's login topic.
+        void Push(Order order)
+        {
+            byte[] encoded = MessageTransformerHelper.encode(order.Status);
+            history.Add(new KeyValuePair<long, byte[]>(order.Status.getTransID(), encoded));
+            Send(session.GetTopic(LoginTopic(order.Owner)), session.CreateBytesMessage(encoded));
+        }
+
+        OMSDTO NewOrder(NewOrderDTO request, string sessionKey)
+        {
+            NewOrderResponseDTO response = new NewOrderResponseDTO();
+            response.getDTOHeader().setLoginID(request.getDTOHeader().getLoginID());
+            CopyFields(request, response);
+            string login = SessionLogin(sessionKey);
+            if (login == null) { SetError(response, NO_SESSION, "Not logged in"); return response; }
+            if (request.getQty() < 1) { SetError(response, INVALID_QTY, "Invalid quantity"); return response; }
+            if (request.getPrice() < 0) { SetError(response, INVALID_PRICE, "Invalid price"); return response; }
+            OrderStatusDTO status = new OrderStatusDTO();
+            status.getDTOHeader().setLoginID(login);
+            CopyFields(request, status);
+            status.setTransID(++lastTransID);
+            status.setOrderID("OMS" + lastTransID);
+            status.setLegNO(1);
+            status.setExecQty(0);
+            status.setRemainingQty(request.getQty());
+            Order order = new Order { Owner = login, Status = status };
+            orders.Add(order);
+            // Accepted and sent on (the reply); confirmed (the pushed status).
+            CopyFields(status, response);
+            response.setOrderStatus((int)OrderStatusValues.SE);
+            status.setOrderType((int)OrderTypeValue.NEW_ORDER_CONFIRM);
+            status.setOrderStatus((int)OrderStatusValues.CONF);
+            Push(order);
+            return response;
+        }
+
+        Order FindOpen(long transID)
+        {
+            Order order = orders.Find(o => o.Status.getTransID() == transID);
+            return order == null || order.Status.getOrderStatus() == (int)OrderStatusValues.CAN ? null : order;
+        }
+
+        OMSDTO ModifyOrder(ModifyOrderDTO request, string sessionKey)
+        {
+            ModifyOrderResponseDTO response = new ModifyOrderResponseDTO();
+            response.getDTOHeader().setLoginID(request.getDTOHeader().getLoginID());
+            CopyFields(request, response);
+            Order order = FindOpen(request.getTransID());
+            if (SessionLogin(sessionKey) == null) { SetError(response, NO_SESSION, "Not logged in"); return response; }
+            if (order == null) { SetError(response, ORDER_NOT_FOUND, "Order not found"); return response; }
+            if (request.getQty() < 1) { SetError(response, INVALID_QTY, "Invalid quantity"); return response; }
+            if (request.getPrice() < 0) { SetError(response, INVALID_PRICE, "Invalid price"); return response; }
+            CopyFields(request, order.Status, "TransID", "OrderID", "ExecQty", "OrderStatus");
+            order.Status.setRemainingQty(order.Status.getQty() - order.Status.getExecQty());
+            order.Status.setOrderType((int)OrderTypeValue.MODIFY_ORDER_CONFIRM);
+            CopyFields(order.Status, response, "OrderType");
+            Push(order);
+            return response;
+        }
+
+        OMSDTO CancelOrder(CancelOrderDTO request, string sessionKey)
+        {
+            CancelOrderResponseDTO response = new CancelOrderResponseDTO();
+            response.getDTOHeader().setLoginID(request.getDTOHeader().getLoginID());
+            CopyFields(request, response);
+            Order order = FindOpen(request.getTransID());
+            if (SessionLogin(sessionKey) == null) { SetError(response, NO_SESSION, "Not logged in"); return response; }
+            if (order == null) { SetError(response, ORDER_NOT_FOUND, "Order not found"); return response; }
+            order.Status.setOrderType((int)OrderTypeValue.CANCEL_ORDER_CONFIRM);
+            order.Status.setOrderStatus((int)OrderStatusValues.CAN);
+            order.Status.setRemainingQty(0);
+            CopyFields(order.Status, response, "OrderType");
+            Push(order);
+            return response;
+        }
+
+        string Field(object[] map, string name)
+        {
+            object value = map[dict.getFieldID(name)];
+            return value == null ? null : value.ToString();
+        }
+
+        static object Get(object dto, string name)
+        {
+            return dto.GetType().GetMethod("get" + name, Type.EmptyTypes).Invoke(dto, null);
+        }
+
+        DataTable OrderTable(IEnumerable<OrderStatusDTO> rows)
+        {
+            DataTable table = new DataTable("Result");
+            foreach (string column in OrderColumns) table.Columns.Add(column);
+            foreach (OrderStatusDTO row in rows)
+            {
+                object[] values = new object[OrderColumns.Length];
+                for (int i = 0; i < values.Length; i++) values[i] = Get(row, OrderColumns[i]);
+                table.Rows.Add(values);
+            }
+            return table;
+        }
+
+        // The orders of a user, narrowed by the request's ordering user, venue and security where given.
+        List<OrderStatusDTO> UserOrders(string login, object[] map)
+        {
+            List<OrderStatusDTO> rows = new List<OrderStatusDTO>();
+            foreach (Order order in orders)
+            {
+                bool match = order.Owner == login;
+                foreach (string filter in new[] { "OrderingUserCode", "VenueCode", "SecurityCode" })
+                {
+                    string wanted = Field(map, filter);
+                    if (!string.IsNullOrEmpty(wanted) && wanted != (string)Get(order.Status, filter)) match = false;
+                }
+                if (match) rows.Add(order.Status);
+            }
+            return rows;
+        }
+
+        OMSDTO Report(object[] map, string sessionKey)
+        {
+            ReportResponse response = new ReportResponse();
+            int method = Convert.ToInt32(Field(map, "MethodName") ?? "0");
+            int form = Convert.ToInt32(Field(map, "RptResponseMsgType") ?? "1");
+            string login = SessionLogin(sessionKey);
+            response.getDTOHeader().setSessionKey(sessionKey);
+            response.setReportType(method.ToString());
+            response.setRptResponseMsgType(form);
+            DataTable table;
+            if (login == null)
+            {
+                SetError(response, NO_SESSION, "Not logged in");
+                response.setErrorCode(NO_SESSION);
+                return response;
+            }
+            response.getDTOHeader().setLoginID(login);
+            switch (method)
+            {
+                case (int)MethodNamesValues.GET_ORDER_BOOK:
+                    table = OrderTable(UserOrders(login, map));
+                    break;
+                case (int)MethodNamesValues.GET_ORDER_DETAILS:
+                    long transID = Convert.ToInt64(Field(map, "TransID") ?? "0");
+                    List<OrderStatusDTO> steps = new List<OrderStatusDTO>();
+                    foreach (KeyValuePair<long, byte[]> sent in history)
+                        if (sent.Key == transID) steps.Add((OrderStatusDTO)MessageTransformerHelper.decode(sent.Value));
+                    table = OrderTable(steps);
+                    break;
+                case (int)MethodNamesValues.GET_TRADE_SUMMARY:
+                case (int)MethodNamesValues.GET_USER_NET_POSITION:
+                case (int)MethodNamesValues.GET_USER_PORTFOLIO:
+                    table = Summary(UserOrders(login, map), method == (int)MethodNamesValues.GET_TRADE_SUMMARY);
+                    break;
+                case 45:
+                    table = GeneralProcedure(Field(map, "GeneralReportStr"));
+                    if (table == null)
+                    {
+                        SetError(response, UNKNOWN_REQUEST, "Unknown report");
+                        response.setErrorCode(UNKNOWN_REQUEST);
+                        return response;
+                    }
+                    break;
+                default:
+                    // The other report methods (product conversion, BTST history, buying power ...)
+                    // have only the orders received behind them.
+                    table = OrderTable(UserOrders(login, map));
+                    break;
+            }
+            response.setRecordCount(table.Rows.Count);
+            string text = form == 2 ? Delimited(table) : Xml(table);
+            if (Field(map, "Misc5") == "ZIP")
+            {
+                response.setCompressed(true);
+                response.setReturnBytes(new[] { Zlib(Encoding.UTF8.GetBytes(text)) });
+            }
+            else
+            {
+                response.setResponse(text);
+            }
+            return response;
+        }
+
+        // The compressed body as the client's ZipUtility reads it: a zlib header, then deflate data.
+        static byte[] Zlib(byte[] bytes)
+        {
+            MemoryStream zipped = new MemoryStream();
+            zipped.WriteByte(0x78);
+            zipped.WriteByte(0x9C);
+            using (DeflateStream deflate = new DeflateStream(zipped, CompressionMode.Compress, true))
+                deflate.Write(bytes, 0, bytes.Length);
+            return zipped.ToArray();
+        }
+
+        // Per security and side: orders, their quantity and value, and what was executed of them
+        // (trade summary); or the net executed quantity (positions). Nothing executes here, no
+        // exchange being behind this server, so executions stay as the orders carry them.
+        DataTable Summary(List<OrderStatusDTO> rows, bool bySide)
+        {
+            DataTable table = new DataTable("Result");
+            foreach (string column in bySide
+                ? new[] { "VenueCode", "SecurityCode", "BuySell", "Orders", "Qty", "Value", "ExecQty" }
+                : new[] { "VenueCode", "SecurityCode", "BuyQty", "SellQty", "NetQty" })
+                table.Columns.Add(column);
+            Dictionary<string, DataRow> byKey = new Dictionary<string, DataRow>();
+            foreach (OrderStatusDTO order in rows)
+            {
+                string key = order.getVenueCode() + "|" + order.getSecurityCode() + (bySide ? "|" + order.getBuySell() : "");
+                DataRow row;
+                if (!byKey.TryGetValue(key, out row))
+                {
+                    row = table.NewRow();
+                    row["VenueCode"] = order.getVenueCode();
+                    row["SecurityCode"] = order.getSecurityCode();
+                    foreach (DataColumn column in table.Columns)
+                        if (row[column] == DBNull.Value) row[column] = 0;
+                    if (bySide) row["BuySell"] = order.getBuySell();
+                    table.Rows.Add(row);
+                    byKey[key] = row;
+                }
+                double exec = order.getExecQty();
+                if (bySide)
+                {
+                    if (order.getOrderStatus() == (int)OrderStatusValues.CAN && exec == 0) continue;
+                    row["Orders"] = Convert.ToInt32(row["Orders"]) + 1;
+                    row["Qty"] = Convert.ToDouble(row["Qty"]) + order.getQty();
+                    row["Value"] = Convert.ToDouble(row["Value"]) + order.getQty() * order.getPrice();
+                    row["ExecQty"] = Convert.ToDouble(row["ExecQty"]) + exec;
+                }
+                else
+                {
+                    string side = order.getBuySell() == (int)BuySellValues.BUY ? "BuyQty" : "SellQty";
+                    row[side] = Convert.ToDouble(row[side]) + exec;
+                    row["NetQty"] = Convert.ToDouble(row["BuyQty"]) - Convert.ToDouble(row["SellQty"]);
+                }
+            }
+            return table;
+        }
+
+        // NAME#KEY=value|KEY=value|... : a name with INSERT in it keeps the values as a row under the
+        // name's first part (MESSENGER_INSERTMESSAGE keeps a MESSENGER row); any other name returns the
+        // rows kept under its first part whose values match those given.
+        DataTable GeneralProcedure(string call)
+        {
+            if (string.IsNullOrEmpty(call) || call.IndexOf('#') < 0) return null;
+            string name = call.Substring(0, call.IndexOf('#')).Trim().ToUpperInvariant();
+            string subject = name.Split('_')[0];
+            Dictionary<string, string> values = new Dictionary<string, string>();
+            foreach (string pair in call.Substring(call.IndexOf('#') + 1).Split('|'))
+            {
+                int eq = pair.IndexOf('=');
+                if (eq > 0) values[pair.Substring(0, eq).Trim()] = pair.Substring(eq + 1);
+            }
+            List<Dictionary<string, string>> rows = new List<Dictionary<string, string>>();
+            if (name.Contains("INSERT"))
+            {
+                values["P_TIME"] = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss");
+                generalRows.Add(new KeyValuePair<string, Dictionary<string, string>>(subject, values));
+                rows.Add(values);
+            }
+            else
+            {
+                foreach (KeyValuePair<string, Dictionary<string, string>> kept in generalRows)
+                {
+                    if (kept.Key != subject) continue;
+                    bool match = true;
+                    foreach (KeyValuePair<string, string> given in values)
+                    {
+                        string have;
+                        if (given.Value.Trim().Length > 0 && kept.Value.TryGetValue(given.Key, out have) && have != given.Value) match = false;
+                    }
+                    if (match) rows.Add(kept.Value);
+                }
+            }
+            DataTable table = new DataTable("Result");
+            foreach (Dictionary<string, string> row in rows)
+                foreach (string key in row.Keys)
+                    if (!table.Columns.Contains(key)) table.Columns.Add(key);
+            foreach (Dictionary<string, string> row in rows)
+            {
+                DataRow added = table.NewRow();
+                foreach (KeyValuePair<string, string> value in row) added[value.Key] = value.Value;
+                table.Rows.Add(added);
+            }
+            return table;
+        }
+
+        // Report form 1: the DataSet as XML, with its schema so that an empty table keeps its columns.
+        static string Xml(DataTable table)
+        {
+            DataSet data = new DataSet("NewDataSet");
+            data.Tables.Add(table);
+            StringWriter writer = new StringWriter();
+            data.WriteXml(writer, XmlWriteMode.WriteSchema);
+            return writer.ToString();
+        }
+
+        // Report form 2: row count, column names, then rows; fields split by 30, these parts by 31.
+        static string Delimited(DataTable table)
+        {
+            StringBuilder text = new StringBuilder();
+            text.Append(table.Rows.Count).Append((char)31);
+            List<string> names = new List<string>();
+            foreach (DataColumn column in table.Columns) names.Add(column.ColumnName);
+            text.Append(string.Join(((char)30).ToString(), names.ToArray()));
+            foreach (DataRow row in table.Rows)
+            {
+                text.Append((char)31);
+                List<string> values = new List<string>();
+                foreach (object value in row.ItemArray) values.Add(Convert.ToString(value));
+                text.Append(string.Join(((char)30).ToString(), values.ToArray()));
+            }
+            return text.ToString();
+        }
+
+        // 028's admin messages: the properties are kept; CLRCACHE of the users (or ALL) reads the
+        // users file again. A reply (ErrorCode 0) goes back where the message names a reply-to.
+        void OnAdmin(IMessage message)
+        {
+            try
+            {
+                Dictionary<string, object> kept = new Dictionary<string, object>();
+                foreach (object key in message.Properties.Keys) kept[key.ToString()] = message.Properties[key.ToString()];
+                adminMessages.Add(kept);
+                string type = kept.ContainsKey("MessageType") ? Convert.ToString(kept["MessageType"]) : "";
+                string tableName = kept.ContainsKey("TableName") ? Convert.ToString(kept["TableName"]) : "";
+                Console.WriteLine(DateTime.Now + " admin " + ((IQueue)message.NMSDestination).QueueName + " " + type + " " + tableName);
+                if (type == "CLRCACHE" && (tableName == "USERS" || tableName == "ALL")) LoadUsers();
+                if (message.NMSReplyTo == null) return;
+                IMapMessage answer = session.CreateMapMessage();
+                answer.Properties.SetString("ErrorCode", "0");
+                answer.Properties.SetString("ErrorCategory", "0");
+                answer.Properties.SetString("MessageType", type);
+                answer.NMSCorrelationID = message.NMSCorrelationID;
+                Send(message.NMSReplyTo, answer);
+            }
+            catch (Exception e)
+            {
+                Console.WriteLine(DateTime.Now + " admin message dropped: " + e);
+            }
+        }
+    }
+}

@@ -1,0 +1,158 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using LorvaNor;
+using SubscribSymbols.gclass;
+using Xunit;
+
+namespace Tests.LorvaNor
+{
+    /// <summary>
+    /// The Graph window (019) opened as its host does: the trading session of 027 (NSE, symbol list,
+    /// feed connection to stubs/feed-server), then the window shown and Graph.SetValues(symbol).
+    /// EOD rows come from the summary service of stubs/chart-server (WsSummary.asmx).
+    /// </summary>
+    public class GraphFixture : IDisposable
+    {
+        public Graph Window;
+
+        public GraphFixture()
+        {
+            Window = new Graph();
+            Window.Show();
+            Graph.SetValues(new SelectedSymbol { strExchange = "NSE", strSymbol = "TCS", strSeries = "EQ", strVenuScripCode = "TCS" });
+        }
+
+        public void Dispose()
+        {
+            Window.Close();
+        }
+    }
+
+    [Collection("MdiTrading")]
+    public class GraphTests : IClassFixture<GraphFixture>
+    {
+        private readonly Graph g;
+
+        public GraphTests(GraphFixture fx)
+        {
+            g = fx.Window;
+        }
+
+        private T Ctl<T>(string name) where T : Control
+        {
+            return (T)g.Controls.Find(name, true)[0];
+        }
+
+        private static void WaitFor(Func<bool> done)
+        {
+            for (int i = 0; i < 150 && !done(); i++)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(100);
+            }
+        }
+
+        // Runs action; the first modal window it opens is handed to onModal (which must close it).
+        private static void WithModal(Action action, Action<Form> onModal)
+        {
+            var open = Application.OpenForms.Cast<Form>().ToList();
+            var timer = new Timer { Interval = 200 };
+            timer.Tick += (s, e) =>
+            {
+                Form f = Application.OpenForms.Cast<Form>().FirstOrDefault(x => !open.Contains(x) && x.Visible);
+                if (f == null) return;
+                timer.Stop();
+                onModal(f);
+            };
+            timer.Start();
+            action();
+            timer.Dispose();
+        }
+
+        private void ShowEod(DateTime from, DateTime to)
+        {
+            Ctl<RadioButton>("m_endofDay").Checked = true;
+            Ctl<DateTimePicker>("fromdateTimePicker").Value = from;
+            Ctl<DateTimePicker>("todateTimePicker").Value = to;
+            Ctl<Button>("btnRefresh").PerformClick();
+        }
+
+        [Fact]
+        public void IntradayChartIsFilledFromTheFeedReply()
+        {
+            Ctl<RadioButton>("m_intraDay").Checked = true;
+            Graph.SetValues(new SelectedSymbol { strExchange = "NSE", strSymbol = "TCS", strSeries = "EQ", strVenuScripCode = "TCS" });
+            string ltp = "Last Traded Price---TCS";
+            WaitFor(() => g.m_stockchart.GetValue(ltp, 3) != -987654321);
+            Assert.Equal(new[] { 3290.0, 3295.5, 3301.0 }, Enumerable.Range(1, 3).Select(r => g.m_stockchart.GetValue(ltp, r)));
+            DateTime t = DateTime.FromOADate(g.m_stockchart.GetJDate(ltp, 2) - 2415018.5);
+            Assert.Equal(DateTime.Today.AddHours(9).AddMinutes(16), t);
+        }
+
+        [Fact]
+        public void EndOfDayChartComesFromTheSummaryService()
+        {
+            ShowEod(new DateTime(2020, 6, 1), new DateTime(2020, 6, 3));
+            WaitFor(() => g.m_stockchart.GetValue("TCS.close", 3) != -987654321);
+            Assert.Equal(new[] { 3310.0, 3325.0, 3335.0 }, Enumerable.Range(1, 3).Select(r => g.m_stockchart.GetValue("TCS.close", r)));
+            // volume is charted in lakhs
+            Assert.Equal(0.06, g.m_stockchart.GetValue("TCS.volume", 2), 6);
+            Assert.Equal(3340.0, g.m_stockchart.GetMaxValue("TCS.high"));
+        }
+
+        [Fact]
+        public void EndOfDayRefusesAnEmptyOrFuturePeriod()
+        {
+            foreach (var range in new[] { new[] { new DateTime(2020, 6, 3), new DateTime(2020, 6, 3) }, new[] { DateTime.Today.AddDays(-3), DateTime.Today.AddDays(2) } })
+            {
+                string shown = null;
+                WithModal(() => ShowEod(range[0], range[1]), f => { shown = MessageText(f); f.Close(); });
+                Assert.Contains(MdiTrading.resources.GetString("message74"), shown);
+                Assert.Equal(-1, g.m_stockchart.GetPanelBySeriesName("TCS.close"));
+            }
+        }
+
+        [Fact]
+        public void SavedChartReopensWithItsDetails()
+        {
+            ShowEod(new DateTime(2020, 6, 1), new DateTime(2020, 6, 3));
+            WaitFor(() => g.m_stockchart.GetValue("TCS.close", 3) != -987654321);
+            string file = Path.Combine(Path.GetTempPath(), "graph" + Guid.NewGuid().ToString("N").Substring(0, 8) + ".scf");
+            MenuStrip menu = Ctl<MenuStrip>("menuStrip1");
+            var items = menu.Items.Cast<ToolStripMenuItem>().First(i => i.Name == "fileToolStripMenuItem").DropDownItems;
+            WithModal(() => items["saveCharfToolStripMenuItem"].PerformClick(), f => ChooseFile(f, file));
+            Assert.True(File.Exists(file.Remove(file.Length - 4) + "file.xml"));
+            WithModal(() => items["loadChartToolStripMenuItem"].PerformClick(), f => ChooseFile(f, file));
+            SavedChart w = Application.OpenForms.OfType<SavedChart>().Last();
+            try
+            {
+                Assert.Equal("Company Name- NSE : TCS\t\tEndOfDay Display  From 01-06-2020 To 03-06-2020", w.rtxtLoadedChart.Text);
+                Assert.Equal(3335.0, w.m_stockchart1.GetValue("TCS.close", 3));
+            }
+            finally
+            {
+                w.Close();
+            }
+        }
+
+        // The text of a message box (Mono's message box form keeps it in a field of its own).
+        private static string MessageText(Form box)
+        {
+            var fields = box.GetType().GetFields(System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.DeclaredOnly);
+            return string.Join(" ", fields.Where(f => f.FieldType == typeof(string)).Select(f => f.GetValue(box)));
+        }
+
+        // Types the file name into the file dialog and accepts it.
+        private static void ChooseFile(Form dialog, string file)
+        {
+            var all = new System.Collections.Generic.List<Control>();
+            Action<Control> walk = null;
+            walk = c => { all.Add(c); foreach (Control k in c.Controls) walk(k); };
+            walk(dialog);
+            all.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = file;
+            ((IButtonControl)dialog.AcceptButton).PerformClick();
+        }
+    }
+}

@@ -1,0 +1,195 @@
+using System;
+using System.Collections;
+using System.Data;
+using System.Threading;
+using Apache.NMS;
+using OMSMessagingAPI;
+using OMSMessagingAPI.LiveUpdation;
+using OMSMessagingAPI.Messages;
+using OMSMessagingAPI.Messages.AS.Request;
+using OMSMessagingAPI.Messages.AS.Response;
+using OMSMessagingAPI.Messages.Order.Response;
+using OMSMessagingAPI.Messages.Order.request;
+using OMSMessagingAPI.Messages.Order.response;
+using OMSMessagingAPI.Messages.Report.Request;
+using OMSMessagingAPI.Messages.Report.Response;
+using OMSMessagingAPI.Services;
+using Xunit;
+
+namespace Tests
+{
+  // Needs the broker and the order-management stand-in (stubs/oms-server/start.sh, users in
+  // stubs/oms-server/users.txt); each test logs in through 023's own OMSAPI, as the programs do.
+  public class OmsServerTests : IDisposable
+  {
+    OMSServices services;
+
+    OMSServices Connect()
+    {
+      OMSAPI api = new OMSAPI();
+      api.init( OMSConfig.getInstance() );
+      api.start();
+      return services = api.getOMSServices();
+    }
+
+    // the broker connection goes, so that no reader thread outlives the test run
+    public void Dispose()
+    {
+      if ( services != null ) ( (OMSServiceProvider)services ).getTransporter().close();
+    }
+
+    static AuthenticationResponseDTO Login( OMSServices services, string login, string password )
+    {
+      AuthenticationRequestDTO req = new AuthenticationRequestDTO();
+      req.getDTOHeader().setLoginID( login );
+      req.setLoginPassword( password );
+      req.setChannel( 4 );
+      return (AuthenticationResponseDTO)services.login( req );
+    }
+
+    [Fact]
+    public void LoginChecksThePasswordAndChangeAndResetReplaceIt()
+    {
+      Connect();
+      AuthenticationResponseDTO bad = Login( services, "dealer1", "wrong" );
+      Assert.Equal( 106, bad.getDTOHeader().getErrorCode() );
+      Assert.Null( bad.getDTOHeader().getSessionKey() );
+
+      AuthenticationResponseDTO ok = Login( services, "dealer1", "dealer1pw" );
+      Assert.Equal( 0, ok.getDTOHeader().getErrorCode() );
+      Assert.NotNull( ok.getDTOHeader().getSessionKey() );
+      Assert.StartsWith( "OMS.UPD.dealer1#", ok.getSubscribeTopics() );
+      Assert.Equal( "DEALER", ok.getRoleName() );
+
+      ChangePasswordRequestDTO change = new ChangePasswordRequestDTO();
+      change.getDTOHeader().setLoginID( "dealer1" );
+      change.getDTOHeader().setSessionKey( ok.getDTOHeader().getSessionKey() );
+      change.setOldPassword( "dealer1pw" );
+      change.setNewPassword( "n3w" );
+      change.setChannel( 4 );
+      Assert.Equal( "SUCCESS", ( (ChangePasswordResponseDTO)services.changePassword( change ) ).getChangePasswordStatus() );
+      Assert.Equal( 106, Login( services, "dealer1", "dealer1pw" ).getDTOHeader().getErrorCode() );
+      Assert.Equal( 0, Login( services, "dealer1", "n3w" ).getDTOHeader().getErrorCode() );
+
+      ResetPasswordRequestDTO reset = new ResetPasswordRequestDTO();
+      reset.getDTOHeader().setLoginID( "dealer1" );
+      reset.setUserID( "dealer1" );
+      reset.setChannel( 4 );
+      reset.setSecretQustionAnswer( "someone@example.com" );
+      Assert.Equal( 106, services.resetPassword( reset ).getDTOHeader().getErrorCode() );
+      reset.setSecretQustionAnswer( "dealer1@example.com" );
+      Assert.Equal( "SUCCESS", ( (ResetPasswordResponseDTO)services.resetPassword( reset ) ).getResetPasswordReqStatus() );
+      AuthenticationResponseDTO again = Login( services, "dealer1", "dealer1pw" );
+      Assert.Equal( 0, again.getDTOHeader().getErrorCode() );
+
+      LogoutRequestDTO logout = new LogoutRequestDTO();
+      logout.getDTOHeader().setLoginID( "dealer1" );
+      logout.getDTOHeader().setSessionKey( again.getDTOHeader().getSessionKey() );
+      Assert.Equal( 0, services.logout( logout ).getDTOHeader().getErrorCode() );
+    }
+
+    class Listener : OMSMessageListener
+    {
+      public OMSDTO Last;
+      public readonly AutoResetEvent Got = new AutoResetEvent( false );
+      public void OnMessageReceived( OMSDTO m ) { Last = m; Got.Set(); }
+      public void OnCRMessageReceived( Hashtable crMap ) { }
+      public void OnRmsMessageReceived( OMSDTO m ) { }
+      public void BPUpdation( IMessage m ) { }
+      public void OnStatusReceived( bool s ) { }
+      public void OnUpdatedActiveConnection( int id ) { }
+      public void RMSUPDATION( IMessage m ) { }
+      public void MarginViolationUPDATION( IMessage m ) { }
+      public void RMSStatusUpdation( IMessage m ) { }
+    }
+
+    static DataRow BookRow( OMSServices services, string sessionKey, long transID )
+    {
+      OrderBookRequest book = OMSDTOFactory.getInstance().getOrderBookRequest();
+      book.getDTOHeader().setLoginID( "trader1" );
+      book.getDTOHeader().setSessionKey( sessionKey );
+      book.setEnteringUserCode( "trader1" );
+      ReportResponse rsp = (ReportResponse)services.getOrderBook( book );
+      Assert.Equal( 0, rsp.getErrorCode() );
+      return rsp.getDataset().Tables["Result"].Select( "TransID = '" + transID + "'" )[0];
+    }
+
+    [Fact]
+    public void OrdersAreNumberedPushedAndShownInTheOrderBook()
+    {
+      Connect();
+      AuthenticationResponseDTO login = Login( services, "trader1", "trader1pw" );
+      string key = login.getDTOHeader().getSessionKey();
+      Assert.Equal( "trader1-", key.Substring( 0, 8 ) );
+      Listener listener = new Listener();
+      services.registerListener( listener );
+      services.subscribeToService();
+
+      NewOrderDTO order = OMSDTOFactory.getInstance().getNewOrderDTO();
+      order.getDTOHeader().setLoginID( "trader1" );
+      order.getDTOHeader().setSessionKey( key );
+      order.setOrderingUserCode( "CL01" );
+      order.setEnteringUserCode( "trader1" );
+      order.setVenueCode( "NSE" );
+      order.setVenueScripCode( "2885" );
+      order.setSecurityCode( "RELIANCE" );
+      order.setBuySell( 1 );
+      order.setProductType( 1 );
+      order.setChannel( 4 );
+      order.setPriceCondition( 2 );
+      order.setSegment( 1 );
+      order.setQty( 10 );
+      order.setPrice( 2450.5 );
+      NewOrderResponseDTO placed = (NewOrderResponseDTO)services.placeOrder( order );
+      Assert.Equal( 0, placed.getDTOHeader().getErrorCode() );
+      Assert.True( placed.getTransID() > 0 );
+
+      Assert.True( listener.Got.WaitOne( 10000 ) );
+      OrderStatusDTO pushed = (OrderStatusDTO)listener.Last;
+      Assert.Equal( placed.getTransID(), pushed.getTransID() );
+      Assert.Equal( 3, pushed.getOrderStatus() ); // confirmed
+
+      DataRow row = BookRow( services, key, placed.getTransID() );
+      Assert.Equal( "RELIANCE", row["SecurityCode"] );
+      Assert.Equal( "10", row["Qty"] );
+      Assert.Equal( "3", row["OrderStatus"] );
+
+      CancelOrderDTO cancel = OMSDTOFactory.getInstance().getCancelOrderDTO();
+      cancel.getDTOHeader().setLoginID( "trader1" );
+      cancel.getDTOHeader().setSessionKey( key );
+      cancel.setEnteringUserCode( "trader1" );
+      cancel.setOrderingUserCode( "CL01" );
+      cancel.setTransID( placed.getTransID() );
+      Assert.Equal( 0, services.cancelOrder( cancel ).getDTOHeader().getErrorCode() );
+      Assert.Equal( "7", BookRow( services, key, placed.getTransID() )["OrderStatus"] );
+      // a cancelled order is no longer open
+      Assert.Equal( 105, services.cancelOrder( cancel ).getDTOHeader().getErrorCode() );
+    }
+
+    [Fact]
+    public void GeneralReportKeepsMessengerMessagesAndAdminMessagesAreAcknowledged()
+    {
+      Connect();
+      string key = Login( services, "trader1", "trader1pw" ).getDTOHeader().getSessionKey();
+      OMSGeneralReportRequestDTO req = OMSDTOFactory.getInstance().oMSGeneralReportRequestDTO();
+      req.getDTOHeader().setLoginID( "trader1" );
+      req.getDTOHeader().setSessionKey( key );
+      req.getDTOHeader().setMessageType( 80 );
+      req.setInitRequest( true );
+      req.setGeneralReportStr( "MESSENGER_INSERTMESSAGE#P_USERCODE=trader1|P_VENUECODE=NSE|P_MESSAGE=results today|" );
+      ReportResponse rsp = (ReportResponse)services.oMSGeneralReportRequestDTO( req );
+      Assert.Equal( 0, rsp.getDTOHeader().getErrorCode() );
+      Assert.Equal( "results today", rsp.getDataset().Tables["Result"].Rows[0]["P_MESSAGE"] );
+
+      // 028's admin message (a map message to the OMS.CONFIG queue) is acknowledged
+      MessageMap clear = new MessageMap();
+      clear.stringMap.Add( "MessageType", "CLRCACHE" );
+      clear.stringMap.Add( "TableName", "ALL" );
+      clear.SetOmsTopc = "OMS.CONFIG";
+      Assert.Equal( 0, services.GeneralUpdations( clear ).ErrorCode );
+
+      req.setGeneralReportStr( "NO_PROCEDURE" );
+      Assert.Equal( 901, ( (ReportResponse)services.oMSGeneralReportRequestDTO( req ) ).getDTOHeader().getErrorCode() );
+    }
+  }
+}

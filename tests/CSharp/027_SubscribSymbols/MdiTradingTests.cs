@@ -1,0 +1,131 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Resources;
+using System.Threading;
+using PluginInterface;
+using SubscribSymbols.gclass;
+using SubscribSymbols.MarketWatch;
+using Xunit;
+
+namespace Tests.SubscribSymbols
+{
+    /// <summary>The host's message area: keeps what the session reports.</summary>
+    public class MessageArea : UpdateMessage
+    {
+        public readonly List<string> Messages = new List<string>();
+        public readonly List<OrderInfo> SquareOffs = new List<OrderInfo>();
+        public void UpdateMessageArea(MsgStruct Message) { lock (Messages) Messages.Add(Message.Msg); }
+        public void UpdateForRejectedPoolSellOrderFromWrapperClass(OrderInfo objorderinfo) { }
+        public void UpdateForSquareOffOrderFromWrapperClass(OrderInfo objorderinfo) { SquareOffs.Add(objorderinfo); }
+    }
+
+    /// <summary>
+    /// The trading session (027 MdiTrading) set up as the Surveillance host does: exchanges, symbol
+    /// lists downloaded from the download stand-in (stubs/symbol-download, port 80) and parsed, FID
+    /// lists, and the market-data connection to the feed stand-in (stubs/feed-server, port 6000).
+    /// </summary>
+    public class MdiTradingFixture
+    {
+        public MdiTrading Session;
+        public MessageArea Area = new MessageArea();
+
+        public MdiTradingFixture()
+        {
+            string appPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\');
+            Directory.CreateDirectory(Path.Combine(appPath, "log"));
+            // the download step must fetch the list, so no earlier copy may be there
+            foreach (string f in Directory.GetFiles(Path.Combine(appPath, "Config"), "symbol_list_*"))
+                File.Delete(f);
+            MdiTrading.MdiConnectionStrutHelper helper = new MdiTrading.MdiConnectionStrutHelper();
+            helper.AppPath = appPath;
+            helper.AppName = "Flip";
+            helper.loginID = "U1";
+            helper.resources = new ResourceManager("SubscribSymbols.Properties.Strings", typeof(MdiTrading).Assembly);
+            helper.symbolDownloadPath = "http://127.0.0.1/Downloads";
+            helper.updateMessageListener = Area;
+            // prefix "0" -> symbol list version 1.0, download allowed, precision 2
+            helper.a_strExgVer = new Dictionary<string, List<string>> { { "0", new List<string> { "1", "0", "1", "2" } } };
+            Session = new MdiTrading(helper);
+            MdiTrading.CurrentExchanges.Clear();
+            Session.Exchanges(new List<string> { "NSE" });
+            ExchangeHelperProperties nse = new ExchangeHelperProperties();
+            nse.SetGetExgName = "NSE";
+            nse.SetGetExgPrefix = "0.";
+            nse.SetGetExgType = "CM";
+            nse.SetGetVenue = "NSE";
+            nse.getsetsegmentNode = new List<string> { "CM" };
+            Dictionary<string, object> props = new Dictionary<string, object> { { "NSE", nse } };
+            Session.m_ConnSettingsReader.m_settings.ReadExchangeDetail(ref props);
+            Session.Download_ParseSymbolFiles();
+            Session.CreateLoadFid();
+            Session.SetDefaultExchange();
+            MdiTrading.MDSConnectHelper mds = new MdiTrading.MDSConnectHelper();
+            mds.strServerIP = "127.0.0.1";
+            mds.nServerport = 6000;
+            mds.strConnProtocol = "TCP";
+            Session.MDSConnection(mds);
+            for (int i = 0; i < 100 && !Area.Messages.Contains("conn_Ready"); i++)
+                Thread.Sleep(100);
+        }
+    }
+
+    [CollectionDefinition("MdiTrading")]
+    public class MdiTradingCollection : ICollectionFixture<MdiTradingFixture>
+    {
+    }
+
+    [Collection("MdiTrading")]
+    public class MdiTradingTests
+    {
+        private readonly MdiTradingFixture fx;
+
+        public MdiTradingTests(MdiTradingFixture fx)
+        {
+            this.fx = fx;
+        }
+
+        [Fact]
+        public void SymbolListIsDownloadedParsedAndFidListsLoaded()
+        {
+            Assert.True(File.Exists(Path.Combine(MdiTrading.AppPath, "Config", "symbol_list_nse_1.csv")));
+            ExchangeHelper nse = MdiTrading.CurrentExchanges["NSE"];
+            Assert.True(MdiTrading.m_bCMExchange);
+            SelectedSymbol tcs = new SelectedSymbol();
+            tcs.strExchange = "NSE";
+            tcs.strSymbol = "TCS";
+            tcs.strSeries = "EQ";
+            Assert.Equal("TCS", nse.GetScripCode(tcs));
+            Assert.Equal("0.00", nse.GetPrecision());
+            // NUMERIC fields map to 1, others to 0
+            Assert.Equal(1, MdiTrading.WatchFid.GetFIDDict()[10]);
+            Assert.Equal(0, MdiTrading.WatchFid.GetFIDDict()[22]);
+            Assert.Equal("Sending message to OMS failed.", MdiTrading.resources.GetString("message113"));
+            Assert.Equal("Insufficient buying power", MdiTrading.ErrCodes.m_Errorcode[103]);
+            Assert.Contains("conn_Ready", fx.Area.Messages);
+        }
+
+        [Fact]
+        public void WatchRowIsUpdatedFromTheFeed()
+        {
+            Watch watch = fx.Session.LoadWorkspaces();
+            watch.Show();
+            SelectedSymbol reliance = new SelectedSymbol();
+            reliance.strExchange = "NSE";
+            reliance.strSymbol = "RELIANCE";
+            reliance.strSeries = "EQ";
+            watch.AddSymbolsToWatch(new List<SelectedSymbol> { reliance }, new List<int>());
+            CiRecord rec = watch.GetSymbolsRec()[1];
+            Assert.Equal("1.0.1.RELIANCE", rec.p_RIC);
+            int col = watch.fgcMarketAll.ColumnCollection.IndexOf("10");
+            string ltp = "";
+            for (int i = 0; i < 100 && ltp == ""; i++)
+            {
+                Thread.Sleep(200);
+                System.Windows.Forms.Application.DoEvents();
+                ltp = Convert.ToString(watch.fgcMarketAll.GetData(rec.p_RowIndex, col));
+            }
+            Assert.StartsWith("245", ltp);
+        }
+    }
+}

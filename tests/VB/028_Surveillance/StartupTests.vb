@@ -1,0 +1,65 @@
+Imports System.Windows.Forms
+Imports PluginInterface.General
+Imports Surveillance
+Imports SubscribSymbols.gclass
+Imports Xunit
+
+Namespace Surveillance028
+
+    ''' <summary>
+    ''' The Surveillance program's start-up (MainWindow.StartSession) without showing a window, against
+    ''' MariaDB (db/), the broker, the OMS stand-in (users.txt), the feed and the symbol download stand-ins.
+    ''' </summary>
+    Public Class StartupTests
+
+        <Fact>
+        Public Sub StartSessionLogsInThroughTheOmsAndSetsUpTheSession()
+            Dim main As New MainWindow
+            Try
+                Assert.Equal("Start Page", main.StartupPage())
+                Assert.False(main.StartSession("admin", "wrong"))       ' the OMS refuses the password
+                Assert.Equal("Start Page", main.StartupPage())
+
+                Assert.True(main.StartSession("admin", "admin"))
+                Assert.Equal("admin", gCommModule.gsUser)
+                Assert.Equal(10, gCommModule.giRoleID)
+                Assert.Equal("ADDMODIFYDELETEVIEWFILEUPLOAD", gCommModule.gsAccessRights)
+                Assert.Equal("IN", gCommModule.Initialsettings("COUNTRY"))
+                Assert.Equal(1, gCommModule.gsVenue("NSE"))
+                Assert.Same(main, HostConfiguration.getInstance().Host)
+                Assert.Equal("Surveillance", main.StartupPage())
+                Assert.Equal("admin", FormHandler.Handler.UserCode)
+                Assert.NotNull(FormHandler.Handler.MainToolStrip)
+
+                ' the EventHandler's menus by role, then Edit and Window
+                Dim tags As List(Of String) = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).Select(Function(m) CStr(m.Tag)).ToList()
+                Assert.Equal(New String() {"View", "Master", "Transactions", "Report", "Settings"}, tags.Take(5).ToArray())
+                Assert.Contains(main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem), Function(m) m.Text = "&Window" AndAlso m.DropDownItems.Count > 10)
+
+                ' 027's session: OMS login, exchanges from the venues, feed connection
+                Assert.Same(main.objMdiTrading, main.objEventHandler.objSubscribMdimain)
+                Assert.Equal(main.SessionKey, MdiTrading.OmsSesssionKey)
+                Assert.StartsWith("admin-", MdiTrading.OmsSesssionKey)
+                Assert.True(MdiTrading.CurrentExchanges.ContainsKey("NSE"))
+                Dim status As ToolStripItem = main.Controls.OfType(Of StatusStrip).First().Items(0)
+                For i As Integer = 0 To 100
+                    If status.Text = "conn_Ready" Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
+                Assert.Equal("conn_Ready", status.Text)
+
+                ' the host hands a cache clear to the OMS and returns its answer
+                Dim request As New RequestMap
+                request.SetString("MessageType", "CLRCACHE")
+                request.SetString("TableName", "USERS")
+                request.SetGetDtoName = "LIVEUPDATION"
+                request.SetOmsTopc = "OMS.CONFIG"
+                Dim answer As ResponceDto = main.getReport(request)
+                Assert.Equal(0, answer.ErrorCode)
+                Assert.Equal("CLRCACHE", answer.Message)
+            Finally
+                main.Dispose()
+            End Try
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,54 @@
+Imports System.Windows.Forms
+Imports Surveillance
+Imports Xunit
+
+Namespace Surveillance028
+
+    ''' <summary>
+    ''' The chart windows of the Window menu, made by the main window for the program's symbol
+    ''' classes, loading from the chart data stand-in (stubs/chart-server: DEMO, token 101, a 1:2
+    ''' split on 2020-06-08, three intraday records).
+    ''' </summary>
+    Public Class WindowJoinTests
+
+        Private Shared Function Find(Of T As Control)(ByVal c As Control) As T
+            For Each k As Control In c.Controls
+                Dim f As T = If(TryCast(k, T), Find(Of T)(k))
+                If f IsNot Nothing Then Return f
+            Next
+            Return Nothing
+        End Function
+
+        Private Shared Sub Wait(ByVal Done As Func(Of Boolean))
+            For i As Integer = 0 To 500
+                If Done() Then Exit For
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Next
+            Assert.True(Done())
+        End Sub
+
+        <Fact>
+        Public Sub ChartWindowsLoadTheInstrumentFromTheChartServer()
+            Dim main As New MainWindow
+            Dim chart As Form = main.NewChartWindow(New ChartServerSymbol("DEMO", 101))
+            Dim flip As Form = main.NewFlipChartWindow(New ChartServerSymbol("DEMO"))
+            Try
+                chart.Show()
+                Dim data As Charts.Chart = Find(Of Charts.Chart)(chart)
+                Wait(Function() data.Data.Close IsNot Nothing AndAlso data.Data.Close.Length = 7)
+                Assert.Equal(54.5F, data.Data.Close(4), 3)     ' 109 before the split, halved by 001
+                Assert.Equal(56.5F, data.Data.Close(6), 3)
+
+                flip.Show()
+                Dim viewer As FlipChart.ChartViewer = Find(Of FlipChart.ChartViewer)(flip)
+                Wait(Function() TypeOf viewer.Chart.Data Is FlipChartSymbol AndAlso viewer.Chart.Data.Close.Length = 3)
+                Assert.Equal(New Single() {55.2F, 55.9F, 56.0F}, viewer.Chart.Data.Close)
+            Finally
+                chart.Close()
+                flip.Close()
+                main.Dispose()
+            End Try
+        End Sub
+    End Class
+End Namespace
