@@ -16,29 +16,6 @@ Namespace Surveillance028
 
         Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=FLIP_SURVEILLANCE;Uid=flip;Pwd=flip;"
 
-        ''' <summary>The host part the screen calls: it keeps the requests sent to the OMS and front end.</summary>
-        Private Class TestHost
-            Implements IPluginHost
-            Public Sent As New List(Of String)
-            Public Function sendOrderInfoDetails(p As OrderDetails, Type As String) As ResponceDto Implements IPluginHost.sendOrderInfoDetails
-                Return Nothing
-            End Function
-            Public Function getReport(r As RequestMap) As ResponceDto Implements IPluginHost.getReport
-                Sent.Add(r.SetOmsTopc & " " & frmAdminModule.GetMessage(r))
-                Return Nothing
-            End Function
-            Public Sub SetMdiStatusMsg(m As MsgStruct) Implements IPluginHost.SetMdiStatusMsg
-            End Sub
-            Public Sub ShowPopUpNotify(m As MsgStruct) Implements IPluginHost.ShowPopUpNotify
-            End Sub
-            Public Sub SetOrderDetais(p As OrderDetails) Implements IPluginHost.SetOrderDetais
-            End Sub
-            Public Function StartupPage() As String Implements IPluginHost.StartupPage
-                Return "Surveillance"
-            End Function
-            Public Sub MTMRequest(o As Object) Implements IPluginHost.MTMRequest
-            End Sub
-        End Class
 
         Private Shared Function Sql(ByVal text As String) As Object
             Using c As New MySqlConnection(Conn)
@@ -159,7 +136,7 @@ Namespace Surveillance028
                 Assert.Equal("T12DL", Find(branch.Nodes, "T12DL").Text)
 
                 ' Delete from the tree's menu (role 10): confirmed, gone from the database and the tree.
-                host.Sent.Clear()
+                host.Requests.Clear()
                 RightClick(frm, Find(branch.Nodes, "T12DL"))
                 Assert.True(Field(Of ToolStripMenuItem)(frm, "mnuDeleteUser").Available)
                 Field(Of ToolStripMenuItem)(frm, "mnuDeleteUser").PerformClick()

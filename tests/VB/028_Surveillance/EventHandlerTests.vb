@@ -12,27 +12,6 @@ Namespace Surveillance028
     ''' </summary>
     Public Class EventHandlerTests
 
-        ''' <summary>The host part the menus read: the page the user is on.</summary>
-        Private Class TestHost
-            Implements IPluginHost
-            Public Function sendOrderInfoDetails(p As OrderDetails, Type As String) As ResponceDto Implements IPluginHost.sendOrderInfoDetails
-                Return Nothing
-            End Function
-            Public Function getReport(r As RequestMap) As ResponceDto Implements IPluginHost.getReport
-                Return Nothing
-            End Function
-            Public Sub SetMdiStatusMsg(m As MsgStruct) Implements IPluginHost.SetMdiStatusMsg
-            End Sub
-            Public Sub ShowPopUpNotify(m As MsgStruct) Implements IPluginHost.ShowPopUpNotify
-            End Sub
-            Public Sub SetOrderDetais(p As OrderDetails) Implements IPluginHost.SetOrderDetais
-            End Sub
-            Public Function StartupPage() As String Implements IPluginHost.StartupPage
-                Return "Surveillance"
-            End Function
-            Public Sub MTMRequest(o As Object) Implements IPluginHost.MTMRequest
-            End Sub
-        End Class
 
         ''' <summary>Session as the main window sets it, then EventHandler as it creates it.</summary>
         Private Shared Function NewHandler(ByVal RoleId As Integer, ByVal Country As String, ByVal ParamArray Disabled() As String) As EventHandler

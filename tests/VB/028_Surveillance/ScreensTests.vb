@@ -15,29 +15,6 @@ Namespace Surveillance028
     Public Class ScreensTests
         Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=FLIP_SURVEILLANCE;Uid=flip;Pwd=flip;Allow Zero Datetime=true"
 
-        ''' <summary>The OMS side of the host: keeps each request and answers it as accepted.</summary>
-        Private Class TestHost
-            Implements IPluginHost
-            Public Requests As New List(Of RequestMap)
-            Public Function getReport(r As RequestMap) As ResponceDto Implements IPluginHost.getReport
-                Requests.Add(r)
-                Return New ResponceDto()
-            End Function
-            Public Function sendOrderInfoDetails(p As OrderDetails, Type As String) As ResponceDto Implements IPluginHost.sendOrderInfoDetails
-                Return Nothing
-            End Function
-            Public Sub SetMdiStatusMsg(m As MsgStruct) Implements IPluginHost.SetMdiStatusMsg
-            End Sub
-            Public Sub ShowPopUpNotify(m As MsgStruct) Implements IPluginHost.ShowPopUpNotify
-            End Sub
-            Public Sub SetOrderDetais(p As OrderDetails) Implements IPluginHost.SetOrderDetais
-            End Sub
-            Public Function StartupPage() As String Implements IPluginHost.StartupPage
-                Return "Surveillance"
-            End Function
-            Public Sub MTMRequest(o As Object) Implements IPluginHost.MTMRequest
-            End Sub
-        End Class
 
         Private Shared Function Sql(ByVal text As String) As Object
             Using c As New MySqlConnection(Conn)
@@ -102,7 +79,7 @@ Namespace Surveillance028
             Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, VarMgn, AddBrokerMgn) VALUES ('T13V', '9001', 'T13SEC', 'Old name', 'EQ', 'EQ', 20, 5)")
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
-            Dim frm As Form = OpenSecurity(New TestHost)
+            Dim frm As Form = OpenSecurity(New TestHost With {.Reply = New ResponceDto()})
             Try
                 Modify(frm)
                 Ctl(Of TextBox)(frm, "txtVenue").Text = "T13V"
@@ -125,7 +102,7 @@ Namespace Surveillance028
 
         <Fact>
         Public Sub MarginSaveWithNoTickedRowIsRefused()
-            Dim host As New TestHost
+            Dim host As New TestHost With {.Reply = New ResponceDto()}
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
             Dim frm As Form = OpenSecurity(host)
