@@ -117,14 +117,12 @@ namespace Logging
             {
                 Monitor.Enter(WritelogQ);
                 WritelogQ.Enqueue(logdata);
+                // A live worker is woken from its wait by the pulse; otherwise a new one is
+                // started, which also happens after the first message. (Mono can abort when a
+                // thread is interrupted often, so the worker is not woken by Interrupt.)
+                Monitor.Pulse(WritelogQ);
                 Monitor.Exit(WritelogQ);
-                // A live worker is woken from its sleep; otherwise a new one is started, which
-                // also happens after the first message.
-                if (LogMsgQThread != null && LogMsgQThread.IsAlive == true)
-                {
-                    LogMsgQThread.Interrupt();
-                }
-                else
+                if (LogMsgQThread == null || LogMsgQThread.IsAlive == false)
                 {
                     LogMsgQThread = new Thread(new ThreadStart(WriteLogLine));
 
@@ -149,10 +147,11 @@ namespace Logging
             {
                 try
                 {
-                    // With an empty queue the worker sleeps until WriteLine interrupts it, and the
-                    // interrupt lands in the ThreadInterruptedException catch below.
+                    // With an empty queue the worker waits until WriteLine pulses the queue.
+                    Monitor.Enter(WritelogQ);
                     if (WritelogQ.Count < 1)
-                        Thread.Sleep(System.Threading.Timeout.Infinite);
+                        Monitor.Wait(WritelogQ);
+                    Monitor.Exit(WritelogQ);
 
                     LogMsg logData = WritelogQ.Peek();
                     string msg;
