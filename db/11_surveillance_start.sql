@@ -3,32 +3,8 @@
 -- settings, the menus disabled for a role, the products and the venues. Seed rows let a new
 -- install log in with the users of stubs/oms-server/users.txt (admin/admin first).
 
-CREATE TABLE IF NOT EXISTS COMPANY (
-    COMPANYID   BIGINT PRIMARY KEY,
-    COMPANYNAME VARCHAR(100) NOT NULL
-) ENGINE=InnoDB;
-
--- 10 administrator (all rights), 20/30/40/50 view only; EventHandler.HideMenues hides by role.
-CREATE TABLE IF NOT EXISTS ROLES (
-    ROLEID   INT PRIMARY KEY,
-    ROLENAME VARCHAR(50) NOT NULL
-) ENGINE=InnoDB;
-
-CREATE TABLE IF NOT EXISTS USERS (
-    USERCODE    VARCHAR(50) PRIMARY KEY,
-    USERNAME    VARCHAR(100),
-    PASSWORD    VARCHAR(100),
-    ROLEID      INT NOT NULL,
-    SUPERUSER   CHAR(1) NOT NULL DEFAULT 'N',
-    COMPANYID   BIGINT NOT NULL DEFAULT 1,
-    GROUPID     BIGINT NOT NULL DEFAULT 1,
-    LOCATION    VARCHAR(100), ADDRESS VARCHAR(200), CITY VARCHAR(50), STATE VARCHAR(50),
-    PINCODE     VARCHAR(20), PHONENO VARCHAR(30), MOBILENO VARCHAR(30), EMAIL VARCHAR(100),
-    CLIENTTYPE  VARCHAR(30),
-    ACTIVE      CHAR(1) NOT NULL DEFAULT 'Y',
-    PARENTUSERS VARCHAR(500),
-    EUSER       VARCHAR(50)
-) ENGINE=InnoDB;
+-- The user, its company and role, and the venues are db/12_user_admin.sql's Users, Company,
+-- UserRoles and Venue (one table each with the user screen; their seed rows are there too).
 
 -- gCommModule.Initialsettings (COUNTRY, ...), key to value.
 CREATE TABLE IF NOT EXISTS INITIALSETTINGS (
@@ -48,31 +24,9 @@ CREATE TABLE IF NOT EXISTS PRODUCTS (
     PRODUCTNAME VARCHAR(50) NOT NULL
 ) ENGINE=InnoDB;
 
--- Venues: gsVenue (name to code), gsVenueSegment, gsmarginType, and the trading session's
--- exchanges (prefix and type as 027's ExchangeHelper takes them; SYMBOLVERSION is the
--- symbol-list version "major|minor|download|precision" of the prefix).
-CREATE TABLE IF NOT EXISTS VENUE (
-    VENUECODE     INT PRIMARY KEY,
-    VENUENAME     VARCHAR(50) NOT NULL,
-    SEGMENT       INT NOT NULL DEFAULT 1,
-    MARGINTYPE    INT NOT NULL DEFAULT 1,
-    EXGPREFIX     VARCHAR(10),
-    EXGTYPE       VARCHAR(10),
-    SYMBOLVERSION VARCHAR(50),
-    ACTIVE        CHAR(1) NOT NULL DEFAULT 'Y'
-) ENGINE=InnoDB;
-
-INSERT IGNORE INTO COMPANY (COMPANYID, COMPANYNAME) VALUES (1, 'Surveillance');
-INSERT IGNORE INTO ROLES (ROLEID, ROLENAME) VALUES (10, 'ADMIN'), (20, 'SUPERVISOR'), (30, 'DEALER'), (40, 'TRADER'), (50, 'VIEWER');
-INSERT IGNORE INTO USERS (USERCODE, USERNAME, ROLEID, SUPERUSER, COMPANYID, GROUPID, ACTIVE, EUSER) VALUES
-    ('admin', 'Administrator', 10, 'N', 1, 1, 'Y', 'admin'),
-    ('dealer1', 'Dealer One', 30, 'N', 1, 1, 'Y', 'admin'),
-    ('trader1', 'Trader One', 40, 'N', 1, 1, 'Y', 'admin');
 INSERT IGNORE INTO INITIALSETTINGS (SETTINGKEY, SETTINGVALUE) VALUES ('COUNTRY', 'IN');
 INSERT IGNORE INTO DISABLEDMENUS (ROLEID, MENUNAME) VALUES (40, 'Gate Keeper');
 INSERT IGNORE INTO PRODUCTS (PRODUCTID, PRODUCTNAME) VALUES (1, 'CNC'), (2, 'MIS'), (3, 'NRML');
-INSERT IGNORE INTO VENUE (VENUECODE, VENUENAME, SEGMENT, MARGINTYPE, EXGPREFIX, EXGTYPE, SYMBOLVERSION, ACTIVE) VALUES
-    (1, 'NSE', 1, 1, '0', 'CM', '1|0|1|2', 'Y');
 -- 010's project row for the main window's sProjectName.
 INSERT IGNORE INTO Projects (Project) VALUES ('Surveillance');
 
@@ -81,8 +35,8 @@ DELIMITER //
 CREATE OR REPLACE PROCEDURE SPGETLOGINUSER(IN p_UserCode VARCHAR(50))
 BEGIN
     SELECT u.USERCODE, u.USERNAME, u.ROLEID, u.SUPERUSER, u.COMPANYID, u.GROUPID, c.COMPANYNAME
-      FROM USERS u LEFT JOIN COMPANY c ON c.COMPANYID = u.COMPANYID
-     WHERE u.USERCODE = p_UserCode AND u.ACTIVE = 'Y';
+      FROM Users u LEFT JOIN Company c ON c.COMPANYID = u.COMPANYID
+     WHERE u.USERCODE = p_UserCode AND u.Status = 1;
 END //
 
 CREATE OR REPLACE PROCEDURE SPGETINITIALSETTINGS()
@@ -102,8 +56,8 @@ END //
 
 CREATE OR REPLACE PROCEDURE SPGETVENUES()
 BEGIN
-    SELECT v.VENUECODE, v.VENUENAME, v.SEGMENT, v.MARGINTYPE, v.EXGPREFIX, v.EXGTYPE, v.SYMBOLVERSION
-      FROM VENUE v WHERE v.ACTIVE = 'Y' ORDER BY v.VENUECODE;
+    SELECT v.VenueId AS VENUECODE, v.VenueCode AS VENUENAME, v.SEGMENT, v.MARGINTYPE, v.EXGPREFIX, v.EXGTYPE, v.SYMBOLVERSION
+      FROM Venue v WHERE v.ACTIVE = 'Y' AND v.VenueId IS NOT NULL ORDER BY v.VenueId;
 END //
 
 DELIMITER ;

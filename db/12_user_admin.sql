@@ -6,6 +6,7 @@
 -- because inside a procedure an unqualified name that is also a parameter means the parameter.
 
 -- Roles: the tree asks GetNextRole for the role with the next higher RoleLevel (Role = level).
+-- Also the start-up's roles (Users.RoleId): below 16 all rights, 20/30/40/50 view only; EventHandler.HideMenues hides by role.
 CREATE TABLE IF NOT EXISTS UserRoles (
     Role       INT PRIMARY KEY,
     RoleName   VARCHAR(50) NOT NULL UNIQUE,
@@ -21,16 +22,22 @@ CREATE TABLE IF NOT EXISTS Company (
 ) ENGINE=InnoDB;
 INSERT IGNORE INTO Company VALUES (1,'FLIP SECURITIES');
 
--- Venues (spSearch VENUE): inactive ones ('N') are left out of the user's venue grid.
+-- Venues (spSearch VENUE): inactive ones ('N') are left out of the user's venue grid. The start-up
+-- (db/11 SPGETVENUES) reads those with a VenueId: gsVenue (code to VenueId), gsVenueSegment,
+-- gsmarginType, and the trading session's exchanges (prefix and type as 027's ExchangeHelper takes
+-- them; SymbolVersion is the symbol-list version "major|minor|download|precision" of the prefix).
 CREATE TABLE IF NOT EXISTS Venue (
     VenueCode         VARCHAR(20) PRIMARY KEY,
     VenueName         VARCHAR(100),
     Active            CHAR(1) NOT NULL DEFAULT 'Y',
     MaximumOrderValue DECIMAL(20,2) NOT NULL DEFAULT 0,
-    MaximumOrderQty   BIGINT NOT NULL DEFAULT 0
+    MaximumOrderQty   BIGINT NOT NULL DEFAULT 0,
+    VenueId INT UNIQUE, Segment INT NOT NULL DEFAULT 1, MarginType INT NOT NULL DEFAULT 1,
+    ExgPrefix VARCHAR(10), ExgType VARCHAR(10), SymbolVersion VARCHAR(50)
 ) ENGINE=InnoDB;
-INSERT IGNORE INTO Venue VALUES ('NSE','National Stock Exchange','Y',2500000,100000),
-    ('BSE','Bombay Stock Exchange','Y',2500000,100000),('NSEFO','NSE Futures and Options','Y',5000000,50000);
+INSERT IGNORE INTO Venue VALUES ('NSE','National Stock Exchange','Y',2500000,100000,1,1,1,'0','CM','1|0|1|2'),
+    ('BSE','Bombay Stock Exchange','Y',2500000,100000,2,1,1,'3','CM','1|0|1|2'),
+    ('NSEFO','NSE Futures and Options','Y',5000000,50000,3,2,1,'2','FO','1|0|1|2');
 
 -- Exchange connections (spSearch EC): the CTCL user id a venue account trades under.
 CREATE TABLE IF NOT EXISTS ExchangeConnection (
@@ -87,11 +94,15 @@ CREATE TABLE IF NOT EXISTS Users (
     CollateralFlatPct     DECIMAL(10,4) NOT NULL DEFAULT 0,
     CollateralRecoveryPct DECIMAL(10,4) NOT NULL DEFAULT 0,
     UnsettledFlag         TINYINT NOT NULL DEFAULT 0,
+    SuperUser             CHAR(1) NOT NULL DEFAULT 'N',
+    GroupId               BIGINT NOT NULL DEFAULT 1,
     EUser                 VARCHAR(30),
     LastUpdatedOn         DATETIME
 ) ENGINE=InnoDB;
 INSERT IGNORE INTO Users (UserCode, UserName, Password, RoleId, Location, EmailId, ClientType, EUser, LastUpdatedOn)
-    VALUES ('ADMIN','ADMINISTRATOR','admin',10,'MUMBAI','admin@localhost','CLI-RETAIL','ADMIN',NOW());
+    VALUES ('admin','ADMINISTRATOR','admin',10,'MUMBAI','admin@localhost','CLI-RETAIL','admin',NOW()),
+    ('dealer1','DEALER ONE','dealer1pw',30,'MUMBAI','dealer1@example.com','CLI-RETAIL','admin',NOW()),
+    ('trader1','TRADER ONE','trader1pw',40,'MUMBAI','trader1@example.com','CLI-RETAIL','admin',NOW());
 
 CREATE TABLE IF NOT EXISTS UserAccount (
     UserCode    VARCHAR(30) NOT NULL,
@@ -369,25 +380,6 @@ BEGIN
     SELECT g.GAType, g.GAName, g.Description, g.Address1, g.Address2, g.Address3, g.District, g.EmailId AS emailid,
            g.Fax AS fax, g.Phone1, g.Phone2, g.PinCode, g.State
     FROM GeoArea g WHERE g.GAType = p_GAType AND g.GAName = p_GAName;
-END //
-
--- Searches of the user screen: venues, exchange connections (CTCL ids) and locations; WhereClause
--- is the caller's filter on the aliases V, E and L.
-CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSearch(IN SearchType VARCHAR(30), IN InitialSearch VARCHAR(5),
-    IN WhereClause TEXT, IN DB VARCHAR(30))
-BEGIN
-    SET @q = CASE SearchType
-        WHEN 'VENUE' THEN 'SELECT V.VENUECODE AS `V.VENUECODE`, V.VENUENAME AS `V.VENUENAME`, V.ACTIVE AS `V.ACTIVE`, V.MAXIMUMORDERVALUE AS `V.MAXIMUMORDERVALUE`, V.MAXIMUMORDERQTY AS `V.MAXIMUMORDERQTY` FROM Venue V'
-        WHEN 'EC' THEN 'SELECT E.VENUECODE AS `E.VENUECODE`, E.CTCLUSERID AS `E.CTCLUSERID` FROM ExchangeConnection E'
-        WHEN 'LOCATION' THEN 'SELECT L.LOCATION AS `Location`, L.COMPANYID AS `L.COMPANYID` FROM Location L'
-    END;
-    IF @q IS NULL THEN
-        SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'Unknown search type';
-    END IF;
-    SET @q = CONCAT(@q, IF(IFNULL(WhereClause, '') <> '', CONCAT(' WHERE ', WhereClause), ''));
-    PREPARE st FROM @q;
-    EXECUTE st;
-    DEALLOCATE PREPARE st;
 END //
 
 -- Profiles: STATUS counts the profiles of that name; GETPROFILE lists them.

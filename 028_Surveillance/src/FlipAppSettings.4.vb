@@ -199,6 +199,10 @@ Partial Public Class FlipAppSettings
         ' This reads the first row, second column of the second result table. It throws if there
         ' are fewer than two tables or that table is empty.
         table = Search.Tables(1)
+        ' The first table lists the fields a formula may name, with the RMS field each stands for.
+        For Each r As DataRow In Search.Tables(0).Rows
+            dictkeyvalue(r(0).ToString) = r(1).ToString
+        Next
         txtMTMDenomenator.Text = table.Rows(0)(1).ToString
 
     End Sub

@@ -67,6 +67,20 @@ Partial Public Class MainWindow
         Return Nothing
     End Function
 
+    ''' <summary>019's graph window as an MDI child, for the row chosen in the active market watch (without one, the window's own pickers).</summary>
+    Private Sub OpenGraph()
+        Dim watch As SubscribSymbols.MarketWatch.Watch = TryCast(ActiveMdiChild, SubscribSymbols.MarketWatch.Watch)
+        Dim rec As SubscribSymbols.gclass.CiRecord = If(watch Is Nothing, Nothing, watch.GetActiveRow())
+        Dim frm As New LorvaNor.Graph()
+        frm.MdiParent = Me
+        frm.Show()
+        If rec Is Nothing Then Exit Sub
+        objMdiTrading.ActiveWatch(watch)
+        Dim sym As SubscribSymbols.gclass.SelectedSymbol = objMdiTrading.GetActiveFrmSelectedSymbol()
+        sym.strVenuScripCode = rec.p_strScripcode
+        LorvaNor.Graph.SetValues(sym)
+    End Sub
+
     ''' <summary>022's buddy list, logged in as the program's user on the network of Config/ChatSettings.xml (once; again after Quit).</summary>
     Private Sub OpenChat()
         If objChat IsNot Nothing AndAlso Not objChat.IsDisposed Then

@@ -150,7 +150,7 @@ Partial Public Class MainWindow
         ProductDT = GetRows("SPGETPRODUCTS")
         gsProduts.Clear()
         For Each r As DataRow In ProductDT.Rows
-            gsProduts(r("PRODUCTID").ToString) = CStr(r("PRODUCTNAME"))
+            gsProduts(CStr(r("PRODUCTNAME"))) = r("PRODUCTID").ToString
         Next
         Dim dtVenue As DataTable = GetRows("SPGETVENUES")
         gsVenue.Clear() : gsVenueSegment.Clear() : gsmarginType.Clear()
@@ -299,6 +299,8 @@ Partial Public Class MainWindow
         AddWindow("Flip Chart", Sub() ShowChart(AddressOf NewFlipChartWindow))
         AddWindow("Ticks Chart", Sub() ShowChart(AddressOf ShowTicksChart))
         AddWindow("Chat", AddressOf OpenChat)
+        AddWindow("Graph", AddressOf OpenGraph)
+        AddOneTouch()
         mnuWindow.DropDownItems.Add(New ToolStripSeparator)
     End Sub
 

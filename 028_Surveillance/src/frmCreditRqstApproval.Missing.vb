@@ -1,12 +1,44 @@
 ''' <summary>
 ''' The rest of the credit-request approval form: its constructor (which builds the designer's
 ''' controls), the controls its designer creates that no other file declares, and the members its files
-''' call and none declares (region selection, status filter, row colours, storing a decision).
+''' call and none declares (region selection, status filter, row colours, storing a decision), and
+''' the handlers of its menus and buttons.
 ''' </summary>
 Partial Public Class frmCreditRqstApproval
 
     Public Sub New()
         InitializeComponent()
+        m_Product = New Dictionary(Of String, String)
+        m_WidthDict = New Dictionary(Of String, Integer)
+        pdVenue = New Dictionary(Of Short, String)
+        pdReqColIndex = New Dictionary(Of Short, Short)
+        pdAppColIndex = New Dictionary(Of Short, Short)
+        objMySetting = MySetting.getInstance()
+        objHostConfiguration = HostConfiguration.getInstance()
+        ' Requests are by product where the company has products (gsProduts), else by venue.
+        ProductT = gsProduts.Count > 0
+        cgdCreditRequest.ContextMenuStrip = mnuPopup
+        lstRegion.ContextMenuStrip = mnuListPopup
+    End Sub
+
+    ''' <summary>
+    ''' Lays out the request table (product or venue columns) and binds the grid before the Load
+    ''' handler restores the saved layout; then fills the regions, which sets the region filter.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        Try
+            If ProductT Then FillProduct() Else FillVenues()
+            cgdCreditRequest.DataSource = dtCrRequest
+            AlignC1Grid()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, gCommModule.gsTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
+        MyBase.OnLoad(e)
+        Try
+            FillRegion()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, gCommModule.gsTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -75,7 +107,11 @@ Partial Public Class frmCreditRqstApproval
         lstRegion.Tag = String.Join(",", regions.ToArray)
     End Sub
 
-    ''' <summary>Shows the requests whose status the View Status boxes tick (the statuses the load asks for).</summary>
+    ''' <summary>The products last applied from cmbProductType ("'CNC','MIS'"); empty shows all.</summary>
+    Private m_ProductFilter As String = ""
+
+    ''' <summary>Shows the requests whose status the View Status boxes tick (the statuses the load asks for)
+    ''' and, by product, of the products applied from cmbProductType.</summary>
     Private Sub UpdateRowFilter()
         Dim statuses As New List(Of String)
         If chkPending.Checked Then statuses.Add(ApprovalStatus.Pending.ToString("d"))
@@ -85,7 +121,9 @@ Partial Public Class frmCreditRqstApproval
                 statuses.Add(st.ToString("d"))
             Next
         End If
-        dtCrRequest.DefaultView.RowFilter = If(statuses.Count = 0, "1 = 0", "ApprovalStatus IN (" & String.Join(",", statuses.ToArray) & ")")
+        Dim filter As String = If(statuses.Count = 0, "1 = 0", "ApprovalStatus IN (" & String.Join(",", statuses.ToArray) & ")")
+        If m_ProductFilter <> "" Then filter &= " AND ProductType IN (" & m_ProductFilter & ")"
+        dtCrRequest.DefaultView.RowFilter = filter
     End Sub
 
     ''' <summary>Colours the rows by status (approved green, rejected red, waiting for the OMS yellow); SelectedOnly colours the current row.</summary>
@@ -107,16 +145,118 @@ Partial Public Class frmCreditRqstApproval
         Next
     End Sub
 
-    ''' <summary>Stores the decision written into the request row (status, approved amount, remarks, approver).</summary>
+    ''' <summary>Stores the decision written into the request row (status, approved amount, remarks,
+    ''' approver): by product for the row's product, by venue for each venue's approved column.</summary>
     Private Sub creditRqstApproval(ByVal CrRequestRow As DataRow)
-        Dim cmd As New DBCommand
-        cmd.SPName = "SPUPDATECREDITREQUEST"
-        cmd.AddParam("p_ReqId", CrRequestRow("ReqId") & "", DbType.String)
-        cmd.AddParam("p_ApprovalStatus", CInt(CrRequestRow("ApprovalStatus")), DbType.Int32)
-        cmd.AddParam("p_ApprovedAmount", Val(If(CrRequestRow.Table.Columns.Contains("Approved Amount"), CrRequestRow("Approved Amount") & "", "0")), DbType.Double)
-        cmd.AddParam("p_Remarks", CrRequestRow("AppRemarks") & "", DbType.String)
-        cmd.AddParam("p_AppUserCode", gsUser, DbType.String)
-        cmd.AddLanguageInSP = False
-        gCommModule.IDB.Execute(cmd)
+        Dim amounts As New Dictionary(Of Short, Double)
+        If ProductT Then
+            Dim productId As String = Nothing
+            If m_Product.TryGetValue(CrRequestRow("ProductType") & "", productId) Then amounts(CShort(Val(productId))) = Val(CrRequestRow("Approved Amount") & "")
+        Else
+            For Each venue As KeyValuePair(Of Short, Short) In pdAppColIndex
+                amounts(venue.Key) = Val(CrRequestRow(venue.Value) & "")
+            Next
+        End If
+        For Each amount As KeyValuePair(Of Short, Double) In amounts
+            Dim cmd As New DBCommand
+            cmd.SPName = "SPUPDATECREDITREQUEST"
+            cmd.AddParam("p_ReqId", CLng(CrRequestRow("ReqId")), DbType.Int64)
+            cmd.AddParam("p_VenueId", amount.Key, DbType.Int16)
+            cmd.AddParam("p_ApprovalStatus", CInt(CrRequestRow("ApprovalStatus")), DbType.Int32)
+            cmd.AddParam("p_ApprovedAmount", amount.Value, DbType.Double)
+            cmd.AddParam("p_Remarks", CrRequestRow("AppRemarks") & "", DbType.String)
+            cmd.AddParam("p_AppUserCode", gsUser, DbType.String)
+            cmd.AddLanguageInSP = False
+            gCommModule.IDB.Execute(cmd)
+        Next
+    End Sub
+
+    ''' <summary>Approves or rejects the grid's current request with the amount and remarks it shows,
+    ''' then reloads the grid as cmdUpdate does.</summary>
+    Private Sub DecideCurrentRequest(ByVal Status As ApprovalStatus)
+        Try
+            Dim CrRequestRow As DataRow = CType(CType(cgdCreditRequest, C1.Win.C1FlexGrid.C1FlexGridBase).Rows(cgdCreditRequest.Row).DataSource, DataRowView).Row
+            ' Only pending requests change, as in cmdUpdate.
+            If CrRequestRow("ApprovalStatus") <> ApprovalStatus.Pending Then Exit Sub
+            CrRequestRow("ApprovalStatus") = Status
+            creditRqstApproval(CrRequestRow)
+            cmdRefresh_Click(Nothing, Nothing)
+        Catch ex As Exception
+            MsgBox(ex.ToString, MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub ApproveToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ApproveToolStripMenuItem.Click
+        DecideCurrentRequest(ApprovalStatus.Waiting_For_OMS)
+    End Sub
+
+    Private Sub RejectToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RejectToolStripMenuItem.Click
+        DecideCurrentRequest(ApprovalStatus.Rejected)
+    End Sub
+
+    ''' <summary>In single mode a double click opens the request in the single approval dialog.</summary>
+    Private Sub cgdCreditRequest_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cgdCreditRequest.DoubleClick
+        If radSingle.Checked AndAlso cgdCreditRequest.Row >= cgdCreditRequest.FixedRows Then
+            ShowSingleApprovalForm(CType(CType(cgdCreditRequest, C1.Win.C1FlexGrid.C1FlexGridBase).Rows(cgdCreditRequest.Row).DataSource, DataRowView).Row)
+            ChangeRowColor(False)
+        End If
+    End Sub
+
+    Private Sub SetAllRegions(ByVal Checked As Boolean)
+        For i As Integer = 0 To lstRegion.Items.Count - 1
+            lstRegion.SetItemChecked(i, Checked)
+        Next
+        lstRegion_SelectedValueChanged(lstRegion, System.EventArgs.Empty)
+    End Sub
+
+    Private Sub ToolStripChkAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripChkAll.Click
+        SetAllRegions(True)
+    End Sub
+
+    Private Sub UnCheckAllToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UnCheckAllToolStripMenuItem.Click
+        SetAllRegions(False)
+    End Sub
+
+    ''' <summary>The view follows the View Status boxes (once the grid is laid out).</summary>
+    Private Sub chkStatus_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkPending.CheckedChanged, chkApproved.CheckedChanged, chkRejected.CheckedChanged
+        If cgdCreditRequest.DataSource Is Nothing Then Exit Sub
+        UpdateRowFilter()
+        ChangeRowColor(False)
+    End Sub
+
+    ''' <summary>Applies the ticked products (the box's text lists them: "CNC, MIS").</summary>
+    Private Sub cmbProductType_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbProductType.Leave
+        Dim products As New List(Of String)
+        For Each p As String In cmbProductType.Text.Split(","c)
+            If p.Trim <> "" Then products.Add("'" & p.Trim.Replace("'", "''") & "'")
+        Next
+        m_ProductFilter = String.Join(",", products.ToArray)
+        UpdateRowFilter()
+        ChangeRowColor(False)
+    End Sub
+
+    ''' <summary>Save Column Settings: the grid layout that the next load reads back (LoadCols).</summary>
+    Private Sub colorFontSettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles colorFontSettingsToolStripMenuItem.Click
+        saveandrestre.Save(Me, cgdCreditRequest, Nothing, False)
+        saveandrestre.CloseFile()
+    End Sub
+
+    Private Sub mnuCopytoExcel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCopytoExcel.Click, mnuExportExcel.Click
+        CopyToExcel(cgdCreditRequest)
+    End Sub
+
+    Private Sub mnuFieldChooser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFieldChooser.Click
+        Dim chooser As New SubscribSymbols.MarketWatch.AddRemoveCols
+        chooser.AddColumnToList(cgdCreditRequest, False)
+    End Sub
+
+    ''' <summary>Cancel drops the edits not yet stored.</summary>
+    Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+        dtCrRequest.RejectChanges()
+        ChangeRowColor(False)
+    End Sub
+
+    Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click
+        Close()
     End Sub
 End Class

@@ -466,6 +466,7 @@ Partial Public Class frmSecurity
 
     Private Sub Handler_Modify(ByVal sender As Object, ByVal e As FormHandler.EventArgs) Handles Handler.Modify
         Try
+            tabSecurity.Enabled = True
             ' Derivative fields are editable only for segment 2 and are locked for every other
             ' segment.
             If liSegment = 2 Then

@@ -18,7 +18,7 @@ Public Module gCommModule
     Public Initialsettings As New Dictionary(Of String, String)
     ''' <summary>Products: PRODUCTID and PRODUCTNAME.</summary>
     Public ProductDT As New DataTable
-    ''' <summary>Product id to product name (credit requests by product).</summary>
+    ''' <summary>Product name to product id (credit requests by product).</summary>
     Public gsProduts As New Dictionary(Of String, String)
     Public mdiParent As Form
     Public MainIcon As Icon
@@ -288,7 +288,7 @@ Public Module gCommModule
         Try
             dt = IDB.GetDT(cmd)
         Finally
-            IDB.Schema = schema
+            IDB.Schema = schema.TrimEnd("_"c, "."c)
         End Try
         Dim baskets As New DataTable
         baskets.Columns.Add("BASKETNAME", GetType(String))

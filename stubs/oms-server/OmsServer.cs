@@ -4,7 +4,9 @@
 // OMSConfig.xml, or the client's defaults) and answers on the request's reply-to topic with its
 // correlation ID, reading and writing 023's own DTOs and serializer. It keeps what it is sent: users
 // from a file (login password role [e-mail]), sessions, orders (numbered here, their status pushed as bytes on
-// the user's login topic), general-report rows, admin messages; reports are built from those.
+// the user's login topic), general-report rows, admin messages; reports are built from those. A one-touch
+// order (OneTouchOrder 1) waits for a receiving dealer: the OMS messages report offers it, and the
+// dealer's accept or reject on OMS.OTO.ORD.REQ (a map message, 023's one-touch mapper) settles it.
 // Run from bin/ (023's mapper loads OMSMessagingAPI.dll and OMSConfig.xml from the program folder):
 //   mono OmsServer.exe users.txt [extra request queue ...]
 using System;
@@ -54,6 +56,9 @@ namespace OmsServer
         // Rows of the general report procedures (NAME#KEY=value|...), by the name's first part.
         readonly List<KeyValuePair<string, Dictionary<string, string>>> generalRows = new List<KeyValuePair<string, Dictionary<string, string>>>();
         readonly List<Dictionary<string, object>> adminMessages = new List<Dictionary<string, object>>();
+        // One-touch orders not yet accepted or rejected, each numbered with a message serial number.
+        readonly List<Order> oneTouch = new List<Order>();
+        long lastMsgSerialNo;
         long lastTransID = DateTime.Now.Ticks / 10000000 % 100000 * 1000;
         ISession session;
 
@@ -73,10 +78,15 @@ namespace OmsServer
             for (int i = 1; i < args.Length; i++) queues.Add(args[i]);
             foreach (string queue in new HashSet<string>(queues))
                 server.session.CreateConsumer(server.session.GetQueue(queue)).Listener += server.OnRequest;
-            // Admin messages of 028 (map messages): the cache and risk settings queues.
+            // Admin messages of 028 (map messages): the cache and risk settings queues, and the topics of
+            // the same names (gCommModule.ActiveMqRequestReply sends there).
             foreach (string queue in new[] { "OMS.CONFIG", "RMS.UPD.REQ" })
+            {
                 server.session.CreateConsumer(server.session.GetQueue(queue)).Listener += server.OnAdmin;
-            Console.WriteLine(DateTime.Now + " OMS stand-in ready: " + string.Join(" ", queues.ToArray()) + " OMS.CONFIG RMS.UPD.REQ");
+                server.session.CreateConsumer(server.session.GetTopic(queue)).Listener += server.OnAdmin;
+            }
+            server.session.CreateConsumer(server.session.GetQueue("OMS.OTO.ORD.REQ")).Listener += server.OnOneTouchReply;
+            Console.WriteLine(DateTime.Now + " OMS stand-in ready: " + string.Join(" ", queues.ToArray()) + " OMS.CONFIG RMS.UPD.REQ OMS.OTO.ORD.REQ");
             Thread.Sleep(Timeout.Infinite);
             return 0;
         }
@@ -304,6 +314,18 @@ namespace OmsServer
             status.setRemainingQty(request.getQty());
             Order order = new Order { Owner = login, Status = status };
             orders.Add(order);
+            if (request.getOneTouchOrder() == 1)
+            {
+                // Waits for a dealer: pending, as a new-order request with its serial numbers.
+                status.setMsgSerialNo(++lastMsgSerialNo);
+                status.setOrdReqSerialNo(lastMsgSerialNo);
+                status.setOrderType((int)OrderTypeValue.NEW_ORDER);
+                status.setOrderStatus((int)OrderStatusValues.PEND);
+                oneTouch.Add(order);
+                CopyFields(status, response);
+                Push(order);
+                return response;
+            }
             // Accepted and sent on (the reply); confirmed (the pushed status).
             CopyFields(status, response);
             response.setOrderStatus((int)OrderStatusValues.SE);
@@ -428,6 +450,23 @@ namespace OmsServer
                 case (int)MethodNamesValues.GET_USER_PORTFOLIO:
                     table = Summary(UserOrders(login, map), method == (int)MethodNamesValues.GET_TRADE_SUMMARY);
                     break;
+                case 9:
+                    // OMS messages (OmsMessagesReguest): with OneTouchOrder 1, the one-touch orders
+                    // of other users still waiting for a dealer, all (serial range 0 to 0) or those
+                    // numbered after FromSerialNo up to ToSerialNo, as encoded order statuses.
+                    if (Field(map, "OneTouchOrder") != "1") goto default;
+                    long from = Convert.ToInt64(Field(map, "FromSerialNo") ?? "0"), to = Convert.ToInt64(Field(map, "ToSerialNo") ?? "0");
+                    List<byte[]> waiting = new List<byte[]>();
+                    foreach (Order order in oneTouch)
+                    {
+                        long serial = order.Status.getMsgSerialNo();
+                        if (order.Owner != login && (to == 0 || (serial > from && serial <= to)))
+                            waiting.Add(MessageTransformerHelper.encode(order.Status));
+                    }
+                    response.setRecordCount(waiting.Count);
+                    response.setCompressed(false);
+                    response.setReturnBytes(waiting.ToArray());
+                    return response;
                 case 45:
                     table = GeneralProcedure(Field(map, "GeneralReportStr"));
                     if (table == null)
@@ -589,6 +628,39 @@ namespace OmsServer
             return text.ToString();
         }
 
+        // A dealer's answer to a one-touch order (OtReplyType 1 accept, 2 reject, ErrorData the
+        // reason): an accepted order is confirmed, a rejected one rejected; the owner is told.
+        void OnOneTouchReply(IMessage message)
+        {
+            try
+            {
+                long transID = message.Properties.Contains("TransID") ? message.Properties.GetLong("TransID") : 0;
+                int reply = message.Properties.Contains("OtReplyType") ? message.Properties.GetInt("OtReplyType") : 0;
+                string dealer = message.Properties.Contains("UserCode") ? message.Properties.GetString("UserCode") : "";
+                Order order = oneTouch.Find(o => o.Status.getTransID() == transID);
+                Console.WriteLine(DateTime.Now + " one-touch " + transID + " reply " + reply + " from " + dealer + (order == null ? " (not waiting)" : ""));
+                if (order == null || (reply != (int)OtReplyTypeValue.ACCEPT && reply != (int)OtReplyTypeValue.REJECT)) return;
+                oneTouch.Remove(order);
+                if (reply == (int)OtReplyTypeValue.ACCEPT)
+                {
+                    order.Status.setOrderType((int)OrderTypeValue.NEW_ORDER_CONFIRM);
+                    order.Status.setOrderStatus((int)OrderStatusValues.CONF);
+                }
+                else
+                {
+                    order.Status.setOrderType((int)OrderTypeValue.NEW_ORDER_REJECT);
+                    order.Status.setOrderStatus((int)OrderStatusValues.REJ);
+                    order.Status.setRemainingQty(0);
+                    if (message.Properties.Contains("ErrorData")) order.Status.setErrorMessage(message.Properties.GetString("ErrorData"));
+                }
+                Push(order);
+            }
+            catch (Exception e)
+            {
+                Console.WriteLine(DateTime.Now + " one-touch reply dropped: " + e);
+            }
+        }
+
         // 028's admin messages: the properties are kept; CLRCACHE of the users (or ALL) reads the
         // users file again. A reply (ErrorCode 0) goes back where the message names a reply-to.
         void OnAdmin(IMessage message)
@@ -600,7 +672,7 @@ namespace OmsServer
                 adminMessages.Add(kept);
                 string type = kept.ContainsKey("MessageType") ? Convert.ToString(kept["MessageType"]) : "";
                 string tableName = kept.ContainsKey("TableName") ? Convert.ToString(kept["TableName"]) : "";
-                Console.WriteLine(DateTime.Now + " admin " + ((IQueue)message.NMSDestination).QueueName + " " + type + " " + tableName);
+                Console.WriteLine(DateTime.Now + " admin " + (message.NMSDestination is IQueue ? ((IQueue)message.NMSDestination).QueueName : ((ITopic)message.NMSDestination).TopicName) + " " + type + " " + tableName);
                 if (type == "CLRCACHE" && (tableName == "USERS" || tableName == "ALL")) LoadUsers();
                 if (message.NMSReplyTo == null) return;
                 IMapMessage answer = session.CreateMapMessage();

@@ -128,14 +128,12 @@ namespace Logging
                 // The queue is shared with the writer thread, so enqueue and dequeue both lock it.
                 Monitor.Enter(WritelogQ);
                 WritelogQ.Enqueue(l);
+                // A live writer waits while the queue is empty, so it is woken by the pulse;
+                // otherwise a new writer is started. (Mono can abort when a thread is
+                // interrupted often, so the writer is not woken by Interrupt.)
+                Monitor.Pulse(WritelogQ);
                 Monitor.Exit(WritelogQ);
-                // A live writer sleeps while the queue is empty, so it is woken by Interrupt;
-                // otherwise a new writer is started.
-                if ((LogMsgQThread != null) && (LogMsgQThread.IsAlive == true))
-                {
-                    LogMsgQThread.Interrupt();
-                }
-                else
+                if ((LogMsgQThread == null) || (LogMsgQThread.IsAlive == false))
                 {
                     LogMsgQThread = new Thread(WriteLogLine);
                     LogMsgQThread.Start();
@@ -160,10 +158,11 @@ namespace Logging
             {
                 try
                 {
-                    // Sleeps until WriteLine interrupts it; the interrupt is caught below and the
-                    // loop checks again.
+                    // Waits until WriteLine pulses the queue.
+                    Monitor.Enter(WritelogQ);
                     if (WritelogQ.Count < 1)
-                        Thread.Sleep(Timeout.Infinite);
+                        Monitor.Wait(WritelogQ);
+                    Monitor.Exit(WritelogQ);
 
                     //peek the queue and check by writing
                     //if no error dequeue.

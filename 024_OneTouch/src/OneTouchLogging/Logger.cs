@@ -125,16 +125,12 @@ namespace OneTouchLogging
             {
                 System.Threading.Monitor.Enter(WritelogQ);
                 WritelogQ.Enqueue(LMesg);
+                // The worker waits when the queue is empty and the pulse wakes it. (Mono can
+                // abort when a thread is interrupted often, so it is not woken by Interrupt.)
+                System.Threading.Monitor.Pulse(WritelogQ);
                 System.Threading.Monitor.Exit(WritelogQ);
 
-                // The worker sleeps indefinitely when the queue is empty. Interrupt wakes it by
-                // raising ThreadInterruptedException, which the loop swallows before checking the
-                // queue again.
-                if ((LogMsgQThread != null) && LogMsgQThread.IsAlive == true)
-                {
-                    LogMsgQThread.Interrupt();
-                }
-                else
+                if ((LogMsgQThread == null) || LogMsgQThread.IsAlive == false)
                 {
                     // A new worker starts only when none is alive, so at most one thread writes
                     // from this instance.
@@ -156,10 +152,12 @@ namespace OneTouchLogging
             {
                 try
                 {
+                    System.Threading.Monitor.Enter(WritelogQ);
                     if (WritelogQ.Count < 1)
                     {
-                        Thread.Sleep(Timeout.Infinite);
+                        System.Threading.Monitor.Wait(WritelogQ);
                     }
+                    System.Threading.Monitor.Exit(WritelogQ);
 
                     // The entry is peeked rather than dequeued. If the write fails it stays at the
                     // head and is retried on the next pass, keeping lines in order.

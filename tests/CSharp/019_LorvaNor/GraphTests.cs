@@ -19,9 +19,13 @@ namespace Tests.LorvaNor
 
         public GraphFixture()
         {
+            var tcs = new SelectedSymbol { strExchange = "NSE", strSymbol = "TCS", strSeries = "EQ", strVenuScripCode = "TCS" };
+            // Without NSE and its symbol list in the session (027 drops an exchange whose list did not
+            // load) the window is built without exchanges and showChart stops at a message box.
+            Assert.Equal("TCS", MdiTrading.CurrentExchanges["NSE"].GetScripCode(tcs));
             Window = new Graph();
             Window.Show();
-            Graph.SetValues(new SelectedSymbol { strExchange = "NSE", strSymbol = "TCS", strSeries = "EQ", strVenuScripCode = "TCS" });
+            Graph.SetValues(tcs);
         }
 
         public void Dispose()

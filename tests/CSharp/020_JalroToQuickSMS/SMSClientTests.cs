@@ -11,6 +11,9 @@ namespace Tests.JalroToQuickSMS
     /// setting QuickSMSGateway in the test config points the client at it. The stand-in appends what
     /// it accepts to /tmp/sms-gateway/sent.txt: number, sender id, message, request id.
     /// </summary>
+    // A collection named to run before "MdiTrading": once System.Web has swapped its configuration in
+    // (019's SOAP client does), the client reads no QuickSMSGateway setting.
+    [Collection("JalroTo QuickSMS")]
     public class SMSClientTests
     {
         const string Record = "/tmp/sms-gateway/sent.txt";

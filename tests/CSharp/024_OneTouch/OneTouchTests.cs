@@ -66,7 +66,7 @@ namespace Tests.OneTouchOrders
             MdiTrading.ltOMSService = services;
             MdiTrading.OmsSesssionKey = session.getDTOHeader().getSessionKey();
             MdiTrading.loginID = "dealer1";
-            IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri("tcp://127.0.0.1:61613")).CreateConnection();
+            IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri(OMSConfig.getInstance().getProviderURL())).CreateConnection();
             conn.Start();
             ISession mq = conn.CreateSession();
             IMessageConsumer omsQueue = mq.CreateConsumer(mq.GetQueue("OMS.OTO.ORD.REQ?consumer.exclusive=true"));

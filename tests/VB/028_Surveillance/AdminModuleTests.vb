@@ -159,6 +159,7 @@ Namespace Surveillance028
             Finally
                 t.Dispose()
                 main.Close()
+                handler.setMainForm(Nothing)
                 FormHandler.Handler.IncludeUserRights = True
                 gCommModule.giRoleID = 0
                 gCommModule.gsAccessRights = ""

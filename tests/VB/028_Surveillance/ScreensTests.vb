@@ -8,7 +8,7 @@ Imports Xunit
 Namespace Surveillance028
 
     ''' <summary>
-    ''' The security master screen (frmSecurity) against MariaDB (db/13_surveillance_screens.sql),
+    ''' The security master screen (frmSecurity) against MariaDB (db/13_surveillance_screens.sql, db/14_security.sql),
     ''' opened with a database and a host as the Surveillance program sets them up; message boxes are
     ''' answered from a timer.
     ''' </summary>
@@ -118,6 +118,153 @@ Namespace Surveillance028
                 frm.Close()
                 FormHandler.Handler.IncludeUserRights = True
                 gCommModule.gsAccessRights = ""
+            End Try
+        End Sub
+
+        ''' <summary>The screen opened, in modify mode, on one tab.</summary>
+        Private Shared Function OpenTab(ByVal host As TestHost, ByVal tab As String) As Form
+            Dim frm As Form = OpenSecurity(host)
+            Modify(frm)
+            Ctl(Of TabControl)(frm, "tabSecurity").SelectedTab = Ctl(Of TabPage)(frm, tab)
+            Return frm
+        End Function
+
+        Private Shared Sub Done(ByVal frm As Form, ByVal t As Timer)
+            t.Dispose()
+            frm.Close()
+            FormHandler.Handler.IncludeUserRights = True
+            gCommModule.gsAccessRights = ""
+        End Sub
+
+        <Fact>
+        Public Sub MarginUpdateShowsTheStoredMarginAndSendsTheEditedOne()
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status, ScripMgn) VALUES ('T13V', '9002', 'T13MGN', 'EQ', 'EQ', 'SO', 0.2)")
+            SubscribSymbols.gclass.MdiTrading.CurrentExchanges("T13V") = New SubscribSymbols.gclass.ExchangeHelper With {.SetGetExgType = "CM"}
+            Dim host As New TestHost With {.Reply = New ResponceDto With {.ErrorCode = 0}}
+            Dim t As Timer = Answerer(New List(Of String))
+            Dim frm As Form = OpenTab(host, "tpgMarginUpdation")
+            Try
+                ' Modify opens the tabs the screen starts with disabled
+                Assert.True(Ctl(Of TabControl)(frm, "tabSecurity").Enabled)
+                Dim instrument = Ctl(Of Panel)(frm, "pnltop").Controls.OfType(Of SubscribSymbols.UserCtrlAddInstrument)().First()
+                instrument.cmbExchange.SelectedItem = "T13V"
+                instrument.txtSymbol.Text = "T13MGN"
+                Ctl(Of Button)(frm, "btnSubmit").PerformClick()
+                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdBrokerageUpdation")
+                Assert.Equal(2, grid.Rows)
+                Assert.Equal(20D, CDec(grid(1, "IntradayMargin")))
+                grid(1, "Chk") = True
+                grid(1, "IntradayMargin") = "30"
+                Ctl(Of Button)(frm, "cmdSave").PerformClick()
+                Dim sent As RequestMap = host.Requests.Single()
+                Assert.Equal(MySetting.getInstance().OMSTopic, sent.SetOmsTopc)
+                Assert.Equal("SECUPD", sent.stringMap("MessageType"))
+                Assert.Equal("9002", sent.stringMap("VenueScripCode"))
+                Assert.Equal(0.3, CDbl(sent.stringMap("INTRADAYMARGIN")))
+                Assert.Equal("Updated", grid(1, "Status"))
+            Finally
+                SubscribSymbols.gclass.MdiTrading.CurrentExchanges.Remove("T13V")
+                Done(frm, t)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub MultiSecurityUpdateSendsOneSecupdPerTickedRow()
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('T13M', '8001', 'T13A', 'EQ', 'EQ', 'SO', 10, 20, 5), ('T13M', '8002', 'T13B', 'EQ', 'EQ', 'SO', 12, 0, 0), ('T13M', '8003', 'T13C', 'EQ', 'EQ', 'SO', 14, 0, 0)")
+            Sql("INSERT IGNORE INTO Venue (VenueCode, VenueName) VALUES ('T13M', 'Test venue 2')")
+            Dim host As New TestHost With {.Reply = New ResponceDto With {.ErrorCode = 0}}
+            Dim t As Timer = Answerer(New List(Of String))
+            Dim frm As Form = OpenTab(host, "tpgMultiSecurityUpdation")
+            Try
+                Ctl(Of ComboBox)(frm, "cmbVenue").SelectedItem = "T13M"
+                Ctl(Of Button)(frm, "cmdView").PerformClick()
+                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdSecurity")
+                Assert.Equal(4, grid.Rows)
+                ' total margin is shown as VarMargin + AddBrokerMgn
+                Assert.Equal(25D, CDec(grid(1, "TotalMargin")))
+                grid(1, "Chk") = True
+                grid(3, "Chk") = True
+                Ctl(Of Button)(frm, "cmdSave").PerformClick()
+                Assert.Equal({"8001", "8003"}, host.Requests.Select(Function(r) r.stringMap("VenueScripCode")).ToArray())
+                Assert.All(host.Requests, Sub(r) Assert.Equal("SECUPD", r.stringMap("MessageType")))
+                Assert.All(host.Requests, Sub(r) Assert.Equal(MySetting.getInstance().OMSTopic, r.SetOmsTopc))
+                Assert.Equal(0.25, CDbl(host.Requests(0).stringMap("TotalMGN")))
+                Assert.Equal("Updated", grid(3, "stat"))
+                Assert.Equal("", grid(2, "stat") & "")
+            Finally
+                Done(frm, t)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub AllowDeniedTradingSavesTheLocationsSecuritiesAndClearsTheOmsCache()
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status) VALUES ('T13V', '9005', 'T13DEN', 'EQ', 'EQ', 'SO')")
+            Sql("DELETE FROM WithdrawnSecurity WHERE VenueCode = 'T13V'")
+            Dim conn As Apache.NMS.IConnection = New Apache.NMS.ActiveMQ.ConnectionFactory(New Uri("tcp://127.0.0.1:61613")).CreateConnection()
+            conn.Start()
+            Dim before As Apache.NMS.ISession = gCommModule.session
+            gCommModule.session = conn.CreateSession()
+            ' the OMS side of OMS.CONFIG: keeps each request and answers it
+            Dim oms As Apache.NMS.ISession = conn.CreateSession()
+            Dim received As New List(Of String)
+            AddHandler oms.CreateConsumer(oms.GetTopic("OMS.CONFIG")).Listener,
+                Sub(m As Apache.NMS.IMessage)
+                    received.Add(m.Properties.GetString("MessageType") & " " & m.Properties.GetString("TableName"))
+                    Dim answer As Apache.NMS.IMessage = oms.CreateMapMessage()
+                    answer.NMSCorrelationID = m.NMSCorrelationID
+                    oms.CreateProducer(m.NMSReplyTo).Send(answer)
+                End Sub
+            Dim seen As New List(Of String)
+            Dim t As Timer = Answerer(seen)
+            Dim frm As Form = OpenTab(New TestHost, "tpgAllowdeniedsecuritytrading")
+            Try
+                Ctl(Of ComboBox)(frm, "cmbVenue1").SelectedItem = "T13V"
+                Ctl(Of RadioButton)(frm, "radLocation").Checked = True
+                Ctl(Of ListBox)(frm, "ListBox1").SelectedItem = "MUMBAI"
+                Ctl(Of Button)(frm, "Button4").PerformClick()
+                Ctl(Of ListBox)(frm, "lstSecurity").SelectedItem = "T13DEN/EQ/EQ/"
+                Ctl(Of Button)(frm, "btnAdd").PerformClick()
+                Ctl(Of Button)(frm, "cmdSave").PerformClick()
+                Assert.Contains("Data saved sucessfully", seen)
+                Threading.SpinWait.SpinUntil(Function() received.Count > 0, 5000)
+                Assert.Equal({"CLRCACHE USERVENUEMEMBERSHIP"}, received.ToArray())
+                ' read back: picking the location lists what was saved for it
+                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdTradableExchanges")
+                grid.Rows = 1
+                Ctl(Of ListBox)(frm, "ListBox2").SelectedItem = "MUMBAI"
+                Assert.Equal(2, grid.Rows)
+                Assert.Equal("T13DEN", grid(1, "Securitycode"))
+                Assert.Equal("T", grid(1, "Status"))
+            Finally
+                Done(frm, t)
+                gCommModule.session = before
+                conn.Close()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub CurrencyOpenPositionSavesTheMaximumExposureAndClearsTheCache()
+            Sql("REPLACE INTO UnderScripMaxExposure (VenueCode, Symbol, MaxExposure, ExposureUsed) VALUES ('T13V', 'T13CUR', 1000, 100)")
+            Dim host As New TestHost With {.Reply = New ResponceDto With {.ErrorCode = 0}}
+            Dim t As Timer = Answerer(New List(Of String))
+            Dim frm As Form = OpenTab(host, "tpgcurrencyopenposition")
+            Try
+                Ctl(Of TextBox)(frm, "txtVenueCode").Text = "T13V"
+                Ctl(Of TextBox)(frm, "txtSecuritycode").Text = "T13CUR"
+                Ctl(Of Button)(frm, "btnGetData").PerformClick()
+                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdcurrencyopenposition")
+                grid(1, "Chk") = True
+                grid(1, "MAXExposure") = "2500"
+                Ctl(Of Button)(frm, "cmdSave").PerformClick()
+                Assert.Equal("Updated", grid(1, "stat"))
+                ' CLRCACHE ALL to OMS.CONFIG and, once answered, the same map to the RMS topic
+                Assert.Equal(2, host.Requests.Count)
+                Assert.Equal("CLRCACHE ALL", host.Requests(0).stringMap("MessageType") & " " & host.Requests(0).stringMap("TableName"))
+                Ctl(Of Button)(frm, "btnGetData").PerformClick()
+                Assert.Equal(2500D, CDec(grid(1, "MAXExposure")))
+                Assert.Equal(2400D, CDec(grid(1, "RemainingExp")))
+            Finally
+                Done(frm, t)
             End Try
         End Sub
     End Class

@@ -59,6 +59,7 @@ Namespace Surveillance028
                 Assert.Equal("CLRCACHE", answer.Message)
             Finally
                 main.Dispose()
+                FormHandler.Handler.MainToolStrip = Nothing
             End Try
         End Sub
     End Class

@@ -19,7 +19,7 @@ Namespace Surveillance028
             Return Nothing
         End Function
 
-        Private Shared Sub Wait(ByVal Done As Func(Of Boolean))
+        Friend Shared Sub Wait(ByVal Done As Func(Of Boolean))
             For i As Integer = 0 To 500
                 If Done() Then Exit For
                 Application.DoEvents()
@@ -48,6 +48,42 @@ Namespace Surveillance028
                 chart.Close()
                 flip.Close()
                 main.Dispose()
+            End Try
+        End Sub
+    End Class
+
+    ''' <summary>019's Graph from the Window menu of the running program, for the row chosen in the market watch.</summary>
+    Public Class GraphJoinTests
+        Implements IClassFixture(Of SurveillanceSession)
+        Private ReadOnly Main As MainWindow
+
+        Public Sub New(ByVal session As SurveillanceSession)
+            Main = session.Main
+        End Sub
+
+        <Fact>
+        Public Sub GraphFromTheWindowMenuChartsTheWatchRowFromTheFeed()
+            ' the session is started: the window is shown without its login
+            Dim login As System.EventHandler = DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), Main, "MainWindow_Load"), System.EventHandler)
+            RemoveHandler Main.Load, login
+            Main.Show()
+            Dim watch As SubscribSymbols.MarketWatch.Watch = Main.objMdiTrading.LoadWorkspaces()
+            watch.MdiParent = Main
+            watch.Show()
+            Dim tcs As New SubscribSymbols.gclass.SelectedSymbol With {.strExchange = "NSE", .strSymbol = "TCS", .strSeries = "EQ"}
+            watch.AddSymbolsToWatch(New List(Of SubscribSymbols.gclass.SelectedSymbol) From {tcs}, New List(Of Integer))
+            watch.fgcMarketAll.Select(1, 1)
+            Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
+            mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Graph").PerformClick()
+            Dim graph As LorvaNor.Graph = Main.MdiChildren.OfType(Of LorvaNor.Graph).Single()
+            Try
+                ' the feed's intraday reply for the row's symbol fills the price series
+                WindowJoinTests.Wait(Function() graph.m_stockchart.GetValue("Last Traded Price---TCS", 3) <> -987654321)
+                Assert.Equal(3301.0, graph.m_stockchart.GetValue("Last Traded Price---TCS", 3))
+            Finally
+                graph.Close()
+                watch.Close()
+                Main.Hide()
             End Try
         End Sub
     End Class
