@@ -563,7 +563,7 @@ Partial Public Class FlipAppSettings
 
     End Sub
 
-    Private Sub cgdkeyvalue_EnterCell(sender As Object, e As EventArgs)
+    Private Sub cgdkeyvalue_EnterCell(sender As Object, e As EventArgs) Handles cgdkeyvalue.EnterCell
         Try
 
         Catch ex As Exception
@@ -571,7 +571,7 @@ Partial Public Class FlipAppSettings
         End Try
     End Sub
 
-    Private Sub cgdkeyvalue_LeaveCell(sender As Object, e As EventArgs)
+    Private Sub cgdkeyvalue_LeaveCell(sender As Object, e As EventArgs) Handles cgdkeyvalue.LeaveCell
     End Sub
 
     Private Sub ComboBox10_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CmbBrokFactor.SelectedIndexChanged

@@ -507,7 +507,7 @@ Partial Public Class FlipAppSettings
         End If
     End Sub
 
-    Private Sub cgdAutoSquareofftimings_EnterCell(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cgdAutoSquareofftimings_EnterCell(ByVal sender As Object, ByVal e As System.EventArgs) Handles cgdAutoSquareofftimings.EnterCell
         If cgdAutoSquareofftimings.ColumnCollection.IndexOf("time") = cgdAutoSquareofftimings.Col Then
             If Not cgdAutoSquareofftimings.GetData(cgdAutoSquareofftimings.Row, cgdAutoSquareofftimings.Col) = Nothing Then
                 ' Timestring starts from the cell's current value, so an existing "09:15" blocks

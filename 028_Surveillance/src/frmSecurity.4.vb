@@ -197,7 +197,7 @@ Partial Public Class frmSecurity
 #End Region
 
 #Region "Cell left"
-    Private Sub cgdSecurity_LeaveCell(sender As Object, e As System.EventArgs)
+    Private Sub cgdSecurity_LeaveCell(sender As Object, e As System.EventArgs) Handles cgdSecurity.LeaveCell
     End Sub
 #End Region
 

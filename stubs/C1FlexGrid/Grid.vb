@@ -155,6 +155,8 @@ Namespace C1.Win.C1FlexGrid
         Public Event AfterResizeColumn As RowColEventHandler
         Public Event AfterScroll As RangeEventHandler
         Public Event AfterAddRow As RowColEventHandler
+        Public Event LeaveCell As EventHandler
+        Public Event EnterCell As EventHandler
 
         Public Sub New()
             _styles = New CellStyleCollection(Me)
@@ -450,9 +452,12 @@ Namespace C1.Win.C1FlexGrid
             FinishEditing(False)
             row = Math.Min(row, _rows.Count - 1) : rowSel = Math.Min(rowSel, _rows.Count - 1)
             col = Math.Min(col, _cols.Count - 1) : colSel = Math.Min(colSel, _cols.Count - 1)
+            Dim moved As Boolean = row <> _row OrElse col <> _col
+            If moved Then RaiseEvent LeaveCell(Me, EventArgs.Empty)
             _row = row : _col = col : _rowSel = rowSel : _colSel = colSel
             If show AndAlso row >= 0 AndAlso col >= 0 Then ShowCell(row, col)
             Invalidate()
+            If moved Then RaiseEvent EnterCell(Me, EventArgs.Empty)
         End Sub
 
         '--- scrolling and layout -----------------------------------------------------------

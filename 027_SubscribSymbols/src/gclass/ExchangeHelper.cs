@@ -214,6 +214,8 @@ namespace SubscribSymbols.gclass
             {
                 case "CM":
                     SetSymbolDataTable(strExg);
+                    m_CMHelpers = new CMHelper();
+                    m_CMHelpers.ParseSymbols(strExg);
                     // Only cash exchanges read the trade-to-trade series list.
                     SetTradeToTradeSeries(strExg);
                     SetPrecision(a_strExgVer);
@@ -222,6 +224,8 @@ namespace SubscribSymbols.gclass
                 case "FO":
                 case "COM":
                     SetSymbolDataTable(strExg);
+                    m_FAOHelpers = new FAOHelper();
+                    m_FAOHelpers.ParseSymbol(strExg);
                     SetPrecision(a_strExgVer);
                     SetSymbolSecurity();
                     break;

@@ -117,6 +117,8 @@ namespace Tests.SubscribSymbols
             watch.AddSymbolsToWatch(new List<SelectedSymbol> { reliance }, new List<int>());
             CiRecord rec = watch.GetSymbolsRec()[1];
             Assert.Equal("1.0.1.RELIANCE", rec.p_RIC);
+            // the research link comes from the exchange's parsed CM symbol list
+            Assert.Equal("http://127.0.0.1/research/RELIANCE.htm", watch.CheckResearchUrl("RELIANCE", "NSE"));
             int col = watch.fgcMarketAll.ColumnCollection.IndexOf("10");
             string ltp = "";
             for (int i = 0; i < 100 && ltp == ""; i++)

@@ -14,15 +14,7 @@ Namespace Surveillance028
     ''' </summary>
     Public Class AdminModuleTests
 
-        Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=FLIP_SURVEILLANCE;Uid=flip;Pwd=flip;"
 
-
-        Private Shared Function Sql(ByVal text As String) As Object
-            Using c As New MySqlConnection(Conn)
-                c.Open()
-                Return New MySqlCommand(text, c).ExecuteScalar()
-            End Using
-        End Function
 
         ''' <summary>Answers each message box (Yes where asked) and keeps its text.</summary>
         Private Shared Function BoxCloser(ByVal seen As List(Of String)) As Timer

@@ -11,18 +11,6 @@ Namespace Surveillance028
     ''' risk management report (frmRiskMgt). Message boxes are answered from a timer.
     ''' </summary>
     Public Class AppSettingsTests
-        Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=FLIP_SURVEILLANCE;Uid=flip;Pwd=flip;Allow Zero Datetime=true"
-
-        Private Shared Function Sql(ByVal text As String) As Object
-            Using c As New MySqlConnection(Conn)
-                c.Open()
-                Return New MySqlCommand(text, c).ExecuteScalar()
-            End Using
-        End Function
-
-        Private Shared Function Ctl(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
-            Return CType(frm.Controls.Find(name, True)(0), T)
-        End Function
 
         ''' <summary>Database, products and messaging as the main window sets them; the RMS and OMS
         ''' answer each request and keep it as "MessageType UpdateSubject/TableName Value".</summary>
@@ -63,23 +51,6 @@ Namespace Surveillance028
                 Application.DoEvents()
             End While
             Return frm
-        End Function
-
-        ''' <summary>Answers each message box the code opens (Yes where it asks) and keeps its text.</summary>
-        Private Shared Function Answerer(ByVal seen As List(Of String)) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms
-                                       If f.GetType().Name.Contains("MessageBox") Then
-                                           seen.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
-                                           Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
-                                           If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            Return t
         End Function
 
         <Fact>

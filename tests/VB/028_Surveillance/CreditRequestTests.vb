@@ -14,7 +14,6 @@ Namespace Surveillance028
     ''' credit-request topic and the program's listener (SurMessageListner).
     ''' </summary>
     Public Class CreditRequestTests
-        Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=FLIP_SURVEILLANCE;Uid=flip;Pwd=flip;Allow Zero Datetime=true"
 
         ''' <summary>Keeps the pop-ups the screen raises.</summary>
         Private Class PopupHost
@@ -25,13 +24,6 @@ Namespace Surveillance028
                 Popups.Add(m.MsgTitle & ": " & m.Msg)
             End Sub
         End Class
-
-        Private Shared Function Sql(ByVal text As String) As Object
-            Using c As New MySqlConnection(Conn)
-                c.Open()
-                Return New MySqlCommand(text, c).ExecuteScalar()
-            End Using
-        End Function
 
         Private Shared Sub AddRequest(ByVal id As Integer, ByVal amount As Integer, Optional ByVal product As Integer = 1)
             Sql("REPLACE INTO CREDITREQUEST (REQID, VENUEID, REGIONID, ORDERINGUSERCODE, ENTERINGUSERCODE, REQTIME, REQAMOUNT, REQUESTERREMARKS) " &
@@ -60,10 +52,6 @@ Namespace Surveillance028
             Return EventHandler.objfrmCreditRequestApproval
         End Function
 
-        Private Shared Function Ctl(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
-            Return CType(frm.Controls.Find(name, True)(0), T)
-        End Function
-
         Private Shared Function Grid(ByVal frm As Form) As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
             Return Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdCreditRequest")
         End Function
@@ -74,22 +62,6 @@ Namespace Surveillance028
                 If CStr(g.GetData(r, g.ColIndex("ReqId"))) = id.ToString Then Return r
             Next
             Return -1
-        End Function
-
-        ''' <summary>Answers each message box the code opens and keeps its text.</summary>
-        Private Shared Function Answerer(ByVal seen As List(Of String)) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms
-                                       If f.GetType().Name.Contains("MessageBox") Then
-                                           seen.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
-                                           f.Close()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            Return t
         End Function
 
         Private Shared Sub Decide(ByVal frm As Form, ByVal id As Integer, ByVal menu As String)

@@ -19,7 +19,7 @@ Namespace Surveillance028
 
         Public Sub New()
             Assert.True(Main.StartSession("admin", "admin"))
-            OneTouchJoinTests.Wait(Function() Status(Main) = "conn_Ready")
+            Wait(Function() Status(Main) = "conn_Ready")
         End Sub
 
         Public Shared Function Status(ByVal main As MainWindow) As String
@@ -27,12 +27,7 @@ Namespace Surveillance028
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            Main.Dispose()
-            FormHandler.Handler.MainToolStrip = Nothing
-            ' the one-touch desk and the other windows the session opened (the desk refuses to close)
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                f.Dispose()
-            Next
+            CloseMain(Main)
         End Sub
     End Class
 
@@ -46,15 +41,6 @@ Namespace Surveillance028
 
         Public Sub New(ByVal session As SurveillanceSession)
             Main = session.Main
-        End Sub
-
-        Public Shared Sub Wait(ByVal Done As Func(Of Boolean))
-            For i As Integer = 0 To 500
-                If Done() Then Exit For
-                Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Next
-            Assert.True(Done())
         End Sub
 
         ''' <summary>What the OMS pushes to the user from now on (order statuses on the login topic).</summary>

@@ -13,15 +13,6 @@ Namespace Surveillance028
     ''' answered from a timer.
     ''' </summary>
     Public Class ScreensTests
-        Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=FLIP_SURVEILLANCE;Uid=flip;Pwd=flip;Allow Zero Datetime=true"
-
-
-        Private Shared Function Sql(ByVal text As String) As Object
-            Using c As New MySqlConnection(Conn)
-                c.Open()
-                Return New MySqlCommand(text, c).ExecuteScalar()
-            End Using
-        End Function
 
         ''' <summary>Database, user and host as the main window sets them, then the screen shown.</summary>
         Private Shared Function OpenSecurity(ByVal host As TestHost) As Form
@@ -46,33 +37,11 @@ Namespace Surveillance028
             Return frm
         End Function
 
-        Private Shared Function Ctl(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
-            Return CType(frm.Controls.Find(name, True)(0), T)
-        End Function
-
         ''' <summary>The screen's form handler into modify mode, as its Modify button does.</summary>
         Private Shared Sub Modify(ByVal frm As Form)
             Dim h As FormHandler.Handler = CType(frm.GetType().GetField("_Handler", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), FormHandler.Handler)
             h.RaiseModify()
         End Sub
-
-        ''' <summary>Answers each message box the code opens (Yes where it asks) and keeps its text.</summary>
-        Private Shared Function Answerer(ByVal seen As List(Of String)) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms
-                                       If f.GetType().Name.Contains("MessageBox") Then
-                                           Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-                                           seen.Add(CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
-                                           Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
-                                           If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            Return t
-        End Function
 
         <Fact>
         Public Sub SingleSecuritySaveUpdatesTheSecurity()

@@ -58,8 +58,7 @@ Namespace Surveillance028
                 Assert.Equal(0, answer.ErrorCode)
                 Assert.Equal("CLRCACHE", answer.Message)
             Finally
-                main.Dispose()
-                FormHandler.Handler.MainToolStrip = Nothing
+                CloseMain(main)
             End Try
         End Sub
     End Class

@@ -1,3 +1,4 @@
+Imports System.Windows.Forms
 Imports PluginInterface
 Imports PluginInterface.General
 Imports Surveillance
@@ -39,4 +40,55 @@ Namespace Surveillance028
         Public Sub MTMRequest(o As Object) Implements IPluginHost.MTMRequest
         End Sub
     End Class
+
+    ''' <summary>What the 028 screen tests share: the database, controls by name and an answerer of message boxes.</summary>
+    Public Module Screens
+        Public Const Conn As String = "Server=127.0.0.1;Port=3306;Database=FLIP_SURVEILLANCE;Uid=flip;Pwd=flip;Allow Zero Datetime=true"
+
+        Public Function Sql(ByVal text As String) As Object
+            Using c As New MySql.Data.MySqlClient.MySqlConnection(Conn)
+                c.Open()
+                Return New MySql.Data.MySqlClient.MySqlCommand(text, c).ExecuteScalar()
+            End Using
+        End Function
+
+        Public Function Ctl(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
+            Return CType(frm.Controls.Find(name, True)(0), T)
+        End Function
+
+        ''' <summary>Answers each message box the code opens (Yes where it asks) and keeps its text.</summary>
+        Public Function Answerer(ByVal seen As List(Of String)) As Timer
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms
+                                       If f.GetType().Name.Contains("MessageBox") Then
+                                           Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                                           seen.Add(CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
+                                           Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                           If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            Return t
+        End Function
+
+        ''' <summary>Runs the message loop until Done holds (10 s at most), then asserts it.</summary>
+        Public Sub Wait(ByVal Done As Func(Of Boolean))
+            For i As Integer = 0 To 500
+                If Done() Then Exit For
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Next
+            Xunit.Assert.True(Done())
+        End Sub
+
+        ''' <summary>Ends the program's session as closing its main window does (logout, broker connection, desk), then disposes it.</summary>
+        Public Sub CloseMain(ByVal main As MainWindow)
+            GetType(Form).GetMethod("OnFormClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, New Object() {New FormClosedEventArgs(CloseReason.UserClosing)})
+            main.Dispose()
+            FormHandler.Handler.MainToolStrip = Nothing
+        End Sub
+    End Module
 End Namespace

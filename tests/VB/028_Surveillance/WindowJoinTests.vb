@@ -19,15 +19,6 @@ Namespace Surveillance028
             Return Nothing
         End Function
 
-        Friend Shared Sub Wait(ByVal Done As Func(Of Boolean))
-            For i As Integer = 0 To 500
-                If Done() Then Exit For
-                Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Next
-            Assert.True(Done())
-        End Sub
-
         <Fact>
         Public Sub ChartWindowsLoadTheInstrumentFromTheChartServer()
             Dim main As New MainWindow
@@ -78,7 +69,7 @@ Namespace Surveillance028
             Dim graph As LorvaNor.Graph = Main.MdiChildren.OfType(Of LorvaNor.Graph).Single()
             Try
                 ' the feed's intraday reply for the row's symbol fills the price series
-                WindowJoinTests.Wait(Function() graph.m_stockchart.GetValue("Last Traded Price---TCS", 3) <> -987654321)
+                Wait(Function() graph.m_stockchart.GetValue("Last Traded Price---TCS", 3) <> -987654321)
                 Assert.Equal(3301.0, graph.m_stockchart.GetValue("Last Traded Price---TCS", 3))
             Finally
                 graph.Close()
