@@ -16,24 +16,6 @@ Namespace Surveillance028
 
 
 
-        ''' <summary>Answers each message box (Yes where asked) and keeps its text.</summary>
-        Private Shared Function BoxCloser(ByVal seen As List(Of String)) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms
-                                       If f.GetType().Name = "MessageBoxForm" Then
-                                           Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-                                           seen.Add(CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
-                                           f.DialogResult = If(seen(seen.Count - 1).EndsWith("?"), DialogResult.Yes, DialogResult.OK)
-                                           f.Close()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            Return t
-        End Function
-
         Private Shared Function Field(Of T)(ByVal frm As frmAdminModule, ByVal name As String) As T
             Return CType(GetType(frmAdminModule).GetProperty(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), T)
         End Function
@@ -78,7 +60,7 @@ Namespace Surveillance028
             Dim main As New Form With {.IsMdiContainer = True}
             main.Show()
             Dim seen As New List(Of String)
-            Dim t As Timer = BoxCloser(seen)
+            Dim t As Timer = Answerer(seen)
             Dim handler As New EventHandler
             handler.setMainForm(main)
             Try

@@ -12,7 +12,7 @@ Imports Xunit
 
 Namespace Surveillance028
 
-    ''' <summary>The program's session (MainWindow.StartSession as admin), shared by the tests of a class.</summary>
+    ''' <summary>The program's session (MainWindow.StartSession as admin), shared by the tests of the "Surveillance session" collection.</summary>
     Public Class SurveillanceSession
         Implements IDisposable
         Public Main As New MainWindow
@@ -35,8 +35,13 @@ Namespace Surveillance028
     ''' The price alerts (016) and the one-touch desk (024) as the main window joins them, against the
     ''' feed stand-in (RELIANCE last traded 2450.50, then 2451.00) and the OMS stand-in over the broker.
     ''' </summary>
+    <CollectionDefinition("Surveillance session")>
+    Public Class SurveillanceSessionCollection
+        Implements ICollectionFixture(Of SurveillanceSession)
+    End Class
+
+    <Collection("Surveillance session")>
     Public Class OneTouchJoinTests
-        Implements IClassFixture(Of SurveillanceSession)
         Private ReadOnly Main As MainWindow
 
         Public Sub New(ByVal session As SurveillanceSession)

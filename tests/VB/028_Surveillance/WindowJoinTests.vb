@@ -44,8 +44,8 @@ Namespace Surveillance028
     End Class
 
     ''' <summary>019's Graph from the Window menu of the running program, for the row chosen in the market watch.</summary>
+    <Collection("Surveillance session")>
     Public Class GraphJoinTests
-        Implements IClassFixture(Of SurveillanceSession)
         Private ReadOnly Main As MainWindow
 
         Public Sub New(ByVal session As SurveillanceSession)
