@@ -282,12 +282,19 @@ Partial Public Class MainWindow
     Private Sub AddWindowMenu()
         AddWindow("Market Watch", Function() objMdiTrading.LoadWorkspaces())
         AddWindow("Market Depth", Function() New SubscribSymbols.MarketWatch.MBPForm())
+        ' the index names of Config/Index_File.txt, which ExchangeHelper.GetRIC and 019's Graph read
+        ExchangeHelper.IndexHelpDictionary.Clear()
+        ExchangeHelper.SetIndexNames()
         AddWindow("Index Ticker", AddressOf NewIndexTicker)
-        AddWindow("Exchange Messages", Function() New SubscribSymbols.MarketWatch.GeneralMsg(New ArrayList(CurrentExchanges), objMdiTrading.mdimsg))
-        AddWindow("Positions", Function() New SubscribSymbols.Reports.PositionForm(objMdiTrading))
-        AddWindow("Product Conversion", Function() New SubscribSymbols.Reports.ProductConversion(New SubscribSymbols.Reports.PositionForm(objMdiTrading)))
-        AddWindow("Product Expansion", Function() New SubscribSymbols.Reports.ProductExpansion())
-        AddWindow("Daily Member Limit", Function() New SubscribSymbols.Reports.DailyMemberLimit())
+        AddWindow("Exchange Messages", AddressOf NewExchangeMessages)
+        AddWindow("Positions", AddressOf NewPositions)
+        AddWindow("Product Conversion", Sub() PositionsMenu("mnuproductConvertToToolStripMenuItem"))
+        AddWindow("Product Expansion", Sub() PositionsMenu("mnuDetails"))
+        AddWindow("Daily Member Limit", Function()
+                                            Dim limit As New SubscribSymbols.Reports.DailyMemberLimit()
+                                            limit.DailyLimitSettings(objMdiTrading)
+                                            Return limit
+                                        End Function)
         AddWindow("Offline Order Sending", Function() New SubscribSymbols.SurvForms.OfflineOrderSending())
         mnuWindow.DropDownItems.Add(New ToolStripSeparator)
         AddWindow("Audit Report", Sub() FormHandler.AuditReport.Show(Me))
@@ -325,6 +332,36 @@ Partial Public Class MainWindow
                                    End Try
                                End Sub
         mnuWindow.DropDownItems.Add(item)
+    End Sub
+
+    ''' <summary>The exchange messages (027 GeneralMsg, subscribed to each exchange's messages) shown in an announcements window.</summary>
+    Private Function NewExchangeMessages() As Form
+        Dim messages As New SubscribSymbols.MarketWatch.GeneralMsg(New ArrayList(CurrentExchanges), objMdiTrading.mdimsg)
+        Dim announcements As New SubscribSymbols.MarketWatch.Announcements(objMdiTrading)
+        messages.RegisterForm(announcements)
+        announcements.InitialSubscribe()
+        messages.Subscribe()
+        AddHandler announcements.FormClosed, Sub() messages.UnRegisterForm(announcements)
+        Return announcements
+    End Function
+
+    ''' <summary>The positions of a client (027 PositionForm with its cash grid laid out).</summary>
+    Private Function NewPositions() As Form
+        Dim positions As New SubscribSymbols.Reports.PositionForm(objMdiTrading)
+        positions.setFlexGrid()
+        Return positions
+    End Function
+
+    ''' <summary>Runs the open positions window's own menu item (Convert To, Details) for its chosen row.</summary>
+    Private Sub PositionsMenu(ByVal Item As String)
+        Dim positions As SubscribSymbols.Reports.PositionForm = MdiChildren.OfType(Of SubscribSymbols.Reports.PositionForm)().FirstOrDefault()
+        If positions Is Nothing Then
+            HandleExecption("Open Positions and choose a row first")
+            Exit Sub
+        End If
+        For Each menu As ContextMenuStrip In {positions.fgcIntradayPosition.ContextMenuStrip, positions.Controls.Find("fgcProductBP", True)(0).ContextMenuStrip}
+            If menu.Items.ContainsKey(Item) Then menu.Items(Item).PerformClick()
+        Next
     End Sub
 
     ''' <summary>The index ticker shows the index in the status bar's labels (027 IndexMdi).</summary>

@@ -1790,12 +1790,17 @@ namespace SubscribSymbols.MarketWatch
                     e.Handled = true;
                 }
             }
-            string strsymbol = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("symbolMarketAll"));
-            string strExg = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("Exchange"));
-            string strInst = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("instType"));
-            string strExpdate = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("expDate"));
-            string strStrike = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("strike"));
-            string strOptType = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("optType"));            
+            // Row is -1 when no row is chosen (C1 hides the selection so; the watch does it on a
+            // click in an empty grid): there is no row to read then.
+            if (fgcMarketAll.Row >= 0)
+            {
+                string strsymbol = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("symbolMarketAll"));
+                string strExg = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("Exchange"));
+                string strInst = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("instType"));
+                string strExpdate = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("expDate"));
+                string strStrike = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("strike"));
+                string strOptType = fgcMarketAll.get_TextMatrix(fgcMarketAll.Row, fgcMarketAll.ColumnCollection.IndexOf("optType"));
+            }
             if (e.Alt && e.KeyCode == Keys.A)
             {
                 this.AddInstruments();

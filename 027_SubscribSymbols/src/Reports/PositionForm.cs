@@ -80,6 +80,9 @@ namespace SubscribSymbols.Reports
         {
            
             InitializeComponent();
+            // The grids' own context menus (Convert To, Buy, Sell and the field chooser).
+            fgcIntradayPosition.ContextMenuStrip = contextmnuIntradayPos;
+            fgcTradePosition.ContextMenuStrip = contextmnuStkinHand;
             #region widthofcolumn set
             this.intraday.Name = "Intraday";           
             this.stockinhand.Name = "StockHand";
@@ -488,13 +491,55 @@ namespace SubscribSymbols.Reports
             RestoreFlexSettings(fgcTradePosition);
         }
 
+        /// <summary>
+        /// The record of the chosen row of the grid that last had the focus (its Key column), or
+        /// null when no row is chosen.
+        /// </summary>
         public FEAPICiRecord GetActiveRow()
         {
-            return null;
+            if (flxGrdFocus == null || flxGrdFocus.RowSel < 1)
+            {
+                return null;
+            }
+            int key = Convert.ToInt32(flxGrdFocus.GetData(flxGrdFocus.RowSel, "Key"));
+            Dictionary<int, FEAPICiRecord> records = flxGrdFocus == fgcIntradayPosition ? m_arIntradayRecords : m_arStkInHandRecords;
+            return records.ContainsKey(key) ? records[key] : null;
         }
 
+        /// <summary>
+        /// Hands the chosen row's order to the host (the MDI parent, an IPluginHost) for the client
+        /// in the trade code box: a buy or sell goes through SetOrderDetais, a square off of qty
+        /// at once through sendOrderInfoDetails, its answer shown in the status bar.
+        /// </summary>
         public void setOrderDetails(string buySell, C1FlexGridClassic flxGrid, double qty, bool Issquareoff)
         {
+            int row = flxGrid.RowSel;
+            PluginInterface.IPluginHost host = MdiParent as PluginInterface.IPluginHost;
+            if (row < 1 || host == null)
+            {
+                return;
+            }
+            PluginInterface.General.OrderDetails order = new PluginInterface.General.OrderDetails();
+            order.SetGetExchange = flxGrid.GetData(row, "VenueCode").ToString();
+            order.SetGetScripCode = flxGrid.GetData(row, "VenueScripCode").ToString();
+            order.SetGetLookup_symbol = flxGrid.GetData(row, "SecurityName").ToString();
+            order.SetGetSeries = flxGrid.GetData(row, "Series").ToString();
+            order.SetGetProduct_type = Convert.ToInt32(flxGrid.GetData(row, "ProductType"));
+            order.SetGetBuy_sell = (int)(buySell.Equals("BUY") ? BuySellValues.BUY : BuySellValues.SELL);
+            order.SetGetQty = qty;
+            order.SetGetOrder_type = (int)OrderTypeValue.NEW_ORDER;
+            order.SetGetOrdering_client_id = cmbTradeCode.Text.Trim();
+            if (Issquareoff)
+            {
+                PluginInterface.General.ResponceDto answer = host.sendOrderInfoDetails(order, "NEW");
+                PluginInterface.General.MsgStruct msg = new PluginInterface.General.MsgStruct();
+                msg.Msg = answer == null ? "OMS not responding" : answer.ErrorCode == 0 ? "Square off sent" : answer.Message;
+                host.SetMdiStatusMsg(msg);
+            }
+            else
+            {
+                host.SetOrderDetais(order);
+            }
         }
 
         private void btnBuy_Click(object sender, EventArgs e)
