@@ -10,9 +10,9 @@ CREATE TABLE IF NOT EXISTS OfflineOrders (
     Series VARCHAR(10) NOT NULL DEFAULT '', ISIN VARCHAR(20) NOT NULL DEFAULT '',
     BuyorSell CHAR(1) NOT NULL, Qty INT NOT NULL, Price DECIMAL(18,4) NOT NULL DEFAULT 0,
     TriggerPrice DECIMAL(18,4) NOT NULL DEFAULT 0, DiscQty INT NOT NULL DEFAULT 0,
-    Product INT NOT NULL DEFAULT 1, PriceCondition INT NOT NULL DEFAULT 1, IOC INT NOT NULL DEFAULT 0,
-    TifCD INT NOT NULL DEFAULT 0, TifDate VARCHAR(20) NOT NULL DEFAULT '',
-    Segment VARCHAR(20) NOT NULL DEFAULT 'CM', InstrumentType VARCHAR(20) NOT NULL DEFAULT '',
+    Product INT NOT NULL DEFAULT 1, PriceCondition INT NOT NULL DEFAULT 2, IOC INT NOT NULL DEFAULT 0,
+    TifCD INT NOT NULL DEFAULT 1, TifDate VARCHAR(20) NOT NULL DEFAULT '',
+    Segment INT NOT NULL DEFAULT 1, InstrumentType VARCHAR(20) NOT NULL DEFAULT '',
     ExpirationDate VARCHAR(20) NOT NULL DEFAULT '', StrikePrice DECIMAL(18,4) NOT NULL DEFAULT 0,
     CallPut VARCHAR(5) NOT NULL DEFAULT '', Style VARCHAR(5) NOT NULL DEFAULT '', Lot INT NOT NULL DEFAULT 1,
     OUserCode VARCHAR(30) NOT NULL, EUserCode VARCHAR(30) NOT NULL, ProClient VARCHAR(10) NOT NULL DEFAULT 'CLIENT',
@@ -20,9 +20,11 @@ CREATE TABLE IF NOT EXISTS OfflineOrders (
     OrderSubType INT NOT NULL DEFAULT 0,
     Status INT NOT NULL DEFAULT 0, TransID BIGINT NOT NULL DEFAULT 0, ErrorCode VARCHAR(200) NOT NULL DEFAULT ''
 ) ENGINE=InnoDB;
-INSERT IGNORE INTO OfflineOrders (Key1, VenueCode, VenueScripCode, SecurityCode, Series, ISIN, BuyorSell, Qty, Price, OUserCode, EUserCode)
+-- The two sample orders wait again after each load.
+INSERT INTO OfflineOrders (Key1, VenueCode, VenueScripCode, SecurityCode, Series, ISIN, BuyorSell, Qty, Price, OUserCode, EUserCode)
 VALUES (1, 'NSE', 'RELIANCE', 'RELIANCE', 'EQ', 'INE002A01018', 'B', 10, 2450.50, 'trader1', 'admin'),
-       (2, 'NSE', 'TCS', 'TCS', 'EQ', 'INE467B01029', 'S', 5, 3301.00, 'trader1', 'admin');
+       (2, 'NSE', 'TCS', 'TCS', 'EQ', 'INE467B01029', 'S', 5, 3301.00, 'trader1', 'admin')
+ON DUPLICATE KEY UPDATE Status = 0, TransID = 0, ErrorCode = '';
 
 -- Instruments a venue allows offline orders for (SpUpdateOfflineSecuritis: U adds, D removes, GET lists).
 CREATE TABLE IF NOT EXISTS OfflineSecurities (
@@ -97,6 +99,3 @@ END //
 
 DELIMITER ;
 
--- MCX, the commodity venue whose member limits the Daily Member Limit window follows (027 asks the
--- feed for them under MCX's prefix).
-INSERT IGNORE INTO Venue VALUES ('MCX','Multi Commodity Exchange','Y',5000000,50000,4,3,1,'5','COM','1|0|1|2');

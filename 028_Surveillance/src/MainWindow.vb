@@ -334,9 +334,9 @@ Partial Public Class MainWindow
         mnuWindow.DropDownItems.Add(item)
     End Sub
 
-    ''' <summary>The exchange messages (027 GeneralMsg, subscribed to each exchange's messages) shown in an announcements window.</summary>
+    ''' <summary>The exchange messages (027 GeneralMsg, subscribed to the messages of each exchange of the trading session) shown in an announcements window.</summary>
     Private Function NewExchangeMessages() As Form
-        Dim messages As New SubscribSymbols.MarketWatch.GeneralMsg(New ArrayList(CurrentExchanges), objMdiTrading.mdimsg)
+        Dim messages As New SubscribSymbols.MarketWatch.GeneralMsg(New ArrayList(MdiTrading.CurrentExchanges.Keys), objMdiTrading.mdimsg)
         Dim announcements As New SubscribSymbols.MarketWatch.Announcements(objMdiTrading)
         messages.RegisterForm(announcements)
         announcements.InitialSubscribe()

@@ -12,8 +12,8 @@ namespace SubscribSymbols.Reports
     using C1.Win.C1FlexGrid.Classic;
     
     /// <summary>
-    /// Grid of daily buy and sell limits per user, filled from two MCX feed subscriptions and
-    /// written to the database on every update.
+    /// Grid of daily buy and sell limits per user, filled from two feed subscriptions of the
+    /// chosen exchange and written to the database on every update.
     /// </summary>
     public class DailyMemberLimit : MagicForm
     {
@@ -173,6 +173,12 @@ namespace SubscribSymbols.Reports
 
             recUpd = new RecordUpdater();
             recUpd2 = new RecordUpdater();
+            // The exchanges of the trading session, whose member limits the feed sends.
+            cmbExchange.Items.Clear();
+            foreach (string strExg in MdiTrading.CurrentExchanges.Keys)
+            {
+                cmbExchange.Items.Add(strExg);
+            }
         }
 
         // Methods
@@ -211,7 +217,7 @@ namespace SubscribSymbols.Reports
         
         public void Subscribe()
         {
-            string a_strExg = "MCX";
+            string a_strExg = cmbExchange.Text;
             this.m_record = new CiRecord();
             this.m_record.SetDisplayForm(this);
             this.m_record.m_bDailyMemberLimit = true;
@@ -221,7 +227,7 @@ namespace SubscribSymbols.Reports
             CiField field3 = new CiField(12);
             // Fid 0x20 must be registered here because DoUpdate reads its data.
             this.m_record.Add(0x20, ref field2, 7);
-            // Without an MCX entry the record is built but never subscribed, so no updates arrive.
+            // Without the chosen exchange the record is built but never subscribed, so no updates arrive.
             if (!MdiTrading.CurrentExchanges.ContainsKey(a_strExg))
             {
                 return;
@@ -232,7 +238,7 @@ namespace SubscribSymbols.Reports
             }
           
             
-            this.m_record.p_Exchange = "MCX"; 
+            this.m_record.p_Exchange = a_strExg;
 
             this.a_ExgHelper.GetRIC(ref this.m_record, "ML1");
             this.recUpd.ListenSubject = m_record.p_RIC;
@@ -249,7 +255,7 @@ namespace SubscribSymbols.Reports
 
         public void SubscribeSecond()
         {
-            string a_strExg = "MCX";
+            string a_strExg = cmbExchange.Text;
             this.m_record2 = new CiRecord();
             this.m_record2.SetDisplayForm(this);
             this.m_record2.m_bDailyMemberLimitSecond = true;
@@ -268,7 +274,7 @@ namespace SubscribSymbols.Reports
             }
 
 
-            this.m_record2.p_Exchange = "MCX";
+            this.m_record2.p_Exchange = a_strExg;
 
             this.a_ExgHelper.GetRIC(ref this.m_record2, "ML");
             this.recUpd2.ListenSubject = m_record2.p_RIC;
