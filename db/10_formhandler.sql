@@ -1,7 +1,8 @@
 -- Tables and stored procedures of the form framework (010_FormHandler): user rights, module
 -- locks, form log, audit trail, user colours, menu hiding, sub search. Parameter names are the
 -- ones the callers pass; columns are always qualified with a table alias, because inside a
--- procedure an unqualified name that is also a parameter means the parameter.
+-- procedure an unqualified name that is also a parameter means the parameter. The program calls
+-- them at its default IDB.Schema "FLIP_SURVEILLANCE", so 009 calls FLIP_SURVEILLANCE_<SPName>.
 
 CREATE TABLE IF NOT EXISTS Projects (
     ProjectId   BIGINT AUTO_INCREMENT PRIMARY KEY,
@@ -130,10 +131,10 @@ CREATE TABLE IF NOT EXISTS UserFormSettings (
 DELIMITER //
 
 -- ---------------------------------------------------------------- rights and menus
-CREATE OR REPLACE PROCEDURE spGetProjectFromName(IN Project VARCHAR(100))
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetProjectFromName(IN Project VARCHAR(100))
     SELECT p.ProjectId FROM Projects p WHERE p.Project = Project //
 
-CREATE OR REPLACE PROCEDURE spUserRights(IN GroupId BIGINT, IN Moduleid BIGINT, IN Projectid BIGINT,
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spUserRights(IN GroupId BIGINT, IN Moduleid BIGINT, IN Projectid BIGINT,
     IN CompanyId BIGINT, IN FormName VARCHAR(200), IN AccessName VARCHAR(100),
     IN ProjectCode VARCHAR(100), IN UserCode VARCHAR(50))
     SELECT r.AddRight, r.ModifyRight, r.DeleteRight, r.PreviewRight, r.PrintRight, r.ModuleId, r.MenuName
@@ -143,13 +144,13 @@ CREATE OR REPLACE PROCEDURE spUserRights(IN GroupId BIGINT, IN Moduleid BIGINT, 
       AND (r.AccessName = AccessName OR r.MenuName = FormName)
     LIMIT 1 //
 
-CREATE OR REPLACE PROCEDURE spGetMenuShowOrHide(IN ProjectName VARCHAR(100), IN UserGroupId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetMenuShowOrHide(IN ProjectName VARCHAR(100), IN UserGroupId BIGINT)
     SELECT r.AccessName FROM UserRights r JOIN Projects p ON p.ProjectId = r.ProjectId
     WHERE p.Project = ProjectName AND r.GroupId = UserGroupId AND r.ShowMenu = 'N' //
 
 -- Runs "SELECT field FROM table WHERE where" as the caller builds it (Handler.SubSearch); the
 -- field comes quoted and is used as a column name.
-CREATE OR REPLACE PROCEDURE spSubSearch(IN CompanyId BIGINT, IN FieldName VARCHAR(200),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSubSearch(IN CompanyId BIGINT, IN FieldName VARCHAR(200),
     IN TableName VARCHAR(200), IN `where` TEXT)
 BEGIN
     SET @sSubSearch = CONCAT('SELECT ', REPLACE(FieldName, '''', ''), ' FROM ', TableName,
@@ -161,7 +162,7 @@ END //
 
 -- ---------------------------------------------------------------- module locks
 -- Returns Handler.LockResult: 0 locked now, 1 already locked by this user, 2 by another user.
-CREATE OR REPLACE PROCEDURE spLockModule(IN moduleid BIGINT, IN usercode VARCHAR(50),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spLockModule(IN moduleid BIGINT, IN usercode VARCHAR(50),
     IN companyid BIGINT, IN FormHandle BIGINT)
 BEGIN
     DECLARE sHolder VARCHAR(50) DEFAULT NULL;
@@ -178,7 +179,7 @@ BEGIN
 END //
 
 -- Returns Handler.UnLockResult: 1 unlocked, 0 no lock of this user and form.
-CREATE OR REPLACE PROCEDURE spUnLockModule(IN moduleid BIGINT, IN usercode VARCHAR(50),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spUnLockModule(IN moduleid BIGINT, IN usercode VARCHAR(50),
     IN companyid BIGINT, IN FormHandle BIGINT)
 BEGIN
     DELETE l FROM ModuleLock l WHERE l.ModuleId = moduleid AND l.CompanyId = companyid
@@ -186,63 +187,63 @@ BEGIN
     SELECT IF(ROW_COUNT() > 0, 1, 0) AS UnLockResult;
 END //
 
-CREATE OR REPLACE PROCEDURE spGetLockedModule(IN CompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetLockedModule(IN CompanyId BIGINT)
     SELECT IFNULL(m.ModuleName, CONCAT('Module ', l.ModuleId)) AS ModuleName, l.ModuleId, l.UserCode,
            p.Project
     FROM ModuleLock l LEFT JOIN Modules m ON m.ModuleId = l.ModuleId
          LEFT JOIN Projects p ON p.ProjectId = m.ProjectId
     WHERE l.CompanyId = CompanyId ORDER BY l.LockTime //
 
-CREATE OR REPLACE PROCEDURE spUnlockModuleByAdmin(IN moduleid BIGINT, IN companyid BIGINT, IN UserCode VARCHAR(50))
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spUnlockModuleByAdmin(IN moduleid BIGINT, IN companyid BIGINT, IN UserCode VARCHAR(50))
     DELETE l FROM ModuleLock l WHERE l.ModuleId = moduleid AND l.CompanyId = companyid //
 
-CREATE OR REPLACE PROCEDURE spCloseFormLog(IN CompanyID BIGINT, IN FormId BIGINT, IN ModuleId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spCloseFormLog(IN CompanyID BIGINT, IN FormId BIGINT, IN ModuleId BIGINT)
     INSERT INTO FormLog (CompanyId, FormId, ModuleId, CloseTime) VALUES (CompanyID, FormId, ModuleId, NOW()) //
 
 -- ---------------------------------------------------------------- audit trail: writing
-CREATE OR REPLACE PROCEDURE SpInsertLog(IN LogID BIGINT, IN Project VARCHAR(100), IN FormName VARCHAR(200),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_SpInsertLog(IN LogID BIGINT, IN Project VARCHAR(100), IN FormName VARCHAR(200),
     IN Operation VARCHAR(20), IN UserName VARCHAR(50), IN Hint VARCHAR(200), IN Exe VARCHAR(200),
     IN FormFullName VARCHAR(200), IN FormTag VARCHAR(200), IN CompanyId BIGINT)
     INSERT INTO AuditLog (LogID, CompanyId, Project, FormName, Operation, UserName, Hint, ExeName, FormFullName, FormTag, TranDate)
         VALUES (LogID, CompanyId, Project, FormName, Operation, UserName, Hint, Exe, FormFullName, FormTag, NOW()) //
 
-CREATE OR REPLACE PROCEDURE SPInsertKeyInfo(IN LogID BIGINT, IN KeyName VARCHAR(100), IN KeyValue VARCHAR(200), IN CompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_SPInsertKeyInfo(IN LogID BIGINT, IN KeyName VARCHAR(100), IN KeyValue VARCHAR(200), IN CompanyId BIGINT)
     INSERT INTO AuditKeyInfo (LogID, CompanyId, KeyName, KeyValue) VALUES (LogID, CompanyId, KeyName, KeyValue) //
 
-CREATE OR REPLACE PROCEDURE spInsertLogDetails(IN LogID BIGINT, IN LogData TEXT, IN LogField VARCHAR(100),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spInsertLogDetails(IN LogID BIGINT, IN LogData TEXT, IN LogField VARCHAR(100),
     IN ControlType VARCHAR(50), IN ControlName VARCHAR(100), IN CompanyId BIGINT)
     INSERT INTO AuditLogDetails (LogID, CompanyId, LogField, LogData, ControlType, ControlName)
         VALUES (LogID, CompanyId, LogField, LogData, ControlType, ControlName) //
 
-CREATE OR REPLACE PROCEDURE SpInsertGridDetails(IN LogID BIGINT, IN GridName VARCHAR(100), IN ColumnName VARCHAR(100),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_SpInsertGridDetails(IN LogID BIGINT, IN GridName VARCHAR(100), IN ColumnName VARCHAR(100),
     IN ColumnData TEXT, IN Visible INT, IN GridRow INT, IN GridCol INT, IN DataType VARCHAR(100),
     IN ColumnCaption VARCHAR(200), IN CompanyId BIGINT)
     INSERT INTO AuditGridDetails (LogID, CompanyId, GridName, ColumnName, ColumnData, Visible, GridRow, GridCol, DataType, ColumnCaption)
         VALUES (LogID, CompanyId, GridName, ColumnName, ColumnData, Visible, GridRow, GridCol, DataType, ColumnCaption) //
 
-CREATE OR REPLACE PROCEDURE SpGetAuditTrailSettings(IN CompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_SpGetAuditTrailSettings(IN CompanyId BIGINT)
     SELECT s.serverCon, s.databaseCon, s.userid, s.password, s.DBDriver, s.Port, s.WebServiceURL
     FROM AuditTrailSettings s WHERE s.CompanyId = CompanyId //
 
-CREATE OR REPLACE PROCEDURE spDeleteAuditTrailVal(IN CompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spDeleteAuditTrailVal(IN CompanyId BIGINT)
     DELETE s FROM AuditTrailSettings s WHERE s.CompanyId = CompanyId //
 
-CREATE OR REPLACE PROCEDURE spInsertAuditTrlSettings(IN CompanyId BIGINT, IN server VARCHAR(100),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spInsertAuditTrlSettings(IN CompanyId BIGINT, IN server VARCHAR(100),
     IN `database` VARCHAR(100), IN userid VARCHAR(50), IN password VARCHAR(50), IN DBDriver VARCHAR(20),
     IN Port VARCHAR(10), IN WebServiceURL VARCHAR(300))
     INSERT INTO AuditTrailSettings (CompanyId, serverCon, databaseCon, userid, password, DBDriver, Port, WebServiceURL)
         VALUES (CompanyId, server, `database`, userid, password, DBDriver, Port, WebServiceURL) //
 
 -- ---------------------------------------------------------------- audit trail: browsing (frmAudit)
-CREATE OR REPLACE PROCEDURE spSelectProject(IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSelectProject(IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
     SELECT DISTINCT a.Project FROM AuditLog a
     WHERE a.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId) ORDER BY a.Project //
 
-CREATE OR REPLACE PROCEDURE spGetFormsFromProject(IN Project VARCHAR(100), IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetFormsFromProject(IN Project VARCHAR(100), IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
     SELECT DISTINCT a.FormName FROM AuditLog a
     WHERE a.Project = Project AND a.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId) ORDER BY a.FormName //
 
-CREATE OR REPLACE PROCEDURE spSelectAuditForms(IN Project VARCHAR(100), IN FormName VARCHAR(200),
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSelectAuditForms(IN Project VARCHAR(100), IN FormName VARCHAR(200),
     IN TranFromDate DATE, IN TranToDate DATE, IN `User` VARCHAR(50), IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
     SELECT a.LogID, a.UserName, DATE_FORMAT(a.TranDate, '%d/%m/%Y %H:%i:%s') AS TranDate, a.Operation
     FROM AuditLog a
@@ -251,29 +252,29 @@ CREATE OR REPLACE PROCEDURE spSelectAuditForms(IN Project VARCHAR(100), IN FormN
       AND a.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId)
     ORDER BY a.TranDate DESC, a.LogID DESC //
 
-CREATE OR REPLACE PROCEDURE spSelectNarration(IN LogID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSelectNarration(IN LogID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
     SELECT k.KeyName, k.KeyValue FROM AuditKeyInfo k
     WHERE k.LogID = LogID AND k.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId) //
 
-CREATE OR REPLACE PROCEDURE spSelectSpecificForms(IN LogID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSelectSpecificForms(IN LogID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
     SELECT a.ExeName, a.FormFullName FROM AuditLog a
     WHERE a.LogID = LogID AND a.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId) //
 
-CREATE OR REPLACE PROCEDURE SPGetFormTag(IN logID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_SPGetFormTag(IN logID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
     SELECT a.FormTag FROM AuditLog a
     WHERE a.LogID = logID AND a.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId) //
 
-CREATE OR REPLACE PROCEDURE spSelectFormslogDetls(IN CompanyId BIGINT, IN LoginCompanyId BIGINT, IN logID BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSelectFormslogDetls(IN CompanyId BIGINT, IN LoginCompanyId BIGINT, IN logID BIGINT)
     SELECT d.LogField, d.LogData, d.ControlType, d.ControlName FROM AuditLogDetails d
     WHERE d.LogID = logID AND d.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId) //
 
-CREATE OR REPLACE PROCEDURE spSelectGridName(IN logID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spSelectGridName(IN logID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
     SELECT DISTINCT g.GridName FROM AuditGridDetails g
     WHERE g.LogID = logID AND g.CompanyId = IF(LoginCompanyId > 0, LoginCompanyId, CompanyId) //
 
 -- Three tables for frmAudit.SetGrid: (0) highest row, highest column and fixed columns,
 -- (1) the columns, (2) the cells.
-CREATE OR REPLACE PROCEDURE spGetGridSetting(IN logID BIGINT, IN GridName VARCHAR(100), IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetGridSetting(IN logID BIGINT, IN GridName VARCHAR(100), IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
 BEGIN
     DECLARE iCompany BIGINT DEFAULT IF(LoginCompanyId > 0, LoginCompanyId, CompanyId);
     SELECT IFNULL(MAX(g.GridRow), 0) AS GridRows, IFNULL(MAX(g.GridCol), 0) AS GridCols,
@@ -289,7 +290,7 @@ END //
 
 -- Fields of two logs of one form: (0) changed (LogData of the first, Data of the second),
 -- (1) in one log only, (2) unchanged, (3) grids of either log.
-CREATE OR REPLACE PROCEDURE spGetLocalControlDifference(IN LogId1 BIGINT, IN LogId2 BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetLocalControlDifference(IN LogId1 BIGINT, IN LogId2 BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
 BEGIN
     DECLARE iCompany BIGINT DEFAULT IF(LoginCompanyId > 0, LoginCompanyId, CompanyId);
     SELECT a.LogField, a.LogData, b.LogData AS Data FROM AuditLogDetails a
@@ -309,7 +310,7 @@ BEGIN
 END //
 
 -- (0) the grids of either log, (1) their cells.
-CREATE OR REPLACE PROCEDURE SpGetAllGridsForCompare(IN logID1 BIGINT, IN logID2 BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_SpGetAllGridsForCompare(IN logID1 BIGINT, IN logID2 BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
 BEGIN
     DECLARE iCompany BIGINT DEFAULT IF(LoginCompanyId > 0, LoginCompanyId, CompanyId);
     SELECT DISTINCT g.GridName FROM AuditGridDetails g WHERE g.LogID IN (logID1, logID2) AND g.CompanyId = iCompany;
@@ -318,7 +319,7 @@ BEGIN
 END //
 
 -- (0) log header, (1) fields, (2) grid names, (3) grid cells of one log, to fill the form again.
-CREATE OR REPLACE PROCEDURE GetGridsForFilling(IN logID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_GetGridsForFilling(IN logID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
 BEGIN
     DECLARE iCompany BIGINT DEFAULT IF(LoginCompanyId > 0, LoginCompanyId, CompanyId);
     SELECT a.* FROM AuditLog a WHERE a.LogID = logID AND a.CompanyId = iCompany;
@@ -328,7 +329,7 @@ BEGIN
     WHERE g.LogID = logID AND g.CompanyId = iCompany ORDER BY g.GridName, g.GridRow, g.GridCol;
 END //
 
-CREATE OR REPLACE PROCEDURE spDeleteLogDetails(IN LogID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spDeleteLogDetails(IN LogID BIGINT, IN CompanyId BIGINT, IN LoginCompanyId BIGINT)
 BEGIN
     DECLARE iCompany BIGINT DEFAULT IF(LoginCompanyId > 0, LoginCompanyId, CompanyId);
     DELETE d FROM AuditLogDetails d WHERE d.LogID = LogID AND d.CompanyId = iCompany;
@@ -337,16 +338,16 @@ BEGIN
     DELETE a FROM AuditLog a WHERE a.LogID = LogID AND a.CompanyId = iCompany;
 END //
 
-CREATE OR REPLACE PROCEDURE spAuditSearch(IN SearchType VARCHAR(20))
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spAuditSearch(IN SearchType VARCHAR(20))
     SELECT DISTINCT a.UserName FROM AuditLog a ORDER BY a.UserName //
 
 -- ---------------------------------------------------------------- user colours
-CREATE OR REPLACE PROCEDURE spGetUserFormSettings(IN CompanyId BIGINT, IN UserCode VARCHAR(50))
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetUserFormSettings(IN CompanyId BIGINT, IN UserCode VARCHAR(50))
     SELECT s.formcolour, s.formbackcolour, s.buttoncolour, s.buttonbackcolour, s.inputcolour, s.inputbackcolour,
            s.gridcolour1, s.gridbackcolour1, s.gridcolour2, s.gridbackcolour2, s.appearance
     FROM UserFormSettings s WHERE s.CompanyId = CompanyId AND s.UserCode = UserCode AND s.ModuleId = 0 //
 
-CREATE OR REPLACE PROCEDURE spupdateusersettings(IN companyid BIGINT, IN usercode VARCHAR(50), IN moduleid BIGINT,
+CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spupdateusersettings(IN companyid BIGINT, IN usercode VARCHAR(50), IN moduleid BIGINT,
     IN formcolour VARCHAR(20), IN formbackcolour VARCHAR(20), IN buttoncolour VARCHAR(20), IN buttonbackcolour VARCHAR(20),
     IN inputcolour VARCHAR(20), IN inputbackcolour VARCHAR(20), IN gridcolour1 VARCHAR(20), IN gridbackcolour1 VARCHAR(20),
     IN Appearance INT, IN gridcolour2 VARCHAR(20), IN gridbackcolour2 VARCHAR(20))

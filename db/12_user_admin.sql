@@ -95,7 +95,6 @@ CREATE TABLE IF NOT EXISTS Users (
     CollateralRecoveryPct DECIMAL(10,4) NOT NULL DEFAULT 0,
     UnsettledFlag         TINYINT NOT NULL DEFAULT 0,
     SuperUser             CHAR(1) NOT NULL DEFAULT 'N',
-    GroupId               BIGINT NOT NULL DEFAULT 1,
     EUser                 VARCHAR(30),
     LastUpdatedOn         DATETIME
 ) ENGINE=InnoDB;
@@ -500,3 +499,20 @@ BEGIN
 END //
 
 DELIMITER ;
+
+-- 010's rights (UserRights, db/10) of each role, the role being the user's form-handler group
+-- (db/11 SPGETLOGINUSER): on the Window menu's 010 screens and User Settings for every role, on
+-- Security for the roles below 20 (EventHandler.HideMenues hides it from 20 up). As
+-- EventHandler.GetAccessRights: below 16 all rights, 20/30/40/50 view only, others none.
+INSERT IGNORE INTO UserRights (GroupId, ProjectId, CompanyId, AccessName, MenuName, ModuleId, AddRight, ModifyRight, DeleteRight, PreviewRight, PrintRight)
+    SELECT r.Role, p.ProjectId, 1, s.AccessName, s.MenuName, s.ModuleId, IF(r.Role < 16, 'Y', 'N'), IF(r.Role < 16, 'Y', 'N'),
+           IF(r.Role < 16, 'Y', 'N'), IF(r.Role < 16 OR r.Role IN (20, 30, 40, 50), 'Y', 'N'), IF(r.Role < 16 OR r.Role IN (20, 30, 40, 50), 'Y', 'N')
+      FROM Projects p, UserRoles r,
+        (SELECT 'mnuAudit' AS AccessName, 'Audit Trail' AS MenuName, 1101 AS ModuleId, 99 AS BelowRole
+         UNION ALL SELECT 'frmAuditTrailSettings', 'Audit Trail Settings', 1102, 99
+         UNION ALL SELECT 'Audit Trail Settings', 'Audit Trail Settings', 1102, 99
+         UNION ALL SELECT 'mnuUserSettings', 'Customize Form', 1103, 99
+         UNION ALL SELECT 'UnlockModule', 'Unlock Module', 1104, 99
+         UNION ALL SELECT 'User Settings', 'User Settings', 1105, 99
+         UNION ALL SELECT 'Security', 'Security', 1106, 20) s
+     WHERE p.Project = 'Surveillance' AND r.Role < s.BelowRole;

@@ -1433,7 +1433,7 @@ Public Class EventHandler
         Me.tsBtnAdd.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         Me.tsBtnAdd.Enabled = False
         Me.tsBtnAdd.ImageTransparentColor = System.Drawing.Color.Black
-        Me.tsBtnAdd.Name = "tsBtnAdd"
+        Me.tsBtnAdd.Name = "tsbtnAdd"
         ' AutoSize is off, so this fixed 30 by 30 size applies.
         Me.tsBtnAdd.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnAdd.TextDirection = System.Windows.Forms.ToolStripTextDirection.Horizontal
@@ -1447,7 +1447,7 @@ Public Class EventHandler
         Me.tsBtnModify.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         Me.tsBtnModify.Enabled = False
         Me.tsBtnModify.ImageTransparentColor = System.Drawing.Color.Black
-        Me.tsBtnModify.Name = "tsBtnModify"
+        Me.tsBtnModify.Name = "tsbtnModify"
         Me.tsBtnModify.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnModify.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.tsBtnModify.ToolTipText = "Modify"
@@ -1460,7 +1460,7 @@ Public Class EventHandler
         Me.tsBtnDelete.Enabled = False
         Me.tsBtnDelete.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.tsBtnDelete.ImageTransparentColor = System.Drawing.Color.Black
-        Me.tsBtnDelete.Name = "tsBtnDelete"
+        Me.tsBtnDelete.Name = "tsbtnDelete"
         Me.tsBtnDelete.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnDelete.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.tsBtnDelete.ToolTipText = "Delete"
@@ -1477,7 +1477,7 @@ Public Class EventHandler
         Me.tsBtnSave.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
         Me.tsBtnSave.Enabled = False
         Me.tsBtnSave.ImageTransparentColor = System.Drawing.Color.Black
-        Me.tsBtnSave.Name = "tsBtnSave"
+        Me.tsBtnSave.Name = "tsbtnSave"
         Me.tsBtnSave.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnSave.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.tsBtnSave.ToolTipText = "Save"
@@ -1488,7 +1488,7 @@ Public Class EventHandler
         Me.tsBtnCancel.BackColor = System.Drawing.Color.Transparent
         Me.tsBtnCancel.Enabled = False
         Me.tsBtnCancel.ImageTransparentColor = System.Drawing.Color.Black
-        Me.tsBtnCancel.Name = "tsBtnCancel"
+        Me.tsBtnCancel.Name = "tsbtnCancel"
         Me.tsBtnCancel.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnCancel.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.tsBtnCancel.ToolTipText = "Cancel"
@@ -1498,7 +1498,7 @@ Public Class EventHandler
         Me.tsBtnClose.AutoSize = False
         Me.tsBtnClose.Enabled = False
         Me.tsBtnClose.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.tsBtnClose.Name = "tsBtnClose"
+        Me.tsBtnClose.Name = "tsbtnClose"
         Me.tsBtnClose.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnClose.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.tsBtnClose.ToolTipText = "Close"
@@ -1513,7 +1513,7 @@ Public Class EventHandler
         Me.tsBtnFind.AutoSize = False
         Me.tsBtnFind.Enabled = False
         Me.tsBtnFind.ImageTransparentColor = System.Drawing.Color.Black
-        Me.tsBtnFind.Name = "tsBtnFind"
+        Me.tsBtnFind.Name = "tsbtnFind"
         Me.tsBtnFind.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnFind.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.tsBtnFind.ToolTipText = "Find"
@@ -1523,7 +1523,7 @@ Public Class EventHandler
         Me.tsBtnPrint.AutoSize = False
         Me.tsBtnPrint.Enabled = False
         Me.tsBtnPrint.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.tsBtnPrint.Name = "tsBtnPrint"
+        Me.tsBtnPrint.Name = "tsbtnPrint"
         Me.tsBtnPrint.Size = New System.Drawing.Size(30, 30)
         Me.tsBtnPrint.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.tsBtnPrint.ToolTipText = "Print"

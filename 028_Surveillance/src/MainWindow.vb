@@ -104,7 +104,7 @@ Partial Public Class MainWindow
         Dim db As New DBTransactionFrameWork.MYSQL
         db.ConnectionString = "Data Source=" & objMySetting.localserver & ";Password=" & objMySetting.localpassword & ";User Id=" & objMySetting.localuserid &
                               ";Database=" & objMySetting.localDataBase & ";Port=" & objMySetting.PortNo & ";Allow Zero Datetime=true"
-        db.Schema = ""
+        db.Schema = "FLIP_SURVEILLANCE"
         gCommModule.IDB = db
 
         ' 3. OMS (023) and the login

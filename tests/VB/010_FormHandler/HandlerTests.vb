@@ -30,7 +30,7 @@ Public Class HandlerTests
         Sql("REPLACE INTO Modules VALUES (9701,'FH Orders'," & pid & ")")
         Dim db As New DBTransactionFrameWork.MYSQL()
         db.ConnectionString = Conn
-        db.Schema = ""
+        db.Schema = "FLIP_SURVEILLANCE"
         DBTransactionFrameWork.MYSQL.objDBKeyGenerator.SPName = "spGenerateKey"
         DBTransactionFrameWork.MYSQL.objDBKeyGenerator.KeyName = "KeyName"
         DBTransactionFrameWork.MYSQL.objDBKeyGenerator.UserCode = "fhuser"
