@@ -141,6 +141,13 @@ namespace Logging
 
 
         }
+        public void CloseThread()
+        {
+            // Throws if no message has been written yet, since the thread is created only by
+            // WriteLine.
+            LogMsgQThread.Abort();
+        }
+
         public void WriteLogLine()
         {
             while (true)

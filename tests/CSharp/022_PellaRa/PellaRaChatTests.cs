@@ -1,13 +1,12 @@
-extern alias PellaRaLib;
 using System;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using System.Xml;
 using Apache.NMS;
-using PellaRaLib::PellaRa;
+using PellaRa;
 using Xunit;
-using ChatList = PellaRaLib::PellaRa.PellaRa;
+using ChatList = PellaRa.PellaRa;
 
 namespace Tests
 {
@@ -43,7 +42,7 @@ namespace Tests
       var seenByB = new System.Collections.Concurrent.ConcurrentQueue<IMessage>();
       tb.OnMessageRecived += m => seenByB.Enqueue( m );
       tb.subscribe( "LANDENIX.STATUS", b );
-      tb.SendStatus( b, "LANDENIX.STATUS", PellaRaLib::LoginStatus.Login );
+      tb.SendStatus( b, "LANDENIX.STATUS", LoginStatus.Login );
       Thread.Sleep( 500 );
 
       ChatList chat = new ChatList();
@@ -70,7 +69,7 @@ namespace Tests
           && m.Properties.GetInt( "ReqType" ) == 5 && m.Properties.GetString( "Message" ) == "hi B"
           && m.Properties.GetString( "Usercode" ) == a ) ) );
 
-        tb.SendStatus( b, "LANDENIX.STATUS", PellaRaLib::LoginStatus.Logout );
+        tb.SendStatus( b, "LANDENIX.STATUS", LoginStatus.Logout );
         Assert.True( WaitFor( () => chat.lstChatList.Items[0].ImageIndex == 1 ) );
       }
       finally
