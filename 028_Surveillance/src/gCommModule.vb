@@ -250,13 +250,22 @@ Public Module gCommModule
 
     ''' <summary>The series of the venue's securities of one instrument type.</summary>
     Public Sub FillSeries(ByVal cmb As ComboBox, ByVal Venue As String, ByVal InstrumentType As String)
-        FillDistinct(cmb, SearchTable("SECURITY", "Venuecode='" & Venue.Replace("'", "''") & "' and INSTRUMENTTYPE='" & InstrumentType.Replace("'", "''") & "'"), "SERIES")
+        FillDistinct(cmb, SeriesTable(Venue, InstrumentType), "SERIES")
     End Sub
 
     ''' <summary>The instrument types of the venue's securities.</summary>
     Public Sub FillInstrumenttype(ByVal cmb As ComboBox, ByVal Venue As String)
-        FillDistinct(cmb, SearchTable("SECURITY", "Venuecode='" & Venue.Replace("'", "''") & "'"), "INSTRUMENTTYPE")
+        FillDistinct(cmb, SeriesTable(Venue, ""), "INSTRUMENTTYPE")
     End Sub
+
+    ''' <summary>Instrument type and series of the venue's securities (every type for an empty one).</summary>
+    Private Function SeriesTable(ByVal Venue As String, ByVal InstrumentType As String) As DataTable
+        Dim cmd As New DBCommand
+        cmd.SPName = "spGetSeries"
+        cmd.AddParam("P_VENUECODE", Venue, DbType.String)
+        cmd.AddParam("P_INSTRUMENTTYPE", InstrumentType, DbType.String)
+        Return IDB.GetDT(cmd)
+    End Function
 
     ''' <summary>The products (ProductDT): shows the name, the value is the product id.</summary>
     Public Sub FillProductType(ByVal cmb As ComboBox)
