@@ -179,7 +179,39 @@ Public Class OracleDB
         lObjTrans.Rollback()
     End Sub
     Function ExecuteAllRequest(ByVal lArrListRequest As ArrayList) As String
-        Return "Success"
+        Dim lObjDS As New DataSet
+        Dim lObjCmd As New OracleCommand
+        Try
+            lObjCmd.Connection = Me.gObjConOracle
+            ' Every request of the batch runs in the transaction that BeginTransaction opened, so
+            ' the caller's Commit or RollBack covers all of them.
+            lObjCmd.Transaction = Me.lObjTrans
+            For Each lObjRequest As DataRequest In lArrListRequest
+                lObjCmd.Parameters.Clear()
+                If lObjRequest.RequestType = "Query" Then
+                    lObjCmd.CommandText = lObjRequest.RequestQry
+                    lObjCmd.CommandType = CommandType.Text
+                    ' Query results in a batch go into a local dataset that is not returned.
+                    lObjDA = New OracleDataAdapter(lObjCmd)
+                    lObjDA.Fill(lObjDS, "Table")
+                    lObjDA.Dispose()
+                ElseIf lObjRequest.RequestType = "StoredProcedure" Then
+                    lObjCmd.CommandText = lObjRequest.Header
+                    lObjCmd.CommandType = CommandType.StoredProcedure
+                    OracleCommandBuilder.DeriveParameters(lObjCmd)
+                    ' Oracle derives no return value for a procedure, so Hashtable key k (0 to
+                    ' Count-1) goes to the k-th declared parameter.
+                    For liCount As Integer = 0 To lObjRequest.pobjParamValue.Count - 1 Step 1
+                        lObjCmd.Parameters(liCount).Value = lObjRequest.pobjParamValue(liCount)
+                    Next
+                    lObjCmd.ExecuteNonQuery()
+                End If
+            Next
+            Return "SUCCESS"
+        Catch ex As Exception
+            ' A failure is returned as text; the caller rolls back on anything but "SUCCESS".
+            Return ex.Message
+        End Try
     End Function
     '-------GetDS
     Function GetDS(ByRef lObjRequest As DataRequest) As DataSet
