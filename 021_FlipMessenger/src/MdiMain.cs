@@ -114,9 +114,10 @@ namespace FlipMessenger
             MdiTrading.ErrCodes = new ErrorCodeHelper();
             try
             {
-                m_OmsApi = new OMSAPI();
-                m_OmsApi.init(OMSConfig.getInstance());
-                m_OmsApi.start();
+                OMSAPI omsApi = new OMSAPI();
+                omsApi.init(OMSConfig.getInstance());
+                omsApi.start();
+                m_OmsApi = omsApi;
                 OMSServices services = m_OmsApi.getOMSServices();
                 AuthenticationRequestDTO authReq = OMSDTOFactory.getInstance().getAuthenticationRequestDTO();
                 authReq.getDTOHeader().setLoginID(userID);
@@ -218,11 +219,24 @@ namespace FlipMessenger
             Close();
         }
 
+        /// <summary>
+        /// Logs out of the OMS when signed in and closes the connections, so the program ends.
+        /// </summary>
         private void MdiMain_FormClosed(object sender, FormClosedEventArgs e)
         {
             MessageTransporter.GetInstance.close();
-            if (m_OmsApi != null)
-                m_OmsApi.stop();
+            if (m_OmsApi == null)
+                return;
+            if (MdiTrading.OmsSesssionKey != null)
+            {
+                LogoutRequestDTO logout = OMSDTOFactory.getInstance().getLogoutRequestDTO();
+                logout.getDTOHeader().setLoginID(MdiTrading.loginID);
+                logout.getDTOHeader().setSessionKey(MdiTrading.OmsSesssionKey);
+                m_OmsApi.getOMSServices().logout(logout);
+                MdiTrading.OmsSesssionKey = null;
+            }
+            m_OmsApi.stop();
+            m_OmsApi = null;
         }
     }
 }

@@ -4,8 +4,8 @@ using OMSMessagingAPI.Services;
 namespace OMSMessagingAPI
 {
     /// <summary>
-    /// Entry point: init must run before start or getOMSServices, and stop uses the transporter
-    /// that only startTestConnection creates.
+    /// Entry point: init must run before start or getOMSServices; stop closes the connection that
+    /// start opened.
     /// </summary>
     public class OMSAPI
     {
@@ -51,8 +51,7 @@ namespace OMSMessagingAPI
 
         public void stop()
         {
-            // Throws a null reference if startTestConnection has not run.
-            transporter.close();
+            ((OMSServiceProvider)omsServices).getTransporter().close();
         }
 
         /// <summary>

@@ -209,7 +209,29 @@ namespace OmsServer
             response.setServerTime(DateTime.Now);
             // The client subscribes to the first part: the topic this server pushes order status on.
             response.setSubscribeTopics(LoginTopic(login) + "#OMS.FE.UPD");
+            response.setFileVersions(FileVersions());
             return response;
+        }
+
+        // The symbol list versions the client brings its lists up to (021 MdiMain.SetSymbolVersions):
+        // "prefix,major,minor,allow,precision" per exchange, '|' between, one for each list of the
+        // download centre (stubs/symbol-download/symbols, its version in the '#' line's second '|'
+        // field), the prefix from the venues file the programs ship (Config/Exchanges.xml); every
+        // list may be downloaded, prices have two decimals.
+        string FileVersions()
+        {
+            string lists = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(usersFile)), "../symbol-download/symbols");
+            System.Xml.XmlDocument venues = new System.Xml.XmlDocument();
+            venues.Load("Config/Exchanges.xml");
+            List<string> versions = new List<string>();
+            foreach (System.Xml.XmlNode venue in venues.SelectNodes("/Exchanges/Exchanges/Venue"))
+            {
+                string list = Path.Combine(lists, "symbol_list_" + venue.Attributes["VenueName"].Value.ToLower() + "_1.csv");
+                if (!File.Exists(list)) continue;
+                string[] version = File.ReadAllLines(list)[0].Split('|')[1].Split('.');
+                versions.Add(venue["Prefix"].InnerText + "," + version[0] + "," + version[1] + ",1,2");
+            }
+            return string.Join("|", versions.ToArray());
         }
 
         OMSDTO Logout(LogoutRequestDTO request)

@@ -49,9 +49,9 @@ namespace Logging
         public void Init(String LogFileName)
         {
             strLogFile = LogFileName;
-            // Writing an empty line opens and closes the file once, which creates it if it is
-            // absent.
-            _writelog("");
+            // Opening and closing the file once creates it if it is absent (without a blank line).
+            openFile();
+            closeFile();
         }
         #endregion Constructors
 
@@ -125,6 +125,8 @@ namespace Logging
                 if (LogMsgQThread == null || LogMsgQThread.IsAlive == false)
                 {
                     LogMsgQThread = new Thread(new ThreadStart(WriteLogLine));
+                    // The writer never ends, so it must not keep the program running.
+                    LogMsgQThread.IsBackground = true;
 
                     LogMsgQThread.Start();
                 }
