@@ -5,7 +5,9 @@ using System.Linq;
 using System.Windows.Forms;
 using Apache.NMS;
 using FlipMessenger;
+using OMSMessagingAPI;
 using OMSMessagingAPI.Messages;
+using OMSMessagingAPI.Messages.AS.Request;
 using OMSMessagingAPI.Messages.Report.Request;
 using OMSMessagingAPI.Messages.Report.Response;
 using SubscribSymbols.gclass;
@@ -31,14 +33,17 @@ namespace Tests.FlipMessenger
         {
             madeConfig = !Directory.Exists(Config);
             Directory.CreateDirectory(Config);
-            foreach (string name in new[] { "MessengerSettings.xml", "Exchanges.xml" })
+            foreach (string name in new[] { "MessengerSettings.xml", "Exchanges.xml", "ErrorCodes.txt" })
             {
                 string file = Path.Combine(Config, name);
                 saved[file] = File.Exists(file) ? File.ReadAllText(file) : null;
             }
-            string shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Config", "Exchanges.xml");
-            if (Path.GetFullPath(shipped) != Path.GetFullPath(Path.Combine(Config, "Exchanges.xml")))
-                File.Copy(shipped, Path.Combine(Config, "Exchanges.xml"), true);
+            foreach (string name in new[] { "Exchanges.xml", "ErrorCodes.txt" })
+            {
+                string shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Config", name);
+                if (Path.GetFullPath(shipped) != Path.GetFullPath(Path.Combine(Config, name)))
+                    File.Copy(shipped, Path.Combine(Config, name), true);
+            }
             File.WriteAllText(Path.Combine(Config, "MessengerSettings.xml"),
                 "<Settings><TransactionIP>127.0.0.1</TransactionIP><MDSIP>127.0.0.1:61613</MDSIP>" +
                 "<Downloadcenter>http://127.0.0.1/Downloads</Downloadcenter><UserId>admin</UserId></Settings>");
@@ -175,27 +180,99 @@ namespace Tests.FlipMessenger
                 Assert.Equal(new[] { "Please enter the message" }, Boxes(form.SendMessage));
         }
 
+        // Starts the program's main window as Program.Main does: its Load asks for the user and
+        // password (input boxes, answered here) and logs in; message boxes are closed, their texts
+        // returned.
+        static List<string> Start(MdiMain main, string user, string password)
+        {
+            Queue<string> answers = new Queue<string>(new[] { user, password });
+            List<string> seen = new List<string>();
+            Timer t = new Timer { Interval = 100 };
+            t.Tick += (s, e) =>
+            {
+                Form top = Application.OpenForms.Cast<Form>().LastOrDefault();
+                if (top != null && top.GetType() == typeof(Form) && top.Modal && answers.Count > 0)
+                {
+                    top.Controls.OfType<TextBox>().First().Text = answers.Dequeue();
+                    ((Button)top.AcceptButton).PerformClick();
+                }
+            };
+            t.Start();
+            try { seen = Boxes(main.Show); } finally { t.Dispose(); }
+            return seen;
+        }
+
+        // Opens a screen from a menu item of the main window and works in it before closing it.
+        static void InScreen<T>(ToolStripItem menu, Action<T> use) where T : Form
+        {
+            Timer t = new Timer { Interval = 100 };
+            t.Tick += (s, e) =>
+            {
+                T form = Application.OpenForms.OfType<T>().FirstOrDefault();
+                if (form == null) return;
+                t.Stop();
+                try { use(form); } finally { form.Close(); }
+            };
+            t.Start();
+            try { menu.PerformClick(); } finally { t.Dispose(); }
+        }
+
         [Fact]
-        public void SymbolDownloadReplacesAnOlderListAndDropsAnExchangeWithoutArchive()
+        public void ExitLogsOutAtTheOms()
+        {
+            MdiMain main = new MdiMain();
+            Assert.Empty(Start(main, "admin", "admin"));
+            string key = MdiTrading.OmsSesssionKey;
+            Assert.NotNull(key);
+            main.MainMenuStrip.Items["mnuExit"].PerformClick();
+            Assert.True(main.IsDisposed);
+            // the OMS no longer knows the session
+            OMSAPI api = new OMSAPI();
+            api.init(OMSConfig.getInstance());
+            api.start();
+            LogoutRequestDTO again = new LogoutRequestDTO();
+            again.getDTOHeader().setLoginID("admin");
+            again.getDTOHeader().setSessionKey(key);
+            Assert.Equal(107, api.getOMSServices().logout(again).getDTOHeader().getErrorCode());
+            api.stop();
+        }
+
+        [Fact]
+        public void WrongPasswordShowsItsTextAndClosesTheProgram()
+        {
+            MdiMain main = new MdiMain();
+            Assert.Equal(new[] { "Invalid login ID or password" }, Start(main, "admin", "wrongpw1"));
+            Assert.True(main.IsDisposed);
+        }
+
+        [Fact]
+        public void EachTickedExchangeHasItsListDownloadedAndOffered()
         {
             foreach (string f in Directory.GetFiles(fx.Config, "symbol_list_*"))
                 File.Delete(f);
-            string nseList = Path.Combine(fx.Config, "symbol_list_nse_1.csv");
-            File.WriteAllText(nseList, "#VenueCode,VenueScripCode,InstrumentType,SecurityCode,Series,|0.5|BE|1\nNSE,OLD,EQUITY,OLD,EQ\n");
+            MdiMain main = new MdiMain();
+            // the exchanges ticked in Settings
             MdiMain.m_ConnSettingsReader.exchanges.Clear();
-            MdiMain.m_ConnSettingsReader.exchanges.AddRange(new[] { "NSE", "BSE" });
-            fx.Main.FillExchanges();
-            // the server has version 1.0 of both lists; the download centre has only NSE's
-            fx.Main.SetSymbolVersions("1.,1,0,1,2|3.,1,0,1,2");
-
-            fx.Main.DownloadSymbols();
-
-            Assert.Equal(new[] { "NSE" }, MdiMain.CurrentExchanges.Keys.ToArray());
-            Assert.Contains("|1.0|", File.ReadAllLines(nseList)[0]);
-            List<string> symbols = null;
-            MdiMain.CurrentExchanges["NSE"].GetSymbolList("EQUITY", ref symbols);
-            Assert.Contains("TCS", symbols);
-            Assert.DoesNotContain("OLD", symbols);
+            MdiMain.m_ConnSettingsReader.exchanges.AddRange(new[] { "NSE", "NSEFO", "BSE", "MCX" });
+            try
+            {
+                Assert.Empty(Start(main, "admin", "admin"));
+                Assert.Equal(new[] { "BSE", "MCX", "NSE", "NSEFO" }, MdiMain.CurrentExchanges.Keys.OrderBy(k => k).ToArray());
+                foreach (string exchange in new[] { "nse", "nsefo", "bse", "mcx" })
+                    Assert.True(File.Exists(Path.Combine(fx.Config, "symbol_list_" + exchange + "_1.csv")), exchange);
+                string[] offered = null;
+                InScreen<frmadminMessage>(main.MainMenuStrip.Items["mnuMessage"], form =>
+                {
+                    ((CheckBox)form.Controls.Find("chkWatchCreationMessage", true)[0]).Checked = true;
+                    ((ComboBox)form.Controls.Find("cmbVenue", true)[0]).SelectedItem = "NSEFO";
+                    offered = new[] { "cmbInstType", "cmbSymbol", "cmbExpDate" }.Select(c => form.Controls.Find(c, true)[0].Text).ToArray();
+                });
+                Assert.Equal(new[] { "FUTIDX", "NIFTY", "31Dec2026" }, offered);
+            }
+            finally
+            {
+                main.Close();
+            }
         }
     }
 }
