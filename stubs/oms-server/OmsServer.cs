@@ -7,6 +7,8 @@
 // the user's login topic), general-report rows, admin messages; reports are built from those. A one-touch
 // order (OneTouchOrder 1) waits for a receiving dealer: the OMS messages report offers it, and the
 // dealer's accept or reject on OMS.OTO.ORD.REQ (a map message, 023's one-touch mapper) settles it.
+// The one-touch orders of onetouch.txt beside the users file (placed by traders' front ends outside
+// this project) wait for a dealer from the start.
 // Run from bin/ (023's mapper loads OMSMessagingAPI.dll and OMSConfig.xml from the program folder):
 //   mono OmsServer.exe users.txt [extra request queue ...]
 using System;
@@ -69,6 +71,7 @@ namespace OmsServer
             IConnection connection = new ConnectionFactory(new Uri("failover:(" + config.getProviderURL() + ")")).CreateConnection();
             connection.Start();
             server.session = connection.CreateSession();
+            server.LoadOneTouch(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(server.usersFile)), "onetouch.txt"));
             List<string> queues = new List<string> {
                 config.getAsReqTopic() ?? "OMS.AS.REQ", config.getNewOrdTopic() ?? "OMS.ORD.NEW",
                 config.getModOrdTopic() ?? "OMS.ORD.MOD", config.getCancelOrdTopic() ?? "OMS.ORD.CNCL",
@@ -95,6 +98,35 @@ namespace OmsServer
         {
             this.usersFile = usersFile;
             LoadUsers();
+        }
+
+        // Pending one-touch orders, one a line: trader exchange symbol series BUY|SELL qty price
+        // product price-condition segment (023's value names), entered as the trader's new orders.
+        void LoadOneTouch(string file)
+        {
+            if (!File.Exists(file)) return;
+            foreach (string line in File.ReadAllLines(file))
+            {
+                string[] parts = line.Split(new[] { ' ', '\t' }, StringSplitOptions.RemoveEmptyEntries);
+                if (parts.Length < 10 || parts[0].StartsWith("#")) continue;
+                NewOrderDTO request = new NewOrderDTO();
+                request.getDTOHeader().setLoginID(parts[0]);
+                request.setOrderingUserCode(parts[0]);
+                request.setEnteringUserCode(parts[0]);
+                request.setVenueCode(parts[1]);
+                request.setVenueScripCode(parts[2]);
+                request.setSecurityCode(parts[2]);
+                request.setSeries(parts[3]);
+                request.setBuySell((int)Enum.Parse(typeof(BuySellValues), parts[4]));
+                request.setQty(double.Parse(parts[5], System.Globalization.CultureInfo.InvariantCulture));
+                request.setPrice(double.Parse(parts[6], System.Globalization.CultureInfo.InvariantCulture));
+                request.setProductType((int)Enum.Parse(typeof(ProductTypeValue), parts[7]));
+                request.setPriceCondition((int)Enum.Parse(typeof(PriceConditionValue), parts[8]));
+                request.setSegment((int)Enum.Parse(typeof(SegmentValue), parts[9]));
+                request.setChannel((int)ChannelValue.FLIP_THICK_TRD);
+                request.setOneTouchOrder(1);
+                Push(Enter(request, parts[0]));
+            }
         }
 
         // The password keys are the values a request carries once decoded here, so a login or change
@@ -304,6 +336,27 @@ namespace OmsServer
             if (login == null) { SetError(response, NO_SESSION, "Not logged in"); return response; }
             if (request.getQty() < 1) { SetError(response, INVALID_QTY, "Invalid quantity"); return response; }
             if (request.getPrice() < 0) { SetError(response, INVALID_PRICE, "Invalid price"); return response; }
+            Order order = Enter(request, login);
+            OrderStatusDTO status = order.Status;
+            if (request.getOneTouchOrder() == 1)
+            {
+                CopyFields(status, response);
+                Push(order);
+                return response;
+            }
+            // Accepted and sent on (the reply); confirmed (the pushed status).
+            CopyFields(status, response);
+            response.setOrderStatus((int)OrderStatusValues.SE);
+            status.setOrderType((int)OrderTypeValue.NEW_ORDER_CONFIRM);
+            status.setOrderStatus((int)OrderStatusValues.CONF);
+            Push(order);
+            return response;
+        }
+
+        // The order, numbered; a one-touch order waits for a dealer: pending, as a new-order request
+        // with its serial numbers.
+        Order Enter(NewOrderDTO request, string login)
+        {
             OrderStatusDTO status = new OrderStatusDTO();
             status.getDTOHeader().setLoginID(login);
             CopyFields(request, status);
@@ -316,23 +369,13 @@ namespace OmsServer
             orders.Add(order);
             if (request.getOneTouchOrder() == 1)
             {
-                // Waits for a dealer: pending, as a new-order request with its serial numbers.
                 status.setMsgSerialNo(++lastMsgSerialNo);
                 status.setOrdReqSerialNo(lastMsgSerialNo);
                 status.setOrderType((int)OrderTypeValue.NEW_ORDER);
                 status.setOrderStatus((int)OrderStatusValues.PEND);
                 oneTouch.Add(order);
-                CopyFields(status, response);
-                Push(order);
-                return response;
             }
-            // Accepted and sent on (the reply); confirmed (the pushed status).
-            CopyFields(status, response);
-            response.setOrderStatus((int)OrderStatusValues.SE);
-            status.setOrderType((int)OrderTypeValue.NEW_ORDER_CONFIRM);
-            status.setOrderStatus((int)OrderStatusValues.CONF);
-            Push(order);
-            return response;
+            return order;
         }
 
         Order FindOpen(long transID)
