@@ -18,8 +18,11 @@ Partial Public Class MainWindow
     ''' <summary>Hands the host's alert side to 016, joins its alert check to the market watch and adds the desk to the Window menu.</summary>
     Private Sub AddOneTouch()
         Dim alerts As New Flip_Alert.Messaging(New HostAlerts(Me))
-        ' 016's alert table sets the watch's FieldUpdate to its alert check when first used
+        ' 016's alert table, when first used, sets the watch's FieldUpdate to its alert check and
+        ' registers the alerts set in the watch's alert dialog
         Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(Global.Trading.MdiTrading).TypeHandle)
+        ' the program shows the alerts that fire (027's notification "Alert"; no settings file of 027 is read here)
+        If Not MdiTrading.PopupStyle.Contains("Alert") Then MdiTrading.PopupStyle.Add("Alert")
         AddWindow("One Touch Orders", AddressOf OpenOneTouch)
     End Sub
 

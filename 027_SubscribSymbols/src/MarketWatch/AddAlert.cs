@@ -22,6 +22,11 @@ namespace SubscribSymbols.MarketWatch
         private Button btnSet = new Button();
         private Button btnRemove = new Button();
         private Button btnCancel = new Button();
+        /// <summary>
+        /// Hands the record to the host's alert check each time its alert is set or removed (016's
+        /// alert table sets it when first used, and registers or drops the record's alert).
+        /// </summary>
+        public static Action<CiRecord> AlertChanged;
 
         public AddAlert(CiRecord a_Record)
         {
@@ -71,6 +76,7 @@ namespace SubscribSymbols.MarketWatch
             m_Record.p_ShowAlert = false;
             m_Record.p_StopAlert = false;
             m_Record.p_SetAlert = true;
+            if (AlertChanged != null) AlertChanged(m_Record);
             this.Close();
         }
 
@@ -79,6 +85,7 @@ namespace SubscribSymbols.MarketWatch
             m_Record.p_SetAlert = false;
             m_Record.p_ShowAlert = false;
             m_Record.p_StopAlert = false;
+            if (AlertChanged != null) AlertChanged(m_Record);
             this.Close();
         }
     }

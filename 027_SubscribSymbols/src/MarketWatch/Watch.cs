@@ -1647,6 +1647,7 @@ namespace SubscribSymbols.MarketWatch
                     m_arDispRecords[key].p_AlertValue = 0;
                     m_arDispRecords[key].p_Alert = "";
                     m_arDispRecords[key].p_ShowAlert = false;                    
+                    if (AddAlert.AlertChanged != null) AddAlert.AlertChanged(m_arDispRecords[key]);
                     fgcMarketAll.SetCellImage(m_arDispRecords[key].p_RowIndex, fgcMarketAll.ColumnCollection.IndexOf("Alert"), null);
                     contextmnusetAlert.Visible = true;
                 }
