@@ -7,6 +7,8 @@ cd "$(dirname "$0")/.."
 bash scripts/services.sh || exit 1
 bash stubs/oms-server/start.sh || exit 1
 bash stubs/symbol-download/start.sh || exit 1
+# the browser that opens company reports (xdg-open runs $BROWSER): the stand-in records the addresses
+export BROWSER="$PWD/stubs/browser/browser.sh"
 cd bin
 export MONO_IOMAP=all
 if [ -z "$DISPLAY" ]; then

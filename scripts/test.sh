@@ -6,7 +6,7 @@
 # stopped after a grace period.
 set -u
 cd "$(dirname "$0")/.."
-export MONO_IOMAP=all
+export MONO_IOMAP=all BROWSER="$PWD/stubs/browser/browser.sh"
 dotnet build Trading.slnx -nologo -v:q -clp:ErrorsOnly || exit 1
 bash scripts/services.sh || exit 1
 RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)

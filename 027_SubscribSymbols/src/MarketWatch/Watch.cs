@@ -2644,7 +2644,13 @@ namespace SubscribSymbols.MarketWatch
                     return;
                 }
                 string strName = pEx.GetCompanyCode(pRec.p_strName);
-                System.Diagnostics.Process.Start(CompanyProfile.GetReportUrl(((CompanyProfile.MenuItem)item.Tag).Report, strName));
+                string url = CompanyProfile.GetReportUrl(((CompanyProfile.MenuItem)item.Tag).Report, strName);
+                // Mono (6.x) opens no address given as the file to start (it looks for a program of
+                // that name only): on Unix the address goes to xdg-open, which opens the browser.
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                    System.Diagnostics.Process.Start("xdg-open", "\"" + url + "\"");
+                else
+                    System.Diagnostics.Process.Start(url);
                 contextMnuCompanyInfo.Tag = null;
             }
         }
