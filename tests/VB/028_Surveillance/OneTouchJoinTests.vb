@@ -1,12 +1,11 @@
 Imports System.Windows.Forms
 Imports Apache.NMS
-Imports Flip_Alert
 Imports OMSMessagingAPI
-Imports OMSMessagingAPI.Messages.AS.Request
 Imports OMSMessagingAPI.Messages.FieldType
 Imports OMSMessagingAPI.Messages.Order.Response
 Imports OMSMessagingAPI.Util
 Imports SubscribSymbols.gclass
+Imports SubscribSymbols.MarketWatch
 Imports Surveillance
 Imports Xunit
 
@@ -22,6 +21,13 @@ Namespace Surveillance028
             Wait(Function() Status(Main) = "conn_Ready")
         End Sub
 
+        ''' <summary>The window shown as after its login (the session is started).</summary>
+        Public Sub Show()
+            Dim login As System.EventHandler = DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), Main, "MainWindow_Load"), System.EventHandler)
+            RemoveHandler Main.Load, login
+            Main.Show()
+        End Sub
+
         Public Shared Function Status(ByVal main As MainWindow) As String
             Return main.Controls.OfType(Of StatusStrip).First().Items(0).Text
         End Function
@@ -31,21 +37,114 @@ Namespace Surveillance028
         End Sub
     End Class
 
-    ''' <summary>
-    ''' The price alerts (016) and the one-touch desk (024) as the main window joins them, against the
-    ''' feed stand-in (RELIANCE last traded 2450.50, then 2451.00) and the OMS stand-in over the broker.
-    ''' </summary>
     <CollectionDefinition("Surveillance session")>
     Public Class SurveillanceSessionCollection
         Implements ICollectionFixture(Of SurveillanceSession)
     End Class
 
+    ''' <summary>
+    ''' The price alerts (016), the one-touch desk (024) and the company reports of the market watch as
+    ''' the main window joins them, against the feed stand-in (RELIANCE last traded 2450.50 then
+    ''' 2451.00, TCS 3301.00 then 3299.75, in a loop), the OMS stand-in (the one-touch orders of
+    ''' stubs/oms-server/onetouch.txt) and the browser stand-in (stubs/browser, through xdg-open).
+    ''' </summary>
     <Collection("Surveillance session")>
     Public Class OneTouchJoinTests
+        Private ReadOnly Session As SurveillanceSession
         Private ReadOnly Main As MainWindow
 
         Public Sub New(ByVal session As SurveillanceSession)
+            Me.Session = session
             Main = session.Main
+        End Sub
+
+        Private Function Window(ByVal Caption As String) As ToolStripMenuItem
+            Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
+            Return mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Caption)
+        End Function
+
+        ''' <summary>Window > Market Watch with the symbols added.</summary>
+        Private Function OpenWatch(ByVal ParamArray Symbols() As String) As Watch
+            Session.Show()
+            Window("Market Watch").PerformClick()
+            Dim watch As Watch = Main.MdiChildren.OfType(Of Watch).Last()
+            watch.AddSymbolsToWatch(Symbols.Select(Function(s) New SelectedSymbol With {.strExchange = "NSE", .strSymbol = s, .strSeries = "EQ"}).ToList(), New List(Of Integer))
+            Return watch
+        End Function
+
+        Private Shared Sub SelectRow(ByVal watch As Watch, ByVal Symbol As String)
+            watch.fgcMarketAll.Select(watch.GetSymbolsRec().Values.First(Function(r) r.p_strName = Symbol).p_RowIndex, 1)
+        End Sub
+
+        Private Shared Function WatchMenu(ByVal watch As Watch, ByVal Name As String) As ToolStripMenuItem
+            Return watch.fgcMarketAll.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Name = Name)
+        End Function
+
+        ''' <summary>Answers each dialog of type T that the code opens: Fill, then the button Button.</summary>
+        Private Shared Function Answer(Of T As Form)(ByVal Fill As Action(Of T), ByVal Button As String) As Timer
+            Dim tm As New Timer With {.Interval = 100}
+            AddHandler tm.Tick, Sub()
+                                    For Each dlg As T In Application.OpenForms.OfType(Of T).ToList()
+                                        Fill(dlg)
+                                        dlg.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Button).PerformClick()
+                                    Next
+                                End Sub
+            tm.Start()
+            Return tm
+        End Function
+
+        ''' <summary>The row's alert dialog from the watch's context menu, answered with Button: Set last traded price is Greater Than Level, or Remove.</summary>
+        Private Shared Sub AlertDialog(ByVal watch As Watch, ByVal Symbol As String, ByVal Button As String, Optional ByVal Level As String = "")
+            SelectRow(watch, Symbol)
+            Dim dialog As Timer = Answer(Of AddAlert)(Sub(f)
+                                                         f.Controls.OfType(Of ComboBox)()(1).SelectedIndex = 1
+                                                         f.Controls.OfType(Of TextBox)()(0).Text = Level
+                                                     End Sub, Button)
+            WatchMenu(watch, "contextmnusetAlert").PerformClick()
+            dialog.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub AlertSetInTheWatchFiresPastItsLevelThroughTheHost()
+            Dim watch As Watch = OpenWatch("RELIANCE", "TCS")
+            Try
+                AlertDialog(watch, "RELIANCE", "Set", "2451")
+                AlertDialog(watch, "TCS", "Set", "3300")
+                ' TCS's 3301.00 passes its level: the host shows the alert in the status bar
+                Wait(Function() SurveillanceSession.Status(Main).Contains("TCS"))
+                Assert.Contains("3300.00", SurveillanceSession.Status(Main))
+                ' RELIANCE's 2451.00 only reaches its level: over the next rounds of the feed nothing else fires
+                For i As Integer = 0 To 150
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(20)
+                Next
+                Assert.Contains("TCS", SurveillanceSession.Status(Main))
+                Assert.DoesNotContain("RELIANCE", SurveillanceSession.Status(Main))
+            Finally
+                AlertDialog(watch, "RELIANCE", "Remove")
+                AlertDialog(watch, "TCS", "Remove")
+                watch.Close()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub CompanyReportsOfTheWatchReachTheBrowser()
+            Dim opened As String = "/tmp/trading-browser/urls.txt"
+            IO.File.Delete(opened)
+            Dim watch As Watch = OpenWatch("TCS")
+            Try
+                SelectRow(watch, "TCS")
+                Dim info As ToolStripMenuItem = WatchMenu(watch, "contextMnuCompanyInfo")
+                info.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Company Snapshot").PerformClick()
+                info.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Balance Sheet").PerformClick()
+                Dim code As String = MdiTrading.CurrentExchanges("NSE").GetCompanyCode("TCS")
+                Dim Urls As Func(Of String()) = Function() If(IO.File.Exists(opened), IO.File.ReadAllLines(opened), New String() {})
+                Wait(Function() Urls().Length = 2)
+                Assert.Equal({CompanyProfile.GetReportUrl(CompanyProfile.ReportType.Companysnapshot, code),
+                              CompanyProfile.GetReportUrl(CompanyProfile.ReportType.BalanceSheets, code)}, Urls().OrderBy(Function(u) u))
+            Finally
+                watch.Close()
+            End Try
         End Sub
 
         ''' <summary>What the OMS pushes to the user from now on (order statuses on the login topic).</summary>
@@ -67,101 +166,40 @@ Namespace Surveillance028
             Return Nothing
         End Function
 
-        Private Shared Function Broker() As IConnection
+        ''' <summary>Selects the desk's row of the symbol's order and clicks Button; the order leaves the desk. Its trans ID.</summary>
+        Private Shared Function Settle(ByVal desk As OneTouch.OneTouchOrder, ByVal Symbol As String, ByVal Button As String) As Long
+            Dim key As String = desk.m_arOrdOneTchDeler.First(Function(o) o.Value.SetGetLookup_symbol = Symbol).Key
+            Dim grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(desk, "fgcOneTchDealer")
+            For r As Integer = 1 To grid.Rows - 1
+                If grid.GetData(r, "transNO").ToString().Trim() & grid.GetData(r, "legNo").ToString().Trim() = key Then grid.Select(r, 1)
+            Next
+            Dim transId As Long = desk.m_arOrdOneTchDeler(key).SetGetTransID
+            Ctl(Of Button)(desk, Button).PerformClick()
+            Assert.False(desk.m_arOrdOneTchDeler.ContainsKey(key))
+            Return transId
+        End Function
+
+        <Fact>
+        Public Sub OneTouchDeskListsTheOmsOrdersAndSettlesThem()
             Dim conn As IConnection = New Apache.NMS.ActiveMQ.ConnectionFactory(New Uri(OMSConfig.getInstance().getProviderURL())).CreateConnection()
             conn.Start()
-            Return conn
-        End Function
-
-        Private Shared Function Order(ByVal login As String) As OrderInfo
-            Return New OrderInfo With {.SetGetLogin_id = login, .SetGetOrdering_User_id = login, .SetGetOrdering_client_id = login,
-                .SetGetExchange = "NSE", .SetGetLookup_symbol = "RELIANCE", .SetGetScripCode = "RELIANCE", .SetGetSeries = "EQ",
-                .SetGetBuy_sell = 1, .SetGetQty = 5, .SetGetPrice = 2451.0, .SetGetExpDate = Date.Today,
-                .SetGetProduct_type = ProductTypeValue.CASH, .SetGetPrice_cond = PriceConditionValue.LMT,
-                .SetGetSegment = SegmentValue.CM, .SetGetTime_cond = MarketPhaseValue.DAY}
-        End Function
-
-        <Fact>
-        Public Sub AlertFiresInTheWatchThroughTheHostAndItsOrderReachesTheOms()
-            Dim watch As SubscribSymbols.MarketWatch.Watch = Main.objMdiTrading.LoadWorkspaces()
-            Assert.NotEqual(IntPtr.Zero, watch.Handle)
-            Dim reliance As New SelectedSymbol With {.strExchange = "NSE", .strSymbol = "RELIANCE", .strSeries = "EQ"}
-            watch.AddSymbolsToWatch(New List(Of SelectedSymbol) From {reliance}, New List(Of Integer))
-            Dim rec As CiRecord = watch.GetSymbolsRec()(1)
-            Dim ordered As OrderInfo = Order("admin")
-            Dim alert As New AlertSet With {.SetGetAlertNO = 1, .SetGetAlertFid = FKeys.LT_PRICE, .SetGetAlertcondition = "G",
-                .SetGetAlertValue = 2450.75D, .SetGetAlert = True, .SetGetWorkSpaceType = "Watch", .SetGetWatch = watch,
-                .SetGetSetOrder = True, .SetGetOrdInfo = ordered}
-            Dim conn As IConnection = Broker()
-            Dim adminTopic As IMessageConsumer = Pushed(conn, "admin")
-            Dim alerts As New CreateAlerts
-            alerts.AddAlerts(1, alert)
-            MdiTrading.PopupStyle.Add("Alert")
-            Global.Trading.MdiTrading.DicAlert(rec.p_strScripcode) = alerts
-            Try
-                ' the feed's 2451.00 passes the level: the host shows the alert in the status bar
-                Wait(Function() alert.SetGetAlertShow)
-                Assert.Contains("RELIANCE", SurveillanceSession.Status(Main))
-                Assert.Contains("2450.75", SurveillanceSession.Status(Main))
-                ' the alert's order, sent through the host, is confirmed by the OMS
-                alert.AlertOrderSend()
-                Dim status As OrderStatusDTO = StatusPushed(adminTopic, Function(s) s.getSecurityCode() = "RELIANCE" AndAlso s.getQty() = 5)
-                Assert.Equal(CInt(OrderStatusValues.CONF), status.getOrderStatus())
-            Finally
-                conn.Close()
-                Global.Trading.MdiTrading.DicAlert.Remove(rec.p_strScripcode)
-                MdiTrading.PopupStyle.Remove("Alert")
-                watch.Dispose()
-            End Try
-        End Sub
-
-        <Fact>
-        Public Sub OneTouchDeskFromTheMenuShowsTheOmsOrdersAndAcceptsThem()
-            ' a trader places a one-touch order; it waits at the OMS for a dealer
-            Dim api As New OMSAPI
-            api.init(OMSConfig.getInstance())
-            api.start()
-            Dim login As New AuthenticationRequestDTO
-            login.getDTOHeader().setLoginID("trader1")
-            login.setLoginPassword("trader1pw")
-            Dim trader As String = api.getOMSServices().login(login).getDTOHeader().getSessionKey()
-            Dim conn As IConnection = Broker()
             Dim traderTopic As IMessageConsumer = Pushed(conn, "trader1")
-            Dim request As OMSMessagingAPI.Messages.Order.request.NewOrderDTO = OMSMessagingAPI.Messages.OMSDTOFactory.getInstance().getNewOrderDTO()
-            request.getDTOHeader().setLoginID("trader1")
-            request.getDTOHeader().setSessionKey(trader)
-            request.setOrderingUserCode("trader1")
-            request.setEnteringUserCode("trader1")
-            request.setVenueCode("NSE")
-            request.setVenueScripCode("RELIANCE")
-            request.setSecurityCode("RELIANCE")
-            request.setProductType(ProductTypeValue.CASH)
-            request.setPriceCondition(PriceConditionValue.LMT)
-            request.setSegment(SegmentValue.CM)
-            request.setChannel(ChannelValue.FLIP_THICK_TRD)
-            request.setBuySell(1)
-            request.setQty(7)
-            request.setPrice(2450.5)
-            request.setOneTouchOrder(1)
-            Dim transId As Long = CType(api.getOMSServices().placeOrder(request), OMSMessagingAPI.Messages.Order.response.NewOrderResponseDTO).getTransID()
             Try
-                Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
-                mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "One Touch Orders").PerformClick()
+                Window("One Touch Orders").PerformClick()
                 Dim desk As OneTouch.OneTouchOrder = Application.OpenForms.OfType(Of OneTouch.OneTouchOrder).Single()
                 Assert.True(desk.Visible)
-                ' the host's receiver brought the waiting order from the OMS
-                Dim key As String = transId & "1"
-                Assert.True(desk.m_arOrdOneTchDeler.ContainsKey(key))
-                Assert.Equal("trader1", desk.m_arOrdOneTchDeler(key).SetGetOrdering_User_id)
-                Assert.Equal(7.0, CDbl(desk.m_arOrdOneTchDeler(key).SetGetQty))
-                Dim accept As Button = CType(desk.Controls.Find("btnAccept", True)(0), Button)
-                For i As Integer = 0 To 20
-                    If Not desk.m_arOrdOneTchDeler.ContainsKey(key) Then Exit For
-                    accept.PerformClick()
-                Next
-                ' the accept reached the OMS, which confirms the order to the trader
-                Dim status As OrderStatusDTO = StatusPushed(traderTopic, Function(s) s.getTransID() = transId AndAlso s.getOrderStatus() <> OrderStatusValues.PEND)
-                Assert.Equal(CInt(OrderStatusValues.CONF), status.getOrderStatus())
+                ' the orders of the OMS stand-in's data file, placed by trader1, wait for the dealer
+                Assert.Equal({"RELIANCE", "TCS"}, desk.m_arOrdOneTchDeler.Values.Select(Function(o) o.SetGetLookup_symbol).OrderBy(Function(s) s))
+                Assert.All(desk.m_arOrdOneTchDeler.Values, Sub(o) Assert.Equal("trader1", o.SetGetOrdering_User_id))
+                ' accepted and rejected at the desk, each reaches the OMS, which tells the trader
+                Dim accepted As Long = Settle(desk, "RELIANCE", "btnAccept")
+                Assert.Equal(CInt(OrderStatusValues.CONF), StatusPushed(traderTopic, Function(s) s.getTransID() = accepted).getOrderStatus())
+                Dim reason As Timer = Answer(Of OneTouch.OneTchRejectMsg)(Sub(f) f.Controls.OfType(Of TextBox)().First().Text = "price too far", "OK")
+                Dim rejected As Long = Settle(desk, "TCS", "btnReject")
+                reason.Dispose()
+                Dim status As OrderStatusDTO = StatusPushed(traderTopic, Function(s) s.getTransID() = rejected)
+                Assert.Equal(CInt(OrderStatusValues.REJ), status.getOrderStatus())
+                Assert.Equal("price too far", status.getErrorMessage())
                 ' the desk hides itself on close
                 desk.Close()
                 Assert.False(desk.Visible)
