@@ -1,6 +1,7 @@
 -- Tables and procedures of 027's trading windows that the Surveillance program's Window menu opens:
 -- offline orders (OfflineOrderSending through SurvForms.DBOperations) and daily member limits
--- (DailyMemberLimit writes each limit the feed sends for a member).
+-- (DailyMemberLimit writes each limit the feed sends for a member). 027 calls them at the program's
+-- default schema, so they are FLIP_SURVEILLANCE_<name>.
 
 -- Orders kept offline until a dealer sends them to the OMS (Offline Order Sending). Key1 numbers
 -- them; Status 0 is waiting, then what the sending screen writes back with the OMS's TransID or error.
@@ -48,8 +49,8 @@ DELIMITER //
 
 -- ALL lists every waiting offline order, GET those whose venue and symbol match the LIKE patterns
 -- (the screen appends %), UPDATE writes back the sending's status, TransID and error for P_Key.
-DROP PROCEDURE IF EXISTS spGetOfflineOrders //
-CREATE PROCEDURE spGetOfflineOrders(IN P_Type VARCHAR(10), IN P_Venue VARCHAR(25), IN P_symbol VARCHAR(45),
+DROP PROCEDURE IF EXISTS FLIP_SURVEILLANCE_spGetOfflineOrders //
+CREATE PROCEDURE FLIP_SURVEILLANCE_spGetOfflineOrders(IN P_Type VARCHAR(10), IN P_Venue VARCHAR(25), IN P_symbol VARCHAR(45),
     IN P_Key INT, IN P_Status INT, IN P_TransID BIGINT, IN p_ErrorCode VARCHAR(200))
 BEGIN
     IF P_Type = 'UPDATE' THEN
@@ -70,8 +71,8 @@ BEGIN
     END IF;
 END //
 
-DROP PROCEDURE IF EXISTS SpUpdateOfflineSecuritis //
-CREATE PROCEDURE SpUpdateOfflineSecuritis(IN P_Type VARCHAR(5), IN P_Venue VARCHAR(20), IN p_ScripCode VARCHAR(40),
+DROP PROCEDURE IF EXISTS FLIP_SURVEILLANCE_SpUpdateOfflineSecuritis //
+CREATE PROCEDURE FLIP_SURVEILLANCE_SpUpdateOfflineSecuritis(IN P_Type VARCHAR(5), IN P_Venue VARCHAR(20), IN p_ScripCode VARCHAR(40),
     IN P_symbol VARCHAR(40), IN P_Series VARCHAR(10), IN p_COMPNAYNAME VARCHAR(100), IN p_SECTORNAME VARCHAR(100),
     IN p_INSTRUMENTTYPE VARCHAR(20), IN p_EXPIRYDATE VARCHAR(20), IN p_STRIKEPRICE VARCHAR(20), IN p_OPTTYPE VARCHAR(5))
 BEGIN
@@ -87,8 +88,8 @@ BEGIN
       FROM OfflineSecurities WHERE VenueCode = P_Venue ORDER BY SecurityCode;
 END //
 
-DROP PROCEDURE IF EXISTS SPUPDATEDAILYMEMBERLIMIT //
-CREATE PROCEDURE SPUPDATEDAILYMEMBERLIMIT(IN P_BrokerID VARCHAR(30), IN P_BCheckFlag BIGINT, IN P_SCheckFlag BIGINT,
+DROP PROCEDURE IF EXISTS FLIP_SURVEILLANCE_SPUPDATEDAILYMEMBERLIMIT //
+CREATE PROCEDURE FLIP_SURVEILLANCE_SPUPDATEDAILYMEMBERLIMIT(IN P_BrokerID VARCHAR(30), IN P_BCheckFlag BIGINT, IN P_SCheckFlag BIGINT,
     IN P_BuyLimit DOUBLE, IN P_SellLimit DOUBLE)
 BEGIN
     INSERT INTO DailyMemberLimit (BrokerID, BCheckFlag, SCheckFlag, BuyLimit, SellLimit)

@@ -17,9 +17,7 @@ Namespace Surveillance028
 
         Public Sub New(ByVal session As SurveillanceSession)
             Main = session.Main
-            ' the session is started: the window is shown without its login
-            RemoveHandler Main.Load, DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), Main, "MainWindow_Load"), System.EventHandler)
-            Main.Show()
+            session.Show()
         End Sub
 
         ''' <summary>Clicks the Window menu item and returns the window it opened.</summary>
