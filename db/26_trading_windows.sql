@@ -4,12 +4,14 @@
 -- default schema, so they are FLIP_SURVEILLANCE_<name>.
 
 -- Orders kept offline until a dealer sends them to the OMS (Offline Order Sending). Key1 numbers
--- them; Status 0 is waiting, then what the sending screen writes back with the OMS's TransID or error.
+-- them; BuyorSell, Product, PriceCondition, IOC, TifCD and Segment are 023's codes (1 buy, 2 sell; 1 CM),
+-- which 006's GridFillHelper turns into names; Status 0 is waiting, then what the sending screen writes
+-- back with the OMS's TransID or error.
 CREATE TABLE IF NOT EXISTS OfflineOrders (
     Key1 INT AUTO_INCREMENT PRIMARY KEY,
     VenueCode VARCHAR(20) NOT NULL, VenueScripCode VARCHAR(40) NOT NULL, SecurityCode VARCHAR(40) NOT NULL,
     Series VARCHAR(10) NOT NULL DEFAULT '', ISIN VARCHAR(20) NOT NULL DEFAULT '',
-    BuyorSell CHAR(1) NOT NULL, Qty INT NOT NULL, Price DECIMAL(18,4) NOT NULL DEFAULT 0,
+    BuyorSell INT NOT NULL, Qty INT NOT NULL, Price DECIMAL(18,4) NOT NULL DEFAULT 0,
     TriggerPrice DECIMAL(18,4) NOT NULL DEFAULT 0, DiscQty INT NOT NULL DEFAULT 0,
     Product INT NOT NULL DEFAULT 1, PriceCondition INT NOT NULL DEFAULT 2, IOC INT NOT NULL DEFAULT 0,
     TifCD INT NOT NULL DEFAULT 1, TifDate VARCHAR(20) NOT NULL DEFAULT '',
@@ -23,8 +25,8 @@ CREATE TABLE IF NOT EXISTS OfflineOrders (
 ) ENGINE=InnoDB;
 -- The two sample orders wait again after each load.
 INSERT INTO OfflineOrders (Key1, VenueCode, VenueScripCode, SecurityCode, Series, ISIN, BuyorSell, Qty, Price, OUserCode, EUserCode)
-VALUES (1, 'NSE', 'RELIANCE', 'RELIANCE', 'EQ', 'INE002A01018', 'B', 10, 2450.50, 'trader1', 'admin'),
-       (2, 'NSE', 'TCS', 'TCS', 'EQ', 'INE467B01029', 'S', 5, 3301.00, 'trader1', 'admin')
+VALUES (1, 'NSE', 'RELIANCE', 'RELIANCE', 'EQ', 'INE002A01018', 1, 10, 2450.50, 'trader1', 'admin'),
+       (2, 'NSE', 'TCS', 'TCS', 'EQ', 'INE467B01029', 2, 5, 3301.00, 'trader1', 'admin')
 ON DUPLICATE KEY UPDATE Status = 0, TransID = 0, ErrorCode = '';
 
 -- Instruments a venue allows offline orders for (SpUpdateOfflineSecuritis: U adds, D removes, GET lists).

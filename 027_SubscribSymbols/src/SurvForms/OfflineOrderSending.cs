@@ -632,7 +632,7 @@ namespace SubscribSymbols.SurvForms
         /// </summary>
         private void cgdSquareOff_AfterEdit(object sender, C1.Win.C1FlexGrid.RowColEventArgs e)
         {
-            if (e.Col == this.cgdSquareOff.ColumnCollection["Select"].DataIndex)
+            if (e.Col == this.cgdSquareOff.ColumnCollection["Select"].Index)
             {
                 bool flag = false;
                 for (int i = 1; i <= (this.cgdSquareOff.Rows - 1); i++)
