@@ -341,7 +341,10 @@ Partial Public Class MainWindow
         messages.RegisterForm(announcements)
         announcements.InitialSubscribe()
         messages.Subscribe()
-        AddHandler announcements.FormClosed, Sub() messages.UnRegisterForm(announcements)
+        AddHandler announcements.FormClosed, Sub()
+                                                  messages.UnRegisterForm(announcements)
+                                                  messages.UnSubscribe()
+                                              End Sub
         Return announcements
     End Function
 

@@ -137,6 +137,13 @@ namespace SubscribSymbols.MarketWatch
             MdsRequests.Subscribe(m_subscriptionRequest);
         }
 
+        /// <summary>Drops the subjects Subscribe asked for (each updater's RemoveSubject).</summary>
+        public void UnSubscribe()
+        {
+            m_subscriptionRequest.RequestType = SubscriptionReqType.BatchUnsubscribe;
+            MdsRequests.Subscribe(m_subscriptionRequest);
+        }
+
         public override void UpdateWatch(CiRecord a_rec)
         {
 
