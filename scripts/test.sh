@@ -13,14 +13,14 @@ RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.co
 passed=0; failed=0; rc=0
 for t in Tests.CSharp Tests.VB; do
   log=bin/$t.log
-  xvfb-run -a mono "$RUNNER" bin/$t.dll -noshadow -verbose > "$log" 2>&1 &
+  xvfb-run -a mono "$RUNNER" "$PWD/bin/$t.dll" -noshadow -verbose > "$log" 2>&1 &
   pid=$!
   for i in $(seq 1 1800); do
     kill -0 $pid 2>/dev/null || break
     grep -q "^  Finished:    $t" "$log" && { sleep 60; break; }
     sleep 1
   done
-  pkill -P $pid 2>/dev/null; kill $pid 2>/dev/null; pkill -f "xunit.console.exe bin/$t.dll" 2>/dev/null
+  pkill -P $pid 2>/dev/null; kill $pid 2>/dev/null; pkill -f "xunit.console.exe $PWD/bin/$t.dll" 2>/dev/null
   grep -E "\[FAIL\]" -A12 "$log" | grep -v "^\s*at (wrapper\|^\s*at System.Reflection" | head -60
   grep -q "^  Finished:    $t" "$log" || { echo "$t did not finish"; rc=1; }
   tot=$(grep -c "\[FINISHED\]" "$log"); f=$(grep -c "\[FAIL\]" "$log")
