@@ -247,7 +247,10 @@ Partial Public Class frmCreditRqstApproval
 
     Private Sub mnuFieldChooser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFieldChooser.Click
         Dim chooser As New SubscribSymbols.MarketWatch.AddRemoveCols
-        chooser.AddColumnToList(cgdCreditRequest, False)
+        chooser.AddColumnToList(Me, cgdCreditRequest, m_WidthDict, New SubscribSymbols.SaveRestore.SaveAndRestore3)
+        ' The chooser's saver (027) keeps its file under another key than this form's: the layout is
+        ' stored again with the saver the next opening reads (as Save Column Settings does).
+        colorFontSettingsToolStripMenuItem_Click(sender, e)
     End Sub
 
     ''' <summary>Cancel drops the edits not yet stored.</summary>

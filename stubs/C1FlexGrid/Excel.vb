@@ -32,7 +32,7 @@ Namespace C1.Win.C1FlexGrid
             If wb Is Nothing Then wb = If(xlsx, CType(New NPOI.XSSF.UserModel.XSSFWorkbook(), IWorkbook), New NPOI.HSSF.UserModel.HSSFWorkbook())
             If String.IsNullOrEmpty(sheetName) Then sheetName = "Sheet1"
             Dim old As Integer = wb.GetSheetIndex(sheetName)
-            If old >= 0 Then wb.RemoveSheetAt(old)
+            If old >= 0 AndAlso old < wb.NumberOfSheets Then wb.RemoveSheetAt(old) ' NPOI's .xls answers 0 when there is no sheet
             Dim sh As ISheet = wb.CreateSheet(sheetName)
             Dim bold As ICellStyle = wb.CreateCellStyle()
             Dim bf As IFont = wb.CreateFont() : bf.IsBold = True : bold.SetFont(bf)
