@@ -95,14 +95,16 @@ BEGIN
     END IF;
 END //
 
--- Multi-security update: the securities of a venue (or an expiry) with their margins. An empty
+-- Multi-security update: the securities of a venue (or an expiry) with their margins in per cent
+-- (the screen shows them as they come and sends them divided by 100). An empty
 -- filter matches all; strike 0 means any strike and -1 a strike of zero.
 CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_spGetSecurity(IN p_VenueCode VARCHAR(20), IN p_InstrumentType VARCHAR(20),
     IN p_SecurityCode VARCHAR(50), IN p_SecurityName VARCHAR(200), IN p_Series VARCHAR(10), IN p_CallPut VARCHAR(2),
     IN p_Style VARCHAR(2), IN p_StrikePrice DECIMAL(20,4), IN p_ExpirationDate VARCHAR(20), IN p_Status VARCHAR(5))
-    SELECT s.VenueCode AS VENUECODE, s.SecurityCode AS SECURITYCODE, s.DlvMargin, s.VenueScripCode AS venuescripcode,
-        s.SecurityName, s.VarMgn AS VARMGN, s.ScripMgn AS ScripMGN, s.AddBrokerMgn, s.VarMgn + s.AddBrokerMgn AS TotalMgn,
-        s.ClosingRate, s.Series, s.Status AS status, s.FaoIntradayOfflineMgn, s.InstrumentType AS INSTRUMENTTYPE,
+    SELECT s.VenueCode AS VENUECODE, s.SecurityCode AS SECURITYCODE, s.DlvMargin * 100 AS DlvMargin, s.VenueScripCode AS venuescripcode,
+        s.SecurityName, s.VarMgn * 100 AS VARMGN, s.ScripMgn * 100 AS ScripMGN, s.AddBrokerMgn * 100 AS AddBrokerMgn,
+        (s.VarMgn + s.AddBrokerMgn) * 100 AS TotalMgn,
+        s.ClosingRate, s.Series, s.Status AS status, s.FaoIntradayOfflineMgn * 100 AS FaoIntradayOfflineMgn, s.InstrumentType AS INSTRUMENTTYPE,
         s.StrikePrice AS STRIKEPRICE, s.SessionEndTime, s.ExpirationDate, s.MinimumMargin AS MINIMUMMARGIN,
         s.VolatileMargin AS VOLATILEMARGIN
     FROM Security s

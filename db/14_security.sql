@@ -24,6 +24,15 @@ CREATE TABLE IF NOT EXISTS UserSecurityInfo (
     PRIMARY KEY (DataType, DataValue, VenueCode)
 ) ENGINE=InnoDB;
 
+-- Sectors and sub-sectors a security's SectorCode / SubSectorCode name (the screen shows the name
+-- through spSubSearch, db/10_formhandler.sql).
+CREATE TABLE IF NOT EXISTS SecuritySector (
+    SectorCode BIGINT NOT NULL PRIMARY KEY, Sector VARCHAR(100) NOT NULL
+) ENGINE=InnoDB;
+CREATE TABLE IF NOT EXISTS SecuritySubSector (
+    SubSectorCode BIGINT NOT NULL PRIMARY KEY, SubSector VARCHAR(100) NOT NULL, SectorCode BIGINT NOT NULL DEFAULT 0
+) ENGINE=InnoDB;
+
 DELIMITER //
 
 -- Searches: WhereClause is the caller's filter on the alias (S, U, V, E, L) or the bare column;

@@ -750,6 +750,7 @@ Partial Class frmSecurity
         Me.cgdSelectFiler.Size = New System.Drawing.Size(120, 60)
         Me.cgdSelectFiler.ColumnInfo = resources.GetString("cgdSelectFiler.ColumnInfo")
         Me.cgdSelectFiler.Rows = 1
+        Me.cgdSelectFiler.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
         Me.cgdSelectFiler.Visible = False
         '
         'chkAll
@@ -776,6 +777,7 @@ Partial Class frmSecurity
         Me.cgdSecurity.Size = New System.Drawing.Size(970, 395)
         Me.cgdSecurity.ColumnInfo = resources.GetString("cgdSecurity.ColumnInfo")
         Me.cgdSecurity.Rows = 1
+        Me.cgdSecurity.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
         Me.cgdSecurity.ContextMenuStrip = Me.mnuExport
         '
         'pnltop
@@ -860,6 +862,7 @@ Partial Class frmSecurity
         Me.cgdBrokerageUpdation.Size = New System.Drawing.Size(980, 420)
         Me.cgdBrokerageUpdation.ColumnInfo = resources.GetString("cgdBrokerageUpdation.ColumnInfo")
         Me.cgdBrokerageUpdation.Rows = 1
+        Me.cgdBrokerageUpdation.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
         Me.cgdBrokerageUpdation.ContextMenuStrip = Me.mnuExport
         '
         'Label36
@@ -1169,6 +1172,7 @@ Partial Class frmSecurity
         Me.cgdcurrencyopenposition.Size = New System.Drawing.Size(975, 480)
         Me.cgdcurrencyopenposition.ColumnInfo = resources.GetString("cgdcurrencyopenposition.ColumnInfo")
         Me.cgdcurrencyopenposition.Rows = 1
+        Me.cgdcurrencyopenposition.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
         '
         'obj
         '

@@ -407,11 +407,11 @@ Partial Public Class frmSecurity
 
             Dim objCmd As DBTransactionFrameWork.DBCommand = New DBTransactionFrameWork.DBCommand
             objCmd.SPName = "spSubSearch"
-            objCmd.AddParam("P_FIELDNAME", "SubSector", DbType.String)
-            objCmd.AddParam("P_TABLENAME", "SecuritySubSector", DbType.String)
-            objCmd.AddParam("P_WHERE", "SubSectorCode=" & e.Result.Item("SubSectorCode") & "", DbType.String)
-            objCmd.AddParam("P_COMPANYID", liCompanyId, DbType.Int64)
-            objCmd.AddParam("P_LANGID", 1, DbType.Int64)
+            ' The parameters of 010's spSubSearch (Handler.SubSearch), the one procedure of that name.
+            objCmd.AddParam("FieldName", "SubSector", DbType.String)
+            objCmd.AddParam("TableName", "SecuritySubSector", DbType.String)
+            objCmd.AddParam("where", "SubSectorCode=" & e.Result.Item("SubSectorCode") & "", DbType.String)
+            objCmd.AddParam("CompanyId", liCompanyId, DbType.Int64)
             objCmd.AddLanguageInSP = False
 
             ' If several rows come back, the last one wins. If none come back, the box keeps its
@@ -423,11 +423,10 @@ Partial Public Class frmSecurity
 
             Dim objCmd1 As DBTransactionFrameWork.DBCommand = New DBTransactionFrameWork.DBCommand
             objCmd1.SPName = "spSubSearch"
-            objCmd1.AddParam("P_FIELDNAME", "Sector", DbType.String)
-            objCmd1.AddParam("P_TABLENAME", "SecuritySector", DbType.String)
-            objCmd1.AddParam("P_WHERE", "SectorCode=" & e.Result.Item("SectorCode") & "", DbType.String)
-            objCmd1.AddParam("P_COMPANYID", liCompanyId, DbType.Int64)
-            objCmd1.AddParam("P_LANGID", 1, DbType.Int64)
+            objCmd1.AddParam("FieldName", "Sector", DbType.String)
+            objCmd1.AddParam("TableName", "SecuritySector", DbType.String)
+            objCmd1.AddParam("where", "SectorCode=" & e.Result.Item("SectorCode") & "", DbType.String)
+            objCmd1.AddParam("CompanyId", liCompanyId, DbType.Int64)
             objCmd1.AddLanguageInSP = False
 
             For Each drDetails In gCommModule.IDB.GetDT(objCmd1).Rows
