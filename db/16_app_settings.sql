@@ -80,6 +80,15 @@ CREATE TABLE IF NOT EXISTS BasketMappingKeyValues (
     KeyCaption VARCHAR(100) NOT NULL DEFAULT '', KeyValue VARCHAR(50) NOT NULL DEFAULT '',
     PRIMARY KEY (ClientType, ProductType, KeyName)
 ) ENGINE=InnoDB;
+-- The caption each key is shown with (the screen takes the stored caption over its own layout).
+CREATE TABLE IF NOT EXISTS BasketKeyCaptions (
+    KeyName VARCHAR(50) NOT NULL PRIMARY KEY, KeyCaption VARCHAR(100) NOT NULL
+) ENGINE=InnoDB;
+INSERT IGNORE INTO BasketKeyCaptions VALUES ('EXPMULTIPLIER', 'EXPOSURE MULTIPLIER'), ('OTHERCHARGES', 'OTHER CHARGES'),
+    ('BROKERAGEFACTOR', 'BROKERAGE FACTOR'), ('BROKERAGE', 'BROKERAGE %'), ('MAXBROKERAGE', 'MAXIMUM BROKERAGE VALUE'),
+    ('SPANMARGINREQ', 'SPAN'), ('ADDTIONALMARGINREQ', 'ADDITIONAL MARGIN'), ('FLATREQ', 'FLAT'),
+    ('BUYEXPMULTIPLIER', 'BUY EXPOSURE'), ('SMARTPLUSMINMARGIN', 'SMARTPLUS MINIMUM MARGIN'),
+    ('SMARTPLUSMARGINPERCENT', 'SMARTPLUS MARGIN %');
 
 -- OMS processes a basket mapping may need.
 CREATE TABLE IF NOT EXISTS OMSProcesses (
@@ -304,7 +313,8 @@ BEGIN
     ELSE
         SELECT b.BasketName, b.BasketId FROM BasketMappings m JOIN Baskets b ON b.BasketId = m.BasketId
         WHERE m.ClientType = P_CLIENTTYPE AND m.ProductType = P_PRODUCTTYPE ORDER BY b.BasketName;
-        SELECT k.KeyName AS KEYNAME, k.KeyCaption, k.KeyValue AS KEYVALUE FROM BasketMappingKeyValues k
+        SELECT k.KeyName AS KEYNAME, COALESCE(NULLIF(k.KeyCaption, ''), c.KeyCaption, '') AS KeyCaption, k.KeyValue AS KEYVALUE
+        FROM BasketMappingKeyValues k LEFT JOIN BasketKeyCaptions c ON c.KeyName = k.KeyName
         WHERE k.ClientType = P_CLIENTTYPE AND k.ProductType = P_PRODUCTTYPE ORDER BY k.KeyName;
     END IF;
 END //
