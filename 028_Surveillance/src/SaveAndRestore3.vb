@@ -148,6 +148,7 @@ Public Class SaveAndRestore3
 
         Catch ex As Exception
             If writer IsNot Nothing Then writer.Close()
+            If formStream IsNot Nothing Then formStream.Close() ' a file it cannot decrypt stays open otherwise
         End Try
     End Sub
 

@@ -149,6 +149,7 @@ namespace SubscribSymbols.SaveRestore
 
 
             StreamWriter writer = new StreamWriter(m_FileName);
+            FileStream fsread = null;
             try
             {
                 DESCryptoServiceProvider cryptic = (DESCryptoServiceProvider)DES.Create();
@@ -159,7 +160,7 @@ namespace SubscribSymbols.SaveRestore
 
                 if (File.Exists("FormInformation"))
                 {
-                    FileStream fsread = new FileStream("FormInformation", FileMode.Open, FileAccess.Read);
+                    fsread = new FileStream("FormInformation", FileMode.Open, FileAccess.Read);
                     CryptoStream crptostream = new CryptoStream(fsread, desencrypt, CryptoStreamMode.Read);
                     StreamReader reader = new StreamReader(crptostream);
 
@@ -180,6 +181,7 @@ namespace SubscribSymbols.SaveRestore
             catch
             {
                 writer.Close();
+                if (fsread != null) fsread.Close(); // a file it cannot decrypt stays open otherwise
             }
         }
 

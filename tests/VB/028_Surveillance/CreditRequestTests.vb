@@ -194,6 +194,59 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
+        Public Sub FieldChooserLayoutIsKeptAndCopyToExcelWritesANewWorkbook()
+            AddRequest(7501, 4200)
+            Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t25-credit.xls")
+            IO.File.Delete(file)
+            Dim cwd As String = Environment.CurrentDirectory
+            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory   ' the program runs in its folder (027's saver writes there)
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            ' the chooser: Region moved out of the shown fields, OK; the save dialog: the new file, Save
+            Dim dialogs As New Timer With {.Interval = 100}
+            AddHandler dialogs.Tick, Sub()
+                                         For Each f As Form In Application.OpenForms
+                                             If TypeOf f Is SubscribSymbols.MarketWatch.AddRemoveCols Then
+                                                 Dim shown As ListBox = Ctl(Of ListBox)(f, "listAdd")
+                                                 shown.SelectedIndex = shown.Items.IndexOf("   Region")
+                                                 CType(f.Controls.Find("btnDelete", True)(0), Button).PerformClick()
+                                                 CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                 Exit For
+                                             ElseIf f.GetType().Name = "DialogForm" AndAlso f.Visible Then
+                                                 Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
+                                                 CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = file
+                                                 CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+                                                 Exit For
+                                             End If
+                                         Next
+                                     End Sub
+            dialogs.Start()
+            Dim frm As Form = Open(New PopupHost())
+            Try
+                Grid(frm).ContextMenuStrip.Items("mnuFieldChooser").PerformClick()
+                Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
+                frm.Close()
+                frm = Open(New PopupHost())
+                Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
+                Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
+                Grid(frm).ContextMenuStrip.Items("mnuCopytoExcel").PerformClick()
+                Using fs As New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read)
+                    Dim sheet As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
+                    Dim header As List(Of String) = sheet.GetRow(0).Cells.Select(Function(c) c.ToString()).ToList()
+                    Dim row As Integer = Enumerable.Range(1, sheet.LastRowNum).First(Function(r) sheet.GetRow(r).GetCell(header.IndexOf("ReqId")).ToString() = "7501")
+                    Assert.Equal("CL7501", sheet.GetRow(row).GetCell(header.IndexOf("O.UserCode")).ToString())
+                    Assert.Equal(4200.0, sheet.GetRow(row).GetCell(header.IndexOf("Requested Amount")).NumericCellValue)
+                End Using
+                Grid(frm).ColHidden(Grid(frm).ColIndex("Region")) = False
+                Grid(frm).ContextMenuStrip.Items("colorFontSettingsToolStripMenuItem").PerformClick()
+            Finally
+                dialogs.Dispose()
+                frm.Close()
+                Environment.CurrentDirectory = cwd
+                Sql("DELETE FROM CREDITREQUEST WHERE REQID = 7501")
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub SavedColumnSettingsAreReadBackOnTheNextLoad()
             Dim frm As Form = Open(New PopupHost())
             Try

@@ -70,6 +70,41 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
+        Public Sub FoundSecurityLoadsWithItsSectorNames()
+            Sql("REPLACE INTO SecuritySector VALUES (25, 'T25 SECTOR')")
+            Sql("REPLACE INTO SecuritySubSector VALUES (250, 'T25 SUBSECTOR', 25)")
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, SectorCode, SubSectorCode) VALUES ('T13V', '9025', 'T25SEC', 'Sector test', 'EQ', 'EQ', 25, 250)")
+            Dim seen As New List(Of String)
+            Dim t As Timer = Answerer(seen)
+            ' the search window: the security's row, then Select
+            Dim pick As New Timer With {.Interval = 100}
+            AddHandler pick.Tick, Sub()
+                                      Dim f As Form = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
+                                      If f Is Nothing Then Exit Sub
+                                      pick.Stop()
+                                      Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                                      Dim rows As DataGridView = CType(GetType(SEARCH.frmSearch).GetField("dgvSearch", flags).GetValue(f), DataGridView)
+                                      rows.CurrentCell = rows.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Index > 0 AndAlso r.Cells.Cast(Of DataGridViewCell).Any(Function(c) Convert.ToString(c.Value) = "9025")).Cells(0)
+                                      CType(GetType(SEARCH.frmSearch).GetField("btnSelect", flags).GetValue(f), Button).PerformClick()
+                                  End Sub
+            pick.Start()
+            Dim frm As Form = OpenSecurity(New TestHost With {.Reply = New ResponceDto()})
+            Try
+                CType(frm.GetType().GetField("_Handler", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), FormHandler.Handler).RaiseFind()
+                Assert.Equal("Sector test", Ctl(Of TextBox)(frm, "txtDescription").Text)
+                Assert.Equal("T25 SECTOR", Ctl(Of TextBox)(frm, "txtSector").Text)
+                Assert.Equal("T25 SUBSECTOR", Ctl(Of TextBox)(frm, "txtSubSector").Text)
+                Assert.Empty(seen)
+            Finally
+                pick.Dispose()
+                t.Dispose()
+                frm.Close()
+                FormHandler.Handler.IncludeUserRights = True
+                gCommModule.gsAccessRights = ""
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub MarginSaveWithNoTickedRowIsRefused()
             Dim host As New TestHost With {.Reply = New ResponceDto()}
             Dim seen As New List(Of String)
@@ -139,7 +174,7 @@ Namespace Surveillance028
 
         <Fact>
         Public Sub MultiSecurityUpdateSendsOneSecupdPerTickedRow()
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('T13M', '8001', 'T13A', 'EQ', 'EQ', 'SO', 10, 20, 5), ('T13M', '8002', 'T13B', 'EQ', 'EQ', 'SO', 12, 0, 0), ('T13M', '8003', 'T13C', 'EQ', 'EQ', 'SO', 14, 0, 0)")
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('T13M', '8001', 'T13A', 'EQ', 'EQ', 'SO', 0.1, 0.2, 0.05), ('T13M', '8002', 'T13B', 'EQ', 'EQ', 'SO', 0.12, 0, 0), ('T13M', '8003', 'T13C', 'EQ', 'EQ', 'SO', 0.14, 0, 0)")
             Sql("INSERT IGNORE INTO Venue (VenueCode, VenueName) VALUES ('T13M', 'Test venue 2')")
             Dim host As New TestHost With {.Reply = New ResponceDto With {.ErrorCode = 0}}
             Dim t As Timer = Answerer(New List(Of String))
