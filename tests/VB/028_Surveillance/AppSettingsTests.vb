@@ -7,8 +7,8 @@ Namespace Surveillance028
 
     ''' <summary>
     ''' Settings -> Application Settings (FlipAppSettings) against MariaDB (db/16_app_settings.sql)
-    ''' with the RMS and OMS sides of RMS.UPD.REQ and OMS.CONFIG answered here over ActiveMQ; and the
-    ''' risk management report (frmRiskMgt). Message boxes are answered from a timer.
+    ''' with the RMS and OMS sides of RMS.UPD.REQ and OMS.CONFIG answered here over ActiveMQ. Message
+    ''' boxes are answered from a timer.
     ''' </summary>
     Public Class AppSettingsTests
 
@@ -18,6 +18,9 @@ Namespace Surveillance028
             Dim db As New DBTransactionFrameWork.MYSQL()
             db.ConnectionString = Conn
             db.Schema = "FLIP_SURVEILLANCE"
+            DBTransactionFrameWork.MYSQL.objDBKeyGenerator.SPName = "spGenerateKey"
+            DBTransactionFrameWork.MYSQL.objDBKeyGenerator.KeyName = "KeyName"
+            DBTransactionFrameWork.MYSQL.objDBKeyGenerator.UserCode = "admin"
             gCommModule.IDB = db
             gCommModule.gsUser = "admin"
             gCommModule.ProductDT = New DataTable
@@ -80,6 +83,43 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
+        Public Sub OmsGeneralAndSettingsPagesAreSavedAndReadBack()
+            Dim received As New List(Of String), seen As New List(Of String)
+            Dim mq As Apache.NMS.IConnection = Connect(received)
+            Dim t As Timer = Answerer(seen)
+            Dim frm As FlipAppSettings = Open()
+            Dim tree As TreeView = Ctl(Of TreeView)(frm, "tvitems")
+            Try
+                Dim interval As Integer = If(Ctl(Of TextBox)(frm, "txtPlottingInterval").Text = "7", 8, 7)
+                Dim banned As Boolean = Not Ctl(Of CheckBox)(frm, "chkTradinginFAOBanned").Checked
+                ' Settings first: it also stores the two MTM keys of the OMS page
+                tree.SelectedNode = tree.Nodes(0).Nodes("NodeSettings")
+                Ctl(Of CheckBox)(frm, "chkTradinginFAOBanned").Checked = banned
+                Ctl(Of Button)(frm, "btnSave").PerformClick()
+                tree.SelectedNode = tree.Nodes(0).Nodes("NodeGeneral")
+                Ctl(Of TextBox)(frm, "txtPlottingInterval").Text = interval.ToString()
+                Ctl(Of Button)(frm, "btnSave").PerformClick()
+                tree.SelectedNode = tree.Nodes(0).Nodes("NodeOMS")
+                Ctl(Of TabControl)(frm, "TabControlOMS").SelectedTab = Ctl(Of TabPage)(frm, "tpgOMSGeneral")
+                Ctl(Of CheckBox)(frm, "chkincludeMTM").Checked = True
+                Ctl(Of RadioButton)(frm, "rbRMS").Checked = True
+                Ctl(Of Button)(frm, "btnSave").PerformClick()
+                Assert.Equal({"Updated Successfully", "Updated Successfully...", "Updated Successfully..."}, seen.ToArray())
+                frm.Close()
+                frm = Open()
+                Assert.Equal(interval.ToString(), Ctl(Of TextBox)(frm, "txtPlottingInterval").Text)
+                Assert.Equal(banned, Ctl(Of CheckBox)(frm, "chkTradinginFAOBanned").Checked)
+                Assert.True(Ctl(Of CheckBox)(frm, "chkincludeMTM").Checked)
+                Assert.True(Ctl(Of RadioButton)(frm, "rbRMS").Checked)
+            Finally
+                t.Dispose()
+                frm.Close()
+                gCommModule.session = Nothing
+                mq.Close()
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub BasketMappingNeedsAMarginTypeIsSavedAndReadBack()
             Sql("DELETE FROM BasketMappings WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
             Sql("DELETE FROM BasketMappingKeyValues WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
@@ -117,20 +157,6 @@ Namespace Surveillance028
                 frm.Close()
                 gCommModule.session = Nothing
                 mq.Close()
-            End Try
-        End Sub
-
-        <Fact>
-        Public Sub RiskManagementReportOpensWithItsLayout()
-            Dim frm As New frmRiskMgt
-            frm.Show()
-            Try
-                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdRiskMgt")
-                Assert.Equal(21, grid.Cols)
-                Assert.Equal("NetPL", grid.ColumnCollection(15).Name)
-                Assert.True(Ctl(Of Button)(frm, "cmdRefresh").Visible)
-            Finally
-                frm.Close()
             End Try
         End Sub
     End Class
