@@ -145,8 +145,8 @@ namespace Charts
 			Plot p = mkPlot(name);
 			if (p == null) return null;
 			ChartPanel panel = new ChartPanel(this);
-			panels.AddPanel(panel);
 			addPlot(panel, p);
+			panels.AddPanel(panel);
 			return p;
 		}
 		public void RemovePanel(ChartPanel panel)
@@ -255,7 +255,6 @@ namespace Charts
 			ChartPanel mp = new ChartPanel(this, true);
 			panels.RemovePanel(main);
 			main = mp;
-			panels.AddPanel(main);
 			notes = new ChartItemsCollection<Note>();
 			System.Collections.Generic.List<Note> later = new System.Collections.Generic.List<Note>();
 			foreach (XmlNode pn in node.SelectNodes("panel")) {
@@ -270,7 +269,6 @@ namespace Charts
 					panel = new ChartPanel(this);
 					int h;
 					if (int.TryParse(((XmlElement)pn).GetAttribute("height"), out h)) panel.Height = h;
-					panels.AddPanel(panel);
 				}
 				foreach (XmlNode plotNode in pn.SelectNodes("plot")) {
 					Plot p = mkPlot(((XmlElement)plotNode).GetAttribute("name"));
@@ -279,6 +277,7 @@ namespace Charts
 					p.LoadAll(plotNode);
 					addPlot(panel, p);
 				}
+				panels.AddPanel(panel);
 				foreach (XmlNode nn in pn.SelectNodes("note")) {
 					Note note = Notes.MakeNote(((XmlElement)nn).GetAttribute("name"), this, panel.ChartPlots);
 					if (note == null) continue;

@@ -137,7 +137,7 @@ namespace Charts
             int n = names.Length;
             string[] nm2 = new string[n];
             for (int i = 0; i < n; i++) {
-                int index = names[i].LastIndexOf('\\');
+                int index = names[i].LastIndexOfAny(new char[] { '\\', Path.DirectorySeparatorChar });
                 if (index >= 0)
                     nm2[i] = names[i].Substring(index + 1);
                 else

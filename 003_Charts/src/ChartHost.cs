@@ -20,8 +20,8 @@ namespace Charts
 		public void AddIndicator(Plot p)
 		{
 			ChartPanel panel = new ChartPanel(this);
-			panels.AddPanel(panel);
 			addPlot(panel, p);
+			panels.AddPanel(panel);
 			DrawRange();
 		}
 		/// <summary>Merges the times of the data and of every compare line, aggregated to the period, into ts.</summary>

@@ -119,6 +119,7 @@ namespace Charts
             drawGrids();
             drawPlots();
             drawFlags();
+            Invalidate();
         }
 
         //== adding and removing plots

@@ -36,6 +36,7 @@ namespace Charts
 		public void Redraw()
 		{	chart.XTicks.ComputeTicks(Width-1-ChartConfig.Pad-1);
 			draw();
+			Invalidate();
 		}
 
 		void draw()

@@ -2,8 +2,8 @@
 ''' The program's symbol for the chart windows of 003 (Charts.ChartSymbol) and 029
 ''' (ChartsData.ChartSymbol): one instrument on the chart data server (My.Settings.ChartServer,
 ''' stubs/chart-server), whose pages the charts read: daily CSV pages, intraday and tick records,
-''' past days by token. Token is the server's number for the instrument (0: none known, no
-''' corporate-action adjustment).
+''' past days by token. Token is the server's number for the instrument, asked from the server
+''' when not given (0: none known, no corporate-action adjustment).
 ''' </summary>
 Public Class ChartServerSymbol
     Implements Charts.ChartSymbol, ChartsData.ChartSymbol
@@ -13,8 +13,15 @@ Public Class ChartServerSymbol
 
     Public Sub New(ByVal Name As String, Optional ByVal Token As Integer = 0)
         Me.Name = Name
-        Me.Token = Token
+        Me.Token = If(Token > 0, Token, TokenOf(Name))
     End Sub
+
+    ''' <summary>The chart server's token for the instrument (its token page), 0 when it knows none.</summary>
+    Public Shared Function TokenOf(ByVal Name As String) As Integer
+        Dim lines(0) As String
+        If CA.WebReader.ReadStrings(ServerURL & "token?sym=" & Uri.EscapeDataString(Name), lines, 0) < 1 Then Return 0
+        Return CInt(Val(lines(0)))
+    End Function
 
     Public Shared ReadOnly Property ServerURL() As String
         Get

@@ -30,7 +30,7 @@ Partial Public Class MainWindow
         frm.Show()
     End Sub
 
-    ''' <summary>003's chart for the symbol, after the chart and corporate-action folders and addresses are set (once).</summary>
+    ''' <summary>003's chart for the symbol, after the chart and corporate-action folders and addresses are set (once); its Save button saves the chart or loads one saved for the symbol.</summary>
     Public Function NewChartWindow(ByVal sym As ChartServerSymbol) As Form
         If Not ChartsReady Then
             Dim u As String = ChartServerSymbol.ServerURL
@@ -41,7 +41,17 @@ Partial Public Class MainWindow
         Dim view As New Charts.ChartView With {.Dock = DockStyle.Fill}
         Dim tools As New ToolStrip
         tools.Items.AddRange(New ToolStripItem() {view.ChangePeriodsButton, view.IndicatorsButton, view.ZoomInButton, view.ZoomOutButton,
-                                                  view.ZoomResetButton, view.CrossHairButton, view.LogScaleButton})
+                                                  view.ZoomResetButton, view.CrossHairButton, view.LogScaleButton, view.SaveButton})
+        Dim save As ToolStripDropDownButton = CType(tools.Items(tools.Items.Count - 1), ToolStripDropDownButton)
+        Dim load As New ToolStripMenuItem("Load Chart")
+        save.DropDownItems.AddRange(New ToolStripItem() {New ToolStripMenuItem("Save Chart", Nothing, Sub() view.SaveChart()), load})
+        AddHandler save.DropDownOpening, Sub()
+                                             load.DropDownItems.Clear()
+                                             For Each name As String In Charts.ChartDirectories.GetSavedFileNames(sym.GetNameForSavedFile())
+                                                 Dim saved As String = name
+                                                 load.DropDownItems.Add(saved, Nothing, Sub() view.LoadChart(saved))
+                                             Next
+                                         End Sub
         Dim frm As New Form With {.Text = "Chart - " & sym.Name, .Size = New Size(720, 460)}
         frm.Controls.Add(view)
         frm.Controls.Add(tools)

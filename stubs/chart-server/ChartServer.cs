@@ -5,6 +5,7 @@
 //   /history?date=D&token=T the same records for one past day
 //   /ticks?sym=S&seq=N      'T', one byte, time, price x10000, cumulative quantity (big-endian ints) from trade N, "#T" + next seq
 //   /ca /map /eqbe /times ?from=N   001's four files ("a|b|..." lines) from line N
+//   /token?sym=S            the symbol's token (the number /history and 001's files know it by), nothing when unknown
 // Price file lines: symbol,token,YYYYMMDD,HHMMSS(empty for a daily bar),open,high,low,close,volume
 // Actions file (optional) lines: kind|line, kind being ca, map, eqbe or times.
 // Times are seconds from 1980-01-01, as the charts' ChartTime counts them.
@@ -92,6 +93,10 @@ partial class ChartServer
 				m.WriteByte((byte)'T'); m.WriteByte((byte)' '); Put(m, Secs(d[i])); Put(m, P(d[i].C, 10000)); Put(m, cum);
 			}
 			m.WriteByte((byte)'#'); m.WriteByte((byte)'T'); Put(m, i);
+		}
+		else if (path == "token") {
+			Bar b = bars.Find(x => x.Sym == sym);
+			byte[] t = Encoding.ASCII.GetBytes(b == null ? "" : b.Token + "\n"); m.Write(t, 0, t.Length);
 		}
 		else if (path == "WsSummary.asmx") Soap(c, m);
 		else if (files.ContainsKey(path)) {
