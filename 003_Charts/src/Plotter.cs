@@ -247,7 +247,7 @@ namespace Charts
 			xs[legends.Length] = x;
 			if (closable) g.DrawImage(Visuals.CloseButton, Width - 14, (Height - 12) / 2);
 		}
-		int hit(int x) { for (int i = 0; i < legends.Length; i++) if (x >= xs[i] && x < xs[i + 1]) return i; return -1; }
+		int hit(int x) { for (int i = 0; i < legends.Length && i + 1 < xs.Length; i++) if (x >= xs[i] && x < xs[i + 1]) return i; return -1; }
 		protected override void OnMouseMove(MouseEventArgs e) { int h = hit(e.X); if (h != hot) { hot = h; Invalidate(); } }
 		protected override void OnMouseLeave(EventArgs e) { hot = -1; Invalidate(); }
 		protected override void OnMouseDown(MouseEventArgs e)
