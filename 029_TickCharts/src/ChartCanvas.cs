@@ -171,8 +171,7 @@ namespace TickCharts {
 			int n = 0;
 			int x1 = 0;
 			int y1 = 0;
-			// The end slot is never drawn even though setSpan counts it.
-			for (int x = start; x < end; x++) {
+			for (int x = start; x <= end; x++) {
 				int y = t[x - start];
 				// A negative entry marks a slot with no sample, and the line is drawn straight
 				// across it.
@@ -201,7 +200,7 @@ namespace TickCharts {
 
 			// Bars rise from the y of the axis minimum.
 			int y1 = getY(min);
-			for (int x = start; x < end; x++) {
+			for (int x = start; x <= end; x++) {
 				int y = t[x - start];
 				if (y >= 0) {
 					int x2 = getX(x);
@@ -222,7 +221,7 @@ namespace TickCharts {
 			if (xt < 0 || xt >= width)
 				return -1;
 
-			for (int i = start; i < end; i++) {
+			for (int i = start; i <= end; i++) {
 				int y = t[i - start];
 				if (y >= 0) {
 					if (n == 0) {
@@ -257,7 +256,7 @@ namespace TickCharts {
 				return -1;
 
 			int y1 = getY(min);
-			for (int x = start; x < end; x++) {
+			for (int x = start; x <= end; x++) {
 				int y = t[x - start];
 				if (y >= 0) {
 					int x2 = getX(x);

@@ -58,7 +58,7 @@ public class ChartPanel : ChartControl {
 		// The x span covers the whole time scale, one slot per second.
 		plots.setSpan(0, xaxis.TimeScale.Length-1);
 		plots.draw();
-		
+		Invalidate(true);
 	}
 }
 
