@@ -291,6 +291,8 @@ namespace LorvaNor
                 m_record.SetDisplayForm(this);
                 m_record.Add((int)CiField.CiFieldNameType.FID_TROTPRICE, ref s_lastField, 0);   // price
                 m_record.Add((int)CiField.CiFieldNameType.FID_ACVOL, ref s_lastVol, 1);  //Vol
+                CiField s_lastTime = new CiField((int)FIDS.TRADE_TIME);
+                m_record.Add((int)FIDS.TRADE_TIME, ref s_lastTime, 0);  // trade time, read with the price by UpdateWatch(CiRecord)
                 m_recUpdater.SetDisplayRecord(ref m_record);
 
                 m_InitialRecord = new CiRecord();
