@@ -5,40 +5,185 @@ Imports Xunit
 Namespace Surveillance028
 
     ''' <summary>
-    ''' The chart windows of the Window menu, made by the main window for the program's symbol
-    ''' classes, loading from the chart data stand-in (stubs/chart-server: DEMO, token 101, a 1:2
-    ''' split on 2020-06-08, three intraday records).
+    ''' The chart windows of the Window menu in the running program, for the symbol typed into its
+    ''' prompt, loading from the chart data stand-in (stubs/chart-server: DEMO, token 101, a 1:2
+    ''' split on 2020-06-08, three intraday records; TCS, token 102, three days).
     ''' </summary>
+    <Collection("Surveillance session")>
     Public Class WindowJoinTests
+        Implements IDisposable
+        Private ReadOnly Main As MainWindow
+
+        Public Sub New(ByVal session As SurveillanceSession)
+            Main = session.Main
+            RemoveHandler Main.Load, DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), Main, "MainWindow_Load"), System.EventHandler)
+            Main.Show()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Main.Hide()
+        End Sub
 
         Private Shared Function Find(Of T As Control)(ByVal c As Control) As T
-            For Each k As Control In c.Controls
-                Dim f As T = If(TryCast(k, T), Find(Of T)(k))
-                If f IsNot Nothing Then Return f
-            Next
-            Return Nothing
+            Return All(Of T)(c).FirstOrDefault()
+        End Function
+
+        Private Shared Function All(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
+            Return c.Controls.Cast(Of Control).SelectMany(Function(k) If(TypeOf k Is T, {CType(CObj(k), T)}, {}).Concat(All(Of T)(k)))
+        End Function
+
+        ''' <summary>Answers each dialog the program opens meanwhile: Text into its text box, then OK.</summary>
+        Private Shared Function Answer(ByVal Text As String) As Timer
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       Dim box As TextBox = Find(Of TextBox)(f)
+                                       If box IsNot Nothing AndAlso Text IsNot Nothing Then box.Text = Text
+                                       All(Of Button)(f).First(Function(b) b.Text.Replace("&", "").ToUpper() = "OK").PerformClick()
+                                   Next
+                               End Sub
+            t.Start()
+            Return t
+        End Function
+
+        ''' <summary>Window, then Item, for the symbol typed into the program's prompt; the window it opens.</summary>
+        Private Function Open(ByVal Item As String, ByVal Symbol As String) As Form
+            Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+            Using t As Timer = Answer(Symbol)
+                Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
+                mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Item).PerformClick()
+            End Using
+            Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not before.Contains(f))
+        End Function
+
+        Private Shared Function Loaded(ByVal frm As Form, ByVal Bars As Integer) As Charts.Chart
+            Dim chart As Charts.Chart = Find(Of Charts.Chart)(frm)
+            Wait(Function() chart.Data.Close IsNot Nothing AndAlso chart.Data.Close.Length = Bars)
+            Return chart
         End Function
 
         <Fact>
-        Public Sub ChartWindowsLoadTheInstrumentFromTheChartServer()
-            Dim main As New MainWindow
-            Dim chart As Form = main.NewChartWindow(New ChartServerSymbol("DEMO", 101))
-            Dim flip As Form = main.NewFlipChartWindow(New ChartServerSymbol("DEMO"))
+        Public Sub ChartShowsTheClosesOfTheTypedSymbolSplitAdjusted()
+            Dim demo As Form = Open("Chart", "DEMO")
+            Dim tcs As Form = Open("Chart", "TCS")
             Try
-                chart.Show()
-                Dim data As Charts.Chart = Find(Of Charts.Chart)(chart)
-                Wait(Function() data.Data.Close IsNot Nothing AndAlso data.Data.Close.Length = 7)
-                Assert.Equal(54.5F, data.Data.Close(4), 3)     ' 109 before the split, halved by 001
-                Assert.Equal(56.5F, data.Data.Close(6), 3)
-
-                flip.Show()
-                Dim viewer As FlipChart.ChartViewer = Find(Of FlipChart.ChartViewer)(flip)
-                Wait(Function() TypeOf viewer.Chart.Data Is FlipChartSymbol AndAlso viewer.Chart.Data.Close.Length = 3)
-                Assert.Equal(New Single() {55.2F, 55.9F, 56.0F}, viewer.Chart.Data.Close)
+                Assert.Equal(New Single() {51, 52.5F, 52, 53.5F, 54.5F, 55, 56.5F}, Loaded(demo, 7).Data.Close)  ' 102..109 before the split, halved
+                Assert.Equal(New Single() {3310, 3325, 3335}, Loaded(tcs, 3).Data.Close)
             Finally
-                chart.Close()
-                flip.Close()
-                main.Dispose()
+                demo.Close()
+                tcs.Close()
+            End Try
+        End Sub
+
+        ''' <summary>Adds the indicator named Title from the chart window's Indicators button; its plot.</summary>
+        Private Shared Function AddIndicator(ByVal frm As Form, ByVal Title As String) As Charts.Plot
+            Dim button As Charts.IndicatorsButton = Find(Of ToolStrip)(frm).Items.OfType(Of Charts.IndicatorsButton).Single()
+            Dim menu As ContextMenuStrip = CType(GetType(Charts.IndicatorsButton).GetField("menu", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(button), ContextMenuStrip)
+            menu.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Title).PerformClick()
+            Dim chart As Charts.Chart = Find(Of Charts.Chart)(frm)
+            Return chart.Panels(chart.Panels.Count - 1).ChartPlots.Plots(0)
+        End Function
+
+        <Fact>
+        Public Sub AnIndicatorAddedToEachChartWindowIsDrawnFromTheServerPrices()
+            Dim chartWindow As Form = Open("Chart", "DEMO")
+            Dim flipWindow As Form = Open("Flip Chart", "DEMO")
+            Try
+                Loaded(chartWindow, 7)
+                ' on balance volume of the adjusted closes: + 2400 - 1800 + 3000 + 2200 + 2400 + 2000 (volumes before the split doubled)
+                Dim obv As Charts.Plot = AddIndicator(chartWindow, "On Balance Volume")
+                Application.DoEvents()
+                Assert.Equal(10200.0F, obv.Maximum)
+
+                Dim viewer As FlipChart.ChartViewer = Find(Of FlipChart.ChartViewer)(flipWindow)
+                Wait(Function() TypeOf viewer.Chart.Data Is FlipChartSymbol AndAlso viewer.Chart.Data.Close.Length = 3)
+                Dim indicators As ToolStripMenuItem = viewer.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Indicators")
+                Using t As Timer = Answer(Nothing)     ' the indicator's settings, as they are
+                    indicators.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Volume").PerformClick()
+                End Using
+                Application.DoEvents()
+                Dim volume As Charts.Plot = viewer.Chart.Panels(1).ChartPlots.Plots(0)
+                Assert.Equal(New Single() {100, 150}, {volume.Minimum, volume.Maximum})   ' the three records: 100, 150, 120
+            Finally
+                chartWindow.Close()
+                flipWindow.Close()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub AChartSavedFromItsWindowLoadsAgainWithItsIndicator()
+            Dim frm As Form = Open("Chart", "DEMO")
+            Dim saved As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(MainWindow).Assembly.Location), "FlipCharts", "Charts", "DEMO", "join test")
+            Dim save As ToolStripDropDownButton = Find(Of ToolStrip)(frm).Items.OfType(Of ToolStripDropDownButton).Last()
+            Try
+                Dim chart As Charts.Chart = Loaded(frm, 7)
+                AddIndicator(frm, "On Balance Volume")
+                Using t As Timer = Answer("join test")
+                    save.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Save Chart").PerformClick()
+                End Using
+                chart.RemovePanel(chart.Panels(1))
+
+                save.ShowDropDown()
+                Dim load As ToolStripMenuItem = save.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Load Chart")
+                load.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "join test").PerformClick()
+                Application.DoEvents()
+                Assert.Equal(2, chart.Panels.Count)
+                Dim obv As Charts.Plot = chart.Panels(1).ChartPlots.Plots(0)
+                Assert.IsType(Of Charts.OnBalanceVolume)(obv)
+                Assert.Equal(10200.0F, obv.Maximum)
+                Assert.Equal(54.5F, chart.Data.Close(4))
+            Finally
+                save.HideDropDown()
+                frm.Close()
+                IO.File.Delete(saved)
+            End Try
+        End Sub
+
+        ''' <summary>Whether the control, drawn as it paints, holds a black pixel right of x = From (a fraction of its width).</summary>
+        Private Shared Function DarkRightOf(ByVal c As Control, ByVal From As Double) As Boolean
+            Using b As New Drawing.Bitmap(c.Width, c.Height)
+                c.DrawToBitmap(b, New Drawing.Rectangle(0, 0, c.Width, c.Height))
+                For x As Integer = CInt(c.Width * From) To c.Width - 1
+                    For y As Integer = 0 To c.Height - 1
+                        If b.GetPixel(x, y).GetBrightness() < 0.2 Then Return True
+                    Next
+                Next
+            End Using
+            Return False
+        End Function
+
+        <Fact>
+        Public Sub AxisPlotsAndTicksLineRepaintAfterEachChange()
+            Dim frm As Form = Open("Chart", "DEMO")
+            Try
+                Dim chart As Charts.Chart = Loaded(frm, 7)
+                Application.DoEvents()
+                Dim repainted As New List(Of Control)
+                For Each c As Control In {Find(Of Charts.XAxis)(frm), chart.Panels(0).ChartPlots}
+                    AddHandler c.Invalidated, Sub(sender, e) repainted.Add(CType(sender, Control))
+                Next
+                Find(Of ToolStrip)(frm).Items.OfType(Of Charts.ZoomInButton).Single().PerformClick()
+                Assert.Equal(2, repainted.Distinct().Count())
+                repainted.Clear()
+                Find(Of ToolStrip)(frm).Items.OfType(Of ToolStripDropDownButton).First().DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Weekly").PerformClick()
+                Assert.Equal(2, repainted.Distinct().Count())
+            Finally
+                frm.Close()
+            End Try
+
+            ' the ticks window (one for the program, showing itself): DEMO's line reaches its last tick (09:25, 56.00), then TCS (no ticks) leaves it blank
+            Open("Ticks Chart", "DEMO")
+            Dim ticks As TickCharts.TicksChartFrame = Application.OpenForms.OfType(Of TickCharts.TicksChartFrame).Single()
+            Dim price As TickCharts.ChartPlots = Find(Of TickCharts.ChartPlots)(ticks)
+            Dim painted As Integer = 0
+            AddHandler price.Invalidated, Sub() painted += 1
+            Try
+                Wait(Function() painted > 0 AndAlso DarkRightOf(price, 0.75))
+                painted = 0
+                Open("Ticks Chart", "TCS")
+                Wait(Function() painted > 0 AndAlso Not DarkRightOf(price, 0))
+            Finally
+                ticks.Close()
             End Try
         End Sub
     End Class
@@ -71,6 +216,9 @@ Namespace Surveillance028
                 ' the feed's intraday reply for the row's symbol fills the price series
                 Wait(Function() graph.m_stockchart.GetValue("Last Traded Price---TCS", 3) <> -987654321)
                 Assert.Equal(3301.0, graph.m_stockchart.GetValue("Last Traded Price---TCS", 3))
+                ' then each live trade of the row's symbol adds a point (the feed's TCS trades: 3301.00, 3299.75)
+                Wait(Function() graph.m_stockchart.RecordCount > 3)
+                Assert.Contains(graph.m_stockchart.GetValue("Last Traded Price---TCS", 4), {3301.0, 3299.75})
             Finally
                 graph.Close()
                 watch.Close()
