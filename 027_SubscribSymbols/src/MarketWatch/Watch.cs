@@ -1647,6 +1647,7 @@ namespace SubscribSymbols.MarketWatch
                     m_arDispRecords[key].p_AlertValue = 0;
                     m_arDispRecords[key].p_Alert = "";
                     m_arDispRecords[key].p_ShowAlert = false;                    
+                    if (AddAlert.AlertChanged != null) AddAlert.AlertChanged(m_arDispRecords[key]);
                     fgcMarketAll.SetCellImage(m_arDispRecords[key].p_RowIndex, fgcMarketAll.ColumnCollection.IndexOf("Alert"), null);
                     contextmnusetAlert.Visible = true;
                 }
@@ -2643,7 +2644,13 @@ namespace SubscribSymbols.MarketWatch
                     return;
                 }
                 string strName = pEx.GetCompanyCode(pRec.p_strName);
-                System.Diagnostics.Process.Start(CompanyProfile.GetReportUrl(((CompanyProfile.MenuItem)item.Tag).Report, strName));
+                string url = CompanyProfile.GetReportUrl(((CompanyProfile.MenuItem)item.Tag).Report, strName);
+                // Mono (6.x) opens no address given as the file to start (it looks for a program of
+                // that name only): on Unix the address goes to xdg-open, which opens the browser.
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                    System.Diagnostics.Process.Start("xdg-open", "\"" + url + "\"");
+                else
+                    System.Diagnostics.Process.Start(url);
                 contextMnuCompanyInfo.Tag = null;
             }
         }
