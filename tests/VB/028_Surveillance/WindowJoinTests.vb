@@ -16,8 +16,7 @@ Namespace Surveillance028
 
         Public Sub New(ByVal session As SurveillanceSession)
             Main = session.Main
-            RemoveHandler Main.Load, DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), Main, "MainWindow_Load"), System.EventHandler)
-            Main.Show()
+            session.Show()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -191,18 +190,17 @@ Namespace Surveillance028
     ''' <summary>019's Graph from the Window menu of the running program, for the row chosen in the market watch.</summary>
     <Collection("Surveillance session")>
     Public Class GraphJoinTests
+        Private ReadOnly Session As SurveillanceSession
         Private ReadOnly Main As MainWindow
 
         Public Sub New(ByVal session As SurveillanceSession)
+            Me.Session = session
             Main = session.Main
         End Sub
 
         <Fact>
         Public Sub GraphFromTheWindowMenuChartsTheWatchRowFromTheFeed()
-            ' the session is started: the window is shown without its login
-            Dim login As System.EventHandler = DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), Main, "MainWindow_Load"), System.EventHandler)
-            RemoveHandler Main.Load, login
-            Main.Show()
+            Session.Show()
             Dim watch As SubscribSymbols.MarketWatch.Watch = Main.objMdiTrading.LoadWorkspaces()
             watch.MdiParent = Main
             watch.Show()
