@@ -182,7 +182,7 @@ Namespace Surveillance028
                 Open("Ticks Chart", "TCS")
                 Wait(Function() painted > 0 AndAlso Not DarkRightOf(price, 0))
             Finally
-                ticks.Close()
+                ticks.Dispose()     ' closing only hides the program's one ticks window; it would stay among the open forms
             End Try
         End Sub
     End Class
