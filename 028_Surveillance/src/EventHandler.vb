@@ -1425,6 +1425,8 @@ Public Class EventHandler
     ''' </summary>
     Public Function HandlerMenu()
         FindToolStripMenuItem.Image = My.Resources._1304601589_Search
+        AddToolStripMenuItem.Text = "&Add" : ModifyToolStripMenuItem.Text = "&Modify"
+        DeleteToolStripMenuItem.Text = "&Delete" : FindToolStripMenuItem.Text = "&Find"
         AddToolStripMenuItem.Enabled = False
         ModifyToolStripMenuItem.Enabled = False
         DeleteToolStripMenuItem.Enabled = False
@@ -1588,6 +1590,11 @@ Public Class EventHandler
         Return objMenuStrip
 
     End Function
+
+    ''' <summary>The toolbar's Exit closes the main window, which logs out and ends the program.</summary>
+    Private Sub tsBtnExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsBtnExit.Click
+        ParentForm.Close()
+    End Sub
 
     Public Sub mnuAllmessage_Click(ByVal sender As Object, ByVal e As EventArgs)
         If Not objHostConfiguration.Host.StartupPage().StartsWith("Start Page") Then

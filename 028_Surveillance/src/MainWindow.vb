@@ -45,6 +45,7 @@ Partial Public Class MainWindow
     End Sub
 
 #Region "Start-up"
+    ''' <summary>Logs in; a refused or cancelled login closes the window once Load is over (Mono fails on a Close during Load).</summary>
     Private Sub MainWindow_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim User As String = "", Password As String = ""
         Dim args() As String = Environment.GetCommandLineArgs()
@@ -52,18 +53,18 @@ Partial Public Class MainWindow
             User = args(1)
             Password = args(2)
         ElseIf Not AskLogin(User, Password) Then
-            Close()
+            BeginInvoke(New MethodInvoker(AddressOf Close))
             Exit Sub
         End If
         Try
             If Not StartSession(User, Password) Then
                 MessageBox.Show("Login failed: " & lblStatus.Text, gsTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Close()
+                BeginInvoke(New MethodInvoker(AddressOf Close))
             End If
         Catch ex As Exception
             pLogger.WriteLine(Logging.LogType.Error, ex.ToString)
             HandleExecption(ex.Message)
-            Close()
+            BeginInvoke(New MethodInvoker(AddressOf Close))
         End Try
     End Sub
 
@@ -171,6 +172,9 @@ Partial Public Class MainWindow
         FormHandler.Handler.CompanyId = CInt(row("COMPANYID"))
         FormHandler.Handler.UserCode = gsUser
         FormHandler.Handler.GroupId = CInt(row("GROUPID"))
+        ' The Window menu's Audit Report and Colour Settings: 010 keeps the audit trail and applies the user's colours.
+        FormHandler.Handler.EnableAuditTrail = True
+        FormHandler.FormAppearance.Acivate()
 
         ' 6. The ActiveMQ session of the listeners and ActiveMqRequestReply
         Dim factory As New Apache.NMS.ActiveMQ.ConnectionFactory(New Uri("failover:(" & OMSConfig.getInstance().getProviderURL() & ")"))

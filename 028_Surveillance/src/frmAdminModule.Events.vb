@@ -3,8 +3,8 @@ Imports DBTransactionFrameWork
 ''' <summary>
 ''' Events of the user administration screen that no code joined, written as their names and the
 ''' program call for: opening (form handler, rights, grids, tree and lists), focus inside the main
-''' window, disposal, the tree's Add and Delete items, the form handler's add, modify and save of a
-''' user, and the tree's database calls (rename, unique name, move) through gCommModule.IDB.
+''' window, disposal, the tree's Add and Delete items, the form handler's add, modify, save and main
+''' search of a user, and the tree's database calls (rename, unique name, move) through gCommModule.IDB.
 ''' </summary>
 Partial Public Class frmAdminModule
 
@@ -140,6 +140,21 @@ Partial Public Class frmAdminModule
             e.Cancel = True
             Message.Message.HandleError(ex)
         End Try
+    End Sub
+
+    ''' <summary>The toolbar's Find (and F3): 026's search window on the users.</summary>
+    Private Sub Handler_PrepareMainSearch(ByVal sender As Object, ByVal e As FormHandler.SearchArgs) Handles Handler.PrepareMainSearch
+        Dim cmd As New DBCommand
+        cmd.SPName = "spSearch"
+        cmd.AddParam("SearchType", "USERS", DbType.String)
+        cmd.AddParam("DB", "", DbType.String)
+        cmd.AddLanguageInSP = False
+        e.SearchCommand = cmd
+    End Sub
+
+    ''' <summary>The picked user's details, as selecting its node loads them.</summary>
+    Private Sub Handler_MainSearchResult(ByVal sender As Object, ByVal e As FormHandler.SearchResultArgs) Handles Handler.MainSearchResult
+        FillUserDetails(e.Result.Item("USERCODE") & "")
     End Sub
 
     ''' <summary>

@@ -14,5 +14,14 @@ Namespace My
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.Surveillance.MainWindow
         End Sub
+
+        ''' <summary>
+        ''' The main window has closed (and logged out of the OMS): the program ends, with the threads the
+        ''' libraries leave running (the logger's writer, the broker and feed connections).
+        ''' </summary>
+        Protected Overrides Sub OnShutdown()
+            MyBase.OnShutdown()
+            Environment.Exit(0)
+        End Sub
     End Class
 End Namespace
