@@ -444,7 +444,7 @@ Start:
                         ' compared against alias names.
                         If Not param.MySqlDbType = MySqlDbType.Float And Not param.MySqlDbType = MySqlDbType.Double Then
                             If Not IsArray(param.Value) Then
-                                If Not IsNumeric(param.Value) Then
+                                If TypeOf param.Value Is String AndAlso Not IsNumeric(param.Value) Then
                                     If param.Value.ToUpper = ls_Aliaskey(CType(index, Integer)).AliasName.ToUpper Then
                                         param.Value = ls_Aliaskey(CType(index, Integer)).KeyValue
                                     End If

@@ -174,6 +174,7 @@ Partial Public Class MainWindow
         FormHandler.Handler.GroupId = CInt(row("GROUPID"))
         ' The Window menu's Audit Report and Colour Settings: 010 keeps the audit trail and applies the user's colours.
         FormHandler.Handler.EnableAuditTrail = True
+        FormHandler.Handler.ExeName = IO.Path.GetFileName(GetType(MainWindow).Assembly.Location)
         FormHandler.FormAppearance.Acivate()
 
         ' 6. The ActiveMQ session of the listeners and ActiveMqRequestReply

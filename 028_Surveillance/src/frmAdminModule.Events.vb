@@ -152,8 +152,10 @@ Partial Public Class frmAdminModule
         e.SearchCommand = cmd
     End Sub
 
-    ''' <summary>The picked user's details, as selecting its node loads them.</summary>
+    ''' <summary>The picked user's details, as selecting its node loads them; its role for a modify (no node is being edited).</summary>
     Private Sub Handler_MainSearchResult(ByVal sender As Object, ByVal e As FormHandler.SearchResultArgs) Handles Handler.MainSearchResult
+        lobjEditNode = Nothing
+        RoleId = e.Result.Item("ROLEID") & ""
         FillUserDetails(e.Result.Item("USERCODE") & "")
     End Sub
 
