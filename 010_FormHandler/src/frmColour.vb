@@ -72,8 +72,8 @@ Public Class frmColour
 
         Call SetUserFormSettings()
 
-        ' With user settings disabled, the sample controls keep their designer colours.
-        If bUserFormSettingsEnabled = False Then
+        ' With user settings disabled or none saved yet, the sample controls keep their designer colours.
+        If bUserFormSettingsEnabled = False Or bSetColor = False Then
             Exit Sub
         End If
 
