@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports OMSMessagingAPI.Messages.AS.Request
 Imports PluginInterface.General
 Imports Surveillance
 Imports SubscribSymbols.gclass
@@ -35,6 +36,8 @@ Namespace Surveillance028
                 Dim tags As List(Of String) = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).Select(Function(m) CStr(m.Tag)).ToList()
                 Assert.Equal(New String() {"View", "Master", "Transactions", "Report", "Settings"}, tags.Take(5).ToArray())
                 Assert.Contains(main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem), Function(m) m.Text = "&Window" AndAlso m.DropDownItems.Count > 10)
+                Dim edit As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Edit")
+                Assert.Equal(New String() {"&Add", "&Modify", "&Delete", "&Find"}, edit.DropDownItems.OfType(Of ToolStripItem).Select(Function(m) m.Text).ToArray())
 
                 ' 027's session: OMS login, exchanges from the venues, feed connection
                 Assert.Same(main.objMdiTrading, main.objEventHandler.objSubscribMdimain)
@@ -59,6 +62,22 @@ Namespace Surveillance028
                 Assert.Equal("CLRCACHE", answer.Message)
             Finally
                 CloseMain(main)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ToolbarExitClosesTheProgramsWindowAndLogsOutOfTheOms()
+            Dim main As MainWindow = StartProgram("admin", "admin")
+            Try
+                ClickToolbar(main.objEventHandler.tsBtnExit)
+                Assert.True(main.IsDisposed)
+                ' the OMS has ended the session: a logout with its key is refused
+                Dim logout As New LogoutRequestDTO
+                logout.getDTOHeader().setLoginID("admin")
+                logout.getDTOHeader().setSessionKey(main.SessionKey)
+                Assert.NotEqual(0, main.objOMSServices.logout(logout).getDTOHeader().getErrorCode())
+            Finally
+                FormHandler.Handler.MainToolStrip = Nothing
             End Try
         End Sub
     End Class

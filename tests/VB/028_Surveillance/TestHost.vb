@@ -84,6 +84,36 @@ Namespace Surveillance028
             Xunit.Assert.True(Done())
         End Sub
 
+        ''' <summary>The program started as User (MainWindow.StartSession) and its window shown as after its login.</summary>
+        Public Function StartProgram(ByVal User As String, ByVal Password As String) As MainWindow
+            Dim main As New MainWindow
+            Xunit.Assert.True(main.StartSession(User, Password))
+            RemoveHandler main.Load, DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), main, "MainWindow_Load"), System.EventHandler)
+            main.Show()
+            Return main
+        End Function
+
+        ''' <summary>Clicks the main window's menu item at Path, by captions without their "&amp;" ("Master", "User Settings").</summary>
+        Public Sub ClickMenu(ByVal main As Form, ByVal ParamArray Path() As String)
+            Dim items As ToolStripItemCollection = main.MainMenuStrip.Items
+            Dim item As ToolStripMenuItem = Nothing
+            For Each caption As String In Path
+                item = items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text.Replace("&", "") = caption)
+                items = item.DropDownItems
+            Next
+            item.PerformClick()
+        End Sub
+
+        ''' <summary>
+        ''' Clicks the program's toolbar button as the mouse does: the toolbar's ItemClicked (which 010
+        ''' handles), then the button's Click (Mono's PerformClick raises only the Click).
+        ''' </summary>
+        Public Sub ClickToolbar(ByVal item As ToolStripItem)
+            Xunit.Assert.True(item.Enabled)
+            GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(item.Owner, {New ToolStripItemClickedEventArgs(item)})
+            item.PerformClick()
+        End Sub
+
         ''' <summary>Ends the program's session as closing its main window does (logout, broker connection, desk), then disposes it.</summary>
         Public Sub CloseMain(ByVal main As MainWindow)
             GetType(Form).GetMethod("OnFormClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, New Object() {New FormClosedEventArgs(CloseReason.UserClosing)})
