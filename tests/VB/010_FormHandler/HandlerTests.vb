@@ -18,7 +18,7 @@ Public Class HandlerTests
         Dim bar As Surveillance.EventHandler = main.objEventHandler
         Try
             ClickMenu(main, "Window", "Audit Trail Settings")
-            Dim settings As Form = main.MdiChildren.Last()
+            Dim settings As Form = main.MdiChildren.First(Function(f) f.Name = "frmAuditTrailSettings")
             ClickToolbar(bar.tsBtnAdd)
             Ctl(Of ComboBox)(settings, "cboDbDriver").SelectedIndex = 0              ' SQL SERVER
             Ctl(Of TextBox)(settings, "txtserver").Text = "127.0.0.1"
@@ -53,7 +53,7 @@ Public Class HandlerTests
                  End Function)
 
             ClickMenu(main, "Window", "Audit Report")
-            Dim report As Form = main.MdiChildren.Last()
+            Dim report As Form = main.MdiChildren.First(Function(f) f.Name = "frmAudit")
             Dim tree As TreeView = Ctl(Of TreeView)(report, "trvMain")
             Dim project As TreeNode = tree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Surveillance")
             project.Expand()
@@ -75,7 +75,7 @@ Public Class HandlerTests
         Dim main As MainWindow = StartProgram("admin", "admin")
         Try
             ClickMenu(main, "Window", "Colour Settings")
-            Dim colour As Form = main.MdiChildren.Last()
+            Dim colour As Form = main.MdiChildren.First(Function(f) f.Name = "frmColour")
             colour.BackColor = Color.Yellow                                       ' as its Back Colour item sets it
             Ctl(Of Button)(colour, "cmdApply").PerformClick()
             Assert.Equal({"Changes updated successfully"}, seen)
@@ -104,7 +104,7 @@ Public Class HandlerTests
         Dim main As MainWindow = StartProgram("admin", "admin")
         Try
             ClickMenu(main, "Window", "Unlock Screens")
-            Dim frm As Form = main.MdiChildren.Last()
+            Dim frm As Form = main.MdiChildren.First(Function(f) f.Name = "frmUnlockModule")
             Dim grd As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "grdUnlock")
             Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
             Dim row As Integer = Enumerable.Range(1, grd.Rows - 1).First(Function(r) CStr(grd(r, "ModuleName") & "") = "User Settings")

@@ -119,6 +119,8 @@ Namespace Surveillance028
             GetType(Form).GetMethod("OnFormClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, New Object() {New FormClosedEventArgs(CloseReason.UserClosing)})
             main.Dispose()
             FormHandler.Handler.MainToolStrip = Nothing
+            FormHandler.Handler.CacheUserRights = New DataTable      ' 010 caches one user's rights per process
+            FormHandler.Handler.EnableAuditTrail = False
         End Sub
     End Module
 End Namespace
