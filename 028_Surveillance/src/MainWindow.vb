@@ -205,7 +205,7 @@ Partial Public Class MainWindow
         helper.loginID = gsUser
         helper.OmsSesssionKey = SessionKey
         helper.ltOMSService = objOMSServices
-        helper.OMSNO = ""
+        helper.OMSNO = "OMS" ' the OMS's queues: 027 adds ".RPT.REQ" for reports, or sends general reports to "OMS" itself
         helper.resources = New Global.System.Resources.ResourceManager("SubscribSymbols.Properties.Strings", GetType(MdiTrading).Assembly)
         helper.symbolDownloadPath = "http://" & objMySetting.MDSServerIP & "/Downloads"
         helper.a_strExgVer = New Dictionary(Of String, List(Of String))
@@ -489,6 +489,8 @@ Partial Public Class MainWindow
                 dto.setPrice(CDbl(p_OrderInfoDetails.SetGetPrice))
                 dto.setOrderType(p_OrderInfoDetails.SetGetOrder_type)
                 dto.setProductType(p_OrderInfoDetails.SetGetProduct_type)
+                dto.setPriceCondition(CInt([Enum].Parse(GetType(OMSMessagingAPI.Messages.FieldType.PriceConditionValue), p_OrderInfoDetails.SetGetPrice_cond)))
+                dto.setSegment(p_OrderInfoDetails.SetGetSegment)
                 dto.setOrderingUserCode(p_OrderInfoDetails.SetGetOrdering_client_id)
                 dto.setEnteringUserCode(gsUser)
                 answer = objOMSServices.placeOrder(dto)

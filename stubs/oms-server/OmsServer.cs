@@ -8,7 +8,10 @@
 // order (OneTouchOrder 1) waits for a receiving dealer: the OMS messages report offers it, and the
 // dealer's accept or reject on OMS.OTO.ORD.REQ (a map message, 023's one-touch mapper) settles it.
 // The one-touch orders of onetouch.txt beside the users file (placed by traders' front ends outside
-// this project) wait for a dealer from the start.
+// this project) wait for a dealer from the start. The positions of positions.txt beside it (clients'
+// trades done outside, and their buying power limits) answer the positions report (method 29, its
+// BPDet, Cash and Intraday tables), the buying power drill-down (30) and product conversions, which
+// move quantity from one product to another (kept and listed by method 27, cancellable).
 // Run from bin/ (023's mapper loads OMSMessagingAPI.dll and OMSConfig.xml from the program folder):
 //   mono OmsServer.exe users.txt [extra request queue ...]
 using System;
@@ -16,6 +19,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.IO.Compression;
+using System.Linq;
 using System.Reflection;
 using System.Text;
 using System.Threading;
@@ -27,6 +31,7 @@ using OMSMessagingAPI.Messages.AS.Request;
 using OMSMessagingAPI.Messages.AS.Response;
 using OMSMessagingAPI.Messages.FieldType;
 using OMSMessagingAPI.Messages.Order.request;
+using OMSMessagingAPI.Messages.Order.Request;
 using OMSMessagingAPI.Messages.Order.response;
 using OMSMessagingAPI.Messages.Order.Response;
 using OMSMessagingAPI.Messages.Report.Response;
@@ -48,6 +53,18 @@ namespace OmsServer
 
         class Order { public string Owner; public OrderStatusDTO Status; }
 
+        // A client's day in one product of one security: traded (outside), converted out, received.
+        class Position
+        {
+            public string Client, Venue, Scrip; public int Product;
+            public double[] Qty = new double[6], Val = new double[6];   // bought, sold, converted buy/sell, received buy/sell
+            public double Net { get { return Qty[0] - Qty[2] + Qty[4] - (Qty[1] - Qty[3] + Qty[5]); } }
+            public double Avg(int side) { double q = Qty[side] - Qty[side + 2] + Qty[side + 4]; return q == 0 ? 0 : (Val[side] - Val[side + 2] + Val[side + 4]) / q; }
+        }
+
+        // A conversion: the request's fields and its number, status and side.
+        class Conversion { public ProductTypeConversionRequestDTO Request; public long ID; public int Status, Side; public double Value; }
+
         readonly OMSFEDictionary dict = OMSFEDictionary.getInstance();
         readonly string usersFile;
         Dictionary<string, User> users;
@@ -60,6 +77,10 @@ namespace OmsServer
         readonly List<Dictionary<string, object>> adminMessages = new List<Dictionary<string, object>>();
         // One-touch orders not yet accepted or rejected, each numbered with a message serial number.
         readonly List<Order> oneTouch = new List<Order>();
+        readonly List<Position> positions = new List<Position>();
+        // Buying power limits: client, product, source, amount (booked in the file's order).
+        readonly List<string[]> limits = new List<string[]>();
+        readonly List<Conversion> conversions = new List<Conversion>();
         long lastMsgSerialNo;
         long lastTransID = DateTime.Now.Ticks / 10000000 % 100000 * 1000;
         ISession session;
@@ -72,12 +93,15 @@ namespace OmsServer
             connection.Start();
             server.session = connection.CreateSession();
             server.LoadOneTouch(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(server.usersFile)), "onetouch.txt"));
+            server.LoadPositions(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(server.usersFile)), "positions.txt"));
             List<string> queues = new List<string> {
                 config.getAsReqTopic() ?? "OMS.AS.REQ", config.getNewOrdTopic() ?? "OMS.ORD.NEW",
                 config.getModOrdTopic() ?? "OMS.ORD.MOD", config.getCancelOrdTopic() ?? "OMS.ORD.CNCL",
                 config.getOnLineOrderTopic() ?? "GP.ORDERS", config.getNewOfflineOrdTopic() ?? "OMS.ORD.OFFLINE",
                 config.getReportReqTopic() ?? "OMS.RPT.REQ", config.getOnLineQueryTopic() ?? "GP.QUERIES",
-                config.getOnGeneralQueryTopic() ?? "GP.GENERAL.QUERIES", config.getRmsRptReqTopic() ?? "RMS.RPT.REQ" };
+                config.getOnGeneralQueryTopic() ?? "GP.GENERAL.QUERIES", config.getRmsRptReqTopic() ?? "RMS.RPT.REQ",
+                config.getProductConversionTopic() ?? "OMS.PRODCONV.REQ", config.getProductConversionCancelTopic() ?? "OMS.PRODCONV.REQ",
+                "OMS" };   // 027's general reports to the OMS number itself (OMSNO, "OMS" in 028's session)
             for (int i = 1; i < args.Length; i++) queues.Add(args[i]);
             foreach (string queue in new HashSet<string>(queues))
                 server.session.CreateConsumer(server.session.GetQueue(queue)).Listener += server.OnRequest;
@@ -127,6 +151,32 @@ namespace OmsServer
                 request.setOneTouchOrder(1);
                 Push(Enter(request, parts[0]));
             }
+        }
+
+        // Positions, one a line: client exchange symbol product BUY|SELL qty price (a trade of the day),
+        // or client LIMIT product source amount (buying power of the product from that source).
+        void LoadPositions(string file)
+        {
+            if (!File.Exists(file)) return;
+            System.Globalization.CultureInfo inv = System.Globalization.CultureInfo.InvariantCulture;
+            foreach (string line in File.ReadAllLines(file))
+            {
+                string[] parts = line.Split(new[] { ' ', '\t' }, StringSplitOptions.RemoveEmptyEntries);
+                if (parts.Length < 5 || parts[0].StartsWith("#")) continue;
+                if (parts[1] == "LIMIT") { limits.Add(parts); continue; }
+                Position position = FindPosition(parts[0], parts[1], parts[2], (int)Enum.Parse(typeof(ProductTypeValue), parts[3]), true);
+                int side = parts[4] == "SELL" ? 1 : 0;
+                double qty = double.Parse(parts[5], inv);
+                position.Qty[side] += qty;
+                position.Val[side] += qty * double.Parse(parts[6], inv);
+            }
+        }
+
+        Position FindPosition(string client, string venue, string scrip, int product, bool add)
+        {
+            Position position = positions.Find(p => string.Equals(p.Client, client, StringComparison.OrdinalIgnoreCase) && p.Venue == venue && p.Scrip == scrip && p.Product == product);
+            if (position == null && add) positions.Add(position = new Position { Client = client, Venue = venue, Scrip = scrip, Product = product });
+            return position;
         }
 
         // The password keys are the values a request carries once decoded here, so a login or change
@@ -188,6 +238,8 @@ namespace OmsServer
                     case 10: reply = NewOrder((NewOrderDTO)MessageTransformerHelper.decode(body), sessionKey); break;
                     case 11: reply = ModifyOrder((ModifyOrderDTO)MessageTransformerHelper.decode(body), sessionKey); break;
                     case 12: reply = CancelOrder((CancelOrderDTO)MessageTransformerHelper.decode(body), sessionKey); break;
+                    case 57: reply = ConvertProduct((ProductTypeConversionRequestDTO)MessageTransformerHelper.decode(body), sessionKey); break;
+                    case 58: reply = CancelConversion((ProductTypeConversionCancelRequestDTO)MessageTransformerHelper.decode(body), sessionKey); break;
                     default:
                         // Every report form (17, the general report 83 and what callers stamp
                         // otherwise) carries a method number; 023's mapper knows only some of their
@@ -491,6 +543,7 @@ namespace OmsServer
             response.setReportType(method.ToString());
             response.setRptResponseMsgType(form);
             DataTable table;
+            DataTable[] tables = null;
             if (login == null)
             {
                 SetError(response, NO_SESSION, "Not logged in");
@@ -512,8 +565,17 @@ namespace OmsServer
                     break;
                 case (int)MethodNamesValues.GET_TRADE_SUMMARY:
                 case (int)MethodNamesValues.GET_USER_NET_POSITION:
-                case (int)MethodNamesValues.GET_USER_PORTFOLIO:
                     table = Summary(UserOrders(login, map), method == (int)MethodNamesValues.GET_TRADE_SUMMARY);
+                    break;
+                case (int)MethodNamesValues.GET_USER_PORTFOLIO:
+                    tables = Portfolio(Field(map, "UserCode") ?? "", Field(map, "VenueCode") ?? "");
+                    table = tables[0];
+                    break;
+                case (int)MethodNamesValues.GET_BP_DRILL_DOWN:
+                    table = DrillDown(Field(map, "OrderingUserCode") ?? "", Field(map, "Misc1") ?? "");
+                    break;
+                case (int)MethodNamesValues.GET_PROD_CONVERSION_STATUS:
+                    table = ConversionTable(map);
                     break;
                 case 9:
                     // OMS messages (OmsMessagesReguest): with OneTouchOrder 1, the one-touch orders
@@ -548,7 +610,8 @@ namespace OmsServer
                     break;
             }
             response.setRecordCount(table.Rows.Count);
-            string text = form == 2 ? Delimited(table) : Xml(table);
+            tables = tables ?? new[] { table };
+            string text = form == 2 ? Delimited(tables) : Xml(tables);
             if (Field(map, "Misc5") == "ZIP")
             {
                 response.setCompressed(true);
@@ -570,6 +633,157 @@ namespace OmsServer
             using (DeflateStream deflate = new DeflateStream(zipped, CompressionMode.Compress, true))
                 deflate.Write(bytes, 0, bytes.Length);
             return zipped.ToArray();
+        }
+
+        // A report table: the first columns text, the rest numbers.
+        static DataTable Table(string name, int texts, params string[] columns)
+        {
+            DataTable table = new DataTable(name);
+            for (int i = 0; i < columns.Length; i++) table.Columns.Add(columns[i], i < texts ? typeof(string) : typeof(double));
+            return table;
+        }
+
+        bool IsClient(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
+
+        // What the client's open positions of the product take of its buying power: the open
+        // quantity at its average price.
+        double Used(string client, int product)
+        {
+            double used = 0;
+            foreach (Position p in positions)
+                if (IsClient(p.Client, client) && p.Product == product) used += Math.Abs(p.Net) * p.Avg(p.Net > 0 ? 0 : 1);
+            return used;
+        }
+
+        // The positions report (method 29) of a client, on a venue or all: its day per security and
+        // product (Intraday, with the quantities its open orders here still wait for), its buying
+        // power per product (Cash) and its purchases, sales and deposits (BPDet, one row).
+        DataTable[] Portfolio(string client, string venue)
+        {
+            DataTable intraday = Table("Intraday", 2, "VenueCode", "VenueScripCode", "ProductType", "BoughtQty", "SoldQty", "BuyValNew", "SellValNew",
+                "PendingBoughtQty", "PendingSoldQty", "CONVERTEDBUYQTY", "CONVERTEDBUYVAL", "CONVERTEDSELLQTY", "CONVERTEDSELLVAL",
+                "RECEIVEDBUYQTY", "RECEIVEDBUYVAL", "RECEIVEDSELLQTY", "RECEIVEDSELLVAL");
+            double[] bought = new double[2], sold = new double[2];   // CASH, the other products
+            foreach (Position p in positions)
+            {
+                if (!IsClient(p.Client, client) || (venue != "" && p.Venue != venue)) continue;
+                double[] pending = new double[2];
+                foreach (Order order in orders)
+                {
+                    OrderStatusDTO o = order.Status;
+                    if (IsClient(o.getOrderingUserCode(), client) && o.getVenueCode() == p.Venue && o.getVenueScripCode() == p.Scrip && o.getProductType() == p.Product
+                        && o.getOrderStatus() != (int)OrderStatusValues.CAN && o.getOrderStatus() != (int)OrderStatusValues.REJ)
+                        pending[o.getBuySell() == (int)BuySellValues.BUY ? 0 : 1] += o.getRemainingQty();
+                }
+                intraday.Rows.Add(p.Venue, p.Scrip, p.Product, p.Qty[0], p.Qty[1], p.Val[0], p.Val[1], pending[0], pending[1],
+                    p.Qty[2], p.Val[2], p.Qty[3], p.Val[3], p.Qty[4], p.Val[4], p.Qty[5], p.Val[5]);
+                int kind = p.Product == (int)ProductTypeValue.CASH ? 0 : 1;
+                bought[kind] += p.Val[0];
+                sold[kind] += p.Val[1];
+            }
+            DataTable cash = Table("Cash", 1, "PRODUCTNAME", "InitialBP", "BPUsed", "BPRemaining");
+            double deposit = 0;
+            foreach (string[] limit in limits)
+            {
+                if (!IsClient(limit[0], client)) continue;
+                double amount = double.Parse(limit[4], System.Globalization.CultureInfo.InvariantCulture);
+                deposit += amount;
+                DataRow row = cash.Select("PRODUCTNAME = '" + limit[2] + "'").FirstOrDefault();
+                if (row == null)
+                {
+                    double used = Used(client, (int)Enum.Parse(typeof(ProductTypeValue), limit[2]));
+                    row = cash.Rows.Add(limit[2], 0, used, -used);
+                }
+                row["InitialBP"] = (double)row["InitialBP"] + amount;
+                row["BPRemaining"] = (double)row["BPRemaining"] + amount;
+            }
+            DataTable details = Table("BPDet", 0, "DEPOSIT", "CashPurchase", "CashSales", "MarginPurchase", "MarginSales");
+            details.Rows.Add(deposit, bought[0], sold[0], bought[1], sold[1]);
+            return new[] { intraday, cash, details };
+        }
+
+        // The buying power drill-down (method 30) of a client's product: one column per source of
+        // its limit, the initial amounts and what the open positions use of them, booked from the
+        // first source on.
+        DataTable DrillDown(string client, string product)
+        {
+            DataTable table = Table("Result", 1, "DESCRIPTION");
+            DataRow initial = table.Rows.Add("Initial BP"), used = table.Rows.Add("BP Used");
+            ProductTypeValue type;
+            double left = Enum.TryParse(product, out type) ? Used(client, (int)type) : 0;
+            foreach (string[] limit in limits)
+            {
+                if (!IsClient(limit[0], client) || limit[2] != product || table.Columns.Contains(limit[3])) continue;
+                double amount = double.Parse(limit[4], System.Globalization.CultureInfo.InvariantCulture);
+                table.Columns.Add(limit[3], typeof(double));
+                initial[limit[3]] = amount;
+                used[limit[3]] = Math.Min(left, amount);
+                left -= Math.Min(left, amount);
+            }
+            return table;
+        }
+
+        // The conversions kept (method 27), narrowed by client, venue and security where given.
+        DataTable ConversionTable(object[] map)
+        {
+            DataTable table = Table("Result", 7, "REQID", "ENTERINGUSERCODE", "ORDERINGUSERCODE", "VENUECODE", "SECURITYCODE", "VENUESCRIPCODE",
+                "STATUS", "FROMPRODUCT", "TOPRODUCT", "BUYORSELL", "QUANTITY");
+            foreach (Conversion c in conversions)
+            {
+                ProductTypeConversionRequestDTO r = c.Request;
+                string client = Field(map, "OrderingUserCode"), venue = Field(map, "VenueCode"), security = Field(map, "SecurityCode");
+                if ((string.IsNullOrEmpty(client) || IsClient(client, r.getOrderingUserCode())) && (string.IsNullOrEmpty(venue) || venue == r.getVenueCode())
+                    && (string.IsNullOrEmpty(security) || security == r.getSecurityCode()))
+                    table.Rows.Add(c.ID.ToString(), r.getEnteringUserCode(), r.getOrderingUserCode(), r.getVenueCode(), r.getSecurityCode(), r.getVenueScripCode(),
+                        c.Status.ToString(), r.getFromProductType(), r.getToProductType(), c.Side == 0 ? (int)BuySellValues.BUY : (int)BuySellValues.SELL, r.getQty());
+            }
+            return table;
+        }
+
+        // A product conversion: the quantity, up to the open position of the source product, moves
+        // at its average price to the target product (converted out of one, received by the other).
+        OMSDTO ConvertProduct(ProductTypeConversionRequestDTO request, string sessionKey)
+        {
+            ProductTypeConversionResponseDTO response = new ProductTypeConversionResponseDTO();
+            response.getDTOHeader().setLoginID(request.getDTOHeader().getLoginID());
+            CopyFields(request, response);
+            if (SessionLogin(sessionKey) == null) { SetError(response, NO_SESSION, "Not logged in"); return response; }
+            Position from = FindPosition(request.getOrderingUserCode(), request.getVenueCode(), request.getVenueScripCode(), request.getFromProductType(), false);
+            if (from == null || from.Net == 0) { SetError(response, ORDER_NOT_FOUND, "No open position to convert"); return response; }
+            if (request.getQty() < 1 || request.getQty() > Math.Abs(from.Net)) { SetError(response, INVALID_QTY, "Invalid quantity"); return response; }
+            Conversion conversion = new Conversion { Request = request, ID = ++lastTransID, Status = (int)OrderStatusValues.CONF, Side = from.Net > 0 ? 0 : 1 };
+            conversion.Value = request.getQty() * from.Avg(conversion.Side);
+            Move(conversion, 1);
+            conversions.Add(conversion);
+            response.setRequestID(conversion.ID);
+            Console.WriteLine(DateTime.Now + " conversion " + conversion.ID + " " + request.getOrderingUserCode() + " " + request.getVenueScripCode() + " "
+                + request.getQty() + " " + (ProductTypeValue)request.getFromProductType() + " -> " + (ProductTypeValue)request.getToProductType());
+            return response;
+        }
+
+        void Move(Conversion c, int sign)
+        {
+            ProductTypeConversionRequestDTO r = c.Request;
+            Position from = FindPosition(r.getOrderingUserCode(), r.getVenueCode(), r.getVenueScripCode(), r.getFromProductType(), true);
+            Position to = FindPosition(r.getOrderingUserCode(), r.getVenueCode(), r.getVenueScripCode(), r.getToProductType(), true);
+            from.Qty[c.Side + 2] += sign * r.getQty();
+            from.Val[c.Side + 2] += sign * c.Value;
+            to.Qty[c.Side + 4] += sign * r.getQty();
+            to.Val[c.Side + 4] += sign * c.Value;
+        }
+
+        // A conversion not yet cancelled is taken back.
+        OMSDTO CancelConversion(ProductTypeConversionCancelRequestDTO request, string sessionKey)
+        {
+            ProductTypeConversionCancelResponseDTO response = new ProductTypeConversionCancelResponseDTO();
+            response.getDTOHeader().setLoginID(request.getDTOHeader().getLoginID());
+            response.setRequestID(request.getRequestID());
+            Conversion conversion = conversions.Find(c => c.ID == request.getRequestID() && c.Status != (int)OrderStatusValues.CAN);
+            if (SessionLogin(sessionKey) == null) { SetError(response, NO_SESSION, "Not logged in"); return response; }
+            if (conversion == null) { SetError(response, ORDER_NOT_FOUND, "Conversion not found"); return response; }
+            Move(conversion, -1);
+            conversion.Status = (int)OrderStatusValues.CAN;
+            return response;
         }
 
         // Per security and side: orders, their quantity and value, and what was executed of them
@@ -666,19 +880,30 @@ namespace OmsServer
         }
 
         // Report form 1: the DataSet as XML, with its schema so that an empty table keeps its columns.
-        static string Xml(DataTable table)
+        static string Xml(DataTable[] tables)
         {
             DataSet data = new DataSet("NewDataSet");
-            data.Tables.Add(table);
+            foreach (DataTable table in tables) data.Tables.Add(table);
             StringWriter writer = new StringWriter();
             data.WriteXml(writer, XmlWriteMode.WriteSchema);
             return writer.ToString();
         }
 
-        // Report form 2: row count, column names, then rows; fields split by 30, these parts by 31.
-        static string Delimited(DataTable table)
+        // Report form 2: row count, column names, then rows; fields split by 30, these parts by 31,
+        // tables by 29.
+        static string Delimited(DataTable[] tables)
         {
             StringBuilder text = new StringBuilder();
+            foreach (DataTable table in tables)
+            {
+                if (text.Length > 0) text.Append((char)29);
+                Delimited(table, text);
+            }
+            return text.ToString();
+        }
+
+        static void Delimited(DataTable table, StringBuilder text)
+        {
             text.Append(table.Rows.Count).Append((char)31);
             List<string> names = new List<string>();
             foreach (DataColumn column in table.Columns) names.Add(column.ColumnName);
@@ -690,7 +915,6 @@ namespace OmsServer
                 foreach (object value in row.ItemArray) values.Add(Convert.ToString(value));
                 text.Append(string.Join(((char)30).ToString(), values.ToArray()));
             }
-            return text.ToString();
         }
 
         // A dealer's answer to a one-touch order (OtReplyType 1 accept, 2 reject, ErrorData the

@@ -508,8 +508,8 @@ namespace SubscribSymbols.Reports
 
         /// <summary>
         /// Hands the chosen row's order to the host (the MDI parent, an IPluginHost) for the client
-        /// in the trade code box: a buy or sell goes through SetOrderDetais, a square off of qty
-        /// at once through sendOrderInfoDetails, its answer shown in the status bar.
+        /// in the trade code box, at market: a buy or sell goes through SetOrderDetais, a square off
+        /// of qty at once through sendOrderInfoDetails, its answer shown in the status bar.
         /// </summary>
         public void setOrderDetails(string buySell, C1FlexGridClassic flxGrid, double qty, bool Issquareoff)
         {
@@ -529,6 +529,8 @@ namespace SubscribSymbols.Reports
             order.SetGetQty = qty;
             order.SetGetOrder_type = (int)OrderTypeValue.NEW_ORDER;
             order.SetGetOrdering_client_id = cmbTradeCode.Text.Trim();
+            order.SetGetPrice_cond = PriceConditionValue.MKT.ToString();
+            order.SetGetSegment = (int)(MdiTrading.CurrentExchanges[order.SetGetExchange].SetGetExgType.Equals("FO") ? SegmentValue.FO : SegmentValue.CM);
             if (Issquareoff)
             {
                 PluginInterface.General.ResponceDto answer = host.sendOrderInfoDetails(order, "NEW");
