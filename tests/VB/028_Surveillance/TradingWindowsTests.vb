@@ -121,23 +121,54 @@ Namespace Surveillance028
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The positions of trader1 from the OMS stand-in's data file (stubs/oms-server/positions.txt); a square
+        ''' off of a row and a product conversion of another reach the OMS and show in the next View.
+        ''' </summary>
         <Fact>
-        Public Sub PositionsAskTheOmsForTheClientAndRefuseAnEmptyCode()
+        Public Sub PositionsShowTheOmsPositionsAndSquareOffAndConvertARow()
             Dim positions As PositionForm = Open(Of PositionForm)("Positions")
             Dim seen As New List(Of String)
             Dim boxes As Timer = Answerer(seen)
+            Dim converter As New Timer With {.Interval = 200}
+            AddHandler converter.Tick, Sub()
+                                           Dim dlg As ProductConversion = Application.OpenForms.OfType(Of ProductConversion)().FirstOrDefault()
+                                           If dlg Is Nothing OrElse Not dlg.Visible Then Exit Sub
+                                           converter.Stop()
+                                           Ctl(Of TextBox)(dlg, "txtConvertQty").Text = "3"
+                                           Ctl(Of Button)(dlg, "btnConvert").PerformClick()
+                                       End Sub
             Try
                 Dim view As Button = Ctl(Of Button)(positions, "btnSearch")
+                Dim Pause = Sub()
+                                Threading.Thread.Sleep(3100)                    ' View waits 3 s between queries
+                                Application.DoEvents()
+                            End Sub
                 view.PerformClick()
                 Assert.Equal({"Please enter a trading code."}, seen.ToArray())
-                Threading.Thread.Sleep(3100)                                    ' View waits 3 s between queries
-                Application.DoEvents()
+                Pause()
                 positions.SetUserCose("trader1")
                 view.PerformClick()
-                Dim cash As C1FlexGridClassic = Ctl(Of C1FlexGridClassic)(positions, "fgcCash")
-                Assert.Equal("DEBITS", cash.TextMatrix(0, 0))               ' laid out by setFlexGrid
-                Assert.Equal(1, seen.Count)
+                Dim grid As C1FlexGridClassic = positions.fgcIntradayPosition
+                Dim Cell = Function(r As Integer, c As String) grid.GetData(r, c).ToString()
+                Assert.Equal(3, grid.Rows)
+                Assert.Equal({"INTRADAY", "RELIANCE", "10", "4", "0"}, {Cell(1, "ProductType"), Cell(1, "SecurityName"), Cell(1, "BoughtQty"), Cell(1, "SoldQty"), Cell(1, "PendingSoldQty")})
+                Assert.Equal(6.0, grid.GetData(1, "NetPos"))
+                Assert.Equal("CASH", Cell(2, "ProductType"))
+                Assert.Equal("DEBITS", Ctl(Of C1FlexGridClassic)(positions, "fgcCash").TextMatrix(0, 0))
+                grid.Select(1, 1)
+                positions.setSqrOff(grid)                                        ' the Sqr Off button's work: SELL 6 at market
+                Assert.Equal("Square off sent", Main.Controls.OfType(Of StatusStrip).First().Items("lblStatus").Text)
+                Pause()
+                grid.Select(2, 1)                                                ' TCS CASH, 5 bought
+                converter.Start()
+                Open(Of PositionForm)("Product Conversion")
+                Assert.Equal({"Please enter a trading code.", "Product converted successfully"}, seen.ToArray())
+                Assert.Equal(4, grid.Rows)                                       ' refreshed after the conversion
+                Assert.Equal("6", Cell(1, "PendingSoldQty"))                     ' the square off waits at the OMS
+                Assert.Equal({"2", "3"}, {Cell(2, "totbqty"), Cell(3, "Recvbqty")})
             Finally
+                converter.Stop()
                 boxes.Stop()
                 positions.Close()
             End Try
