@@ -604,7 +604,7 @@ namespace OmsServer
                     }
                     break;
                 default:
-                    // The other report methods (product conversion, BTST history, buying power ...)
+                    // The other report methods (BTST history, convert to delivery ...)
                     // have only the orders received behind them.
                     table = OrderTable(UserOrders(login, map));
                     break;
