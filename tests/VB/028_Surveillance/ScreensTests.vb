@@ -1,274 +1,211 @@
 Imports System.Windows.Forms
-Imports MySql.Data.MySqlClient
-Imports PluginInterface
-Imports PluginInterface.General
 Imports Surveillance
 Imports Xunit
 
 Namespace Surveillance028
 
     ''' <summary>
-    ''' The security master screen (frmSecurity) against MariaDB (db/13_surveillance_screens.sql, db/14_security.sql),
-    ''' opened with a database and a host as the Surveillance program sets them up; message boxes are
-    ''' answered from a timer.
+    ''' Transactions -> Security (frmSecurity) in the program started as admin, with the program's
+    ''' toolbar, against MariaDB (db/13, db/14) and the OMS stand-in, which takes the SECUPD and
+    ''' CLRCACHE requests (its log) and answers them (SettingsLog holds the outcome).
     ''' </summary>
     Public Class ScreensTests
 
-        ''' <summary>Database, user and host as the main window sets them, then the screen shown.</summary>
-        Private Shared Function OpenSecurity(ByVal host As TestHost) As Form
-            Dim db As New DBTransactionFrameWork.MYSQL()
-            db.ConnectionString = Conn
-            db.Schema = "FLIP_SURVEILLANCE"
-            DBTransactionFrameWork.MYSQL.objDBKeyGenerator.SPName = "spGenerateKey"
-            DBTransactionFrameWork.MYSQL.objDBKeyGenerator.KeyName = "KeyName"
-            DBTransactionFrameWork.MYSQL.objDBKeyGenerator.UserCode = "admin"
-            DBTransactionFrameWork.MYSQL.objDBKeyGenerator.CompanyID = 1
-            gCommModule.IDB = db
-            gCommModule.gsUser = "admin"
-            gCommModule.gsAccessRights = "ADDMODIFYDELETEVIEWFILEUPLOAD"
-            FormHandler.Handler.IDBOperation = db
-            FormHandler.Handler.CompanyId = 1
-            FormHandler.Handler.UserCode = "admin"
-            FormHandler.Handler.IncludeUserRights = False
-            HostConfiguration.getInstance().Host = host
-            Sql("INSERT IGNORE INTO Venue (VenueCode, VenueName) VALUES ('T13V', 'Test venue')")
-            Dim frm As New frmSecurity
-            frm.Show()
+        Private Shared Function Grid(ByVal frm As Form, ByVal name As String) As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+            Return Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, name)
+        End Function
+
+        Private Shared Function RowOf(ByVal g As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByVal col As String, ByVal value As String) As Integer
+            Return Enumerable.Range(1, g.Rows - 1).First(Function(r) CStr(g(r, col)) = value)
+        End Function
+
+        Private Shared Function LastLog(ByVal MsgType As String) As String
+            Return CStr(Sql("SELECT CONCAT(Status, ' ', Message) FROM SettingsLog WHERE MsgType = '" & MsgType & "' ORDER BY LogId DESC LIMIT 1"))
+        End Function
+
+        ''' <summary>The screen from its menu; with Tab, in modify mode (the toolbar's Modify) on that tab.</summary>
+        Private Shared Function Open(ByVal main As MainWindow, Optional ByVal Tab As String = Nothing) As frmSecurity
+            ClickMenu(main, "Transactions", "Security")
+            Dim frm As frmSecurity = EventHandler.objfrmSecurity
+            If Tab IsNot Nothing Then
+                ClickToolbar(main.objEventHandler.tsBtnModify)
+                Ctl(Of TabControl)(frm, "tabSecurity").SelectedTab = Ctl(Of TabPage)(frm, Tab)
+            End If
             Return frm
         End Function
 
-        ''' <summary>The screen's form handler into modify mode, as its Modify button does.</summary>
-        Private Shared Sub Modify(ByVal frm As Form)
-            Dim h As FormHandler.Handler = CType(frm.GetType().GetField("_Handler", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), FormHandler.Handler)
-            h.RaiseModify()
+        ''' <summary>The toolbar's Cancel (closing in modify mode asks to save) and Close, then the program closed.</summary>
+        Private Shared Sub Finish(ByVal main As MainWindow, ByVal t As Timer)
+            Dim bar As EventHandler = main.objEventHandler
+            If bar.tsBtnCancel.Enabled Then ClickToolbar(bar.tsBtnCancel)
+            If EventHandler.objfrmSecurity IsNot Nothing Then ClickToolbar(bar.tsBtnClose)
+            t.Dispose()
+            CloseMain(main)
         End Sub
 
         <Fact>
-        Public Sub SingleSecuritySaveUpdatesTheSecurity()
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, VarMgn, AddBrokerMgn) VALUES ('T13V', '9001', 'T13SEC', 'Old name', 'EQ', 'EQ', 20, 5)")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim frm As Form = OpenSecurity(New TestHost With {.Reply = New ResponceDto()})
-            Try
-                Modify(frm)
-                Ctl(Of TextBox)(frm, "txtVenue").Text = "T13V"
-                Ctl(Of TextBox)(frm, "txtVenueScripCode").Text = "9001"
-                Ctl(Of TextBox)(frm, "txtSecCode").Text = "T13SEC"
-                Ctl(Of TextBox)(frm, "txtDescription").Text = "New name"
-                Ctl(Of TextBox)(frm, "txtSeries").Text = "EQ"
-                Ctl(Of TextBox)(frm, "txtCollatteralPercentage").Text = "12.5"
-                Ctl(Of Button)(frm, "cmdSave").PerformClick()
-                Assert.Equal("New name", Sql("SELECT SecurityName FROM Security WHERE VenueCode='T13V' AND VenueScripCode='9001'"))
-                Assert.Equal(0.125D, CDec(Sql("SELECT HaircutPercentage FROM Security WHERE VenueCode='T13V' AND VenueScripCode='9001'")))
-
-            Finally
-                t.Dispose()
-                frm.Close()
-                FormHandler.Handler.IncludeUserRights = True
-                gCommModule.gsAccessRights = ""
-            End Try
-        End Sub
-
-        <Fact>
-        Public Sub FoundSecurityLoadsWithItsSectorNames()
+        Public Sub FoundSecurityLoadsWithItsSectorsAndIsSaved()
             Sql("REPLACE INTO SecuritySector VALUES (25, 'T25 SECTOR')")
             Sql("REPLACE INTO SecuritySubSector VALUES (250, 'T25 SUBSECTOR', 25)")
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, SectorCode, SubSectorCode) VALUES ('T13V', '9025', 'T25SEC', 'Sector test', 'EQ', 'EQ', 25, 250)")
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, SectorCode, SubSectorCode) VALUES ('NSE', '92501', 'T25SEC', 'Old name', 'EQ', 'EQ', 25, 250)")
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
             ' the search window: the security's row, then Select
             Dim pick As New Timer With {.Interval = 100}
             AddHandler pick.Tick, Sub()
-                                      Dim f As Form = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
+                                      Dim f As SEARCH.frmSearch = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
                                       If f Is Nothing Then Exit Sub
                                       pick.Stop()
-                                      Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-                                      Dim rows As DataGridView = CType(GetType(SEARCH.frmSearch).GetField("dgvSearch", flags).GetValue(f), DataGridView)
-                                      rows.CurrentCell = rows.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Index > 0 AndAlso r.Cells.Cast(Of DataGridViewCell).Any(Function(c) Convert.ToString(c.Value) = "9025")).Cells(0)
-                                      CType(GetType(SEARCH.frmSearch).GetField("btnSelect", flags).GetValue(f), Button).PerformClick()
+                                      Dim rows As DataGridView = f.Controls.OfType(Of DataGridView)().First()
+                                      rows.CurrentCell = rows.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) CStr(c.Value & "") = "92501")).Cells(0)
+                                      f.Controls.OfType(Of Panel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = "&Select").PerformClick()
                                   End Sub
             pick.Start()
-            Dim frm As Form = OpenSecurity(New TestHost With {.Reply = New ResponceDto()})
+            Dim main As MainWindow = StartProgram("admin", "admin")
+            Dim bar As EventHandler = main.objEventHandler
             Try
-                CType(frm.GetType().GetField("_Handler", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), FormHandler.Handler).RaiseFind()
-                Assert.Equal("Sector test", Ctl(Of TextBox)(frm, "txtDescription").Text)
+                Dim frm As frmSecurity = Open(main)
+                ClickToolbar(bar.tsBtnFind)
+                Assert.Equal("Old name", Ctl(Of TextBox)(frm, "txtDescription").Text)
                 Assert.Equal("T25 SECTOR", Ctl(Of TextBox)(frm, "txtSector").Text)
                 Assert.Equal("T25 SUBSECTOR", Ctl(Of TextBox)(frm, "txtSubSector").Text)
-                Assert.Empty(seen)
+                ClickToolbar(bar.tsBtnModify)
+                Ctl(Of TextBox)(frm, "txtDescription").Text = "New name"
+                Ctl(Of TextBox)(frm, "txtCollatteralPercentage").Text = "12.5"
+                ClickToolbar(bar.tsBtnSave)
+                Assert.Equal("New name|0.125000|250", CStr(Sql("SELECT CONCAT(SecurityName, '|', HaircutPercentage, '|', SubSectorCode) FROM Security WHERE VenueCode='NSE' AND VenueScripCode='92501'")))
+                Assert.Equal({"Data updated successfully"}, seen.ToArray())
             Finally
                 pick.Dispose()
-                t.Dispose()
-                frm.Close()
-                FormHandler.Handler.IncludeUserRights = True
-                gCommModule.gsAccessRights = ""
+                Finish(main, t)
             End Try
         End Sub
 
         <Fact>
-        Public Sub MarginSaveWithNoTickedRowIsRefused()
-            Dim host As New TestHost With {.Reply = New ResponceDto()}
+        Public Sub TickedSecuritiesAreSentToTheOmsAndTheGridCopiedToExcel()
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('NSE', '92511', 'T25A', 'EQ', 'EQ', 0.1, 0.2, 0.05), ('NSE', '92512', 'T25B', 'EQ', 'EQ', 0.12, 0, 0), ('NSE', '92513', 'T25C', 'EQ', 'EQ', 0.14, 0.3, 0)")
+            Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t25-security.xls")
+            IO.File.Delete(file)
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
-            Dim frm As Form = OpenSecurity(host)
+            Dim dialog As Timer = SaveAs(file)
+            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
-                Modify(frm)
-                Ctl(Of TabControl)(frm, "tabSecurity").SelectedTab = Ctl(Of TabPage)(frm, "tpgMarginUpdation")
-                ' a save with no row ticked is refused and sends nothing
-                Ctl(Of Button)(frm, "cmdSave").PerformClick()
-                Assert.Contains("Please Tick Atleast One Checkbox", seen)
-                Assert.Empty(host.Requests)
-            Finally
-                t.Dispose()
-                frm.Close()
-                FormHandler.Handler.IncludeUserRights = True
-                gCommModule.gsAccessRights = ""
-            End Try
-        End Sub
-
-        ''' <summary>The screen opened, in modify mode, on one tab.</summary>
-        Private Shared Function OpenTab(ByVal host As TestHost, ByVal tab As String) As Form
-            Dim frm As Form = OpenSecurity(host)
-            Modify(frm)
-            Ctl(Of TabControl)(frm, "tabSecurity").SelectedTab = Ctl(Of TabPage)(frm, tab)
-            Return frm
-        End Function
-
-        Private Shared Sub Done(ByVal frm As Form, ByVal t As Timer)
-            t.Dispose()
-            frm.Close()
-            FormHandler.Handler.IncludeUserRights = True
-            gCommModule.gsAccessRights = ""
-        End Sub
-
-        <Fact>
-        Public Sub MarginUpdateShowsTheStoredMarginAndSendsTheEditedOne()
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status, ScripMgn) VALUES ('T13V', '9002', 'T13MGN', 'EQ', 'EQ', 'SO', 0.2)")
-            SubscribSymbols.gclass.MdiTrading.CurrentExchanges("T13V") = New SubscribSymbols.gclass.ExchangeHelper With {.SetGetExgType = "CM"}
-            Dim host As New TestHost With {.Reply = New ResponceDto With {.ErrorCode = 0}}
-            Dim t As Timer = Answerer(New List(Of String))
-            Dim frm As Form = OpenTab(host, "tpgMarginUpdation")
-            Try
-                ' Modify opens the tabs the screen starts with disabled
-                Assert.True(Ctl(Of TabControl)(frm, "tabSecurity").Enabled)
-                Dim instrument = Ctl(Of Panel)(frm, "pnltop").Controls.OfType(Of SubscribSymbols.UserCtrlAddInstrument)().First()
-                instrument.cmbExchange.SelectedItem = "T13V"
-                instrument.txtSymbol.Text = "T13MGN"
-                Ctl(Of Button)(frm, "btnSubmit").PerformClick()
-                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdBrokerageUpdation")
-                Assert.Equal(2, grid.Rows)
-                Assert.Equal(20D, CDec(grid(1, "IntradayMargin")))
-                grid(1, "Chk") = True
-                grid(1, "IntradayMargin") = "30"
-                Ctl(Of Button)(frm, "cmdSave").PerformClick()
-                Dim sent As RequestMap = host.Requests.Single()
-                Assert.Equal(MySetting.getInstance().OMSTopic, sent.SetOmsTopc)
-                Assert.Equal("SECUPD", sent.stringMap("MessageType"))
-                Assert.Equal("9002", sent.stringMap("VenueScripCode"))
-                Assert.Equal(0.3, CDbl(sent.stringMap("INTRADAYMARGIN")))
-                Assert.Equal("Updated", grid(1, "Status"))
-            Finally
-                SubscribSymbols.gclass.MdiTrading.CurrentExchanges.Remove("T13V")
-                Done(frm, t)
-            End Try
-        End Sub
-
-        <Fact>
-        Public Sub MultiSecurityUpdateSendsOneSecupdPerTickedRow()
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('T13M', '8001', 'T13A', 'EQ', 'EQ', 'SO', 0.1, 0.2, 0.05), ('T13M', '8002', 'T13B', 'EQ', 'EQ', 'SO', 0.12, 0, 0), ('T13M', '8003', 'T13C', 'EQ', 'EQ', 'SO', 0.14, 0, 0)")
-            Sql("INSERT IGNORE INTO Venue (VenueCode, VenueName) VALUES ('T13M', 'Test venue 2')")
-            Dim host As New TestHost With {.Reply = New ResponceDto With {.ErrorCode = 0}}
-            Dim t As Timer = Answerer(New List(Of String))
-            Dim frm As Form = OpenTab(host, "tpgMultiSecurityUpdation")
-            Try
-                Ctl(Of ComboBox)(frm, "cmbVenue").SelectedItem = "T13M"
+                Dim frm As frmSecurity = Open(main, "tpgMultiSecurityUpdation")
+                Ctl(Of ComboBox)(frm, "cmbVenue").SelectedItem = "NSE"
                 Ctl(Of Button)(frm, "cmdView").PerformClick()
-                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdSecurity")
-                Assert.Equal(4, grid.Rows)
-                ' total margin is shown as VarMargin + AddBrokerMgn
-                Assert.Equal(25D, CDec(grid(1, "TotalMargin")))
-                grid(1, "Chk") = True
-                grid(3, "Chk") = True
-                Ctl(Of Button)(frm, "cmdSave").PerformClick()
-                Assert.Equal({"8001", "8003"}, host.Requests.Select(Function(r) r.stringMap("VenueScripCode")).ToArray())
-                Assert.All(host.Requests, Sub(r) Assert.Equal("SECUPD", r.stringMap("MessageType")))
-                Assert.All(host.Requests, Sub(r) Assert.Equal(MySetting.getInstance().OMSTopic, r.SetOmsTopc))
-                Assert.Equal(0.25, CDbl(host.Requests(0).stringMap("TotalMGN")))
-                Assert.Equal("Updated", grid(3, "stat"))
-                Assert.Equal("", grid(2, "stat") & "")
+                Dim g = Grid(frm, "cgdSecurity")
+                Dim a As Integer = RowOf(g, "venuescripcode", "92511"), c As Integer = RowOf(g, "venuescripcode", "92513")
+                ' margins in per cent, the total as VarMargin + AddBrokerMgn
+                Assert.Equal(25D, CDec(g(a, "TotalMargin")))
+                Assert.Equal(10D, CDec(g(a, "ScripMargin")))
+                g(a, "Chk") = True
+                g(c, "Chk") = True
+                Dim before As Integer = OmsAdmin().Count
+                ClickToolbar(main.objEventHandler.tsBtnSave)
+                Assert.Equal({"OMS.CONFIG SECUPD Security", "OMS.CONFIG SECUPD Security"}, OmsAdmin().Skip(before).ToArray())
+                Assert.Equal({"Updated", "Updated", ""}, {g(a, "stat"), g(c, "stat"), g(RowOf(g, "venuescripcode", "92512"), "stat") & ""})
+                Assert.StartsWith("Success", LastLog("SECUPD"))
+                Assert.Contains("VenueScripCode=''92513'' EUser=''admin'' ScripMGN=''0.14'' TotalMGN=''0.30''", LastLog("SECUPD"))
+
+                ' Copy To Excel (the grid's menu) to a new workbook, read back
+                g.ContextMenuStrip.Items("mnuCopyToExcel").PerformClick()
+                Dim rows As List(Of String) = ReadSheet(file)
+                Assert.Contains(rows, Function(r) r.Contains("NSE" & vbTab & "T25B" & vbTab & "92512"))
             Finally
-                Done(frm, t)
+                dialog.Dispose()
+                Finish(main, t)
             End Try
         End Sub
 
         <Fact>
-        Public Sub AllowDeniedTradingSavesTheLocationsSecuritiesAndClearsTheOmsCache()
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, Status) VALUES ('T13V', '9005', 'T13DEN', 'EQ', 'EQ', 'SO')")
-            Sql("DELETE FROM WithdrawnSecurity WHERE VenueCode = 'T13V'")
-            Dim conn As Apache.NMS.IConnection = New Apache.NMS.ActiveMQ.ConnectionFactory(New Uri("tcp://127.0.0.1:61613")).CreateConnection()
-            conn.Start()
-            Dim before As Apache.NMS.ISession = gCommModule.session
-            gCommModule.session = conn.CreateSession()
-            ' the OMS side of OMS.CONFIG: keeps each request and answers it
-            Dim oms As Apache.NMS.ISession = conn.CreateSession()
-            Dim received As New List(Of String)
-            AddHandler oms.CreateConsumer(oms.GetTopic("OMS.CONFIG")).Listener,
-                Sub(m As Apache.NMS.IMessage)
-                    received.Add(m.Properties.GetString("MessageType") & " " & m.Properties.GetString("TableName"))
-                    Dim answer As Apache.NMS.IMessage = oms.CreateMapMessage()
-                    answer.NMSCorrelationID = m.NMSCorrelationID
-                    oms.CreateProducer(m.NMSReplyTo).Send(answer)
-                End Sub
+        Public Sub MarginSaveNeedsATickedRowThenSendsTheEditedMargin()
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, ScripMgn) VALUES ('NSE', '92521', 'T25MGN', 'EQ', 'EQ', 0.2)")
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
-            Dim frm As Form = OpenTab(New TestHost, "tpgAllowdeniedsecuritytrading")
+            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
-                Ctl(Of ComboBox)(frm, "cmbVenue1").SelectedItem = "T13V"
+                Dim frm As frmSecurity = Open(main, "tpgMarginUpdation")
+                Dim instrument = Ctl(Of Panel)(frm, "pnltop").Controls.OfType(Of SubscribSymbols.UserCtrlAddInstrument)().First()
+                instrument.cmbExchange.SelectedItem = "NSE"
+                instrument.txtSymbol.Text = "T25MGN"
+                Ctl(Of Button)(frm, "btnSubmit").PerformClick()
+                Dim g = Grid(frm, "cgdBrokerageUpdation")
+                Assert.Equal(2, g.Rows)
+                Assert.Equal(20D, CDec(g(1, "IntradayMargin")))
+                ' nothing ticked: refused
+                ClickToolbar(main.objEventHandler.tsBtnSave)
+                Assert.Equal({"Please Tick Atleast One Checkbox"}, seen.ToArray())
+                g(1, "Chk") = True
+                g(1, "IntradayMargin") = "30"
+                Dim before As Integer = OmsAdmin().Count
+                ClickToolbar(main.objEventHandler.tsBtnSave)
+                Assert.Equal({"OMS.CONFIG SECUPD Security"}, OmsAdmin().Skip(before).ToArray())
+                Assert.Equal("Updated", g(1, "Status"))
+                Assert.Contains("VenueScripCode=''92521''", LastLog("SECUPD"))
+                Assert.Contains("INTRADAYMARGIN=''0.3''", LastLog("SECUPD"))
+            Finally
+                Finish(main, t)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub AllowedDeniedSecurityIsStoredForTheLocationAndReadBack()
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType) VALUES ('NSE', '92531', 'T25DEN', 'EQ', 'EQ')")
+            Sql("DELETE FROM WithdrawnSecurity WHERE VenueCode = 'NSE' AND DataValue = 'MUMBAI'")
+            Dim seen As New List(Of String)
+            Dim t As Timer = Answerer(seen)
+            Dim main As MainWindow = StartProgram("admin", "admin")
+            Try
+                Dim frm As frmSecurity = Open(main, "tpgAllowdeniedsecuritytrading")
+                Ctl(Of ComboBox)(frm, "cmbVenue1").SelectedItem = "NSE"
                 Ctl(Of RadioButton)(frm, "radLocation").Checked = True
                 Ctl(Of ListBox)(frm, "ListBox1").SelectedItem = "MUMBAI"
                 Ctl(Of Button)(frm, "Button4").PerformClick()
-                Ctl(Of ListBox)(frm, "lstSecurity").SelectedItem = "T13DEN/EQ/EQ/"
+                Ctl(Of ListBox)(frm, "lstSecurity").SelectedItem = "T25DEN/EQ/EQ/"
                 Ctl(Of Button)(frm, "btnAdd").PerformClick()
-                Ctl(Of Button)(frm, "cmdSave").PerformClick()
+                Dim before As Integer = OmsAdmin().Count
+                ClickToolbar(main.objEventHandler.tsBtnSave)
                 Assert.Contains("Data saved sucessfully", seen)
-                Threading.SpinWait.SpinUntil(Function() received.Count > 0, 5000)
-                Assert.Equal({"CLRCACHE USERVENUEMEMBERSHIP"}, received.ToArray())
+                Assert.Equal("T", Sql("SELECT Status FROM WithdrawnSecurity WHERE DataType = 'L' AND DataValue = 'MUMBAI' AND ScripCode = '92531'"))
+                Assert.Equal({"OMS.CONFIG CLRCACHE USERVENUEMEMBERSHIP"}, OmsAdmin().Skip(before).ToArray())
                 ' read back: picking the location lists what was saved for it
-                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdTradableExchanges")
-                grid.Rows = 1
+                Dim g = Grid(frm, "cgdTradableExchanges")
+                g.Rows = 1
                 Ctl(Of ListBox)(frm, "ListBox2").SelectedItem = "MUMBAI"
-                Assert.Equal(2, grid.Rows)
-                Assert.Equal("T13DEN", grid(1, "Securitycode"))
-                Assert.Equal("T", grid(1, "Status"))
+                Assert.Equal("T25DEN", g(RowOf(g, "Venuescripcode", "92531"), "Securitycode"))
             Finally
-                Done(frm, t)
-                gCommModule.session = before
-                conn.Close()
+                Finish(main, t)
             End Try
         End Sub
 
         <Fact>
-        Public Sub CurrencyOpenPositionSavesTheMaximumExposureAndClearsTheCache()
-            Sql("REPLACE INTO UnderScripMaxExposure (VenueCode, Symbol, MaxExposure, ExposureUsed) VALUES ('T13V', 'T13CUR', 1000, 100)")
-            Dim host As New TestHost With {.Reply = New ResponceDto With {.ErrorCode = 0}}
-            Dim t As Timer = Answerer(New List(Of String))
-            Dim frm As Form = OpenTab(host, "tpgcurrencyopenposition")
+        Public Sub CurrencyOpenPositionStoresTheMaximumExposureAndClearsTheOmsCache()
+            Sql("REPLACE INTO UnderScripMaxExposure (VenueCode, Symbol, MaxExposure, ExposureUsed) VALUES ('NSE', 'T25CUR', 1000, 100)")
+            Dim seen As New List(Of String)
+            Dim t As Timer = Answerer(seen)
+            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
-                Ctl(Of TextBox)(frm, "txtVenueCode").Text = "T13V"
-                Ctl(Of TextBox)(frm, "txtSecuritycode").Text = "T13CUR"
+                Dim frm As frmSecurity = Open(main, "tpgcurrencyopenposition")
+                Ctl(Of TextBox)(frm, "txtVenueCode").Text = "NSE"
+                Ctl(Of TextBox)(frm, "txtSecuritycode").Text = "T25CUR"
                 Ctl(Of Button)(frm, "btnGetData").PerformClick()
-                Dim grid = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdcurrencyopenposition")
-                grid(1, "Chk") = True
-                grid(1, "MAXExposure") = "2500"
-                Ctl(Of Button)(frm, "cmdSave").PerformClick()
-                Assert.Equal("Updated", grid(1, "stat"))
-                ' CLRCACHE ALL to OMS.CONFIG and, once answered, the same map to the RMS topic
-                Assert.Equal(2, host.Requests.Count)
-                Assert.Equal("CLRCACHE ALL", host.Requests(0).stringMap("MessageType") & " " & host.Requests(0).stringMap("TableName"))
+                Dim g = Grid(frm, "cgdcurrencyopenposition")
+                g(1, "Chk") = True
+                g(1, "MAXExposure") = "2500"
+                Dim before As Integer = OmsAdmin().Count
+                ClickToolbar(main.objEventHandler.tsBtnSave)
+                Assert.Equal("Updated", g(1, "stat"))
+                Assert.Contains("Data Updated Successfully", seen)
+                Assert.Equal(2500D, CDec(Sql("SELECT MaxExposure FROM UnderScripMaxExposure WHERE Symbol = 'T25CUR'")))
+                ' CLRCACHE ALL to the OMS and, once answered, to the RMS
+                Wait(Function() OmsAdmin().Count >= before + 2)
+                Assert.Equal({"OMS.CONFIG CLRCACHE ALL", "RMS.UPD.REQ CLRCACHE ALL"}, OmsAdmin().Skip(before).ToArray())
+                Assert.Equal("Success Currency open position", LastLog("CLRCACHE"))
                 Ctl(Of Button)(frm, "btnGetData").PerformClick()
-                Assert.Equal(2500D, CDec(grid(1, "MAXExposure")))
-                Assert.Equal(2400D, CDec(grid(1, "RemainingExp")))
+                Assert.Equal(2400D, CDec(g(1, "RemainingExp")))
             Finally
-                Done(frm, t)
+                Finish(main, t)
             End Try
         End Sub
     End Class

@@ -114,6 +114,36 @@ Namespace Surveillance028
             item.PerformClick()
         End Sub
 
+        ''' <summary>The admin messages the OMS stand-in has taken, as "queue MessageType TableName" (its log).</summary>
+        Public Function OmsAdmin() As List(Of String)
+            Using r As New IO.StreamReader(New IO.FileStream("/tmp/trading-oms-server/oms-server.log", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                Return r.ReadToEnd().Split(ControlChars.Lf).Where(Function(l) l.Contains(" admin ")).Select(Function(l) l.Substring(l.IndexOf(" admin ") + 7).Trim()).ToList()
+            End Using
+        End Function
+
+        ''' <summary>Answers the program's save-file dialog (Mono's) with FileName, from a timer.</summary>
+        Public Function SaveAs(ByVal FileName As String) As Timer
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d.GetType().Name = "DialogForm" AndAlso d.Visible)
+                                   If f Is Nothing Then Exit Sub
+                                   Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
+                                   CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = FileName
+                                   CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+                               End Sub
+            t.Start()
+            Return t
+        End Function
+
+        ''' <summary>The first sheet of the workbook FileName, each row as its cells joined by tabs.</summary>
+        Public Function ReadSheet(ByVal FileName As String) As List(Of String)
+            Using fs As New IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read)
+                Dim sheet As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
+                Return Enumerable.Range(0, sheet.LastRowNum + 1).Where(Function(r) sheet.GetRow(r) IsNot Nothing).Select(Function(r) String.Join(vbTab, sheet.GetRow(r).Cells.Select(Function(c) c.ToString()))).ToList()
+            End Using
+        End Function
+
         ''' <summary>Ends the program's session as closing its main window does (logout, broker connection, desk), then disposes it.</summary>
         Public Sub CloseMain(ByVal main As MainWindow)
             GetType(Form).GetMethod("OnFormClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, New Object() {New FormClosedEventArgs(CloseReason.UserClosing)})
