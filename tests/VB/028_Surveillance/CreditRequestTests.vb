@@ -1,55 +1,29 @@
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports MySql.Data.MySqlClient
-Imports PluginInterface
-Imports PluginInterface.General
 Imports Surveillance
 Imports Xunit
 
 Namespace Surveillance028
 
     ''' <summary>
-    ''' Credit request approval (frmCreditRqstApproval) against MariaDB (db/15_credit_request.sql),
-    ''' requests by product (CNC = product 1) in region R1; live requests through the broker's
-    ''' credit-request topic and the program's listener (SurMessageListner).
+    ''' Transactions -> Credit Request Approval (frmCreditRqstApproval) in the program started as admin,
+    ''' against MariaDB (db/15_credit_request.sql): requests by product (CNC = product 1) in region R1;
+    ''' live requests published on the broker's credit-request topic, as the OMS does, reach the
+    ''' program's own listener.
     ''' </summary>
     Public Class CreditRequestTests
-
-        ''' <summary>Keeps the pop-ups the screen raises.</summary>
-        Private Class PopupHost
-            Inherits TestHost
-            Implements IPluginHost
-            Public Popups As New List(Of String)
-            Public Sub Popup(ByVal m As MsgStruct) Implements IPluginHost.ShowPopUpNotify
-                Popups.Add(m.MsgTitle & ": " & m.Msg)
-            End Sub
-        End Class
 
         Private Shared Sub AddRequest(ByVal id As Integer, ByVal amount As Integer, Optional ByVal product As Integer = 1)
             Sql("REPLACE INTO CREDITREQUEST (REQID, VENUEID, REGIONID, ORDERINGUSERCODE, ENTERINGUSERCODE, REQTIME, REQAMOUNT, REQUESTERREMARKS) " &
                 "VALUES (" & id & ", " & product & ", 'R1', 'CL" & id & "', 'dealer1', NOW(), " & amount & ", 'need limit')")
         End Sub
 
-        ''' <summary>Database, user, products and host as the main window sets them; the screen opened
-        ''' from the menu with region R1 remembered.</summary>
-        Private Shared Function Open(ByVal host As IPluginHost) As Form
-            Dim db As New DBTransactionFrameWork.MYSQL()
-            db.ConnectionString = Conn
-            db.Schema = "FLIP_SURVEILLANCE"
-            gCommModule.IDB = db
-            gCommModule.gsUser = "admin"
-            gCommModule.gsProduts.Clear()
-            gCommModule.gsProduts("CNC") = "1"
-            gCommModule.gsProduts("MIS") = "2"
-            FormHandler.Handler.IDBOperation = db
-            FormHandler.Handler.CompanyId = 1
-            HostConfiguration.getInstance().Host = host
-            MySetting.getInstance().CreditRqstRegions = "'R1'"
-            MySetting.getInstance().CreditRequestpopup = True
-            Dim ev As New EventHandler()
-            ev.setMainForm(Nothing)     ' a window of its own, not of an earlier test's main window
-            ev.mnuCreditRequestApproval_Click(Nothing, Nothing)
-            Return EventHandler.objfrmCreditRequestApproval
+        ''' <summary>The screen from its menu, every region ticked (the region list's Check All).</summary>
+        Private Shared Function Open(ByVal main As MainWindow) As Form
+            ClickMenu(main, "Transactions", "Credit Request Approval")
+            Dim frm As Form = EventHandler.objfrmCreditRequestApproval
+            Ctl(Of CheckedListBox)(frm, "lstRegion").ContextMenuStrip.Items("ToolStripChkAll").PerformClick()
+            Return frm
         End Function
 
         Private Shared Function Grid(ByVal frm As Form) As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
@@ -64,9 +38,20 @@ Namespace Surveillance028
             Return -1
         End Function
 
+        Private Shared Function Cell(ByVal frm As Form, ByVal id As Integer, ByVal col As String) As Object
+            Return Grid(frm).GetData(RowOf(frm, id), Grid(frm).ColIndex(col))
+        End Function
+
         Private Shared Sub Decide(ByVal frm As Form, ByVal id As Integer, ByVal menu As String)
             Grid(frm).Row = RowOf(frm, id)
             Grid(frm).ContextMenuStrip.Items(menu).PerformClick()
+        End Sub
+
+        ''' <summary>The screen closed (if open), the answerer stopped, the program closed.</summary>
+        Private Shared Sub Finish(ByVal main As MainWindow, ByVal t As Timer)
+            If EventHandler.objfrmCreditRequestApproval IsNot Nothing Then EventHandler.objfrmCreditRequestApproval.Close()
+            t.Dispose()
+            CloseMain(main)
         End Sub
 
         <Fact>
@@ -76,42 +61,35 @@ Namespace Surveillance028
             AddRequest(7103, 300, 2)
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
-            Dim frm As Form = Open(New PopupHost())
+            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
+                Dim frm As Form = Open(main)
                 Ctl(Of CheckBox)(frm, "chkApproved").Checked = True
                 Ctl(Of CheckBox)(frm, "chkRejected").Checked = True
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
-                Assert.Equal("MIS", Grid(frm).GetData(RowOf(frm, 7103), Grid(frm).ColIndex("ProductType")))
+                Assert.Equal("MIS", Cell(frm, 7103, "ProductType"))
                 ' leaving the product box with CNC ticked shows CNC requests only
                 Dim products As ComboBox = Ctl(Of ComboBox)(frm, "cmbProductType")
                 products.SelectedItem = "CNC"
                 GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(products, {EventArgs.Empty})
                 Assert.Equal(-1, RowOf(frm, 7103))
-                Assert.Equal("CNC", Grid(frm).GetData(RowOf(frm, 7101), Grid(frm).ColIndex("ProductType")))
+                Assert.Equal("CNC", Cell(frm, 7101, "ProductType"))
 
                 Decide(frm, 7101, "ApproveToolStripMenuItem")
                 Decide(frm, 7102, "RejectToolStripMenuItem")
-                Assert.Equal(1, CInt(Sql("SELECT STATUS FROM CREDITREQUEST WHERE REQID = 7101")))
-                Assert.Equal("admin", Sql("SELECT APPROVEDUSERCODE FROM CREDITREQUEST WHERE REQID = 7101"))
-                Assert.Equal(2, CInt(Sql("SELECT STATUS FROM CREDITREQUEST WHERE REQID = 7102")))
-                Dim g As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Grid(frm)
-                Assert.Equal("Waiting_For_OMS", g.GetData(RowOf(frm, 7101), g.ColIndex("Status")))
-                Assert.Equal(Color.LightYellow, g.GetCellRange(RowOf(frm, 7101), 0).Style.BackColor)
-                Assert.Equal("Rejected", g.GetData(RowOf(frm, 7102), g.ColIndex("Status")))
-                Assert.Equal(Color.LightPink, g.GetCellRange(RowOf(frm, 7102), 0).Style.BackColor)
+                Assert.Equal("1 admin|2 admin", CStr(Sql("SELECT GROUP_CONCAT(CONCAT_WS(' ', STATUS, APPROVEDUSERCODE) ORDER BY REQID SEPARATOR '|') FROM CREDITREQUEST WHERE REQID IN (7101, 7102)")))
+                Assert.Equal("Waiting_For_OMS", Cell(frm, 7101, "Status"))
+                Assert.Equal(Color.LightYellow, Grid(frm).GetCellRange(RowOf(frm, 7101), 0).Style.BackColor)
+                Assert.Equal("Rejected", Cell(frm, 7102, "Status"))
+                Assert.Equal(Color.LightPink, Grid(frm).GetCellRange(RowOf(frm, 7102), 0).Style.BackColor)
 
-                ' with every region unticked nothing is asked for; ticking all brings the requests back
-                CType(frm.Controls.Find("lstRegion", True)(0).ContextMenuStrip.Items("UnCheckAllToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                ' with every region unticked nothing is asked for
+                Ctl(Of CheckedListBox)(frm, "lstRegion").ContextMenuStrip.Items("UnCheckAllToolStripMenuItem").PerformClick()
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
                 Assert.Equal(-1, RowOf(frm, 7101))
-                CType(frm.Controls.Find("lstRegion", True)(0).ContextMenuStrip.Items("ToolStripChkAll"), ToolStripMenuItem).PerformClick()
-                Assert.Equal("'R1','R2'", frm.Controls.Find("lstRegion", True)(0).Tag)
-                Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
-                Assert.NotEqual(-1, RowOf(frm, 7101))
                 Assert.Empty(seen)
             Finally
-                t.Dispose()
-                frm.Close()
+                Finish(main, t)
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID IN (7101, 7102, 7103)")
             End Try
         End Sub
@@ -122,56 +100,50 @@ Namespace Surveillance028
             AddRequest(7402, 2000)
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
-            Dim frm As Form = Open(New PopupHost())
+            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
+                Dim frm As Form = Open(main)
                 Ctl(Of RadioButton)(frm, "radBulk").Checked = True
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
-                Dim g As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Grid(frm)
-                g.SetData(RowOf(frm, 7402), g.ColIndex("BulkUpdate"), "R")
+                Grid(frm).SetData(RowOf(frm, 7402), Grid(frm).ColIndex("BulkUpdate"), "R")
                 Ctl(Of Button)(frm, "cmdUpdate").PerformClick()
-                Assert.Equal(1, CInt(Sql("SELECT STATUS FROM CREDITREQUEST WHERE REQID = 7401")))
-                Assert.Equal(2, CInt(Sql("SELECT STATUS FROM CREDITREQUEST WHERE REQID = 7402")))
+                Assert.Equal("1|2", CStr(Sql("SELECT GROUP_CONCAT(STATUS ORDER BY REQID SEPARATOR '|') FROM CREDITREQUEST WHERE REQID IN (7401, 7402)")))
                 Assert.Equal({"Updated"}, seen)
                 ' bulk mode shows pending requests only
                 Assert.Equal(-1, RowOf(frm, 7401))
             Finally
-                t.Dispose()
-                frm.Close()
+                Finish(main, t)
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID IN (7401, 7402)")
             End Try
         End Sub
 
         <Fact>
-        Public Sub LiveRequestReachesTheOpenScreenAndPopsUp()
-            Dim host As New PopupHost()
+        Public Sub LiveRequestReachesTheOpenScreenAndTheStatusBar()
+            Dim seen As New List(Of String)
+            Dim t As Timer = Answerer(seen)
+            Dim main As MainWindow = StartProgram("admin", "admin")
+            ' the OMS side of the credit-request topic
             Dim conn As Apache.NMS.IConnection = New Apache.NMS.ActiveMQ.ConnectionFactory(New Uri("tcp://127.0.0.1:61613")).CreateConnection()
-            conn.Start()
-            gCommModule.session = conn.CreateSession()
-            Dim frm As Form = Open(host)
             Try
-                Dim listener As New SurMessageListner
-                listener.SubscribeToActiveMqService(MainWindow.CreditRequestTopic)
-                Threading.Thread.Sleep(300)
-                Dim msg As Apache.NMS.IMessage = gCommModule.session.CreateMapMessage()
+                Dim frm As Form = Open(main)
+                conn.Start()
+                Dim oms As Apache.NMS.ISession = conn.CreateSession()
+                Dim msg As Apache.NMS.IMessage = oms.CreateMapMessage()
                 Dim props() As String = {"Region", "40|R1", "CRRequest", "1,2500", "ReqId", "7201", "ReqTime", Now.ToString(),
                     "OrderingUserCode", "CL7201", "EnteringUserCode", "dealer1", "RequesterRemarks", "urgent", "ChequeBounce", "N",
                     "PendingCheque", "N", "Noofreq", "1", "ClientType", "CLI-RETAIL"}
                 For i As Integer = 0 To props.Length - 1 Step 2
                     msg.Properties.SetString(props(i), props(i + 1))
                 Next
-                gCommModule.session.CreateProducer(gCommModule.session.GetTopic(MainWindow.CreditRequestTopic)).Send(msg)
-                Dim until As Date = Now.AddSeconds(10)
-                While RowOf(frm, 7201) < 0 AndAlso Now < until
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(20)
-                End While
-                Dim g As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Grid(frm)
-                Assert.Equal("CNC", g.GetData(RowOf(frm, 7201), g.ColIndex("ProductType")))
-                Assert.Equal(2500.0, CDbl(g.GetData(RowOf(frm, 7201), g.ColIndex("Requested Amount"))))
-                Assert.Equal({"Credit Request: CL7201 CNC Amount 2500"}, host.Popups)
+                oms.CreateProducer(oms.GetTopic(MainWindow.CreditRequestTopic)).Send(msg)
+                Wait(Function() RowOf(frm, 7201) >= 0)
+                Assert.Equal("CNC", Cell(frm, 7201, "ProductType"))
+                Assert.Equal(2500.0, CDbl(Cell(frm, 7201, "Requested Amount")))
+                Wait(Function() main.Controls.OfType(Of StatusStrip).First().Items("lblStatus").Text = "CL7201 CNC Amount 2500")
+                Assert.Empty(seen)
             Finally
-                frm.Close()
                 conn.Close()
+                Finish(main, t)
             End Try
         End Sub
 
@@ -180,88 +152,69 @@ Namespace Surveillance028
             AddRequest(7301, 100)
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
-            Dim frm As Form = Open(New PopupHost())
+            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
+                Dim frm As Form = Open(main)
                 Ctl(Of DateTimePicker)(frm, "dtpFromDate").Value = Now.Date.AddDays(2)
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
-                Assert.Contains("From date should be less than to date", seen)
+                Assert.Equal({"From date should be less than to date"}, seen)
                 Assert.Equal(-1, RowOf(frm, 7301))
             Finally
-                t.Dispose()
-                frm.Close()
+                Finish(main, t)
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID = 7301")
             End Try
         End Sub
 
         <Fact>
-        Public Sub FieldChooserLayoutIsKeptAndCopyToExcelWritesANewWorkbook()
+        Public Sub FieldChooserAndColumnSettingsAreKeptAndCopyToExcelWritesANewWorkbook()
             AddRequest(7501, 4200)
             Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t25-credit.xls")
             IO.File.Delete(file)
             Dim cwd As String = Environment.CurrentDirectory
             Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory   ' the program runs in its folder (027's saver writes there)
-            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-            ' the chooser: Region moved out of the shown fields, OK; the save dialog: the new file, Save
-            Dim dialogs As New Timer With {.Interval = 100}
-            AddHandler dialogs.Tick, Sub()
-                                         For Each f As Form In Application.OpenForms
-                                             If TypeOf f Is SubscribSymbols.MarketWatch.AddRemoveCols Then
-                                                 Dim shown As ListBox = Ctl(Of ListBox)(f, "listAdd")
-                                                 shown.SelectedIndex = shown.Items.IndexOf("   Region")
-                                                 CType(f.Controls.Find("btnDelete", True)(0), Button).PerformClick()
-                                                 CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
-                                                 Exit For
-                                             ElseIf f.GetType().Name = "DialogForm" AndAlso f.Visible Then
-                                                 Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
-                                                 CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = file
-                                                 CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
-                                                 Exit For
-                                             End If
-                                         Next
+            Dim seen As New List(Of String)
+            Dim t As Timer = Answerer(seen)
+            ' the Field Chooser: Region moved out of the shown fields, OK
+            Dim chooser As New Timer With {.Interval = 100}
+            AddHandler chooser.Tick, Sub()
+                                         Dim f As Form = Application.OpenForms.OfType(Of SubscribSymbols.MarketWatch.AddRemoveCols)().FirstOrDefault()
+                                         If f Is Nothing Then Exit Sub
+                                         Dim shown As ListBox = Ctl(Of ListBox)(f, "listAdd")
+                                         shown.SelectedIndex = shown.Items.IndexOf("   Region")
+                                         Ctl(Of Button)(f, "btnDelete").PerformClick()
+                                         Ctl(Of Button)(f, "btnOK").PerformClick()
                                      End Sub
-            dialogs.Start()
-            Dim frm As Form = Open(New PopupHost())
+            chooser.Start()
+            Dim dialog As Timer = SaveAs(file)
+            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
+                Dim frm As Form = Open(main)
                 Grid(frm).ContextMenuStrip.Items("mnuFieldChooser").PerformClick()
                 Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
                 frm.Close()
-                frm = Open(New PopupHost())
+                frm = Open(main)
                 Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
+
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
                 Grid(frm).ContextMenuStrip.Items("mnuCopytoExcel").PerformClick()
-                Using fs As New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read)
-                    Dim sheet As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
-                    Dim header As List(Of String) = sheet.GetRow(0).Cells.Select(Function(c) c.ToString()).ToList()
-                    Dim row As Integer = Enumerable.Range(1, sheet.LastRowNum).First(Function(r) sheet.GetRow(r).GetCell(header.IndexOf("ReqId")).ToString() = "7501")
-                    Assert.Equal("CL7501", sheet.GetRow(row).GetCell(header.IndexOf("O.UserCode")).ToString())
-                    Assert.Equal(4200.0, sheet.GetRow(row).GetCell(header.IndexOf("Requested Amount")).NumericCellValue)
-                End Using
+                Dim rows As List(Of String) = ReadSheet(file)
+                Dim header As List(Of String) = rows(0).Split(ControlChars.Tab).ToList()
+                Dim row() As String = rows.Select(Function(r) r.Split(ControlChars.Tab)).First(Function(r) r(header.IndexOf("ReqId")) = "7501")
+                Assert.Equal({"CL7501", "4200"}, {row(header.IndexOf("O.UserCode")), row(header.IndexOf("Requested Amount"))})
+
+                ' Region shown again, Save Column Settings: so on the next opening
                 Grid(frm).ColHidden(Grid(frm).ColIndex("Region")) = False
                 Grid(frm).ContextMenuStrip.Items("colorFontSettingsToolStripMenuItem").PerformClick()
-            Finally
-                dialogs.Dispose()
                 frm.Close()
+                frm = Open(main)
+                Assert.False(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
+                Assert.Empty(seen)
+            Finally
+                chooser.Dispose()
+                dialog.Dispose()
+                Finish(main, t)
                 Environment.CurrentDirectory = cwd
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID = 7501")
-            End Try
-        End Sub
-
-        <Fact>
-        Public Sub SavedColumnSettingsAreReadBackOnTheNextLoad()
-            Dim frm As Form = Open(New PopupHost())
-            Try
-                Grid(frm).ColHidden(Grid(frm).ColIndex("Region")) = True
-                Grid(frm).ContextMenuStrip.Items("colorFontSettingsToolStripMenuItem").PerformClick()
-            Finally
-                frm.Close()
-            End Try
-            frm = Open(New PopupHost())
-            Try
-                Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
-                Grid(frm).ColHidden(Grid(frm).ColIndex("Region")) = False
-                Grid(frm).ContextMenuStrip.Items("colorFontSettingsToolStripMenuItem").PerformClick()
-            Finally
-                frm.Close()
             End Try
         End Sub
     End Class

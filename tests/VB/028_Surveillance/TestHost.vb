@@ -140,7 +140,8 @@ Namespace Surveillance028
         Public Function ReadSheet(ByVal FileName As String) As List(Of String)
             Using fs As New IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read)
                 Dim sheet As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
-                Return Enumerable.Range(0, sheet.LastRowNum + 1).Where(Function(r) sheet.GetRow(r) IsNot Nothing).Select(Function(r) String.Join(vbTab, sheet.GetRow(r).Cells.Select(Function(c) c.ToString()))).ToList()
+                Dim rows = Enumerable.Range(0, sheet.LastRowNum + 1).Select(Function(r) sheet.GetRow(r)).Where(Function(r) r IsNot Nothing)
+                Return rows.Select(Function(r) String.Join(vbTab, Enumerable.Range(0, Math.Max(0, CInt(r.LastCellNum))).Select(Function(c) If(r.GetCell(c) Is Nothing, "", r.GetCell(c).ToString())))).ToList()
             End Using
         End Function
 
