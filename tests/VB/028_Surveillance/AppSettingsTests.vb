@@ -20,12 +20,6 @@ Namespace Surveillance028
             Return frm
         End Function
 
-        Private Shared Sub Finish(ByVal main As MainWindow, ByVal t As Timer)
-            If EventHandler.ObjFlipAppSettings IsNot Nothing Then EventHandler.ObjFlipAppSettings.Close()
-            t.Dispose()
-            CloseMain(main)
-        End Sub
-
         <Fact>
         Public Sub RmsOmsGeneralAndSettingsPagesAreSavedAndReadBack()
             Sql("UPDATE RMSSettings SET KeyValue = '09:15:00' WHERE KeyName = 'AUTOSQUAREOFFSTARTTIME'")
@@ -67,7 +61,8 @@ Namespace Surveillance028
                 Assert.True(Ctl(Of CheckBox)(frm, "chkincludeMTM").Checked)
                 Assert.True(Ctl(Of RadioButton)(frm, "rbRMS").Checked)
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
 
@@ -106,7 +101,8 @@ Namespace Surveillance028
                 Assert.Equal("2.5", frm.cgdkeyvalue(1, "Value"))
                 Assert.True(Ctl(Of CheckBox)(frm, "chkSelectSpan").Checked)
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
     End Class

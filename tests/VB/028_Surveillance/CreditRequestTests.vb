@@ -47,13 +47,6 @@ Namespace Surveillance028
             Grid(frm).ContextMenuStrip.Items(menu).PerformClick()
         End Sub
 
-        ''' <summary>The screen closed (if open), the answerer stopped, the program closed.</summary>
-        Private Shared Sub Finish(ByVal main As MainWindow, ByVal t As Timer)
-            If EventHandler.objfrmCreditRequestApproval IsNot Nothing Then EventHandler.objfrmCreditRequestApproval.Close()
-            t.Dispose()
-            CloseMain(main)
-        End Sub
-
         <Fact>
         Public Sub ApproveAndRejectStoreTheDecisionAndColourTheRows()
             AddRequest(7101, 5000)
@@ -89,7 +82,8 @@ Namespace Surveillance028
                 Assert.Equal(-1, RowOf(frm, 7101))
                 Assert.Empty(seen)
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID IN (7101, 7102, 7103)")
             End Try
         End Sub
@@ -112,7 +106,8 @@ Namespace Surveillance028
                 ' bulk mode shows pending requests only
                 Assert.Equal(-1, RowOf(frm, 7401))
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID IN (7401, 7402)")
             End Try
         End Sub
@@ -143,7 +138,8 @@ Namespace Surveillance028
                 Assert.Empty(seen)
             Finally
                 conn.Close()
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
 
@@ -160,7 +156,8 @@ Namespace Surveillance028
                 Assert.Equal({"From date should be less than to date"}, seen)
                 Assert.Equal(-1, RowOf(frm, 7301))
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID = 7301")
             End Try
         End Sub
@@ -212,7 +209,8 @@ Namespace Surveillance028
             Finally
                 chooser.Dispose()
                 dialog.Dispose()
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
                 Environment.CurrentDirectory = cwd
                 Sql("DELETE FROM CREDITREQUEST WHERE REQID = 7501")
             End Try

@@ -34,15 +34,6 @@ Namespace Surveillance028
             Return frm
         End Function
 
-        ''' <summary>The toolbar's Cancel (closing in modify mode asks to save) and Close, then the program closed.</summary>
-        Private Shared Sub Finish(ByVal main As MainWindow, ByVal t As Timer)
-            Dim bar As EventHandler = main.objEventHandler
-            If bar.tsBtnCancel.Enabled Then ClickToolbar(bar.tsBtnCancel)
-            If EventHandler.objfrmSecurity IsNot Nothing Then ClickToolbar(bar.tsBtnClose)
-            t.Dispose()
-            CloseMain(main)
-        End Sub
-
         <Fact>
         Public Sub FoundSecurityLoadsWithItsSectorsAndIsSaved()
             Sql("REPLACE INTO SecuritySector VALUES (25, 'T25 SECTOR')")
@@ -77,7 +68,8 @@ Namespace Surveillance028
                 Assert.Equal({"Data updated successfully"}, seen.ToArray())
             Finally
                 pick.Dispose()
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
 
@@ -114,7 +106,8 @@ Namespace Surveillance028
                 Assert.Contains(rows, Function(r) r.Contains("NSE" & vbTab & "T25B" & vbTab & "92512"))
             Finally
                 dialog.Dispose()
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
 
@@ -145,7 +138,8 @@ Namespace Surveillance028
                 Assert.Contains("VenueScripCode=''92521''", LastLog("SECUPD"))
                 Assert.Contains("INTRADAYMARGIN=''0.3''", LastLog("SECUPD"))
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
 
@@ -175,7 +169,8 @@ Namespace Surveillance028
                 Ctl(Of ListBox)(frm, "ListBox2").SelectedItem = "MUMBAI"
                 Assert.Equal("T25DEN", g(RowOf(g, "Venuescripcode", "92531"), "Securitycode"))
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
 
@@ -205,7 +200,8 @@ Namespace Surveillance028
                 Ctl(Of Button)(frm, "btnGetData").PerformClick()
                 Assert.Equal(2400D, CDec(g(1, "RemainingExp")))
             Finally
-                Finish(main, t)
+                t.Dispose()
+                CloseMain(main)
             End Try
         End Sub
     End Class

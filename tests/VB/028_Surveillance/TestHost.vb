@@ -107,11 +107,21 @@ Namespace Surveillance028
             End Using
         End Function
 
-        ''' <summary>Ends the program's session as closing its main window does (logout, broker connection, desk), then disposes it.</summary>
+        ''' <summary>
+        ''' Ends the program's session as closing its main window does (logout, broker connection, desk), then
+        ''' disposes it with the screens it holds: as after the program's exit, EventHandler keeps none of them.
+        ''' </summary>
         Public Sub CloseMain(ByVal main As MainWindow)
             GetType(Form).GetMethod("OnFormClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, New Object() {New FormClosedEventArgs(CloseReason.UserClosing)})
             main.Dispose()
             FormHandler.Handler.MainToolStrip = Nothing
+            FormHandler.Handler.CacheUserRights = New DataTable          ' 010 caches the rights of the process's one user
+            For Each screen As Reflection.FieldInfo In GetType(EventHandler).GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public)
+                If TypeOf screen.GetValue(Nothing) Is Form Then
+                    CType(screen.GetValue(Nothing), Form).Dispose()
+                    screen.SetValue(Nothing, Nothing)
+                End If
+            Next
         End Sub
     End Module
 End Namespace
