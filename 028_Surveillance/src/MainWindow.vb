@@ -515,6 +515,7 @@ Partial Public Class MainWindow
 
     ''' <summary>Shows the message in the status bar (from any thread).</summary>
     Public Sub SetMdiStatusMsg(ByVal StatusMsg As MsgStruct) Implements IPluginHost.SetMdiStatusMsg
+        If IsDisposed Then Exit Sub     ' the feed's thread may still report after the window has closed
         If StatusStrip.InvokeRequired Then
             StatusStrip.BeginInvoke(New Action(Of MsgStruct)(AddressOf SetMdiStatusMsg), StatusMsg)
             Exit Sub

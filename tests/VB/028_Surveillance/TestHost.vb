@@ -1,45 +1,7 @@
 Imports System.Windows.Forms
-Imports PluginInterface
-Imports PluginInterface.General
 Imports Surveillance
 
 Namespace Surveillance028
-
-    ''' <summary>
-    ''' The host part the 028 screens call: keeps each request sent to the OMS and front end and
-    ''' answers it with Reply (Nothing unless a test sets it).
-    ''' </summary>
-    Public Class TestHost
-        Implements IPluginHost
-        Public Requests As New List(Of RequestMap)
-        Public Reply As ResponceDto
-
-        ''' <summary>Each request as its topic and message text.</summary>
-        Public ReadOnly Property Sent() As List(Of String)
-            Get
-                Return Requests.Select(Function(r) r.SetOmsTopc & " " & frmAdminModule.GetMessage(r)).ToList()
-            End Get
-        End Property
-
-        Public Function getReport(r As RequestMap) As ResponceDto Implements IPluginHost.getReport
-            Requests.Add(r)
-            Return Reply
-        End Function
-        Public Function sendOrderInfoDetails(p As OrderDetails, Type As String) As ResponceDto Implements IPluginHost.sendOrderInfoDetails
-            Return Nothing
-        End Function
-        Public Sub SetMdiStatusMsg(m As MsgStruct) Implements IPluginHost.SetMdiStatusMsg
-        End Sub
-        Public Sub ShowPopUpNotify(m As MsgStruct) Implements IPluginHost.ShowPopUpNotify
-        End Sub
-        Public Sub SetOrderDetais(p As OrderDetails) Implements IPluginHost.SetOrderDetais
-        End Sub
-        Public Function StartupPage() As String Implements IPluginHost.StartupPage
-            Return "Surveillance"
-        End Function
-        Public Sub MTMRequest(o As Object) Implements IPluginHost.MTMRequest
-        End Sub
-    End Class
 
     ''' <summary>What the 028 screen tests share: the database, controls by name and an answerer of message boxes.</summary>
     Public Module Screens
@@ -114,13 +76,53 @@ Namespace Surveillance028
             item.PerformClick()
         End Sub
 
-        ''' <summary>Ends the program's session as closing its main window does (logout, broker connection, desk), then disposes it.</summary>
+        ''' <summary>The admin messages the OMS stand-in has taken, as "queue MessageType TableName" (its log).</summary>
+        Public Function OmsAdmin() As List(Of String)
+            Using r As New IO.StreamReader(New IO.FileStream("/tmp/trading-oms-server/oms-server.log", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                Return r.ReadToEnd().Split(ControlChars.Lf).Where(Function(l) l.Contains(" admin ")).Select(Function(l) l.Substring(l.IndexOf(" admin ") + 7).Trim()).ToList()
+            End Using
+        End Function
+
+        ''' <summary>Answers the program's save-file dialog (Mono's) with FileName, from a timer.</summary>
+        Public Function SaveAs(ByVal FileName As String) As Timer
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d.GetType().Name = "DialogForm" AndAlso d.Visible)
+                                   If f Is Nothing Then Exit Sub
+                                   Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
+                                   CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = FileName
+                                   CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+                               End Sub
+            t.Start()
+            Return t
+        End Function
+
+        ''' <summary>The first sheet of the workbook FileName, each row as its cells joined by tabs.</summary>
+        Public Function ReadSheet(ByVal FileName As String) As List(Of String)
+            Using fs As New IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read)
+                Dim sheet As NPOI.SS.UserModel.ISheet = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheetAt(0)
+                Dim rows = Enumerable.Range(0, sheet.LastRowNum + 1).Select(Function(r) sheet.GetRow(r)).Where(Function(r) r IsNot Nothing)
+                Return rows.Select(Function(r) String.Join(vbTab, Enumerable.Range(0, Math.Max(0, CInt(r.LastCellNum))).Select(Function(c) If(r.GetCell(c) Is Nothing, "", r.GetCell(c).ToString())))).ToList()
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' Ends the program's session as closing its main window does (logout, broker connection, desk), then
+        ''' disposes it with the screens it holds: as after the program's exit, EventHandler keeps none of them.
+        ''' </summary>
         Public Sub CloseMain(ByVal main As MainWindow)
             GetType(Form).GetMethod("OnFormClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, New Object() {New FormClosedEventArgs(CloseReason.UserClosing)})
             main.Dispose()
             FormHandler.Handler.MainToolStrip = Nothing
             FormHandler.Handler.CacheUserRights = New DataTable      ' 010 caches one user's rights per process
             FormHandler.Handler.EnableAuditTrail = False
+            For Each screen As Reflection.FieldInfo In GetType(EventHandler).GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public)
+                If TypeOf screen.GetValue(Nothing) Is Form Then
+                    CType(screen.GetValue(Nothing), Form).Dispose()
+                    screen.SetValue(Nothing, Nothing)
+                End If
+            Next
         End Sub
     End Module
 End Namespace
