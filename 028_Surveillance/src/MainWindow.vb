@@ -245,6 +245,9 @@ Partial Public Class MainWindow
         objMdiTrading.m_ConnSettingsReader.m_settings.ReadExchangeDetail(props)
         objMdiTrading.Download_ParseSymbolFiles()
         objMdiTrading.CreateLoadFid()
+        ' the index names of Config/Index_File.txt, which ExchangeHelper.GetRIC and 019's Graph read
+        ExchangeHelper.IndexHelpDictionary.Clear()
+        ExchangeHelper.SetIndexNames()
         objMdiTrading.SetDefaultExchange()
         Dim mds As New MdiTrading.MDSConnectHelper
         mds.strServerIP = objMySetting.MDSServerIP
@@ -287,9 +290,6 @@ Partial Public Class MainWindow
     Private Sub AddWindowMenu()
         AddWindow("Market Watch", Function() objMdiTrading.LoadWorkspaces())
         AddWindow("Market Depth", Function() New SubscribSymbols.MarketWatch.MBPForm())
-        ' the index names of Config/Index_File.txt, which ExchangeHelper.GetRIC and 019's Graph read
-        ExchangeHelper.IndexHelpDictionary.Clear()
-        ExchangeHelper.SetIndexNames()
         AddWindow("Index Ticker", AddressOf NewIndexTicker)
         AddWindow("Exchange Messages", AddressOf NewExchangeMessages)
         AddWindow("Positions", AddressOf NewPositions)
