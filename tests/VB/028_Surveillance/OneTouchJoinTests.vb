@@ -14,17 +14,14 @@ Namespace Surveillance028
     ''' <summary>The program's session (MainWindow.StartSession as admin), shared by the tests of the "Surveillance session" collection.</summary>
     Public Class SurveillanceSession
         Implements IDisposable
-        Public Main As New MainWindow
+        Public Main As MainWindow = StartProgram("admin", "admin")
 
         Public Sub New()
-            Assert.True(Main.StartSession("admin", "admin"))
             Wait(Function() Status(Main) = "conn_Ready")
         End Sub
 
         ''' <summary>The window shown as after its login (the session is started).</summary>
         Public Sub Show()
-            Dim login As System.EventHandler = DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), Main, "MainWindow_Load"), System.EventHandler)
-            RemoveHandler Main.Load, login
             Main.Show()
         End Sub
 

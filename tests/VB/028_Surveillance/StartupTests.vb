@@ -8,14 +8,14 @@ Imports Xunit
 Namespace Surveillance028
 
     ''' <summary>
-    ''' The Surveillance program's start-up (MainWindow.StartSession) without showing a window, against
+    ''' The Surveillance program's start-up (MainWindow.StartSession) in its shown window, against
     ''' MariaDB (db/), the broker, the OMS stand-in (users.txt), the feed and the symbol download stand-ins.
     ''' </summary>
     Public Class StartupTests
 
         <Fact>
         Public Sub StartSessionLogsInThroughTheOmsAndSetsUpTheSession()
-            Dim main As New MainWindow
+            Dim main As MainWindow = ShownWindow()
             Try
                 Assert.Equal("Start Page", main.StartupPage())
                 Assert.False(main.StartSession("admin", "wrong"))       ' the OMS refuses the password
@@ -45,11 +45,7 @@ Namespace Surveillance028
                 Assert.StartsWith("admin-", MdiTrading.OmsSesssionKey)
                 Assert.True(MdiTrading.CurrentExchanges.ContainsKey("NSE"))
                 Dim status As ToolStripItem = main.Controls.OfType(Of StatusStrip).First().Items(0)
-                For i As Integer = 0 To 100
-                    If status.Text = "conn_Ready" Then Exit For
-                    Threading.Thread.Sleep(100)
-                Next
-                Assert.Equal("conn_Ready", status.Text)
+                Wait(Function() status.Text = "conn_Ready")
 
                 ' the host hands a cache clear to the OMS and returns its answer
                 Dim request As New RequestMap

@@ -46,12 +46,21 @@ Namespace Surveillance028
             Xunit.Assert.True(Done())
         End Sub
 
-        ''' <summary>The program started as User (MainWindow.StartSession) and its window shown as after its login.</summary>
-        Public Function StartProgram(ByVal User As String, ByVal Password As String) As MainWindow
+        ''' <summary>
+        ''' The program's window shown as before its login: Load's login dialog left out, the window's handles made, so the
+        ''' feed's thread hands its status messages to the window's thread as in the program (Load starts the session).
+        ''' </summary>
+        Public Function ShownWindow() As MainWindow
             Dim main As New MainWindow
-            Xunit.Assert.True(main.StartSession(User, Password))
             RemoveHandler main.Load, DirectCast([Delegate].CreateDelegate(GetType(System.EventHandler), main, "MainWindow_Load"), System.EventHandler)
             main.Show()
+            Return main
+        End Function
+
+        ''' <summary>The program started as User: its window shown, then MainWindow.StartSession as its Load runs it after the login.</summary>
+        Public Function StartProgram(ByVal User As String, ByVal Password As String) As MainWindow
+            Dim main As MainWindow = ShownWindow()
+            Xunit.Assert.True(main.StartSession(User, Password))
             Return main
         End Function
 
