@@ -8,6 +8,10 @@ set -u
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all BROWSER="$PWD/stubs/browser/browser.sh"
 dotnet build Trading.slnx -nologo -v:q -clp:ErrorsOnly || exit 1
+# each run starts from the data files: a new database, and a new broker with the stand-ins that keep state on it
+mariadb-admin -S /run/mysqld/mysqld.sock -uroot -f drop FLIP_SURVEILLANCE > /dev/null 2>&1
+for s in oms-server chat-server activemq; do bash stubs/$s/start.sh stop; done
+rm -rf /tmp/trading-activemq/data
 bash scripts/services.sh || exit 1
 RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0; failed=0; rc=0

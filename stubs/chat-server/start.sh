@@ -2,11 +2,16 @@
 # Starts the chat server stand-in (ChatServer.exe, built into bin/) unless it is already running.
 # It needs the ActiveMQ broker (stubs/activemq/start.sh) on 127.0.0.1:61613 and listens on no port
 # of its own: it serves the queue LANDENIX.SERVERREQ and the topic LANDENIX.STATUS there.
+# Stop: stubs/chat-server/start.sh stop
 cd "$(dirname "$0")/../.."
 export MONO_IOMAP=all
 PIDFILE=/tmp/chat-server/chat-server.pid
 LOG=/tmp/chat-server/chat-server.log
 mkdir -p /tmp/chat-server
+if [ "$1" = "stop" ]; then
+  [ -f $PIDFILE ] && grep -q ChatServer.exe /proc/$(cat $PIDFILE)/cmdline 2>/dev/null && kill $(cat $PIDFILE)
+  rm -f $PIDFILE; exit 0
+fi
 if [ -f $PIDFILE ] && grep -q ChatServer.exe /proc/$(cat $PIDFILE)/cmdline 2>/dev/null; then exit 0; fi
 : > $LOG
 nohup mono bin/ChatServer.exe tcp://127.0.0.1:61613 >> $LOG 2>&1 &
