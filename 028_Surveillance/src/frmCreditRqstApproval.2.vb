@@ -245,7 +245,7 @@ Partial Public Class frmCreditRqstApproval
                         ' amount at 0. The sign is dropped from the shown amounts and kept in TYPE
                         ' instead.
                         Decimal.TryParse(tr("ReqAmount").ToString, tdecreqAmount)
-                        Decimal.TryParse(tr("ReqAmount").ToString, tdecapdAmount)
+                        Decimal.TryParse(tr("ApprovedAmount").ToString, tdecapdAmount)
                         lcNewRow("Requested Amount") = Math.Abs(tdecreqAmount)
                         lcNewRow("ReqRemarks") = tr("RequesterRemarks")
                         lcNewRow("AppUserCode") = tr("ApprovedUserCode")
@@ -288,7 +288,7 @@ Partial Public Class frmCreditRqstApproval
                         Dim tdecreqAmount As Decimal
                         Dim tdecapdAmount As Decimal
                         Decimal.TryParse(tr("ReqAmount").ToString, tdecapdAmount)
-                        Decimal.TryParse(tr("ReqAmount").ToString, tdecreqAmount)
+                        Decimal.TryParse(tr("ApprovedAmount").ToString, tdecreqAmount)
                         If CType(tr("Status"), Integer) = 0 Then
                             lcstatuscheck = True
                         Else
