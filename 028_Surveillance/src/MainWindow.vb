@@ -225,9 +225,11 @@ Partial Public Class MainWindow
             HostConfiguration.getInstance().m_Errorcode(pair.Key) = pair.Value
         Next
 
-        ' 9. Credit requests
+        ' 9. Credit requests, and the OMS's pushes to the session (buying power: Live Updation)
         objSurMessageListner = New SurMessageListner
         objSurMessageListner.SubscribeToActiveMqService(CreditRequestTopic)
+        objOMSServices.registerListener(New OMSSessionListener(Me))
+        objOMSServices.subscribeToService()
 
         objMdiTrading.SetIDB(db)
         MdiTrading.CurrentExchanges.Clear()

@@ -144,6 +144,7 @@ End Class
 Public Class frmLiveUpdation
     Inherits frmGridList
     Public Sub New()
+        Text = "Live Updation"
         grdList.Columns.Add("UserCode", "User Code")
         grdList.Columns.Add("ProductType", "Product")
         grdList.Columns.Add("BP", "Buying Power")

@@ -11,7 +11,9 @@
 // this project) wait for a dealer from the start. The positions of positions.txt beside it (clients'
 // trades done outside, and their buying power limits) answer the positions report (method 29, its
 // BPDet, Cash and Intraday tables), the buying power drill-down (30) and product conversions, which
-// move quantity from one product to another (kept and listed by method 27, cancellable).
+// move quantity from one product to another (kept and listed by method 27, cancellable). Each change
+// of a client's buying power of a product (an order's block, a conversion) is pushed to every
+// session as a BPUPD map message on OMS.SURV.RES.<login>, the topic 023's subscribeToService takes.
 // Run from bin/ (023's mapper loads OMSMessagingAPI.dll and OMSConfig.xml from the program folder):
 //   mono OmsServer.exe users.txt [extra request queue ...]
 using System;
@@ -81,6 +83,8 @@ namespace OmsServer
         // Buying power limits: client, product, source, amount (booked in the file's order).
         readonly List<string[]> limits = new List<string[]>();
         readonly List<Conversion> conversions = new List<Conversion>();
+        // The buying power last pushed (BPUPD), by client and product.
+        readonly Dictionary<string, double> pushedBP = new Dictionary<string, double>();
         long lastMsgSerialNo;
         long lastTransID = DateTime.Now.Ticks / 10000000 % 100000 * 1000;
         ISession session;
@@ -92,8 +96,8 @@ namespace OmsServer
             IConnection connection = new ConnectionFactory(new Uri("failover:(" + config.getProviderURL() + ")")).CreateConnection();
             connection.Start();
             server.session = connection.CreateSession();
-            server.LoadOneTouch(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(server.usersFile)), "onetouch.txt"));
             server.LoadPositions(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(server.usersFile)), "positions.txt"));
+            server.LoadOneTouch(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(server.usersFile)), "onetouch.txt"));
             List<string> queues = new List<string> {
                 config.getAsReqTopic() ?? "OMS.AS.REQ", config.getNewOrdTopic() ?? "OMS.ORD.NEW",
                 config.getModOrdTopic() ?? "OMS.ORD.MOD", config.getCancelOrdTopic() ?? "OMS.ORD.CNCL",
@@ -399,6 +403,47 @@ namespace OmsServer
             byte[] encoded = MessageTransformerHelper.encode(order.Status);
             history.Add(new KeyValuePair<long, byte[]>(order.Status.getTransID(), encoded));
             Send(session.GetTopic(LoginTopic(order.Owner)), session.CreateBytesMessage(encoded));
+            PushBuyingPower(order.Status.getOrderingUserCode(), order.Status.getProductType());
+        }
+
+        // A client's buying power of a product: its limits, less what its open positions use and
+        // what its open orders here block (the remaining quantity at the order's price).
+        double BuyingPower(string client, int product)
+        {
+            double bp = -Used(client, product);
+            foreach (string[] limit in limits)
+                if (IsClient(limit[0], client) && (int)Enum.Parse(typeof(ProductTypeValue), limit[2]) == product)
+                    bp += double.Parse(limit[4], System.Globalization.CultureInfo.InvariantCulture);
+            foreach (Order order in orders)
+            {
+                OrderStatusDTO o = order.Status;
+                if (IsClient(o.getOrderingUserCode(), client) && o.getProductType() == product
+                    && o.getOrderStatus() != (int)OrderStatusValues.CAN && o.getOrderStatus() != (int)OrderStatusValues.REJ)
+                    bp -= o.getRemainingQty() * o.getPrice();
+            }
+            return bp;
+        }
+
+        // When the client's buying power of the product has changed, every session is told (BPUPD:
+        // UserCode, ProductType as 023 names it, TotalBP) on the topic its subscribeToService takes.
+        void PushBuyingPower(string client, int product)
+        {
+            if (string.IsNullOrEmpty(client)) return;
+            client = users.Keys.FirstOrDefault(login => IsClient(login, client)) ?? client;   // as the OMS spells its users
+            double bp = BuyingPower(client, product), last;
+            string key = client.ToUpperInvariant() + "|" + product;
+            if (pushedBP.TryGetValue(key, out last) && last == bp) return;
+            pushedBP[key] = bp;
+            foreach (string login in new HashSet<string>(sessions.Values))
+            {
+                IMapMessage message = session.CreateMapMessage();
+                message.Properties.SetString("MessageType", "BPUPD");
+                message.Properties.SetString("UserCode", client);
+                message.Properties.SetString("ProductType", ((ProductTypeValue)product).ToString());
+                message.Properties.SetDouble("TotalBP", bp);
+                Send(session.GetTopic("OMS.SURV.RES." + login), message);
+            }
+            Console.WriteLine(DateTime.Now + " BPUPD " + client + " " + (ProductTypeValue)product + " " + bp);
         }
 
         OMSDTO NewOrder(NewOrderDTO request, string sessionKey)
@@ -770,6 +815,8 @@ namespace OmsServer
             from.Val[c.Side + 2] += sign * c.Value;
             to.Qty[c.Side + 4] += sign * r.getQty();
             to.Val[c.Side + 4] += sign * c.Value;
+            PushBuyingPower(r.getOrderingUserCode(), r.getFromProductType());
+            PushBuyingPower(r.getOrderingUserCode(), r.getToProductType());
         }
 
         // A conversion not yet cancelled is taken back.
