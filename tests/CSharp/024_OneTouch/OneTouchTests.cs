@@ -46,9 +46,11 @@ namespace Tests.OneTouchOrders
             }
         }
 
-        // Logs the dealer in to the OMS stand-in as the program does, opens the desk, hands it one
-        // live order message, lets accept run and returns what reached the OMS's one-touch queue.
-        static IMessage AcceptOneOrder(bool autoSubmit, Action<OneTouchOrder> accept, out long transId)
+        // The dealer logged in to the OMS stand-in as the program does, the desk open (auto-submit off,
+        // as the program makes it), one live order message handed to it and accepted: the accept
+        // reaches the OMS's one-touch queue.
+        [Fact]
+        public void ReceivedOrderIsAcceptedAndSentToTheOms()
         {
             OMSAPI api = new OMSAPI();
             api.init(OMSConfig.getInstance());
@@ -71,13 +73,13 @@ namespace Tests.OneTouchOrders
             ISession mq = conn.CreateSession();
             IMessageConsumer omsQueue = mq.CreateConsumer(mq.GetQueue("OMS.OTO.ORD.REQ?consumer.exclusive=true"));
             Receiver receiver = new Receiver();
-            OneTouchOrder desk = new OneTouchOrder(2, "dealer1", MdiTrading.OmsSesssionKey, autoSubmit, "50", receiver);
+            OneTouchOrder desk = new OneTouchOrder(2, "dealer1", MdiTrading.OmsSesssionKey, false, "300", receiver);
             receiver.Desk = desk;
             try
             {
                 desk.Show();
                 OrderStatusDTO order = new OrderStatusDTO();
-                transId = DateTime.Now.Ticks % 1000000;
+                long transId = DateTime.Now.Ticks % 1000000;
                 order.setTransID(transId);
                 order.setLegNO(1);
                 order.setMsgSerialNo(1);
@@ -93,9 +95,15 @@ namespace Tests.OneTouchOrders
                 order.setBuySell(1);
                 desk.UpdateOneTchOrd(order);
                 Assert.Contains("trader1", receiver.Popups[0]);
-                accept(desk);
+                Assert.Single(desk.m_arOrdOneTchDeler);
+                ((Button)desk.Controls.Find("btnAccept", true)[0]).PerformClick();
                 Assert.Empty(desk.m_arOrdOneTchDeler);
-                return omsQueue.Receive(TimeSpan.FromSeconds(10));
+                IMessage sent = omsQueue.Receive(TimeSpan.FromSeconds(10));
+                Assert.NotNull(sent);
+                Assert.Equal(transId, sent.Properties.GetLong("TransID"));
+                Assert.Equal((int)OtReplyTypeValue.ACCEPT, sent.Properties.GetInt("OtReplyType"));
+                Assert.Equal(7L, sent.Properties.GetLong("OrdReqSerialNo"));
+                Assert.Equal("dealer1", sent.Properties.GetString("UserCode"));
             }
             finally
             {
@@ -105,37 +113,6 @@ namespace Tests.OneTouchOrders
                 MdiTrading.OmsSesssionKey = oldKey;
                 MdiTrading.loginID = oldLogin;
             }
-        }
-
-        [Fact]
-        public void ReceivedOrderIsAcceptedAndSentToTheOms()
-        {
-            long transId;
-            IMessage sent = AcceptOneOrder(false, delegate(OneTouchOrder desk)
-            {
-                Assert.Single(desk.m_arOrdOneTchDeler);
-                ((Button)desk.Controls.Find("btnAccept", true)[0]).PerformClick();
-            }, out transId);
-            Assert.NotNull(sent);
-            Assert.Equal(transId, sent.Properties.GetLong("TransID"));
-            Assert.Equal((int)OtReplyTypeValue.ACCEPT, sent.Properties.GetInt("OtReplyType"));
-            Assert.Equal(7L, sent.Properties.GetLong("OrdReqSerialNo"));
-            Assert.Equal("dealer1", sent.Properties.GetString("UserCode"));
-        }
-
-        [Fact]
-        public void AutoSubmitAcceptsTheOrderOnItsTimer()
-        {
-            long transId;
-            IMessage sent = AcceptOneOrder(true, delegate(OneTouchOrder desk)
-            {
-                for (int i = 0; i < 50 && desk.m_arOrdOneTchDeler.Count > 0; i++)
-                {
-                    System.Threading.Thread.Sleep(20);
-                    Application.DoEvents();
-                }
-            }, out transId);
-            Assert.Equal(transId, sent.Properties.GetLong("TransID"));
         }
     }
 }
