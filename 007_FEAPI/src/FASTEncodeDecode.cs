@@ -235,17 +235,17 @@ namespace FEAPI
         }
 
         /// <summary>
-        /// Scales by 10 to the power of precision and truncates toward zero. For example, 1.2345
-        /// with precision 2 is sent as 123.
+        /// Scales by 10 to the power of precision and rounds to the nearest integer. For example,
+        /// 1.2345 with precision 2 is sent as 123, and 2450.45 (2450.4499... as a double) as 245045.
         /// </summary>
         public int encodeSignedDecimal(double value, int precision)
         {
-            return encodeSignedInteger((long)(value * Math.Pow(10, precision)));
+            return encodeSignedInteger((long)Math.Round(value * Math.Pow(10, precision)));
         }
 
         public int encodeUnsignedDecimal(double value, int precision)
         {
-            long integerValue = (long)(value * Math.Pow(10, precision));
+            long integerValue = (long)Math.Round(value * Math.Pow(10, precision));
             return encodeUnsignedInteger(integerValue);
         }
 
