@@ -642,6 +642,7 @@ namespace SubscribSymbols.MarketWatch
 
                         CellRange rng = fgcMarketAll.GetCellRange(rowNo, colNo, rowNo, colNo);
                         rng.Image = theImage;
+                        rng.Style = null;
                     }
                 }
             }            
@@ -659,6 +660,7 @@ namespace SubscribSymbols.MarketWatch
                 Img2 = fgcMarketAll.GetCellImage(nIDEvent, fgcMarketAll.ColumnCollection.IndexOf("corporate"));
                 CellRange rng = fgcMarketAll.GetCellRange(nIDEvent, 1, nIDEvent, fgcMarketAll.ColumnCollection.Count - 1);
                 rng.Image = rngImg;
+                rng.Style = null;
                 fgcMarketAll.SetCellImage(nIDEvent, fgcMarketAll.ColumnCollection.IndexOf("Alert"), Img1);
                 fgcMarketAll.SetCellImage(nIDEvent, fgcMarketAll.ColumnCollection.IndexOf("corporate"), Img2);
             }
@@ -691,8 +693,8 @@ namespace SubscribSymbols.MarketWatch
             
             CellRange rng = fgcMarketAll.GetCellRange(a_rowNo, a_colNo, a_rowNo, a_colNo);
             rng.Image = theImage;            
-            // The image is tiled over the cell in image-only mode. It stays until OnTickTimer or
-            // OnTickWithoutTimer clears it.
+            // The image is tiled over the cell in image-only mode. OnTickTimer or OnTickWithoutTimer
+            // clears it and drops this style, so the cell shows its text again.
             rng.StyleNew.Display = DisplayEnum.ImageOnly;
             rng.StyleNew.ImageAlign = ImageAlignEnum.Tile;            
         }

@@ -1534,6 +1534,7 @@ namespace SubscribSymbols.Reports
                         System.Drawing.Image img = null;
                         C1.Win.C1FlexGrid.CellRange rangeMTM = flexGrid.GetCellRange(rowIndex, i, rowIndex, i);
                         rangeMTM.Image = img;
+                        rangeMTM.Style = null;
                     }
                 }
             }
