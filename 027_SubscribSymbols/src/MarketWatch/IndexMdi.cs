@@ -51,15 +51,15 @@ namespace SubscribSymbols.MarketWatch
             m_record.SetDisplayForm(this);
             CiField field_NAME = new CiField(40);
 
-            // Fids 40, 10 and 11 must match the GetFieldByFid lookups in DoUpdate, or those
+            // Fids 40, 10 and 12 must match the GetFieldByFid lookups in DoUpdate, or those
             // lookups return null and no update is shown.
             m_record.Add(40, ref field_NAME, 7);
 
             CiField field_VALUE = new CiField(10);
             m_record.Add(10, ref field_VALUE, 1);
 
-            CiField field_PCTCHANGE = new CiField(11);
-            m_record.Add(11, ref field_PCTCHANGE, 2);
+            CiField field_PCTCHANGE = new CiField(12);
+            m_record.Add(12, ref field_PCTCHANGE, 2);
 
             m_recUpdate = new RecordUpdater();
             m_recUpdate.SetDisplayRecord(ref m_record);
@@ -163,9 +163,9 @@ namespace SubscribSymbols.MarketWatch
                 {
                     CiField field_NAME = a_rec.GetFieldByFid(40);
                     CiField field_VALUE = a_rec.GetFieldByFid(10);
-                    CiField field_PCTCHANGE = a_rec.GetFieldByFid(11);
+                    CiField field_PCTCHANGE = a_rec.GetFieldByFid(12);
 
-                    // Only the name and value are null-checked. A missing fid 11 throws here, and
+                    // Only the name and value are null-checked. A missing fid 12 throws here, and
                     // the catch below logs it.
                     if (field_NAME != null && field_VALUE != null)
                     {
