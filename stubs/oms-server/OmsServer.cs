@@ -655,14 +655,37 @@ namespace OmsServer
             return used;
         }
 
+        // A security's row of the download centre's symbol list (stubs/symbol-download/symbols), by the
+        // names of the list's '#' line; empty when the list does not hold it.
+        Dictionary<string, string> Listed(string venue, string scrip)
+        {
+            Dictionary<string, string> row = new Dictionary<string, string>();
+            string list = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(usersFile)), "../symbol-download/symbols/symbol_list_" + venue.ToLower() + "_1.csv");
+            if (!File.Exists(list)) return row;
+            string[] lines = File.ReadAllLines(list), names = lines[0].TrimStart('#').Split(',');
+            string[] cells = lines.Skip(1).Select(l => l.Split(',')).FirstOrDefault(c => c.Length > 1 && c[1] == scrip);
+            for (int i = 0; cells != null && i < Math.Min(names.Length, cells.Length); i++) row[names[i]] = cells[i];
+            return row;
+        }
+
+        static double Number(Dictionary<string, string> row, string name, double otherwise)
+        {
+            string text;
+            double value;
+            return row.TryGetValue(name, out text) && double.TryParse(text, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out value) ? value : otherwise;
+        }
+
         // The positions report (method 29) of a client, on a venue or all: its day per security and
-        // product (Intraday, with the quantities its open orders here still wait for), its buying
-        // power per product (Cash) and its purchases, sales and deposits (BPDet, one row).
+        // product (Intraday, with the quantities its open orders here still wait for, and the
+        // security's ISIN, market lot, units, strike and last price known here, its closing rate, from
+        // the symbol list; price and general multipliers 1; nothing booked apart from the day's
+        // values), its buying power per product (Cash) and its purchases, sales and deposits (BPDet, one row).
         DataTable[] Portfolio(string client, string venue)
         {
-            DataTable intraday = Table("Intraday", 2, "VenueCode", "VenueScripCode", "ProductType", "BoughtQty", "SoldQty", "BuyValNew", "SellValNew",
+            DataTable intraday = Table("Intraday", 3, "VenueCode", "VenueScripCode", "ISIN", "ProductType", "BoughtQty", "SoldQty", "BuyValNew", "SellValNew",
                 "PendingBoughtQty", "PendingSoldQty", "CONVERTEDBUYQTY", "CONVERTEDBUYVAL", "CONVERTEDSELLQTY", "CONVERTEDSELLVAL",
-                "RECEIVEDBUYQTY", "RECEIVEDBUYVAL", "RECEIVEDSELLQTY", "RECEIVEDSELLVAL");
+                "RECEIVEDBUYQTY", "RECEIVEDBUYVAL", "RECEIVEDSELLQTY", "RECEIVEDSELLVAL",
+                "LOTSIZE", "Units", "StrikePrice", "LastTradePrice", "BookedPandL", "PRICENUM", "PRICEDEN", "GENNUM", "GENDEN");
             double[] bought = new double[2], sold = new double[2];   // CASH, the other products
             foreach (Position p in positions)
             {
@@ -675,8 +698,10 @@ namespace OmsServer
                         && o.getOrderStatus() != (int)OrderStatusValues.CAN && o.getOrderStatus() != (int)OrderStatusValues.REJ)
                         pending[o.getBuySell() == (int)BuySellValues.BUY ? 0 : 1] += o.getRemainingQty();
                 }
-                intraday.Rows.Add(p.Venue, p.Scrip, p.Product, p.Qty[0], p.Qty[1], p.Val[0], p.Val[1], pending[0], pending[1],
-                    p.Qty[2], p.Val[2], p.Qty[3], p.Val[3], p.Qty[4], p.Val[4], p.Qty[5], p.Val[5]);
+                Dictionary<string, string> listed = Listed(p.Venue, p.Scrip);
+                intraday.Rows.Add(p.Venue, p.Scrip, listed.ContainsKey("ISIN") ? listed["ISIN"] : "", p.Product, p.Qty[0], p.Qty[1], p.Val[0], p.Val[1], pending[0], pending[1],
+                    p.Qty[2], p.Val[2], p.Qty[3], p.Val[3], p.Qty[4], p.Val[4], p.Qty[5], p.Val[5],
+                    Number(listed, "MarketLot", 1), Number(listed, "Units", 1), Number(listed, "StrikePrice", 0), Number(listed, "ClosingRate", 0), 0, 1, 1, 1, 1);
                 int kind = p.Product == (int)ProductTypeValue.CASH ? 0 : 1;
                 bought[kind] += p.Val[0];
                 sold[kind] += p.Val[1];
