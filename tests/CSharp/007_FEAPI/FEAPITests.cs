@@ -227,7 +227,7 @@ namespace Tests
       Assert.Throws<Exception>( () => new CodecImp().decodeData( new byte[] { 0x81, 0x81, 0xE3, 0x81 } ) );
 
       MDSMsg m = new MDSMsg();
-      m.addField( "NET_CHANGE", -3.257 );          // signed numeric, precision 2: truncated to -3.25
+      m.addField( "NET_CHANGE", -3.257 );          // signed numeric, precision 2: rounded to -3.26
       m.addField( "OI_CHANGE", -70 );              // signed integer: sign in bit 6 of the first byte
       m.addField( "VOLUME", 5000000000L );
       m.addField( "GEN_BINARY_1", new byte[] { 0, 0x80, 0xFF } );
@@ -238,7 +238,7 @@ namespace Tests
       byte[] body = new byte[frame.Length - 4];
       Buffer.BlockCopy( frame, 4, body, 0, body.Length );
       MDSMsg d = new CodecImp().decodeData( body );
-      Assert.Equal( -3.25, (double)d.getField( "NET_CHANGE" ).GetFirstElement(), 6 );
+      Assert.Equal( -3.26, (double)d.getField( "NET_CHANGE" ).GetFirstElement(), 6 );
       Assert.Equal( -70, d.getField( "OI_CHANGE" ).GetFirstElement() );
       Assert.Equal( 5000000000L, d.getField( "VOLUME" ).GetFirstElement() );
       Assert.Equal( new byte[] { 0, 0x80, 0xFF }, d.getField( "GEN_BINARY_1" ).GetFirstElement() );

@@ -47,27 +47,12 @@ Namespace Surveillance028
     ''' </summary>
     <Collection("Surveillance session")>
     Public Class OneTouchJoinTests
-        Private ReadOnly Session As SurveillanceSession
         Private ReadOnly Main As MainWindow
 
         Public Sub New(ByVal session As SurveillanceSession)
-            Me.Session = session
             Main = session.Main
+            session.Show()
         End Sub
-
-        Private Function Window(ByVal Caption As String) As ToolStripMenuItem
-            Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
-            Return mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Caption)
-        End Function
-
-        ''' <summary>Window > Market Watch with the symbols added.</summary>
-        Private Function OpenWatch(ByVal ParamArray Symbols() As String) As Watch
-            Session.Show()
-            Window("Market Watch").PerformClick()
-            Dim watch As Watch = Main.MdiChildren.OfType(Of Watch).Last()
-            watch.AddSymbolsToWatch(Symbols.Select(Function(s) New SelectedSymbol With {.strExchange = "NSE", .strSymbol = s, .strSeries = "EQ"}).ToList(), New List(Of Integer))
-            Return watch
-        End Function
 
         Private Shared Sub SelectRow(ByVal watch As Watch, ByVal Symbol As String)
             watch.fgcMarketAll.Select(watch.GetSymbolsRec().Values.First(Function(r) r.p_strName = Symbol).p_RowIndex, 1)
@@ -103,13 +88,21 @@ Namespace Surveillance028
 
         <Fact>
         Public Sub AlertSetInTheWatchFiresPastItsLevelThroughTheHost()
-            Dim watch As Watch = OpenWatch("RELIANCE", "TCS")
+            Dim watch As Watch = OpenWatch(Main, "RELIANCE", "TCS")
             Try
                 AlertDialog(watch, "RELIANCE", "Set", "2451")
                 AlertDialog(watch, "TCS", "Set", "3300")
                 ' TCS's 3301.00 passes its level: the host shows the alert in the status bar
                 Wait(Function() SurveillanceSession.Status(Main).Contains("TCS"))
                 Assert.Contains("3300.00", SurveillanceSession.Status(Main))
+                Assert.StartsWith("Last Traded Price of ", SurveillanceSession.Status(Main))     ' the alert's caption
+                ' and its title, with the text in the program's log
+                Dim log As String = Surveillance.Logging.Logger.GetNewLogFilename()
+                Wait(Function()
+                         Using r As New IO.StreamReader(New IO.FileStream(log, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                             Return r.ReadToEnd().Contains("Alert : Last Traded Price of ")
+                         End Using
+                     End Function)
                 ' RELIANCE's 2451.00 only reaches its level: over the next rounds of the feed nothing else fires
                 For i As Integer = 0 To 150
                     Application.DoEvents()
@@ -128,7 +121,7 @@ Namespace Surveillance028
         Public Sub CompanyReportsOfTheWatchReachTheBrowser()
             Dim opened As String = "/tmp/trading-browser/urls.txt"
             IO.File.Delete(opened)
-            Dim watch As Watch = OpenWatch("TCS")
+            Dim watch As Watch = OpenWatch(Main, "TCS")
             Try
                 SelectRow(watch, "TCS")
                 Dim info As ToolStripMenuItem = WatchMenu(watch, "contextMnuCompanyInfo")
@@ -182,7 +175,7 @@ Namespace Surveillance028
             conn.Start()
             Dim traderTopic As IMessageConsumer = Pushed(conn, "trader1")
             Try
-                Window("One Touch Orders").PerformClick()
+                ClickMenu(Main, "Window", "One Touch Orders")
                 Dim desk As OneTouch.OneTouchOrder = Application.OpenForms.OfType(Of OneTouch.OneTouchOrder).Single()
                 Assert.True(desk.Visible)
                 ' the orders of the OMS stand-in's data file, placed by trader1, wait for the dealer

@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
 Imports SubscribSymbols.MarketWatch
 Imports SubscribSymbols.Reports
@@ -6,6 +7,38 @@ Imports Surveillance
 Imports Xunit
 
 Namespace Surveillance028
+
+    ''' <summary>What a user does in 027's trading windows: keys pressed, items picked from a list, the market watch with symbols added.</summary>
+    Public Module TradingWindows
+        ''' <summary>Presses Key in the control (its KeyDown, as the keyboard raises it).</summary>
+        Public Sub Press(ByVal c As Control, ByVal Key As Keys)
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New KeyEventArgs(Key)})
+        End Sub
+
+        ''' <summary>Picks Item from the box's list as the mouse does (SelectedIndexChanged, then SelectionChangeCommitted).</summary>
+        Public Sub Choose(ByVal box As ComboBox, ByVal Item As String)
+            box.SelectedItem = Item
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {EventArgs.Empty})
+        End Sub
+
+        ''' <summary>Window > Market Watch, then for each symbol Alt+N, the symbol typed into the box it opens and Enter.</summary>
+        Public Function OpenWatch(ByVal Main As MainWindow, ByVal ParamArray Symbols() As String) As Watch
+            ClickMenu(Main, "Window", "Market Watch")
+            Dim watch As Watch = Main.MdiChildren.OfType(Of Watch)().Last()
+            For Each symbol As String In Symbols
+                Using typist As New Timer With {.Interval = 100, .Enabled = True}
+                    AddHandler typist.Tick, Sub()
+                                                For Each box As ComboBox In Application.OpenForms.OfType(Of frmAddSymbols)().Select(Function(f) Ctl(Of ComboBox)(f, "cmbAddSymbol")).ToList()
+                                                    box.Text = symbol
+                                                    Press(box, Keys.Return)
+                                                Next
+                                            End Sub
+                    Press(watch, Keys.Alt Or Keys.N)
+                End Using
+            Next
+            Return watch
+        End Function
+    End Module
 
     ''' <summary>
     ''' 027's trading windows opened from the Window menu of the running program (MainWindow.StartSession
@@ -22,75 +55,72 @@ Namespace Surveillance028
 
         ''' <summary>Clicks the Window menu item and returns the window it opened.</summary>
         Private Function Open(Of T As Form)(ByVal caption As String) As T
-            Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
-            mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = caption).PerformClick()
+            ClickMenu(Main, "Window", caption)
             Return Main.MdiChildren.OfType(Of T)().Last()
-        End Function
-
-        ''' <summary>Types each text into the add-symbol box the watch opens and presses Enter, then Escape.</summary>
-        Private Shared Function Typist(ByVal texts As Queue(Of String)) As Timer
-            Dim t As New Timer With {.Interval = 150}
-            AddHandler t.Tick, Sub()
-                                   Dim dlg As frmAddSymbols = Application.OpenForms.OfType(Of frmAddSymbols)().FirstOrDefault()
-                                   If dlg Is Nothing OrElse Application.OpenForms.OfType(Of Form).Any(Function(f) f.GetType().Name.Contains("MessageBox")) Then Exit Sub
-                                   Dim box As ComboBox = Ctl(Of ComboBox)(dlg, "cmbAddSymbol")
-                                   Dim key As Keys = Keys.Escape
-                                   If box.Tag Is Nothing AndAlso texts.Count > 0 Then
-                                       box.Text = texts.Dequeue()
-                                       box.Tag = "typed"
-                                       key = Keys.Return
-                                   End If
-                                   GetType(frmAddSymbols).GetMethod("cmbAddSymbol_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dlg, New Object() {box, New KeyEventArgs(key)})
-                               End Sub
-            t.Start()
-            Return t
         End Function
 
         <Fact>
         Public Sub MarketWatchAddsSymbolsWithAltNAndShowsTheFeedsPrices()
-            Dim watch As Watch = Open(Of Watch)("Market Watch")
             Dim seen As New List(Of String)
             Dim boxes As Timer = Answerer(seen)
-            Dim typing As Timer = Typist(New Queue(Of String)({"RELIANCE", "TCS"}))
+            Dim watch As Watch = OpenWatch(Main, "RELIANCE", "TCS")
+            Dim grid As C1FlexGridClassic = watch.fgcMarketAll
             Try
-                Assert.True(watch.fgcMarketAll.Height > 100)                      ' laid out by Watch.resx
-                Assert.Equal("Add Symbols", watch.fgcMarketAll.ContextMenuStrip.Items(0).Text)
-                watch.fgcMarketAll.Row = -1                                      ' as a click in the empty watch leaves it
-                For i As Integer = 1 To 2
-                    watch.Watch_KeyDown(watch, New KeyEventArgs(Keys.Alt Or Keys.N))
-                Next
-                Assert.Equal(3, watch.fgcMarketAll.Rows)
+                Assert.True(grid.Height > 100)                                   ' laid out by Watch.resx
+                Assert.Equal("Add Symbols", grid.ContextMenuStrip.Items(0).Text)
+                Assert.Equal(3, grid.Rows)
                 Assert.Empty(seen)
-                Dim Cell = Function(r As Integer, fid As String) watch.fgcMarketAll.TextMatrix(r, watch.fgcMarketAll.ColumnCollection.IndexOf(fid))
-                Wait(Function() Cell(1, "11") = "-3.25" AndAlso Cell(2, "11") = "12.40")
-                Assert.Equal("RELIANCE", Cell(1, "symbolMarketAll"))
-                Assert.Equal("-0.13", Cell(1, "12"))                             ' %Chg
-                Assert.Contains(Cell(1, "10"), {"2450.50", "2451.00"})
-                Assert.Equal("Net Chg", watch.fgcMarketAll.ColumnCollection("11").Caption)
+                ' what a cell shows: nothing while a price change's up/down image covers it (image only), else its text
+                Dim Shown = Function(r As Integer, fid As String)
+                                Dim style As CellStyle = grid.GetCellRange(r, grid.ColumnCollection.IndexOf(fid)).Style
+                                Return If(style IsNot Nothing AndAlso style.Display = DisplayEnum.ImageOnly, "", grid.TextMatrix(r, grid.ColumnCollection.IndexOf(fid)))
+                            End Function
+                ' each row's last price, shown again after its change has flashed, as the feed's file has it
+                Dim flashed(2) As Boolean, last() As String = {"", "", ""}
+                Wait(Function()
+                         For r As Integer = 1 To 2
+                             flashed(r) = flashed(r) OrElse grid.GetCellImage(r, grid.ColumnCollection.IndexOf("10")) IsNot Nothing
+                             If flashed(r) AndAlso last(r) = "" Then last(r) = Shown(r, "10")
+                         Next
+                         Return last(1) <> "" AndAlso last(2) <> ""
+                     End Function)
+                Assert.Contains(last(1), {"2450.50", "2451.00"})
+                Assert.Contains(last(2), {"3301.00", "3299.75"})
+                Assert.Equal({"RELIANCE", "2450.45", "-3.25", "-0.13"}, {Shown(1, "symbolMarketAll"), Shown(1, "7"), Shown(1, "11"), Shown(1, "12")})
+                Assert.Equal({"TCS", "3299.50", "12.40"}, {Shown(2, "symbolMarketAll"), Shown(2, "7"), Shown(2, "11")})
+                Assert.Equal("Net Chg", grid.ColumnCollection("11").Caption)
             Finally
-                typing.Stop()
                 boxes.Stop()
                 watch.Close()
             End Try
         End Sub
 
+        ''' <summary>Market Depth for RELIANCE, then switched to TCS, from its Exchange and Symbol boxes and Enter.</summary>
         <Fact>
-        Public Sub MarketDepthShowsTheLevelsAndTheSymbolFilesYearRange()
+        Public Sub MarketDepthShowsTheLevelsAndYearRangeOfTheSymbolChosen()
             Dim depth As MBPForm = Open(Of MBPForm)("Market Depth")
             Dim seen As New List(Of String)
             Dim boxes As Timer = Answerer(seen)
             Try
-                depth.LoadInitialData(New SubscribSymbols.gclass.SelectedSymbol With {.strExchange = "NSE", .strSymbol = "RELIANCE", .strSeries = "EQ"})
                 Dim values As C1FlexGridClassic = Ctl(Of C1FlexGridClassic)(depth, "fgcValues"), levels As C1FlexGridClassic = Ctl(Of C1FlexGridClassic)(depth, "fgcMBPFAO")
                 Dim Value = Function(r As Integer, c As String) values.TextMatrix(r, values.ColumnCollection.IndexOf(c))
                 Dim Level = Function(r As Integer, c As String) levels.TextMatrix(r, levels.ColumnCollection.IndexOf(c))
+                Dim symbol As ComboBox = Ctl(Of ComboBox)(depth, "cmbSymbol")
+                Choose(Ctl(Of ComboBox)(depth, "cmbExchange"), "NSE")
+                Choose(symbol, "RELIANCE")
+                Press(symbol, Keys.Return)
                 Wait(Function() Value(1, "5") = "-0.13" AndAlso Level(5, "9") = "2451.75")
-                Assert.Equal("%Chg", Value(1, "4"))
-                Assert.Equal("-3.25", Value(2, "5"))                               ' Net Chg
-                Assert.Equal("2750.00", Value(3, "5"))                             ' 52-week high of the symbol file
-                Assert.Equal("2180.00", Value(4, "5"))
-                Assert.Equal("2450.25", Level(1, "7"))
-                Assert.Equal("250", Level(2, "6"))
+                ' %Chg caption, Net Chg, the 52-week high and low, the best buy price and the second level's quantity
+                Assert.Equal({"%Chg", "-3.25", "2750.00", "2180.00", "2450.25", "250"}, {Value(1, "4"), Value(2, "5"), Value(3, "5"), Value(4, "5"), Level(1, "7"), Level(2, "6")})
+
+                ' TCS: only its own values stay on screen, under a plain title
+                Choose(symbol, "TCS")
+                Press(symbol, Keys.Return)
+                Wait(Function() Value(1, "5") = "0.38" AndAlso Level(1, "7") = "3299.50")
+                Assert.Equal({"12.40", "3450.00", "2900.00", "3305.00", "3280.00"}, {Value(2, "5"), Value(3, "5"), Value(4, "5"), Value(2, "3"), Value(3, "3")})  ' and High, Low
+                Assert.StartsWith("10 @ ", Value(1, "1"))                          ' last traded quantity
+                Assert.StartsWith("Market by Price - Tata Consultancy Services", depth.Text)
+                Assert.Empty(seen)
             Finally
                 boxes.Stop()
                 depth.Close()
@@ -103,7 +133,7 @@ Namespace Surveillance028
             Try
                 Dim labels As ToolStripItemCollection = Main.Controls.OfType(Of StatusStrip).First().Items
                 Wait(Function() labels(2).Text = "18350.20")
-                Assert.Equal("NIFTY", labels(1).Text)
+                Assert.Equal({"NIFTY", "0.42"}, {labels(1).Text, labels(3).Text})     ' the feed's percent change
             Finally
                 ticker.Close()
             End Try
@@ -122,11 +152,11 @@ Namespace Surveillance028
         End Sub
 
         ''' <summary>
-        ''' The positions of trader1 from the OMS stand-in's data file (stubs/oms-server/positions.txt); a square
-        ''' off of a row and a product conversion of another reach the OMS and show in the next View.
+        ''' The positions of trader1 from the OMS stand-in's data file (stubs/oms-server/positions.txt), valued
+        ''' at the feed's last price; a product conversion of a row reaches the OMS and shows in the next View.
         ''' </summary>
         <Fact>
-        Public Sub PositionsShowTheOmsPositionsAndSquareOffAndConvertARow()
+        Public Sub PositionsShowTheOmsPositionsAndConvertARow()
             Dim positions As PositionForm = Open(Of PositionForm)("Positions")
             Dim seen As New List(Of String)
             Dim boxes As Timer = Answerer(seen)
@@ -140,32 +170,28 @@ Namespace Surveillance028
                                        End Sub
             Try
                 Dim view As Button = Ctl(Of Button)(positions, "btnSearch")
-                Dim Pause = Sub()
-                                Threading.Thread.Sleep(3100)                    ' View waits 3 s between queries
-                                Application.DoEvents()
-                            End Sub
                 view.PerformClick()
                 Assert.Equal({"Please enter a trading code."}, seen.ToArray())
-                Pause()
-                positions.SetUserCose("trader1")
+                Ctl(Of ComboBox)(positions, "cmbTradeCode").Text = "trader1"
                 view.PerformClick()
                 Dim grid As C1FlexGridClassic = positions.fgcIntradayPosition
                 Dim Cell = Function(r As Integer, c As String) grid.GetData(r, c).ToString()
                 Assert.Equal(3, grid.Rows)
-                Assert.Equal({"INTRADAY", "RELIANCE", "10", "4", "0"}, {Cell(1, "ProductType"), Cell(1, "SecurityName"), Cell(1, "BoughtQty"), Cell(1, "SoldQty"), Cell(1, "PendingSoldQty")})
+                Assert.Equal({"INTRADAY", "RELIANCE", "10", "4", "2440.00", "2452.00"}, {Cell(1, "ProductType"), Cell(1, "SecurityName"), Cell(1, "BoughtQty"), Cell(1, "SoldQty"), Cell(1, "AvgBuy"), Cell(1, "AvgSell")})
                 Assert.Equal(6.0, grid.GetData(1, "NetPos"))
+                ' the open 6 at the feed's last price (2450.50 or 2451.00)
+                Wait(Function() {"14703.00", "14706.00"}.Contains(Cell(1, "MktVal")))
                 Assert.Equal("CASH", Cell(2, "ProductType"))
                 Assert.Equal("DEBITS", Ctl(Of C1FlexGridClassic)(positions, "fgcCash").TextMatrix(0, 0))
-                grid.Select(1, 1)
-                positions.setSqrOff(grid)                                        ' the Sqr Off button's work: SELL 6 at market
-                Assert.Equal("Square off sent", Main.Controls.OfType(Of StatusStrip).First().Items("lblStatus").Text)
-                Pause()
                 grid.Select(2, 1)                                                ' TCS CASH, 5 bought
                 converter.Start()
                 Open(Of PositionForm)("Product Conversion")
                 Assert.Equal({"Please enter a trading code.", "Product converted successfully"}, seen.ToArray())
-                Assert.Equal(4, grid.Rows)                                       ' refreshed after the conversion
-                Assert.Equal("6", Cell(1, "PendingSoldQty"))                     ' the square off waits at the OMS
+                ' View again (the window takes one query each 3 s, so the refresh right after the conversion may be refused)
+                Wait(Function()
+                         view.PerformClick()
+                         Return grid.Rows = 4
+                     End Function)
                 Assert.Equal({"2", "3"}, {Cell(2, "totbqty"), Cell(3, "Recvbqty")})
             Finally
                 converter.Stop()

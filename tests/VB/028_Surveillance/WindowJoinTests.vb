@@ -190,25 +190,18 @@ Namespace Surveillance028
     ''' <summary>019's Graph from the Window menu of the running program, for the row chosen in the market watch.</summary>
     <Collection("Surveillance session")>
     Public Class GraphJoinTests
-        Private ReadOnly Session As SurveillanceSession
         Private ReadOnly Main As MainWindow
 
         Public Sub New(ByVal session As SurveillanceSession)
-            Me.Session = session
             Main = session.Main
+            session.Show()
         End Sub
 
         <Fact>
         Public Sub GraphFromTheWindowMenuChartsTheWatchRowFromTheFeed()
-            Session.Show()
-            Dim watch As SubscribSymbols.MarketWatch.Watch = Main.objMdiTrading.LoadWorkspaces()
-            watch.MdiParent = Main
-            watch.Show()
-            Dim tcs As New SubscribSymbols.gclass.SelectedSymbol With {.strExchange = "NSE", .strSymbol = "TCS", .strSeries = "EQ"}
-            watch.AddSymbolsToWatch(New List(Of SubscribSymbols.gclass.SelectedSymbol) From {tcs}, New List(Of Integer))
+            Dim watch As SubscribSymbols.MarketWatch.Watch = OpenWatch(Main, "TCS")
             watch.fgcMarketAll.Select(1, 1)
-            Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
-            mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Graph").PerformClick()
+            ClickMenu(Main, "Window", "Graph")
             Dim graph As LorvaNor.Graph = Main.MdiChildren.OfType(Of LorvaNor.Graph).Single()
             Try
                 ' the feed's intraday reply for the row's symbol fills the price series
