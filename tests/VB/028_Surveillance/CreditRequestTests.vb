@@ -149,7 +149,7 @@ Namespace Surveillance028
 
         ''' <summary>
         ''' Transactions -> Live Updation: the buying power that the OMS pushes to the program's session
-        ''' (BPUPD) when trader1's own front end places an order and converts a product; once closed, the
+        ''' (BPUPD) when a dealer's own front end (dealer1) places an order and converts a product; once closed, the
         ''' screen opens again on the next push.
         ''' </summary>
         <Fact>
@@ -163,45 +163,45 @@ Namespace Surveillance028
             Dim BP = Function(product As String) As Object
                          If EventHandler.objfrmLiveUpdation Is Nothing Then Return Nothing
                          Dim rows = EventHandler.objfrmLiveUpdation.Controls.OfType(Of DataGridView)().Single().Rows.Cast(Of DataGridViewRow)()
-                         Dim row As DataGridViewRow = rows.FirstOrDefault(Function(r) CStr(r.Cells("UserCode").Value) = "trader1" AndAlso CStr(r.Cells("ProductType").Value) = product)
+                         Dim row As DataGridViewRow = rows.FirstOrDefault(Function(r) CStr(r.Cells("UserCode").Value) = "dealer1" AndAlso CStr(r.Cells("ProductType").Value) = product)
                          Return If(row Is Nothing, Nothing, row.Cells("BP").Value)
                      End Function
             Try
                 Dim login As New OMSMessagingAPI.Messages.AS.Request.AuthenticationRequestDTO
-                login.getDTOHeader().setLoginID("trader1")
-                login.setLoginPassword("trader1pw")
+                login.getDTOHeader().setLoginID("dealer1")
+                login.setLoginPassword("dealer1pw")
                 login.setChannel(4)
                 Dim key As String = trader.login(login).getDTOHeader().getSessionKey()
                 ClickMenu(main, "Transactions", "Live Updation")
-                ' trader1 buys 2 RELIANCE INTRADAY at 2450
+                ' dealer1 buys 2 TCS INTRADAY at 3300
                 Dim order = factory.getNewOrderDTO()
-                order.getDTOHeader().setLoginID("trader1")
+                order.getDTOHeader().setLoginID("dealer1")
                 order.getDTOHeader().setSessionKey(key)
-                order.setOrderingUserCode("trader1") : order.setEnteringUserCode("trader1")
-                order.setVenueCode("NSE") : order.setVenueScripCode("RELIANCE") : order.setSecurityCode("RELIANCE")
+                order.setOrderingUserCode("dealer1") : order.setEnteringUserCode("dealer1")
+                order.setVenueCode("NSE") : order.setVenueScripCode("TCS") : order.setSecurityCode("TCS")
                 order.setBuySell(1) : order.setProductType(2) : order.setChannel(4) : order.setPriceCondition(2) : order.setSegment(1)
-                order.setQty(2) : order.setPrice(2450)
+                order.setQty(2) : order.setPrice(3300)
                 Dim transID As Long = CType(trader.placeOrder(order), OMSMessagingAPI.Messages.Order.Response.NewOrderResponseDTO).getTransID()
                 Wait(Function() BP("INTRADAY") IsNot Nothing)
                 Dim intraday As Double = CDbl(BP("INTRADAY"))
-                ' one RELIANCE of the INTRADAY position (bought at 2440, stubs/oms-server/positions.txt) converted to CASH
+                ' one TCS of dealer1's INTRADAY position (sold at 3310, stubs/oms-server/positions.txt) converted to CASH
                 Dim conversion = factory.getProductTypeConversionRequestDTO()
-                conversion.getDTOHeader().setLoginID("trader1")
+                conversion.getDTOHeader().setLoginID("dealer1")
                 conversion.getDTOHeader().setSessionKey(key)
-                conversion.setOrderingUserCode("trader1") : conversion.setEnteringUserCode("trader1")
-                conversion.setVenueCode("NSE") : conversion.setVenueScripCode("RELIANCE") : conversion.setSecurityCode("RELIANCE")
+                conversion.setOrderingUserCode("dealer1") : conversion.setEnteringUserCode("dealer1")
+                conversion.setVenueCode("NSE") : conversion.setVenueScripCode("TCS") : conversion.setSecurityCode("TCS")
                 conversion.setFromProductType(2) : conversion.setToProductType(1) : conversion.setQty(1)
                 Assert.Equal(0, trader.ConvertProductType(conversion).getDTOHeader().getErrorCode())
-                Wait(Function() CDbl(BP("INTRADAY")) = intraday + 2440 AndAlso BP("CASH") IsNot Nothing)
+                Wait(Function() CDbl(BP("INTRADAY")) = intraday + 3310 AndAlso BP("CASH") IsNot Nothing)
                 ' closed, the screen opens with the next push: the order cancelled frees what it blocked
                 EventHandler.objfrmLiveUpdation.Close()
                 Dim cancel = factory.getCancelOrderDTO()
-                cancel.getDTOHeader().setLoginID("trader1")
+                cancel.getDTOHeader().setLoginID("dealer1")
                 cancel.getDTOHeader().setSessionKey(key)
-                cancel.setEnteringUserCode("trader1") : cancel.setOrderingUserCode("trader1")
+                cancel.setEnteringUserCode("dealer1") : cancel.setOrderingUserCode("dealer1")
                 cancel.setTransID(transID)
                 trader.cancelOrder(cancel)
-                Wait(Function() BP("INTRADAY") IsNot Nothing AndAlso CDbl(BP("INTRADAY")) = intraday + 2440 + 4900)
+                Wait(Function() BP("INTRADAY") IsNot Nothing AndAlso CDbl(BP("INTRADAY")) = intraday + 3310 + 6600)
             Finally
                 CType(trader, OMSMessagingAPI.Services.OMSServiceProvider).getTransporter().close()
                 CloseMain(main)
