@@ -8,10 +8,15 @@ set -u
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all BROWSER="$PWD/stubs/browser/browser.sh"
 dotnet build Trading.slnx -nologo -v:q -clp:ErrorsOnly || exit 1
-# each run starts from the data files: a new database, and a new broker with the stand-ins that keep state on it
+# each run starts from this checkout's code and data files: the database is dropped, the broker and the stand-ins
+# are stopped (those serving a port: what listens on it), and scripts/services.sh starts them again
 mariadb-admin -S /run/mysqld/mysqld.sock -uroot -f drop FLIP_SURVEILLANCE > /dev/null 2>&1
 for s in oms-server chat-server activemq; do bash stubs/$s/start.sh stop; done
 rm -rf /tmp/trading-activemq/data
+for port in 6000 8096 8095 80; do
+  kill $(ss -ltnpH "sport = :$port" | grep -o 'pid=[0-9]*' | cut -d= -f2 | sort -u) 2>/dev/null
+  for i in $(seq 1 50); do [ -z "$(ss -ltnH "sport = :$port")" ] && break; sleep 0.2; done
+done
 bash scripts/services.sh || exit 1
 RUNNER=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0; failed=0; rc=0
