@@ -23,7 +23,7 @@ namespace Charts
 		ChartItemsCollection<Note> notes = new ChartItemsCollection<Note>();
 		int[] timeScale = new int[0];
 		short[] xscales = new short[0];
-		int start, end, endTime, period = Periods.P1d, xmargin = 10;
+		int start, end, endTime, period = Periods.P1d, xmargin = 2;
 		bool intraday, logScale, xgrid = true, ygrid = true;
 		Color background = Color.White, line = Color.Black, border = Color.Gray, text = Color.Black;
 
@@ -67,7 +67,10 @@ namespace Charts
 		public int EndTime { get { return endTime; } set { endTime = value; } }
 		public bool Intraday { get { return intraday; } set { intraday = value; } }
 		public int Period { get { return period; } set { period = value; } }
-		/// <summary>Empty slots kept after the last bar, where projected studies can draw.</summary>
+		/// <summary>
+		/// Empty slots kept after the last bar, where projected studies can draw; fewer than the 3
+		/// slots that ChartView's Zoom In keeps at the end, so a zoomed view still holds the last bars.
+		/// </summary>
 		public int XMargin
 		{
 			get { return xmargin; }

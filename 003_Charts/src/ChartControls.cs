@@ -65,14 +65,27 @@ namespace Charts
 			l.Sort();
 			return l.ToArray();
 		}
+		/// <summary>
+		/// Mono's drop-downs neither scroll nor take columns, so the names go into sub-menus by their
+		/// initials ("A - L"), at most 20 to each, where every one can be picked with the mouse.
+		/// </summary>
 		internal static ToolStripDropDownMenu Fill(ToolStripDropDownMenu m, Chart chart)
 		{
-			m.MaximumSize = new Size(250, 400);
-			foreach (string n in Names()) {
-				ToolStripMenuItem t = new ToolStripMenuItem(System.Text.RegularExpressions.Regex.Replace(n, "(?<=[a-z])(?=[A-Z])", " "));
-				string name = n;
+			string[] names = Names();
+			ToolStripMenuItem group = null;
+			char first = ' ';
+			for (int i = 0; i < names.Length; i++) {
+				string name = names[i];
+				int initial = Array.FindAll(names, x => x[0] == name[0]).Length;
+				if (group == null || name[0] != names[i - 1][0] && group.DropDownItems.Count + initial > 20) {
+					group = new ToolStripMenuItem();
+					m.Items.Add(group);
+					first = name[0];
+				}
+				group.Text = first + " - " + name[0];
+				ToolStripMenuItem t = new ToolStripMenuItem(System.Text.RegularExpressions.Regex.Replace(name, "(?<=[a-z])(?=[A-Z])", " "));
 				t.Click += delegate { chart.AddIndicator(name); };
-				m.Items.Add(t);
+				group.DropDownItems.Add(t);
 			}
 			return m;
 		}
