@@ -67,7 +67,8 @@ namespace Charts
 		}
 		/// <summary>
 		/// Mono's drop-downs neither scroll nor take columns, so the names go into sub-menus by their
-		/// initials ("A - L"), at most 20 to each, where every one can be picked with the mouse.
+		/// initials ("A - D"), up to 15 to each (an initial is not split), where each can be picked
+		/// with the mouse.
 		/// </summary>
 		internal static ToolStripDropDownMenu Fill(ToolStripDropDownMenu m, Chart chart)
 		{
@@ -77,7 +78,7 @@ namespace Charts
 			for (int i = 0; i < names.Length; i++) {
 				string name = names[i];
 				int initial = Array.FindAll(names, x => x[0] == name[0]).Length;
-				if (group == null || name[0] != names[i - 1][0] && group.DropDownItems.Count + initial > 20) {
+				if (group == null || name[0] != names[i - 1][0] && group.DropDownItems.Count + initial > 15) {
 					group = new ToolStripMenuItem();
 					m.Items.Add(group);
 					first = name[0];
