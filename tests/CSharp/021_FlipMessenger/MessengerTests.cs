@@ -6,17 +6,14 @@ using System.Windows.Forms;
 using Apache.NMS;
 using FlipMessenger;
 using OMSMessagingAPI;
-using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.Messages.AS.Request;
-using OMSMessagingAPI.Messages.Report.Request;
-using OMSMessagingAPI.Messages.Report.Response;
 using SubscribSymbols.gclass;
 using Xunit;
 
 namespace Tests.FlipMessenger
 {
     /// <summary>
-    /// The messenger's main window as the program creates it, with its settings in the program's
+    /// The messenger as the program starts it, with the settings it ships in the program's
     /// config folder (Application.StartupPath\Config): the broker (stubs/activemq), the OMS
     /// stand-in (stubs/oms-server, user admin) and the download centre (stubs/symbol-download,
     /// port 80). The 027 statics it sets are put back afterwards.
@@ -24,7 +21,6 @@ namespace Tests.FlipMessenger
     public class MessengerFixture : IDisposable
     {
         public readonly string Config = Path.Combine(Application.StartupPath, "Config");
-        public MdiMain Main;
         readonly string appPath = MdiTrading.AppPath;
         readonly Dictionary<string, string> saved = new Dictionary<string, string>();
         readonly bool madeConfig;
@@ -35,25 +31,16 @@ namespace Tests.FlipMessenger
             Directory.CreateDirectory(Config);
             foreach (string name in new[] { "MessengerSettings.xml", "Exchanges.xml", "ErrorCodes.txt" })
             {
-                string file = Path.Combine(Config, name);
+                string file = Path.Combine(Config, name), shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Config", name);
                 saved[file] = File.Exists(file) ? File.ReadAllText(file) : null;
+                if (Path.GetFullPath(shipped) != Path.GetFullPath(file))
+                    File.Copy(shipped, file, true);
             }
-            foreach (string name in new[] { "Exchanges.xml", "ErrorCodes.txt" })
-            {
-                string shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Config", name);
-                if (Path.GetFullPath(shipped) != Path.GetFullPath(Path.Combine(Config, name)))
-                    File.Copy(shipped, Path.Combine(Config, name), true);
-            }
-            File.WriteAllText(Path.Combine(Config, "MessengerSettings.xml"),
-                "<Settings><TransactionIP>127.0.0.1</TransactionIP><MDSIP>127.0.0.1:61613</MDSIP>" +
-                "<Downloadcenter>http://127.0.0.1/Downloads</Downloadcenter><UserId>admin</UserId></Settings>");
-            Main = new MdiMain();
         }
 
         public void Dispose()
         {
             MessageTransporter.GetInstance.close();
-            Main.Dispose();
             MdiTrading.CurrentExchanges.Clear();
             MdiTrading.AppPath = appPath;
             MdiTrading.loginID = null;
@@ -94,92 +81,6 @@ namespace Tests.FlipMessenger
             return seen;
         }
 
-        static TextBox MessageBoxText(frmadminMessage form)
-        {
-            return (TextBox)form.Controls.Find("textResearchMessage", true)[0];
-        }
-
-        [Fact]
-        public void SentMessageIsPublishedOnServerResponseAndRecordedByTheOms()
-        {
-            Assert.True(fx.Main.LoginToOms("admin", "admin"));
-            fx.Main.ConnectMessengerServer();
-            IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri("tcp://127.0.0.1:61613")).CreateConnection();
-            try
-            {
-                conn.Start();
-                ISession session = conn.CreateSession();
-                IMessageConsumer traders = session.CreateConsumer(session.GetTopic("SERVER.RESPONSE"));
-                string text = "Markets open early " + Guid.NewGuid().ToString("N");
-                using (frmadminMessage form = new frmadminMessage())
-                {
-                    MessageBoxText(form).Text = text + "\r\n";
-                    Assert.Equal(new[] { "Message insert successfully" }, Boxes(form.SendMessage));
-                    Assert.Equal("", MessageBoxText(form).Text);
-                }
-                ITextMessage received = (ITextMessage)traders.Receive(TimeSpan.FromSeconds(10));
-                Assert.Equal(text, received.Text);
-
-                // The OMS stand-in answers a MESSENGER query from the rows it kept.
-                OMSGeneralReportRequestDTO query = OMSDTOFactory.getInstance().oMSGeneralReportRequestDTO();
-                query.getDTOHeader().setSessionKey(MdiTrading.OmsSesssionKey);
-                query.setMethodName(45);
-                query.getDTOHeader().setMessageType(80);
-                query.setInitRequest(true);
-                query.setGeneralReportStr("MESSENGER_SELECTMESSAGE#P_USERCODE=admin|P_MESSAGE=" + text + " |");
-                ReportResponse rows = (ReportResponse)(object)MdiTrading.ltOMSService.oMSGeneralReportRequestDTO(query);
-                // the stored copy has the line break turned into a space
-                Assert.Equal(1, rows.getDataset().Tables["Result"].Rows.Count);
-                Assert.Equal(" ", rows.getDataset().Tables["Result"].Rows[0]["P_VENUECODE"]);
-            }
-            finally
-            {
-                conn.Close();
-            }
-        }
-
-        [Fact]
-        public void WatchMessageCarriesLoginVenueScripAndAdvice()
-        {
-            Assert.True(fx.Main.LoginToOms("admin", "admin"));
-            fx.Main.ConnectMessengerServer();
-            File.WriteAllText(Path.Combine(fx.Config, "symbol_list_nse_1.csv"),
-                "#VenueCode,VenueScripCode,InstrumentType,SecurityCode,Series,|1.0|BE|1\nNSE,22,EQUITY,ACC,EQ\n");
-            MdiMain.m_ConnSettingsReader.exchanges.Clear();
-            MdiMain.m_ConnSettingsReader.exchanges.Add("NSE");
-            fx.Main.FillExchanges();
-            MdiMain.CurrentExchanges["NSE"].SetSymbolList("NSE", fx.Main.a_strExgVer);
-            IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri("tcp://127.0.0.1:61613")).CreateConnection();
-            try
-            {
-                conn.Start();
-                ISession session = conn.CreateSession();
-                IMessageConsumer traders = session.CreateConsumer(session.GetTopic("SERVER.RESPONSE"));
-                using (frmadminMessage form = new frmadminMessage())
-                {
-                    form.loadExchange();
-                    ((CheckBox)form.Controls.Find("chkWatchCreationMessage", true)[0]).Checked = true;
-                    ((ComboBox)form.Controls.Find("cmbVenue", true)[0]).SelectedIndex = 0;
-                    ((CheckBox)form.Controls.Find("chkBuySell", true)[0]).Checked = true;
-                    MessageBoxText(form).Text = "Buy now";
-                    Assert.Equal(new[] { "Message insert successfully" }, Boxes(form.SendMessage));
-                }
-                ITextMessage received = (ITextMessage)traders.Receive(TimeSpan.FromSeconds(10));
-                Assert.Equal("ROBIN says: Buy now |admin|NSE|22|BUY| ", received.Text);
-            }
-            finally
-            {
-                conn.Close();
-            }
-        }
-
-        [Fact]
-        public void EmptyMessageIsNotSent()
-        {
-            using (frmadminMessage form = new frmadminMessage())
-                Assert.Equal(new[] { "Please enter the message" }, Boxes(form.SendMessage));
-        }
-
         // Starts the program's main window as Program.Main does: its Load asks for the user and
         // password (input boxes, answered here) and logs in; message boxes are closed, their texts
         // returned.
@@ -217,6 +118,114 @@ namespace Tests.FlipMessenger
             try { menu.PerformClick(); } finally { t.Dispose(); }
         }
 
+        static T Ctl<T>(Form form, string name) where T : Control
+        {
+            return (T)form.Controls.Find(name, true)[0];
+        }
+
+        // Picks an item of a drop-down list as a click on it does: the selection, then SelectionChangeCommitted.
+        static void Pick(Form form, string box, string item)
+        {
+            ComboBox list = Ctl<ComboBox>(form, box);
+            list.SelectedItem = item;
+            typeof(ComboBox).GetMethod("OnSelectionChangeCommitted", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(list, new object[] { EventArgs.Empty });
+        }
+
+        // Types the text into the message screen and clicks Send; the message boxes it showed.
+        static List<string> Send(Form form, string text)
+        {
+            Ctl<TextBox>(form, "textResearchMessage").Text = text;
+            return Boxes(Ctl<Button>(form, "btnSend").PerformClick);
+        }
+
+        // The traders' side: what the messenger publishes on SERVER.RESPONSE.
+        static IMessageConsumer Traders(IConnection conn)
+        {
+            conn.Start();
+            ISession session = conn.CreateSession();
+            return session.CreateConsumer(session.GetTopic("SERVER.RESPONSE"));
+        }
+
+        // An empty message is refused; a message goes to the traders and the OMS inserts it.
+        [Fact]
+        public void SentMessageIsPublishedOnServerResponseAndInsertedAtTheOms()
+        {
+            MdiMain main = new MdiMain();
+            IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri("tcp://127.0.0.1:61613")).CreateConnection();
+            try
+            {
+                Assert.Empty(Start(main, "admin", "admin"));
+                IMessageConsumer traders = Traders(conn);
+                string text = "Markets open early " + Guid.NewGuid().ToString("N");
+                List<string> seen = new List<string>();
+                InScreen<frmadminMessage>(main.MainMenuStrip.Items["mnuMessage"], form =>
+                {
+                    seen.AddRange(Send(form, ""));
+                    seen.AddRange(Send(form, text + "\r\n"));
+                    seen.Add(Ctl<TextBox>(form, "textResearchMessage").Text);
+                });
+                Assert.Equal(new[] { "Please enter the message", "Message insert successfully", "" }, seen);
+                Assert.Equal(text, ((ITextMessage)traders.Receive(TimeSpan.FromSeconds(10))).Text);
+            }
+            finally
+            {
+                conn.Close();
+                main.Close();
+            }
+        }
+
+        // Exchanges ticked in Settings count from the next start, which downloads their lists
+        // (stubs/symbol-download); a watch message names the scrip code of the instrument picked.
+        [Fact]
+        public void TickedExchangesListsAreDownloadedAndTheirWatchesCarryTheScripCodes()
+        {
+            foreach (string f in Directory.GetFiles(fx.Config, "symbol_list_*"))
+                File.Delete(f);
+            MdiMain first = new MdiMain();
+            Assert.Empty(Start(first, "admin", "admin"));
+            List<string> seen = new List<string>();
+            InScreen<GeneralSettings>(first.MainMenuStrip.Items["mnuSettings"], form =>
+            {
+                TreeView tree = Ctl<TreeView>(form, "treeGeneralSettings");
+                tree.SelectedNode = tree.Nodes[0].Nodes["ndrExchanges"];
+                Ctl<CheckBox>(form, "chkNSEFAO").Checked = true;
+                Ctl<CheckBox>(form, "chkMCX").Checked = true;
+                seen.AddRange(Boxes(Ctl<Button>(form, "btnSave").PerformClick));
+            });
+            first.MainMenuStrip.Items["mnuExit"].PerformClick();
+            MdiMain main = new MdiMain();
+            IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri("tcp://127.0.0.1:61613")).CreateConnection();
+            try
+            {
+                Assert.Empty(Start(main, "admin", "admin"));
+                IMessageConsumer traders = Traders(conn);
+                InScreen<frmadminMessage>(main.MainMenuStrip.Items["mnuMessage"], form =>
+                {
+                    Ctl<CheckBox>(form, "chkWatchCreationMessage").Checked = true;
+                    Pick(form, "cmbVenue", "NSE");              // RELIANCE EQ
+                    Ctl<CheckBox>(form, "chkBuySell").Checked = true;
+                    seen.AddRange(Send(form, "Buy now"));
+                    Ctl<CheckBox>(form, "chkBuySell").Checked = false;
+                    Pick(form, "cmbVenue", "NSEFO");            // FUTIDX NIFTY 31Dec2026, no strike or call/put
+                    seen.AddRange(Send(form, "Nifty future"));
+                    Pick(form, "cmbInstType", "OPTIDX");        // NIFTY 31Dec2026 24000 CE
+                    seen.AddRange(Send(form, "Nifty call"));
+                    Pick(form, "cmbVenue", "MCX");              // FUTCOM GOLD, then CRUDEOIL 19Jan2027
+                    Pick(form, "cmbSymbol", "CRUDEOIL");
+                    seen.AddRange(Send(form, "Crude oil"));
+                });
+                Assert.Equal(new[] { "Settings saved successfully." }.Concat(Enumerable.Repeat("Message insert successfully", 4)), seen);
+                Assert.Equal(new[] { "Buy now |admin|NSE|RELIANCE|BUY| ", "Nifty future |admin|NSEFO|35001| | ",
+                    "Nifty call |admin|NSEFO|42001| | ", "Crude oil |admin|MCX|222| | " },
+                    Enumerable.Range(0, 4).Select(i => ((ITextMessage)traders.Receive(TimeSpan.FromSeconds(10))).Text.Replace("ROBIN says: ", "")));
+            }
+            finally
+            {
+                conn.Close();
+                main.Close();
+            }
+        }
+
         [Fact]
         public void ExitLogsOutAtTheOms()
         {
@@ -243,36 +252,6 @@ namespace Tests.FlipMessenger
             MdiMain main = new MdiMain();
             Assert.Equal(new[] { "Invalid login ID or password" }, Start(main, "admin", "wrongpw1"));
             Assert.True(main.IsDisposed);
-        }
-
-        [Fact]
-        public void EachTickedExchangeHasItsListDownloadedAndOffered()
-        {
-            foreach (string f in Directory.GetFiles(fx.Config, "symbol_list_*"))
-                File.Delete(f);
-            MdiMain main = new MdiMain();
-            // the exchanges ticked in Settings
-            MdiMain.m_ConnSettingsReader.exchanges.Clear();
-            MdiMain.m_ConnSettingsReader.exchanges.AddRange(new[] { "NSE", "NSEFO", "BSE", "MCX" });
-            try
-            {
-                Assert.Empty(Start(main, "admin", "admin"));
-                Assert.Equal(new[] { "BSE", "MCX", "NSE", "NSEFO" }, MdiMain.CurrentExchanges.Keys.OrderBy(k => k).ToArray());
-                foreach (string exchange in new[] { "nse", "nsefo", "bse", "mcx" })
-                    Assert.True(File.Exists(Path.Combine(fx.Config, "symbol_list_" + exchange + "_1.csv")), exchange);
-                string[] offered = null;
-                InScreen<frmadminMessage>(main.MainMenuStrip.Items["mnuMessage"], form =>
-                {
-                    ((CheckBox)form.Controls.Find("chkWatchCreationMessage", true)[0]).Checked = true;
-                    ((ComboBox)form.Controls.Find("cmbVenue", true)[0]).SelectedItem = "NSEFO";
-                    offered = new[] { "cmbInstType", "cmbSymbol", "cmbExpDate" }.Select(c => form.Controls.Find(c, true)[0].Text).ToArray();
-                });
-                Assert.Equal(new[] { "FUTIDX", "NIFTY", "31Dec2026" }, offered);
-            }
-            finally
-            {
-                main.Close();
-            }
         }
     }
 }

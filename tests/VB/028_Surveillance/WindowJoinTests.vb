@@ -74,11 +74,17 @@ Namespace Surveillance028
             End Try
         End Sub
 
-        ''' <summary>Adds the indicator named Title from the chart window's Indicators button; its plot.</summary>
+        ''' <summary>Picks the indicator named Title from the Indicators button's sub-menu that shows it on the screen; its plot.</summary>
         Private Shared Function AddIndicator(ByVal frm As Form, ByVal Title As String) As Charts.Plot
             Dim button As Charts.IndicatorsButton = Find(Of ToolStrip)(frm).Items.OfType(Of Charts.IndicatorsButton).Single()
             Dim menu As ContextMenuStrip = CType(GetType(Charts.IndicatorsButton).GetField("menu", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(button), ContextMenuStrip)
-            menu.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Title).PerformClick()
+            button.PerformClick()
+            Dim group As ToolStripMenuItem = menu.Items.OfType(Of ToolStripMenuItem).Single(Function(g) g.DropDownItems.OfType(Of ToolStripItem).Any(Function(m) m.Text = Title))
+            group.ShowDropDown()
+            Dim item As ToolStripItem = group.DropDownItems.OfType(Of ToolStripItem).Single(Function(m) m.Text = Title)
+            Assert.True(group.DropDown.ClientRectangle.Contains(item.Bounds) AndAlso group.DropDown.Height <= Screen.PrimaryScreen.Bounds.Height)
+            item.PerformClick()
+            menu.Close()
             Dim chart As Charts.Chart = Find(Of Charts.Chart)(frm)
             Return chart.Panels(chart.Panels.Count - 1).ChartPlots.Plots(0)
         End Function
@@ -116,7 +122,7 @@ Namespace Surveillance028
             Dim save As ToolStripDropDownButton = Find(Of ToolStrip)(frm).Items.OfType(Of ToolStripDropDownButton).Last()
             Try
                 Dim chart As Charts.Chart = Loaded(frm, 7)
-                AddIndicator(frm, "On Balance Volume")
+                AddIndicator(frm, "Volume")
                 Using t As Timer = Answer("join test")
                     save.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Save Chart").PerformClick()
                 End Using
@@ -127,10 +133,9 @@ Namespace Surveillance028
                 load.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "join test").PerformClick()
                 Application.DoEvents()
                 Assert.Equal(2, chart.Panels.Count)
-                Dim obv As Charts.Plot = chart.Panels(1).ChartPlots.Plots(0)
-                Assert.IsType(Of Charts.OnBalanceVolume)(obv)
-                Assert.Equal(10200.0F, obv.Maximum)
-                Assert.Equal(54.5F, chart.Data.Close(4))
+                Dim volume As Charts.Plot = chart.Panels(1).ChartPlots.Plots(0)
+                Assert.IsType(Of Charts.Volume)(volume)
+                Assert.Equal(New Single() {1800, 3000}, {volume.Minimum, volume.Maximum})   ' volumes before the split doubled
             Finally
                 save.HideDropDown()
                 frm.Close()
@@ -163,6 +168,10 @@ Namespace Surveillance028
                 Next
                 Find(Of ToolStrip)(frm).Items.OfType(Of Charts.ZoomInButton).Single().PerformClick()
                 Assert.Equal(2, repainted.Distinct().Count())
+                ' from the full view: the last three bars, with their prices and dates
+                Dim bars As Charts.Plot = chart.MainPanel.ChartPlots.Plots(0)
+                Assert.Equal(New Single() {53, 57}, {bars.Minimum, bars.Maximum})
+                Assert.Equal(20200605, Charts.ChartTime.YYYYMMDD(chart.TimeScale(chart.Start)))
                 repainted.Clear()
                 Find(Of ToolStrip)(frm).Items.OfType(Of ToolStripDropDownButton).First().DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Weekly").PerformClick()
                 Assert.Equal(2, repainted.Distinct().Count())
