@@ -67,7 +67,7 @@ namespace Charts
 		}
 		/// <summary>
 		/// Mono's drop-downs neither scroll nor take columns, so the names go into sub-menus by their
-		/// initials ("A - D"), up to 15 to each (an initial is not split), where each can be picked
+		/// initials ("A - E"), up to 15 to each (an initial is not split), where each can be picked
 		/// with the mouse.
 		/// </summary>
 		internal static ToolStripDropDownMenu Fill(ToolStripDropDownMenu m, Chart chart)
