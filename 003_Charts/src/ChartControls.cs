@@ -66,9 +66,9 @@ namespace Charts
 			return l.ToArray();
 		}
 		/// <summary>
-		/// Mono's drop-downs neither scroll nor take columns, so the names go into sub-menus by their
-		/// initials ("A - E"), up to 15 to each (an initial is not split), where each can be picked
-		/// with the mouse.
+		/// Mono's drop-down menus do not scroll, and laid out in columns they cut long names, so the
+		/// names go into sub-menus by their initials ("A - E"), up to 15 to each (an initial is not
+		/// split), where each can be picked with the mouse.
 		/// </summary>
 		internal static ToolStripDropDownMenu Fill(ToolStripDropDownMenu m, Chart chart)
 		{
