@@ -195,10 +195,12 @@ namespace FlipMessenger
 
         /// <summary>
         /// Brings the symbol lists of the exchanges up to the server's versions and loads them;
-        /// an exchange left without a list is dropped.
+        /// an exchange left without a list is dropped. 027's symbol helpers name each row's sector
+        /// from SectorNames, which is read first, as 027's own trading host does.
         /// </summary>
         public void DownloadSymbols()
         {
+            SectorNames.ParseSector();
             new SymbolsDownload(this).downloadSymbolList(a_strExgVer);
         }
 
