@@ -29,7 +29,7 @@ namespace Tests.FlipMessenger
         {
             madeConfig = !Directory.Exists(Config);
             Directory.CreateDirectory(Config);
-            foreach (string name in new[] { "MessengerSettings.xml", "Exchanges.xml", "ErrorCodes.txt" })
+            foreach (string name in new[] { "MessengerSettings.xml", "Exchanges.xml", "ErrorCodes.txt", "SecuritySector_Subsector.txt" })
             {
                 string file = Path.Combine(Config, name), shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Config", name);
                 saved[file] = File.Exists(file) ? File.ReadAllText(file) : null;
@@ -179,8 +179,6 @@ namespace Tests.FlipMessenger
         [Fact]
         public void TickedExchangesListsAreDownloadedAndTheirWatchesCarryTheScripCodes()
         {
-            foreach (string f in Directory.GetFiles(fx.Config, "symbol_list_*"))
-                File.Delete(f);
             MdiMain first = new MdiMain();
             Assert.Empty(Start(first, "admin", "admin"));
             List<string> seen = new List<string>();
@@ -193,6 +191,8 @@ namespace Tests.FlipMessenger
                 seen.AddRange(Boxes(Ctl<Button>(form, "btnSave").PerformClick));
             });
             first.MainMenuStrip.Items["mnuExit"].PerformClick();
+            foreach (string f in Directory.GetFiles(fx.Config, "symbol_list_*"))
+                File.Delete(f);     // the lists come afresh from the download centre
             MdiMain main = new MdiMain();
             IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri("tcp://127.0.0.1:61613")).CreateConnection();
             try
