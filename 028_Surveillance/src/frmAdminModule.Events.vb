@@ -57,10 +57,12 @@ Partial Public Class frmAdminModule
 
     ''' <summary>
     ''' Shown for role 10 on user nodes, Tag the user code: confirm, delete the user, tell the OMS
-    ''' and take the node out of the tree.
+    ''' and take the node out of the tree. The tree menu's "Delete &lt;user&gt;" (mnuDelete) does the
+    ''' same where ShowPopUp gives it the user code; its other Tags (role, area) are not users.
     ''' </summary>
-    Private Sub mnuDeleteUser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteUser.Click
-        Dim lUserCode As String = CStr(mnuDeleteUser.Tag)
+    Private Sub mnuDeleteUser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteUser.Click, mnuDelete.Click
+        If Not TypeOf sender.Tag Is String Then Exit Sub
+        Dim lUserCode As String = CStr(sender.Tag)
         Try
             If MessageBox.Show("Do you want to delete the user " & lUserCode & " ?", gsTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then Exit Sub
             Dim cmd As New DBCommand
@@ -77,6 +79,11 @@ Partial Public Class frmAdminModule
     ''' <summary>"Add &lt;role&gt;" on a user node: a new user under it.</summary>
     Private Sub mnuAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAdd.Click
         Handler.RaiseAdd()
+    End Sub
+
+    ''' <summary>Add goes under the tree's active node: with none chosen (no Tag) it does nothing, as Rename does.</summary>
+    Private Sub Handler_BeforeAdd(ByVal sender As Object, ByVal e As FormHandler.EventArgs) Handles Handler.BeforeAdd
+        e.Cancel = lobjActive.Tag Is Nothing
     End Sub
 
     Private Sub Handler_Add(ByVal sender As Object, ByVal e As System.EventArgs) Handles Handler.Add
