@@ -216,7 +216,12 @@ Partial Public Class Handler
             End If
             _Search.Culture = Culture
             objMainSearchInfo.InitialSearch = True
+            objMainSearchInfo.SearchFrom = Global.SEARCH.SearchInfo.SearchType.SubSearch
+            Dim loSubSearch As Global.SEARCH.SearchInfo = objMainSearchInfo
             _Search.Load(objMainSearchInfo, sender)
+            ' After a pick Search_AfterSearch has moved objMainSearchInfo on to CloneObjSearch; the pick
+            ' is read below from this search's own info.
+            objMainSearchInfo = loSubSearch
             objMainSearchInfo.SearchCommand = Nothing
             objMainSearchInfo.WhereCondition = ""
         Catch ex As Exception
@@ -280,6 +285,7 @@ Partial Public Class Handler
             objMainSearchInfo.IDB = IDB
             _Search.Culture = Culture
             objMainSearchInfo.InitialSearch = True
+            objMainSearchInfo.SearchFrom = Global.SEARCH.SearchInfo.SearchType.MainSearch
             _Search.Load(objMainSearchInfo, sender)
             objMainSearchInfo.SearchCommand = Nothing
             objMainSearchInfo.WhereCondition = ""
