@@ -99,6 +99,8 @@ namespace SEARCH
             dgvSearch.DefaultCellStyle.ForeColor = _Settings.NORM_FORE_COLOUR;
             dgvSearch.DefaultCellStyle.SelectionBackColor = Settings.GridSelectionBackColor.IsEmpty ? _Settings.SELECTED_BACK_COLOUR : Settings.GridSelectionBackColor;
             dgvSearch.DefaultCellStyle.SelectionForeColor = Settings.GridSelectionForeColor.IsEmpty ? _Settings.SELECTED_FORE_COLOUR : Settings.GridSelectionForeColor;
+            // A new search shows an empty filter row, so no filter of an earlier search on this SearchInfo applies.
+            if (_SearchInfo.InitialSearch) _SearchInfo.UserFilterFromGrid = "";
             FetchAndBind();
         }
 
