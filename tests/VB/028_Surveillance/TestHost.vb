@@ -80,31 +80,76 @@ Namespace Surveillance028
         ''' handles), then the button's Click (Mono's PerformClick raises only the Click).
         ''' </summary>
         Public Sub ClickToolbar(ByVal item As ToolStripItem)
+            AuditWritten()
             Xunit.Assert.True(item.Enabled)
             GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(item.Owner, {New ToolStripItemClickedEventArgs(item)})
             item.PerformClick()
         End Sub
 
-        ''' <summary>The admin messages the OMS stand-in has taken, as "queue MessageType TableName" (its log).</summary>
-        Public Function OmsAdmin() As List(Of String)
+        '''
+        ''' As a person does before the next action: the audit write that a save of a 010 screen has started
+        ''' on its own thread (Handler.SaveAuditTrail, which ends by clearing the Shared DBTran) has ended.
+        '''
+        Private Sub AuditWritten()
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                For Each h As Reflection.FieldInfo In f.GetType().GetFields(flags).Where(Function(x) x.FieldType Is GetType(FormHandler.Handler))
+                    If h.GetValue(f) Is Nothing Then Continue For
+                    Dim audit As Threading.Thread = CType(GetType(FormHandler.Handler).GetField("t_AuditTrail", flags).GetValue(h.GetValue(f)), Threading.Thread)
+                    If audit IsNot Nothing Then Wait(Function() Not audit.IsAlive)
+                Next
+            Next
+        End Sub
+
+        ''' <summary>The OMS stand-in's log, a line each.</summary>
+        Public Function OmsLog() As String()
             Using r As New IO.StreamReader(New IO.FileStream("/tmp/trading-oms-server/oms-server.log", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
-                Return r.ReadToEnd().Split(ControlChars.Lf).Where(Function(l) l.Contains(" admin ")).Select(Function(l) l.Substring(l.IndexOf(" admin ") + 7).Trim()).ToList()
+                Return r.ReadToEnd().Split(ControlChars.Lf)
             End Using
         End Function
 
-        ''' <summary>Answers the program's save-file dialog (Mono's) with FileName, from a timer.</summary>
-        Public Function SaveAs(ByVal FileName As String) As Timer
-            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        ''' <summary>The admin messages the OMS stand-in has taken, as "queue MessageType TableName" (its log).</summary>
+        Public Function OmsAdmin() As List(Of String)
+            Return OmsLog().Where(Function(l) l.Contains(" admin ")).Select(Function(l) l.Substring(l.IndexOf(" admin ") + 7).Trim()).ToList()
+        End Function
+
+        ''' <summary>Once 026's search window is open, Act on it and its list (row 0 the filter row), from a timer.</summary>
+        Public Function InSearch(ByVal Act As Action(Of Form, DataGridView)) As Timer
             Dim t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
-                                   Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d.GetType().Name = "DialogForm" AndAlso d.Visible)
+                                   Dim f As Form = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
                                    If f Is Nothing Then Exit Sub
-                                   Dim dlg As Object = f.GetType().GetField("owner", flags).GetValue(f)
-                                   CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = FileName
-                                   CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+                                   t.Stop()
+                                   Act(f, f.Controls.OfType(Of DataGridView)().First())
                                End Sub
             t.Start()
             Return t
+        End Function
+
+        ''' <summary>Picks the search window's row whose cell Col is Value, with its Select button.</summary>
+        Public Sub PickRow(ByVal f As Form, ByVal grid As DataGridView, ByVal Col As Integer, ByVal Value As String)
+            grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().Skip(1).First(Function(r) CStr(r.Cells(Col).Value & "") = Value).Cells(0)
+            f.Controls.OfType(Of Panel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = "&Select").PerformClick()
+        End Sub
+
+        ''' <summary>Acts on the common dialog (Mono's: SaveFileDialog, ColorDialog...) that the program shows, from a timer.</summary>
+        Public Function InDialog(ByVal Act As Action(Of CommonDialog)) As Timer
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d.GetType().Name = "DialogForm" AndAlso d.Visible)
+                                   If f IsNot Nothing Then Act(CType(f.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), CommonDialog))
+                               End Sub
+            t.Start()
+            Return t
+        End Function
+
+        ''' <summary>Answers the program's save-file dialog with FileName.</summary>
+        Public Function SaveAs(ByVal FileName As String) As Timer
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            Return InDialog(Sub(dlg)
+                                CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = FileName
+                                CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+                            End Sub)
         End Function
 
         ''' <summary>The first sheet of the workbook FileName, each row as its cells joined by tabs.</summary>
@@ -117,15 +162,18 @@ Namespace Surveillance028
         End Function
 
         ''' <summary>
-        ''' Ends the program's session as closing its main window does (logout, broker connection, desk), then
-        ''' disposes it with the screens it holds: as after the program's exit, EventHandler keeps none of them.
+        ''' Ends the program's session as closing its main window does (logout, broker connection, desk), once the
+        ''' last save's audit is written, then disposes it with the screens it holds: as after the program's exit,
+        ''' EventHandler keeps none of them and 010's per-process state is as a new start finds it.
         ''' </summary>
         Public Sub CloseMain(ByVal main As MainWindow)
+            AuditWritten()
             GetType(Form).GetMethod("OnFormClosed", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, New Object() {New FormClosedEventArgs(CloseReason.UserClosing)})
             main.Dispose()
             FormHandler.Handler.MainToolStrip = Nothing
             FormHandler.Handler.CacheUserRights = New DataTable      ' 010 caches one user's rights per process
             FormHandler.Handler.EnableAuditTrail = False
+            FormHandler.FormAppearance.bSetColor = False            ' and reads the user's colours once
             For Each screen As Reflection.FieldInfo In GetType(EventHandler).GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public)
                 If TypeOf screen.GetValue(Nothing) Is Form Then
                     CType(screen.GetValue(Nothing), Form).Dispose()
