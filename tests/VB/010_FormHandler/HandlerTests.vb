@@ -5,13 +5,13 @@ Imports Xunit
 
 ''' <summary>
 ''' 010's screens on the Surveillance program's Window menu (started with MainWindow.StartSession),
-''' against MariaDB (db/10_formhandler.sql): the audit trail of a change in User Settings, the
-''' user's colours, and the unlocking of a screen another user holds.
+''' against MariaDB (db/10_formhandler.sql): the audit trail settings and the audit of their save,
+''' the user's colours, and the unlocking of a screen another user holds.
 ''' </summary>
 Public Class HandlerTests
 
     <Fact>
-    Public Sub AuditTrailSettingsAreSavedAndAUserChangeShowsInTheAuditReport()
+    Public Sub AuditTrailSettingsAreSavedAndTheirSaveShowsInTheAuditReport()
         Dim seen As New List(Of String)
         Dim t As Timer = Answerer(seen)
         Dim main As MainWindow = StartProgram("admin", "admin")
@@ -27,72 +27,64 @@ Public Class HandlerTests
             Ctl(Of TextBox)(settings, "txtpassword").Text = "auditpw"
             ClickToolbar(bar.tsBtnSave)
             Assert.Equal("127.0.0.1|AUDIT|sql server", CStr(Sql("SELECT CONCAT(serverCon,'|',databaseCon,'|',DBDriver) FROM AuditTrailSettings WHERE CompanyId=1")))
-            Sql("DELETE FROM AuditTrailSettings WHERE CompanyId=1")          ' no SQL Server here: the audit stays in MariaDB
+            ' the save itself is audited, in MariaDB (the audit connection was made when the screen opened)
+            Wait(Function() Sql("SELECT MAX(a.LogID) FROM AuditLog a JOIN AuditLogDetails d ON d.LogID=a.LogID WHERE a.FormName='Audit Trail Settings' AND a.UserName='admin' AND d.LogData='AUDIT'") IsNot DBNull.Value)
             ClickToolbar(bar.tsBtnClose)
-
-            ' a user's city changed in User Settings (found with Find)
-            Dim pick As Timer = New Timer With {.Interval = 100}
-            AddHandler pick.Tick, Sub()
-                                      Dim f As Form = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
-                                      If f Is Nothing Then Exit Sub
-                                      Dim grid As DataGridView = f.Controls.OfType(Of DataGridView)().First()
-                                      grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value & "") = "dealer1").Cells(0)
-                                      f.Controls.OfType(Of Panel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = "&Select").PerformClick()
-                                  End Sub
-            pick.Start()
-            ClickMenu(main, "Master", "User Settings")
-            ClickToolbar(bar.tsBtnFind)
-            pick.Dispose()
-            ClickToolbar(bar.tsBtnModify)
-            CType(GetType(frmAdminModule).GetProperty("txtCity", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Surveillance.EventHandler.objfrmAdminModule), TextBox).Text = "AUDITCITY"
-            ClickToolbar(bar.tsBtnSave)
-            Dim logId As Object = Nothing
-            Wait(Function()
-                     logId = Sql("SELECT MAX(a.LogID) FROM AuditLog a JOIN AuditLogDetails d ON d.LogID=a.LogID WHERE a.FormName='User Settings' AND a.Operation='Modify' AND a.UserName='admin' AND d.LogData='AUDITCITY'")
-                     Return logId IsNot DBNull.Value
-                 End Function)
 
             ClickMenu(main, "Window", "Audit Report")
             Dim report As Form = main.MdiChildren.First(Function(f) f.Name = "frmAudit")
             Dim tree As TreeView = Ctl(Of TreeView)(report, "trvMain")
             Dim project As TreeNode = tree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Surveillance")
             project.Expand()
-            tree.SelectedNode = project.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "User Settings")
-            Assert.Contains(Ctl(Of ListView)(report, "lvwList").Items.Cast(Of ListViewItem), Function(i) i.Text = "admin" AndAlso i.SubItems(2).Text = "Modify")
+            tree.SelectedNode = project.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Audit Trail Settings")
+            Assert.Contains(Ctl(Of ListView)(report, "lvwList").Items.Cast(Of ListViewItem), Function(i) i.Text = "admin" AndAlso i.SubItems(2).Text = "Add")
         Finally
             t.Dispose()
             CloseMain(main)
             Sql("DELETE FROM AuditTrailSettings WHERE CompanyId=1")
-            Sql("UPDATE Users SET City=NULL WHERE UserCode='dealer1'")
         End Try
     End Sub
+
+    ''' <summary>Answers the colour dialog with its base colour Pick (clicked), then OK.</summary>
+    Private Shared Function PickColour(ByVal Pick As Color) As Timer
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Return InDialog(Sub(dlg)
+                            Dim base As Object = GetType(ColorDialog).GetField("baseColorControl", flags).GetValue(dlg)
+                            Dim colour As Control = CType(base.GetType().GetField("smallColorControl", flags).GetValue(base), Array).Cast(Of Control)().First(Function(c) CType(c.GetType().GetField("internalcolor", flags).GetValue(c), Color).ToArgb() = Pick.ToArgb())
+                            GetType(Control).GetMethod("OnClick", flags).Invoke(colour, {EventArgs.Empty})
+                            CType(GetType(ColorDialog).GetField("okButton", flags).GetValue(dlg), Button).PerformClick()
+                        End Sub)
+    End Function
 
     <Fact>
     Public Sub ColourSettingsApplyToAReopenedScreenAndAfterANewStart()
         Sql("DELETE FROM UserFormSettings WHERE UserCode='admin'")
         Dim seen As New List(Of String)
         Dim t As Timer = Answerer(seen)
+        Dim dialog As Timer = PickColour(Color.Yellow)
         Dim main As MainWindow = StartProgram("admin", "admin")
         Try
             ClickMenu(main, "Window", "Colour Settings")
             Dim colour As Form = main.MdiChildren.First(Function(f) f.Name = "frmColour")
-            colour.BackColor = Color.Yellow                                       ' as its Back Colour item sets it
+            Dim at As Point = colour.PointToScreen(New Point(5, 5))            ' its right click (WM_CONTEXTMENU), then Back Colour
+            GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(colour, {System.Windows.Forms.Message.Create(colour.Handle, &H7B, colour.Handle, New IntPtr(at.Y << 16 Or at.X))})
+            colour.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "&Back Colour").PerformClick()
+            Assert.Equal(Color.Yellow.ToArgb(), colour.BackColor.ToArgb())
             Ctl(Of Button)(colour, "cmdApply").PerformClick()
             Assert.Equal({"Changes updated successfully"}, seen)
-            colour.Close()
+            Ctl(Of Button)(colour, "cmdClose").PerformClick()
             ClickMenu(main, "Master", "User Settings")
             Assert.Equal(Color.Yellow.ToArgb(), Surveillance.EventHandler.objfrmAdminModule.BackColor.ToArgb())
             CloseMain(main)
 
-            FormAppearance.bSetColor = False                                      ' a new start: nothing read yet
             main = StartProgram("admin", "admin")
             ClickMenu(main, "Master", "User Settings")
             Assert.Equal(Color.Yellow.ToArgb(), Surveillance.EventHandler.objfrmAdminModule.BackColor.ToArgb())
         Finally
+            dialog.Dispose()
             t.Dispose()
             CloseMain(main)
             Sql("DELETE FROM UserFormSettings WHERE UserCode='admin'")
-            FormAppearance.bSetColor = False
         End Try
     End Sub
 

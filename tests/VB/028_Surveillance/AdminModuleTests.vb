@@ -6,8 +6,9 @@ Namespace Surveillance028
 
     ''' <summary>
     ''' User Settings (frmAdminModule) from the program's Master menu, with the program's toolbar,
-    ''' against MariaDB (db/12_user_admin.sql): a dealer added under a branch, modified and deleted,
-    ''' a required field left empty, a user found with Find and modified, the screen closed.
+    ''' against MariaDB (db/12_user_admin.sql): Add with no node chosen, a dealer added under a branch
+    ''' (its location picked), modified and deleted from its right-click item, a required field left
+    ''' empty, a user found with Find and modified, the screen closed.
     ''' </summary>
     Public Class AdminModuleTests
 
@@ -24,24 +25,12 @@ Namespace Surveillance028
             Return Nothing
         End Function
 
-        ''' <summary>The tree's right click on the node (tvwUsers_MouseDown hands it to ShowPopUp).</summary>
+        ''' <summary>The tree's right click on the node, as the mouse gives it to tvwUsers_MouseDown.</summary>
         Private Shared Sub RightClick(ByVal frm As frmAdminModule, ByVal node As TreeNode)
-            GetType(frmAdminModule).GetMethod("ShowPopUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, {node, New Drawing.Point(0, 0)})
+            node.EnsureVisible()
+            Dim at As New MouseEventArgs(MouseButtons.Right, 1, node.Bounds.X + 2, node.Bounds.Y + 2, 0)
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Field(Of TreeView)(frm, "tvwUsers"), {at})
         End Sub
-
-        ''' <summary>Picks the row whose first cell is Value in 026's search window once it is open, with its Select button.</summary>
-        Private Shared Function PickInSearch(ByVal Value As String) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   Dim f As Form = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
-                                   If f Is Nothing Then Exit Sub
-                                   Dim grid As DataGridView = f.Controls.OfType(Of DataGridView)().First()
-                                   grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value & "") = Value).Cells(0)
-                                   f.Controls.OfType(Of Panel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = "&Select").PerformClick()
-                               End Sub
-            t.Start()
-            Return t
-        End Function
 
         <Fact>
         Public Sub DealerIsAddedModifiedAndDeletedUnderABranch()
@@ -56,19 +45,25 @@ Namespace Surveillance028
             Try
                 ClickMenu(main, "Master", "User Settings")
                 Dim frm As frmAdminModule = EventHandler.objfrmAdminModule
+                ' Add with no node chosen: nothing to add under, the screen stays as it is.
+                ClickToolbar(bar.tsBtnAdd)
+                Assert.False(bar.tsBtnSave.Enabled)
                 Dim zones As TreeNode = Find(Field(Of TreeView)(frm, "tvwUsers").Nodes, "ZONALMANAGERS")
                 zones.Expand()
                 Find(zones.Nodes, "T12ZM").Expand()
                 Find(zones.Nodes, "T12RM").Expand()
                 Dim branch As TreeNode = Find(zones.Nodes, "T12BM")
 
-                ' Add DEALER under the branch, on NSE, saved from the toolbar.
+                ' Add under the right-clicked branch: a DEALER on NSE, its location picked in the search window.
                 RightClick(frm, branch)
-                Assert.Equal("Add DEALER", Field(Of ToolStripMenuItem)(frm, "mnuAdd").Text)
-                Field(Of ToolStripMenuItem)(frm, "mnuAdd").PerformClick()
+                ClickToolbar(bar.tsBtnAdd)
                 Field(Of TextBox)(frm, "txtUserCode").Text = "T12DL"
                 Field(Of TextBox)(frm, "txtUserName").Text = "NEW DEALER"
-                Field(Of TextBox)(frm, "txtLocation").Text = "MUMBAI"
+                Dim pick As Timer = InSearch(Sub(f, g) PickRow(f, g, 0, "MUMBAI"))
+                Field(Of Button)(frm, "cmdLocation").PerformClick()
+                pick.Dispose()
+                Assert.Equal("MUMBAI", Field(Of TextBox)(frm, "txtLocation").Text)
+                Assert.Empty(seen)
                 Field(Of TextBox)(frm, "txtEmail").Text = "dealer@x.in"
                 Dim grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Field(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "cgdTradableExchanges")
                 Dim nse As Integer = Enumerable.Range(2, grid.Rows - 2).First(Function(r) CStr(grid(r, "VENUE")) = "NSE")
@@ -86,16 +81,20 @@ Namespace Surveillance028
                 ClickToolbar(bar.tsBtnSave)
                 Assert.Equal("DEALER TWO|BSE", CStr(Sql("SELECT CONCAT(u.UserName,'|',GROUP_CONCAT(m.VenueCode)) FROM Users u JOIN UserVenueMembership m USING (UserCode) WHERE UserCode='T12DL' GROUP BY u.UserName")))
 
-                ' Delete from the tree's menu (role 10): confirmed, gone from the database and the tree.
+                ' Delete from the dealer's right-click item (role 10): confirmed, gone from the database, the tree and the OMS's cache.
                 RightClick(frm, Find(branch.Nodes, "T12DL"))
-                Field(Of ToolStripMenuItem)(frm, "mnuDeleteUser").PerformClick()
+                Dim delete As ToolStripMenuItem = Field(Of ToolStripMenuItem)(frm, "mnuDelete")
+                Assert.True(delete.Visible AndAlso delete.Text = "Delete T12DL")
+                Dim before As Integer = OmsAdmin().Count
+                delete.PerformClick()
                 Assert.Contains("Do you want to delete the user T12DL ?", seen)
                 Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM Users WHERE UserCode='T12DL'")))
                 Assert.Null(Find(branch.Nodes, "T12DL"))
+                Wait(Function() OmsAdmin().Skip(before).Contains("OMS.CONFIG CLRCACHE USERS"))
 
                 ' A required field left empty: the save stops with the message and writes nothing.
                 RightClick(frm, branch)
-                Field(Of ToolStripMenuItem)(frm, "mnuAdd").PerformClick()
+                ClickToolbar(bar.tsBtnAdd)
                 Field(Of TextBox)(frm, "txtUserCode").Text = "T12D2"
                 seen.Clear()
                 ClickToolbar(bar.tsBtnSave)
@@ -113,7 +112,7 @@ Namespace Surveillance028
         Public Sub ToolbarFindLoadsThePickedUserWhichKeepsItsRoleOnModify()
             Dim main As MainWindow = StartProgram("admin", "admin")
             Dim bar As EventHandler = main.objEventHandler
-            Dim t As Timer = PickInSearch("trader1")
+            Dim t As Timer = InSearch(Sub(f, g) PickRow(f, g, 0, "trader1"))
             Try
                 ClickMenu(main, "Master", "User Settings")
                 Dim frm As frmAdminModule = EventHandler.objfrmAdminModule

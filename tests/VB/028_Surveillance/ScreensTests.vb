@@ -38,25 +38,25 @@ Namespace Surveillance028
         Public Sub FoundSecurityLoadsWithItsSectorsAndIsSaved()
             Sql("REPLACE INTO SecuritySector VALUES (25, 'T25 SECTOR')")
             Sql("REPLACE INTO SecuritySubSector VALUES (250, 'T25 SUBSECTOR', 25)")
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, SectorCode, SubSectorCode) VALUES ('NSE', '92501', 'T25SEC', 'Old name', 'EQ', 'EQ', 25, 250)")
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, SectorCode, SubSectorCode) VALUES ('NSE', '92501', 'T25SEC', 'Old name', 'EQ', 'EQ', 25, 250), ('NSE', '92502', 'T25OTHER', 'Other', 'EQ', 'EQ', 25, 250)")
             Dim seen As New List(Of String)
             Dim t As Timer = Answerer(seen)
-            ' the search window: the security's row, then Select
-            Dim pick As New Timer With {.Interval = 100}
-            AddHandler pick.Tick, Sub()
-                                      Dim f As SEARCH.frmSearch = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
-                                      If f Is Nothing Then Exit Sub
-                                      pick.Stop()
-                                      Dim rows As DataGridView = f.Controls.OfType(Of DataGridView)().First()
-                                      rows.CurrentCell = rows.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) CStr(c.Value & "") = "92501")).Cells(0)
-                                      f.Controls.OfType(Of Panel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = "&Select").PerformClick()
-                                  End Sub
-            pick.Start()
+            Dim listed As List(Of String) = Nothing                  ' the security codes the last search window listed
+            Dim Codes As Func(Of DataGridView, List(Of String)) = Function(g) g.Rows.Cast(Of DataGridViewRow).Skip(1).Select(Function(r) CStr(r.Cells(2).Value)).ToList()
+            ' Find: the security code typed into the filter row (Enter), then the security's row and Select
+            Dim pick As Timer = InSearch(Sub(f, g)
+                                             g.Rows(0).Cells(2).Value = "T25S"
+                                             g.CurrentCell = g.Rows(0).Cells(2)
+                                             GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(g, {New KeyEventArgs(Keys.Enter)})
+                                             listed = Codes(g)
+                                             PickRow(f, g, 1, "92501")
+                                         End Sub)
             Dim main As MainWindow = StartProgram("admin", "admin")
             Dim bar As EventHandler = main.objEventHandler
             Try
                 Dim frm As frmSecurity = Open(main)
                 ClickToolbar(bar.tsBtnFind)
+                Assert.Equal({"T25SEC"}, listed)
                 Assert.Equal("Old name", Ctl(Of TextBox)(frm, "txtDescription").Text)
                 Assert.Equal("T25 SECTOR", Ctl(Of TextBox)(frm, "txtSector").Text)
                 Assert.Equal("T25 SUBSECTOR", Ctl(Of TextBox)(frm, "txtSubSector").Text)
@@ -66,6 +66,19 @@ Namespace Surveillance028
                 ClickToolbar(bar.tsBtnSave)
                 Assert.Equal("New name|0.125000|250", CStr(Sql("SELECT CONCAT(SecurityName, '|', HaircutPercentage, '|', SubSectorCode) FROM Security WHERE VenueCode='NSE' AND VenueScripCode='92501'")))
                 Assert.Equal({"Data updated successfully"}, seen.ToArray())
+
+                ' the Multi Security tab's lookup and the next Find list by their own filter, not the first Find's
+                frm = Open(main, "tpgMultiSecurityUpdation")
+                Ctl(Of ComboBox)(frm, "cmbVenue").SelectedItem = "NSE"
+                For Each search As Action In {Sub() Ctl(Of Button)(frm, "cmdSecurity").PerformClick(), Sub() ClickToolbar(bar.tsBtnFind)}
+                    pick = InSearch(Sub(f, g)
+                                        listed = Codes(g)
+                                        f.Close()
+                                    End Sub)
+                    search()
+                    Assert.Contains("T25OTHER", listed)
+                Next
+                Assert.Single(seen)                                  ' no box (the SQL error of a left-over filter)
             Finally
                 pick.Dispose()
                 t.Dispose()

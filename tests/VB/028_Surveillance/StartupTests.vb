@@ -64,14 +64,13 @@ Namespace Surveillance028
         <Fact>
         Public Sub ToolbarExitClosesTheProgramsWindowAndLogsOutOfTheOms()
             Dim main As MainWindow = StartProgram("admin", "admin")
+            Dim logouts As Func(Of Integer) = Function() OmsLog().Count(Function(l) l.Trim().EndsWith("OMS.AS.REQ type 4 from admin"))
+            Dim before As Integer = logouts()
             Try
                 ClickToolbar(main.objEventHandler.tsBtnExit)
                 Assert.True(main.IsDisposed)
-                ' the OMS has ended the session: a logout with its key is refused
-                Dim logout As New LogoutRequestDTO
-                logout.getDTOHeader().setLoginID("admin")
-                logout.getDTOHeader().setSessionKey(main.SessionKey)
-                Assert.NotEqual(0, main.objOMSServices.logout(logout).getDTOHeader().getErrorCode())
+                Assert.DoesNotContain(main, Application.OpenForms.Cast(Of Form))
+                Wait(Function() logouts() = before + 1)
             Finally
                 FormHandler.Handler.MainToolStrip = Nothing
             End Try
