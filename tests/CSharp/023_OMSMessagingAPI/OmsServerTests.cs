@@ -4,7 +4,6 @@ using System.Data;
 using System.Threading;
 using Apache.NMS;
 using OMSMessagingAPI;
-using OMSMessagingAPI.LiveUpdation;
 using OMSMessagingAPI.Messages;
 using OMSMessagingAPI.Messages.AS.Request;
 using OMSMessagingAPI.Messages.AS.Response;
@@ -44,6 +43,7 @@ namespace Tests
       req.getDTOHeader().setLoginID( login );
       req.setLoginPassword( password );
       req.setChannel( 4 );
+      Assert.NotEqual( password, req.getLoginPassword() );   // it leaves hashed (PassWordEncription in OMSConfig.xml)
       return (AuthenticationResponseDTO)services.login( req );
     }
 
@@ -111,6 +111,7 @@ namespace Tests
       book.setEnteringUserCode( "trader1" );
       ReportResponse rsp = (ReportResponse)services.getOrderBook( book );
       Assert.Equal( 0, rsp.getErrorCode() );
+      Assert.True( rsp.getCompressed() );
       return rsp.getDataset().Tables["Result"].Select( "TransID = '" + transID + "'" )[0];
     }
 
@@ -167,29 +168,32 @@ namespace Tests
     }
 
     [Fact]
-    public void GeneralReportKeepsMessengerMessagesAndAdminMessagesAreAcknowledged()
+    public void AdminMessageOnTheCommonTopicReachesTheListener()
     {
       Connect();
-      string key = Login( services, "trader1", "trader1pw" ).getDTOHeader().getSessionKey();
-      OMSGeneralReportRequestDTO req = OMSDTOFactory.getInstance().oMSGeneralReportRequestDTO();
-      req.getDTOHeader().setLoginID( "trader1" );
-      req.getDTOHeader().setSessionKey( key );
-      req.getDTOHeader().setMessageType( 80 );
-      req.setInitRequest( true );
-      req.setGeneralReportStr( "MESSENGER_INSERTMESSAGE#P_USERCODE=trader1|P_VENUECODE=NSE|P_MESSAGE=results today|" );
-      ReportResponse rsp = (ReportResponse)services.oMSGeneralReportRequestDTO( req );
-      Assert.Equal( 0, rsp.getDTOHeader().getErrorCode() );
-      Assert.Equal( "results today", rsp.getDataset().Tables["Result"].Rows[0]["P_MESSAGE"] );
-
-      // 028's admin message (a map message to the OMS.CONFIG queue) is acknowledged
-      MessageMap clear = new MessageMap();
-      clear.stringMap.Add( "MessageType", "CLRCACHE" );
-      clear.stringMap.Add( "TableName", "ALL" );
-      clear.SetOmsTopc = "OMS.CONFIG";
-      Assert.Equal( 0, services.GeneralUpdations( clear ).ErrorCode );
-
-      req.setGeneralReportStr( "NO_PROCEDURE" );
-      Assert.Equal( 901, ( (ReportResponse)services.oMSGeneralReportRequestDTO( req ) ).getDTOHeader().getErrorCode() );
+      Login( services, "trader1", "trader1pw" );
+      Listener listener = new Listener();
+      services.registerListener( listener );
+      Assert.Equal( 1, services.subscribeToService() );
+      IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory( new Uri( OMSConfig.getInstance().getProviderURL() ) ).CreateConnection();
+      try
+      {
+        // a map message, decoded into the general message DTO
+        ISession session = conn.CreateSession();
+        IMapMessage map = session.CreateMapMessage();
+        map.Properties.SetString( "D", "1" );
+        map.Properties.SetString( "MESSAGETYPE", "USERMSG" );
+        map.Properties.SetString( "MISC1", "market closes early\0\0" );
+        session.CreateProducer( session.GetTopic( "FLIP.COMMON.MSG" ) ).Send( map );
+        Assert.True( listener.Got.WaitOne( 10000 ) );
+        Hashtable admin = ( (OMSGeneralMessageDTO)listener.Last ).getAdminMessage();
+        Assert.Equal( "USERMSG", admin["MESSAGETYPE"] );
+        Assert.Equal( "market closes early", admin["MISC1"] );
+      }
+      finally
+      {
+        conn.Close();
+      }
     }
   }
 }
