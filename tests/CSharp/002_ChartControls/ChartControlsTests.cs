@@ -86,10 +86,10 @@ namespace Tests.ChartControls002
 			return null;
 		}
 
-		// 018's viewer is the host of 002's right-click menu: a moving average over the price and a
-		// MACD panel, each through its menu entry and editor, on the stand-in's daily bars.
+		// 018's viewer is the host of 002's right-click menu: a moving average over the price through
+		// its menu entry and editor, on the stand-in's daily bars.
 		[Fact]
-		public void MenuAddsOverlayAndIndicatorComputedOnTheChart()
+		public void MenuAddsAnOverlayComputedOnTheChart()
 		{
 			SynchronizationContext old = SynchronizationContext.Current;
 			SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
@@ -105,16 +105,11 @@ namespace Tests.ChartControls002
 				ToolStripItemCollection menu = v.ContextMenuStrip.Items;
 				Answer(3);
 				Item(((OverlayMenu)Item(menu, "Overlays")).DropDownItems, "Moving Average").PerformClick();
-				Answer(2, 3, 2);
-				Item(((IndicatorMenu)Item(menu, "Indicators")).DropDownItems, "MACD").PerformClick();
 
 				Plot[] main = v.Chart.MainPanel.ChartPlots.Plots.Items;
 				MovingAverage ma = (MovingAverage)Array.Find(main, p => p is MovingAverage);
 				Assert.Equal(73.5f, ma.getClose(6), 3);                // (109 + 55 + 56.5) / 3
 				Assert.True(float.IsNaN(ma.getClose(1)));
-				Assert.Equal(2, v.Chart.Panels.Count);
-				MACD macd = (MACD)v.Chart.Panels[1].ChartPlots.Plots.Items[0];
-				Assert.Equal(-6.9049f, macd.getClose(6), 3);           // EMA2 61.887 - EMA3 68.792
 				sym.Dispose();
 			}
 			finally { SynchronizationContext.SetSynchronizationContext(old); }

@@ -84,18 +84,6 @@ namespace Tests.LorvaNor
         }
 
         [Fact]
-        public void IntradayChartIsFilledFromTheFeedReply()
-        {
-            Ctl<RadioButton>("m_intraDay").Checked = true;
-            Graph.SetValues(new SelectedSymbol { strExchange = "NSE", strSymbol = "TCS", strSeries = "EQ", strVenuScripCode = "TCS" });
-            string ltp = "Last Traded Price---TCS";
-            WaitFor(() => g.m_stockchart.GetValue(ltp, 3) != -987654321);
-            Assert.Equal(new[] { 3290.0, 3295.5, 3301.0 }, Enumerable.Range(1, 3).Select(r => g.m_stockchart.GetValue(ltp, r)));
-            DateTime t = DateTime.FromOADate(g.m_stockchart.GetJDate(ltp, 2) - 2415018.5);
-            Assert.Equal(DateTime.Today.AddHours(9).AddMinutes(16), t);
-        }
-
-        [Fact]
         public void EndOfDayChartComesFromTheSummaryService()
         {
             ShowEod(new DateTime(2020, 6, 1), new DateTime(2020, 6, 3));

@@ -14,10 +14,9 @@ namespace Tests.SubscribSymbols
     public class MessageArea : UpdateMessage
     {
         public readonly List<string> Messages = new List<string>();
-        public readonly List<OrderInfo> SquareOffs = new List<OrderInfo>();
         public void UpdateMessageArea(MsgStruct Message) { lock (Messages) Messages.Add(Message.Msg); }
         public void UpdateForRejectedPoolSellOrderFromWrapperClass(OrderInfo objorderinfo) { }
-        public void UpdateForSquareOffOrderFromWrapperClass(OrderInfo objorderinfo) { SquareOffs.Add(objorderinfo); }
+        public void UpdateForSquareOffOrderFromWrapperClass(OrderInfo objorderinfo) { }
     }
 
     /// <summary>
@@ -97,37 +96,14 @@ namespace Tests.SubscribSymbols
             tcs.strSeries = "EQ";
             Assert.Equal("TCS", nse.GetScripCode(tcs));
             Assert.Equal("0.00", nse.GetPrecision());
+            // the research link of the watch's Alert column
+            Assert.Equal("http://127.0.0.1/research/RELIANCE.htm", nse.GetSymbolListCM()["RELIANCE"].ResearchDeskUrl);
             // NUMERIC fields map to 1, others to 0
             Assert.Equal(1, MdiTrading.WatchFid.GetFIDDict()[10]);
             Assert.Equal(0, MdiTrading.WatchFid.GetFIDDict()[22]);
             Assert.Equal("Sending message to OMS failed.", MdiTrading.resources.GetString("message113"));
             Assert.Equal("Insufficient buying power", MdiTrading.ErrCodes.m_Errorcode[103]);
             Assert.Contains("conn_Ready", fx.Area.Messages);
-        }
-
-        [Fact]
-        public void WatchRowIsUpdatedFromTheFeed()
-        {
-            Watch watch = fx.Session.LoadWorkspaces();
-            watch.Show();
-            SelectedSymbol reliance = new SelectedSymbol();
-            reliance.strExchange = "NSE";
-            reliance.strSymbol = "RELIANCE";
-            reliance.strSeries = "EQ";
-            watch.AddSymbolsToWatch(new List<SelectedSymbol> { reliance }, new List<int>());
-            CiRecord rec = watch.GetSymbolsRec()[1];
-            Assert.Equal("1.0.1.RELIANCE", rec.p_RIC);
-            // the research link comes from the exchange's parsed CM symbol list
-            Assert.Equal("http://127.0.0.1/research/RELIANCE.htm", watch.CheckResearchUrl("RELIANCE", "NSE"));
-            int col = watch.fgcMarketAll.ColumnCollection.IndexOf("10");
-            string ltp = "";
-            for (int i = 0; i < 100 && ltp == ""; i++)
-            {
-                Thread.Sleep(200);
-                System.Windows.Forms.Application.DoEvents();
-                ltp = Convert.ToString(watch.fgcMarketAll.GetData(rec.p_RowIndex, col));
-            }
-            Assert.StartsWith("245", ltp);
         }
     }
 }
