@@ -64,13 +64,17 @@ namespace Tests
       return c;
     }
 
-    static Session Connect( Config c )
+    // Connects the session of cfg, hands it to use, and removes it again.
+    static void InSession( Config cfg, Action<Session> use )
     {
-      Session s = SessionManager.getInstance().CreateSession( c );
-      MDSMsg reply = s.Connect();
-      Assert.Equal( 0, (int)reply.getField( "ERROR_CD" ).GetFirstElement() );
-      Assert.False( string.IsNullOrEmpty( s.getSessionId() ) );
-      return s;
+      Session s = SessionManager.getInstance().CreateSession( cfg );
+      try
+      {
+        Assert.Equal( 0, (int)s.Connect().getField( "ERROR_CD" ).GetFirstElement() );
+        Assert.False( string.IsNullOrEmpty( s.getSessionId() ) );
+        use( s );
+      }
+      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
     }
 
     static MDSMsg Request( Session s, SubscriptionReqType type, Client c )
@@ -81,38 +85,15 @@ namespace Tests
     }
 
     [Fact]
-    public void LoginSubscribeUpdateAndUnsubscribe()
+    public void SubscribeMoveAndUnsubscribeTheStreamAndRequestReplyAnswers()
     {
-      Config cfg = NewConfig( ConnectionProtocol.TCP, 6000 );
-      Session s = Connect( cfg );
-      try
-      {
-        Client c = new Client { ListenSubject = "1.0.1.RELIANCE", RemoveSubject = "1.0.1.RELIANCE" };
-        Assert.Null( Request( s, SubscriptionReqType.SingleSubscribe, c ).getField( "ERROR_CD" ) );
-        MDSMsg m = c.WaitFor( 10 );
-        Assert.NotNull( m );
-        Assert.Equal( "1.0.1.RELIANCE", m.getField( 76 ).GetFirstElement() );
-        Assert.IsType<double>( m.getField( 10 ).GetFirstElement() );
-
-        Request( s, SubscriptionReqType.SingleUnsubscribe, c );
-        Assert.False( s.SubscriptionPoolState().ContainsKey( "1.0.1.RELIANCE" ) );
-        Thread.Sleep( 500 );
-        c.Clear();
-        Assert.Null( c.WaitFor( 76, 2000 ) );
-      }
-      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
-    }
-
-    [Fact]
-    public void SubscribeUnsubscribeMovesTheStreamAndRequestReplyAnswers()
-    {
-      Config cfg = NewConfig( ConnectionProtocol.TCP, 6000 );
-      Session s = Connect( cfg );
-      try
+      InSession( NewConfig( ConnectionProtocol.TCP, 6000 ), s =>
       {
         Client c = new Client { ListenSubject = "1.0.1.RELIANCE" };
-        Request( s, SubscriptionReqType.SingleSubscribe, c );
-        Assert.NotNull( c.WaitFor( 10 ) );
+        Assert.Null( Request( s, SubscriptionReqType.SingleSubscribe, c ).getField( "ERROR_CD" ) );
+        MDSMsg m = c.WaitFor( 10 );
+        Assert.Equal( "1.0.1.RELIANCE", m.getField( 76 ).GetFirstElement() );
+        Assert.IsType<double>( m.getField( 10 ).GetFirstElement() );
         // one request: listen to TCS, drop RELIANCE (sent in GEN_MESSAGE_1)
         c.ListenSubject = "1.0.1.TCS";
         c.RemoveSubject = "1.0.1.RELIANCE";
@@ -125,6 +106,12 @@ namespace Tests
           Assert.NotEmpty( c.Updates );
           Assert.All( c.Updates, u => Assert.Equal( "1.0.1.TCS", u.getField( 76 ).GetFirstElement() ) );
         }
+        c.RemoveSubject = "1.0.1.TCS";
+        Request( s, SubscriptionReqType.SingleUnsubscribe, c );
+        Assert.False( s.SubscriptionPoolState().ContainsKey( "1.0.1.TCS" ) );
+        Thread.Sleep( 500 );
+        c.Clear();
+        Assert.Null( c.WaitFor( 76, 2000 ) );
 
         // request/reply: a snapshot of the subject, or an error for one the feed does not know
         Client r = new Client { ListenSubject = "2.0.0.NIFTY" };
@@ -133,16 +120,13 @@ namespace Tests
         Client u2 = new Client { ListenSubject = "9.9.9.NONE" };
         Request( s, SubscriptionReqType.RequestReply, u2 );
         Assert.Equal( 1, (int)u2.WaitFor( 102 ).getField( "ERROR_CD" ).GetFirstElement() );
-      }
-      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+      } );
     }
 
     [Fact]
     public void ReconnectsAndResubscribesAfterServerDrop()
     {
-      Config cfg = NewConfig( ConnectionProtocol.TCP, 6000 );
-      Session s = Connect( cfg );
-      try
+      InSession( NewConfig( ConnectionProtocol.TCP, 6000 ), s =>
       {
         Client c = new Client { ListenSubject = "1.0.1.RELIANCE" };
         Request( s, SubscriptionReqType.SingleSubscribe, c );
@@ -154,8 +138,7 @@ namespace Tests
         Assert.NotEqual( first, s.getSessionId() );
         c.Clear();
         Assert.NotNull( c.WaitFor( 10 ) );
-      }
-      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+      } );
     }
 
     [Fact]
@@ -170,15 +153,12 @@ namespace Tests
     [Fact]
     public void HttpLoginStreamsUpdatesOnTheOpenResponse()
     {
-      Config cfg = NewConfig( ConnectionProtocol.HTTP, 8003 );
-      Session s = Connect( cfg );
-      try
+      InSession( NewConfig( ConnectionProtocol.HTTP, 8003 ), s =>
       {
         Client c = new Client { ListenSubject = "1.0.1.TCS" };
         Request( s, SubscriptionReqType.SingleSubscribe, c );
         Assert.Equal( "1.0.1.TCS", c.WaitFor( 10 ).getField( 76 ).GetFirstElement() );
-      }
-      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+      } );
     }
 
     [Fact]
@@ -190,8 +170,7 @@ namespace Tests
       Config cfg = NewConfig( ConnectionProtocol.UDP, 6000 );
       cfg.HelperProtocol = ConnectionProtocol.TCP;
       cfg.LocalEndPort = port;
-      Session s = Connect( cfg );
-      try
+      InSession( cfg, s =>
       {
         // a datagram for a subject nobody subscribes to goes to the network cache...
         MDSMsg m = new MDSMsg();
@@ -210,8 +189,7 @@ namespace Tests
           Assert.Equal( Thread.CurrentThread.ManagedThreadId, c.Threads[0] );
           Assert.Equal( 12.5, c.Updates[0].getField( 10 ).GetFirstElement() );
         }
-      }
-      finally { SessionManager.getInstance().RemoveSession( cfg.SessionName ); }
+      } );
     }
 
     [Fact]
