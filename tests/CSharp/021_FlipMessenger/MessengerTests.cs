@@ -146,41 +146,15 @@ namespace Tests.FlipMessenger
             return session.CreateConsumer(session.GetTopic("SERVER.RESPONSE"));
         }
 
-        // An empty message is refused; a message goes to the traders and the OMS inserts it.
+        // Exchanges ticked in Settings count from the next start (Exit logs out at the OMS), which
+        // downloads their lists (stubs/symbol-download). An empty message is refused; a message goes
+        // to the traders and the OMS inserts it; a watch message names the scrip code of the instrument picked.
         [Fact]
-        public void SentMessageIsPublishedOnServerResponseAndInsertedAtTheOms()
-        {
-            MdiMain main = new MdiMain();
-            IConnection conn = new Apache.NMS.ActiveMQ.ConnectionFactory(new Uri("tcp://127.0.0.1:61613")).CreateConnection();
-            try
-            {
-                Assert.Empty(Start(main, "admin", "admin"));
-                IMessageConsumer traders = Traders(conn);
-                string text = "Markets open early " + Guid.NewGuid().ToString("N");
-                List<string> seen = new List<string>();
-                InScreen<frmadminMessage>(main.MainMenuStrip.Items["mnuMessage"], form =>
-                {
-                    seen.AddRange(Send(form, ""));
-                    seen.AddRange(Send(form, text + "\r\n"));
-                    seen.Add(Ctl<TextBox>(form, "textResearchMessage").Text);
-                });
-                Assert.Equal(new[] { "Please enter the message", "Message insert successfully", "" }, seen);
-                Assert.Equal(text, ((ITextMessage)traders.Receive(TimeSpan.FromSeconds(10))).Text);
-            }
-            finally
-            {
-                conn.Close();
-                main.Close();
-            }
-        }
-
-        // Exchanges ticked in Settings count from the next start, which downloads their lists
-        // (stubs/symbol-download); a watch message names the scrip code of the instrument picked.
-        [Fact]
-        public void TickedExchangesListsAreDownloadedAndTheirWatchesCarryTheScripCodes()
+        public void TickedExchangesCountFromTheNextStartAndMessagesAndWatchesReachTheTraders()
         {
             MdiMain first = new MdiMain();
             Assert.Empty(Start(first, "admin", "admin"));
+            string key = MdiTrading.OmsSesssionKey;
             List<string> seen = new List<string>();
             InScreen<GeneralSettings>(first.MainMenuStrip.Items["mnuSettings"], form =>
             {
@@ -191,6 +165,16 @@ namespace Tests.FlipMessenger
                 seen.AddRange(Boxes(Ctl<Button>(form, "btnSave").PerformClick));
             });
             first.MainMenuStrip.Items["mnuExit"].PerformClick();
+            Assert.True(first.IsDisposed);
+            // the OMS no longer knows the session
+            OMSAPI api = new OMSAPI();
+            api.init(OMSConfig.getInstance());
+            api.start();
+            LogoutRequestDTO again = new LogoutRequestDTO();
+            again.getDTOHeader().setLoginID("admin");
+            again.getDTOHeader().setSessionKey(key);
+            Assert.Equal(107, api.getOMSServices().logout(again).getDTOHeader().getErrorCode());
+            api.stop();
             foreach (string f in Directory.GetFiles(fx.Config, "symbol_list_*"))
                 File.Delete(f);     // the lists come afresh from the download centre
             MdiMain main = new MdiMain();
@@ -199,8 +183,12 @@ namespace Tests.FlipMessenger
             {
                 Assert.Empty(Start(main, "admin", "admin"));
                 IMessageConsumer traders = Traders(conn);
+                string text = "Markets open early " + Guid.NewGuid().ToString("N");
                 InScreen<frmadminMessage>(main.MainMenuStrip.Items["mnuMessage"], form =>
                 {
+                    seen.AddRange(Send(form, ""));
+                    seen.AddRange(Send(form, text + "\r\n"));
+                    seen.Add(Ctl<TextBox>(form, "textResearchMessage").Text);
                     Ctl<CheckBox>(form, "chkWatchCreationMessage").Checked = true;
                     Pick(form, "cmbVenue", "NSE");              // RELIANCE EQ
                     Ctl<CheckBox>(form, "chkBuySell").Checked = true;
@@ -214,36 +202,16 @@ namespace Tests.FlipMessenger
                     Pick(form, "cmbSymbol", "CRUDEOIL");
                     seen.AddRange(Send(form, "Crude oil"));
                 });
-                Assert.Equal(new[] { "Settings saved successfully." }.Concat(Enumerable.Repeat("Message insert successfully", 4)), seen);
-                Assert.Equal(new[] { "Buy now |admin|NSE|RELIANCE|BUY| ", "Nifty future |admin|NSEFO|35001| | ",
+                Assert.Equal(new[] { "Settings saved successfully.", "Please enter the message", "Message insert successfully", "" }.Concat(Enumerable.Repeat("Message insert successfully", 4)), seen);
+                Assert.Equal(new[] { text, "Buy now |admin|NSE|RELIANCE|BUY| ", "Nifty future |admin|NSEFO|35001| | ",
                     "Nifty call |admin|NSEFO|42001| | ", "Crude oil |admin|MCX|222| | " },
-                    Enumerable.Range(0, 4).Select(i => ((ITextMessage)traders.Receive(TimeSpan.FromSeconds(10))).Text.Replace("ROBIN says: ", "")));
+                    Enumerable.Range(0, 5).Select(i => ((ITextMessage)traders.Receive(TimeSpan.FromSeconds(10))).Text.Replace("ROBIN says: ", "")));
             }
             finally
             {
                 conn.Close();
                 main.Close();
             }
-        }
-
-        [Fact]
-        public void ExitLogsOutAtTheOms()
-        {
-            MdiMain main = new MdiMain();
-            Assert.Empty(Start(main, "admin", "admin"));
-            string key = MdiTrading.OmsSesssionKey;
-            Assert.NotNull(key);
-            main.MainMenuStrip.Items["mnuExit"].PerformClick();
-            Assert.True(main.IsDisposed);
-            // the OMS no longer knows the session
-            OMSAPI api = new OMSAPI();
-            api.init(OMSConfig.getInstance());
-            api.start();
-            LogoutRequestDTO again = new LogoutRequestDTO();
-            again.getDTOHeader().setLoginID("admin");
-            again.getDTOHeader().setSessionKey(key);
-            Assert.Equal(107, api.getOMSServices().logout(again).getDTOHeader().getErrorCode());
-            api.stop();
         }
 
         [Fact]
