@@ -1,5 +1,6 @@
 Imports System.Windows.Forms
 Imports Apache.NMS
+Imports C1.Win.C1FlexGrid.Classic
 Imports OMSMessagingAPI
 Imports OMSMessagingAPI.Messages.FieldType
 Imports OMSMessagingAPI.Messages.Order.Response
@@ -18,11 +19,6 @@ Namespace Surveillance028
 
         Public Sub New()
             Wait(Function() Status(Main) = "conn_Ready")
-        End Sub
-
-        ''' <summary>The window shown as after its login (the session is started).</summary>
-        Public Sub Show()
-            Main.Show()
         End Sub
 
         Public Shared Function Status(ByVal main As MainWindow) As String
@@ -51,7 +47,7 @@ Namespace Surveillance028
 
         Public Sub New(ByVal session As SurveillanceSession)
             Main = session.Main
-            session.Show()
+            Main.Show()
         End Sub
 
         Private Shared Sub SelectRow(ByVal watch As Watch, ByVal Symbol As String)
@@ -60,19 +56,6 @@ Namespace Surveillance028
 
         Private Shared Function WatchMenu(ByVal watch As Watch, ByVal Name As String) As ToolStripMenuItem
             Return watch.fgcMarketAll.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Name = Name)
-        End Function
-
-        ''' <summary>Answers each dialog of type T that the code opens: Fill, then the button Button.</summary>
-        Private Shared Function Answer(Of T As Form)(ByVal Fill As Action(Of T), ByVal Button As String) As Timer
-            Dim tm As New Timer With {.Interval = 100}
-            AddHandler tm.Tick, Sub()
-                                    For Each dlg As T In Application.OpenForms.OfType(Of T).ToList()
-                                        Fill(dlg)
-                                        dlg.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Button).PerformClick()
-                                    Next
-                                End Sub
-            tm.Start()
-            Return tm
         End Function
 
         ''' <summary>The row's alert dialog from the watch's context menu, answered with Button: Set last traded price is Greater Than Level, or Remove.</summary>
@@ -125,8 +108,9 @@ Namespace Surveillance028
             Try
                 SelectRow(watch, "TCS")
                 Dim info As ToolStripMenuItem = WatchMenu(watch, "contextMnuCompanyInfo")
-                info.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Company Snapshot").PerformClick()
-                info.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Balance Sheet").PerformClick()
+                For Each report As String In {"Company Snapshot", "Balance Sheet"}
+                    info.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = report).PerformClick()
+                Next
                 Dim code As String = MdiTrading.CurrentExchanges("NSE").GetCompanyCode("TCS")
                 Dim Urls As Func(Of String()) = Function() If(IO.File.Exists(opened), IO.File.ReadAllLines(opened), New String() {})
                 Wait(Function() Urls().Length = 2)
@@ -137,43 +121,33 @@ Namespace Surveillance028
             End Try
         End Sub
 
-        ''' <summary>What the OMS pushes to the user from now on (order statuses on the login topic).</summary>
-        Private Shared Function Pushed(ByVal conn As IConnection, ByVal login As String) As IMessageConsumer
-            Dim mq As ISession = conn.CreateSession()
-            Return mq.CreateConsumer(mq.GetTopic("OMS.UPD." & login))
-        End Function
-
-        ''' <summary>The first pushed status that Wanted accepts; Nothing when none comes.</summary>
-        Private Shared Function StatusPushed(ByVal topic As IMessageConsumer, ByVal Wanted As Func(Of OrderStatusDTO, Boolean)) As OrderStatusDTO
-            For i As Integer = 0 To 20
-                Dim pushed As IBytesMessage = CType(topic.Receive(TimeSpan.FromSeconds(10)), IBytesMessage)
-                If pushed Is Nothing Then Return Nothing
-                Dim body(CInt(pushed.BodyLength) - 1) As Byte
-                pushed.ReadBytes(body)
-                Dim status As OrderStatusDTO = CType(MessageTransformerHelper.decode(body), OrderStatusDTO)
-                If Wanted(status) Then Return status
-            Next
-            Return Nothing
-        End Function
-
-        ''' <summary>Selects the desk's row of the symbol's order and clicks Button; the order leaves the desk. Its trans ID.</summary>
-        Private Shared Function Settle(ByVal desk As OneTouch.OneTouchOrder, ByVal Symbol As String, ByVal Button As String) As Long
+        ''' <summary>Selects the desk's row of the symbol's order and clicks Button; the order leaves the desk. The status the OMS then pushes to the trader (on Pushed); Nothing when none comes.</summary>
+        Private Shared Function Settle(ByVal desk As OneTouch.OneTouchOrder, ByVal Symbol As String, ByVal Button As String, ByVal Pushed As IMessageConsumer) As OrderStatusDTO
             Dim key As String = desk.m_arOrdOneTchDeler.First(Function(o) o.Value.SetGetLookup_symbol = Symbol).Key
-            Dim grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(desk, "fgcOneTchDealer")
+            Dim grid As C1FlexGridClassic = Ctl(Of C1FlexGridClassic)(desk, "fgcOneTchDealer")
             For r As Integer = 1 To grid.Rows - 1
                 If grid.GetData(r, "transNO").ToString().Trim() & grid.GetData(r, "legNo").ToString().Trim() = key Then grid.Select(r, 1)
             Next
             Dim transId As Long = desk.m_arOrdOneTchDeler(key).SetGetTransID
             Ctl(Of Button)(desk, Button).PerformClick()
             Assert.False(desk.m_arOrdOneTchDeler.ContainsKey(key))
-            Return transId
+            For i As Integer = 0 To 20
+                Dim message As IBytesMessage = CType(Pushed.Receive(TimeSpan.FromSeconds(10)), IBytesMessage)
+                If message Is Nothing Then Exit For
+                Dim body(CInt(message.BodyLength) - 1) As Byte
+                message.ReadBytes(body)
+                Dim status As OrderStatusDTO = CType(MessageTransformerHelper.decode(body), OrderStatusDTO)
+                If status.getTransID() = transId Then Return status
+            Next
+            Return Nothing
         End Function
 
         <Fact>
         Public Sub OneTouchDeskListsTheOmsOrdersAndSettlesThem()
             Dim conn As IConnection = New Apache.NMS.ActiveMQ.ConnectionFactory(New Uri(OMSConfig.getInstance().getProviderURL())).CreateConnection()
             conn.Start()
-            Dim traderTopic As IMessageConsumer = Pushed(conn, "trader1")
+            Dim mq As ISession = conn.CreateSession()
+            Dim traderTopic As IMessageConsumer = mq.CreateConsumer(mq.GetTopic("OMS.UPD.trader1"))
             Try
                 ClickMenu(Main, "Window", "One Touch Orders")
                 Dim desk As OneTouch.OneTouchOrder = Application.OpenForms.OfType(Of OneTouch.OneTouchOrder).Single()
@@ -182,16 +156,14 @@ Namespace Surveillance028
                 Assert.Equal({"RELIANCE", "TCS"}, desk.m_arOrdOneTchDeler.Values.Select(Function(o) o.SetGetLookup_symbol).OrderBy(Function(s) s))
                 Assert.All(desk.m_arOrdOneTchDeler.Values, Sub(o) Assert.Equal("trader1", o.SetGetOrdering_User_id))
                 ' accepted and rejected at the desk, each reaches the OMS, which tells the trader
-                Dim accepted As Long = Settle(desk, "RELIANCE", "btnAccept")
-                Assert.Equal(CInt(OrderStatusValues.CONF), StatusPushed(traderTopic, Function(s) s.getTransID() = accepted).getOrderStatus())
-                Dim reason As Timer = Answer(Of OneTouch.OneTchRejectMsg)(Sub(f) f.Controls.OfType(Of TextBox)().First().Text = "price too far", "OK")
-                Dim rejected As Long = Settle(desk, "TCS", "btnReject")
-                reason.Dispose()
-                Dim status As OrderStatusDTO = StatusPushed(traderTopic, Function(s) s.getTransID() = rejected)
+                Assert.Equal(CInt(OrderStatusValues.CONF), Settle(desk, "RELIANCE", "btnAccept", traderTopic).getOrderStatus())
+                Dim status As OrderStatusDTO
+                Using Answer(Of OneTouch.OneTchRejectMsg)(Sub(f) f.Controls.OfType(Of TextBox)().First().Text = "price too far", "OK")
+                    status = Settle(desk, "TCS", "btnReject", traderTopic)
+                End Using
                 Assert.Equal(CInt(OrderStatusValues.REJ), status.getOrderStatus())
                 Assert.Equal("price too far", status.getErrorMessage())
-                ' the desk hides itself on close
-                desk.Close()
+                desk.Close()                                                     ' it hides itself
                 Assert.False(desk.Visible)
             Finally
                 conn.Close()

@@ -38,6 +38,24 @@ Namespace Surveillance028
             Next
             Return watch
         End Function
+
+        ''' <summary>The control's controls of type T, at any depth.</summary>
+        Public Function All(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
+            Return c.Controls.Cast(Of Control).SelectMany(Function(k) If(TypeOf k Is T, {CType(CObj(k), T)}, {}).Concat(All(Of T)(k)))
+        End Function
+
+        ''' <summary>Answers the next modal dialog of type T that the program shows: Fill (if any), then its button Button.</summary>
+        Public Function Answer(Of T As Form)(ByVal Fill As Action(Of T), ByVal Button As String) As Timer
+            Dim tm As New Timer With {.Interval = 100, .Enabled = True}
+            AddHandler tm.Tick, Sub()
+                                    Dim dlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                    If dlg Is Nothing Then Exit Sub
+                                    tm.Stop()
+                                    If Fill IsNot Nothing Then Fill(dlg)
+                                    All(Of Button)(dlg).First(Function(b) b.Text.Replace("&", "").ToUpper() = Button.ToUpper()).PerformClick()
+                                End Sub
+            Return tm
+        End Function
     End Module
 
     ''' <summary>
@@ -50,7 +68,7 @@ Namespace Surveillance028
 
         Public Sub New(ByVal session As SurveillanceSession)
             Main = session.Main
-            session.Show()
+            Main.Show()
         End Sub
 
         ''' <summary>Clicks the Window menu item and returns the window it opened.</summary>
@@ -160,14 +178,6 @@ Namespace Surveillance028
             Dim positions As PositionForm = Open(Of PositionForm)("Positions")
             Dim seen As New List(Of String)
             Dim boxes As Timer = Answerer(seen)
-            Dim converter As New Timer With {.Interval = 200}
-            AddHandler converter.Tick, Sub()
-                                           Dim dlg As ProductConversion = Application.OpenForms.OfType(Of ProductConversion)().FirstOrDefault()
-                                           If dlg Is Nothing OrElse Not dlg.Visible Then Exit Sub
-                                           converter.Stop()
-                                           Ctl(Of TextBox)(dlg, "txtConvertQty").Text = "3"
-                                           Ctl(Of Button)(dlg, "btnConvert").PerformClick()
-                                       End Sub
             Try
                 Dim view As Button = Ctl(Of Button)(positions, "btnSearch")
                 view.PerformClick()
@@ -184,8 +194,9 @@ Namespace Surveillance028
                 Assert.Equal("CASH", Cell(2, "ProductType"))
                 Assert.Equal("DEBITS", Ctl(Of C1FlexGridClassic)(positions, "fgcCash").TextMatrix(0, 0))
                 grid.Select(2, 1)                                                ' TCS CASH, 5 bought
-                converter.Start()
-                Open(Of PositionForm)("Product Conversion")
+                Using Answer(Of ProductConversion)(Sub(d) Ctl(Of TextBox)(d, "txtConvertQty").Text = "3", "Convert")
+                    Open(Of PositionForm)("Product Conversion")
+                End Using
                 Assert.Equal({"Please enter a trading code.", "Product converted successfully"}, seen.ToArray())
                 ' View again (the window takes one query each 3 s, so the refresh right after the conversion may be refused)
                 Wait(Function()
@@ -194,7 +205,6 @@ Namespace Surveillance028
                      End Function)
                 Assert.Equal({"2", "3"}, {Cell(2, "totbqty"), Cell(3, "Recvbqty")})
             Finally
-                converter.Stop()
                 boxes.Stop()
                 positions.Close()
             End Try

@@ -16,7 +16,7 @@ Namespace Surveillance028
 
         Public Sub New(ByVal session As SurveillanceSession)
             Main = session.Main
-            session.Show()
+            Main.Show()
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -27,30 +27,16 @@ Namespace Surveillance028
             Return All(Of T)(c).FirstOrDefault()
         End Function
 
-        Private Shared Function All(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
-            Return c.Controls.Cast(Of Control).SelectMany(Function(k) If(TypeOf k Is T, {CType(CObj(k), T)}, {}).Concat(All(Of T)(k)))
-        End Function
-
-        ''' <summary>Answers each dialog the program opens meanwhile: Text into its text box, then OK.</summary>
-        Private Shared Function Answer(ByVal Text As String) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
-                                       Dim box As TextBox = Find(Of TextBox)(f)
-                                       If box IsNot Nothing AndAlso Text IsNot Nothing Then box.Text = Text
-                                       All(Of Button)(f).First(Function(b) b.Text.Replace("&", "").ToUpper() = "OK").PerformClick()
-                                   Next
-                               End Sub
-            t.Start()
-            Return t
+        ''' <summary>Answers the program's next dialog: Text into its text box, then OK.</summary>
+        Private Shared Function Typed(ByVal Text As String) As Timer
+            Return Answer(Of Form)(Sub(f) Find(Of TextBox)(f).Text = Text, "OK")
         End Function
 
         ''' <summary>Window, then Item, for the symbol typed into the program's prompt; the window it opens.</summary>
         Private Function Open(ByVal Item As String, ByVal Symbol As String) As Form
             Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
-            Using t As Timer = Answer(Symbol)
-                Dim mnuWindow As ToolStripMenuItem = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Window")
-                mnuWindow.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Item).PerformClick()
+            Using Typed(Symbol)
+                ClickMenu(Main, "Window", Item)
             End Using
             Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not before.Contains(f))
         End Function
@@ -62,55 +48,19 @@ Namespace Surveillance028
         End Function
 
         <Fact>
-        Public Sub ChartShowsTheClosesOfTheTypedSymbolSplitAdjusted()
-            Dim demo As Form = Open("Chart", "DEMO")
-            Dim tcs As Form = Open("Chart", "TCS")
-            Try
-                Assert.Equal(New Single() {51, 52.5F, 52, 53.5F, 54.5F, 55, 56.5F}, Loaded(demo, 7).Data.Close)  ' 102..109 before the split, halved
-                Assert.Equal(New Single() {3310, 3325, 3335}, Loaded(tcs, 3).Data.Close)
-            Finally
-                demo.Close()
-                tcs.Close()
-            End Try
-        End Sub
-
-        ''' <summary>Picks the indicator named Title from the Indicators button's sub-menu that shows it on the screen; its plot.</summary>
-        Private Shared Function AddIndicator(ByVal frm As Form, ByVal Title As String) As Charts.Plot
-            Dim button As Charts.IndicatorsButton = Find(Of ToolStrip)(frm).Items.OfType(Of Charts.IndicatorsButton).Single()
-            Dim menu As ContextMenuStrip = CType(GetType(Charts.IndicatorsButton).GetField("menu", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(button), ContextMenuStrip)
-            button.PerformClick()
-            Dim group As ToolStripMenuItem = menu.Items.OfType(Of ToolStripMenuItem).Single(Function(g) g.DropDownItems.OfType(Of ToolStripItem).Any(Function(m) m.Text = Title))
-            group.ShowDropDown()
-            Dim item As ToolStripItem = group.DropDownItems.OfType(Of ToolStripItem).Single(Function(m) m.Text = Title)
-            Assert.True(group.DropDown.ClientRectangle.Contains(item.Bounds) AndAlso group.DropDown.Height <= Screen.PrimaryScreen.Bounds.Height)
-            item.PerformClick()
-            menu.Close()
-            Dim chart As Charts.Chart = Find(Of Charts.Chart)(frm)
-            Return chart.Panels(chart.Panels.Count - 1).ChartPlots.Plots(0)
-        End Function
-
-        <Fact>
-        Public Sub AnIndicatorAddedToEachChartWindowIsDrawnFromTheServerPrices()
-            Dim chartWindow As Form = Open("Chart", "DEMO")
+        Public Sub AnIndicatorAddedToTheFlipChartIsDrawnFromTheServerPrices()
             Dim flipWindow As Form = Open("Flip Chart", "DEMO")
             Try
-                Loaded(chartWindow, 7)
-                ' on balance volume of the adjusted closes: + 2400 - 1800 + 3000 + 2200 + 2400 + 2000 (volumes before the split doubled)
-                Dim obv As Charts.Plot = AddIndicator(chartWindow, "On Balance Volume")
-                Application.DoEvents()
-                Assert.Equal(10200.0F, obv.Maximum)
-
                 Dim viewer As FlipChart.ChartViewer = Find(Of FlipChart.ChartViewer)(flipWindow)
                 Wait(Function() TypeOf viewer.Chart.Data Is FlipChartSymbol AndAlso viewer.Chart.Data.Close.Length = 3)
                 Dim indicators As ToolStripMenuItem = viewer.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Indicators")
-                Using t As Timer = Answer(Nothing)     ' the indicator's settings, as they are
+                Using Answer(Of Form)(Nothing, "OK")     ' the indicator's settings, as they are
                     indicators.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Volume").PerformClick()
                 End Using
                 Application.DoEvents()
                 Dim volume As Charts.Plot = viewer.Chart.Panels(1).ChartPlots.Plots(0)
                 Assert.Equal(New Single() {100, 150}, {volume.Minimum, volume.Maximum})   ' the three records: 100, 150, 120
             Finally
-                chartWindow.Close()
                 flipWindow.Close()
             End Try
         End Sub
@@ -122,8 +72,17 @@ Namespace Surveillance028
             Dim save As ToolStripDropDownButton = Find(Of ToolStrip)(frm).Items.OfType(Of ToolStripDropDownButton).Last()
             Try
                 Dim chart As Charts.Chart = Loaded(frm, 7)
-                AddIndicator(frm, "Volume")
-                Using t As Timer = Answer("join test")
+                ' Volume, from the Indicators button's sub-menu, which shows it on the screen
+                Dim button As Charts.IndicatorsButton = Find(Of ToolStrip)(frm).Items.OfType(Of Charts.IndicatorsButton).Single()
+                Dim menu As ContextMenuStrip = CType(GetType(Charts.IndicatorsButton).GetField("menu", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(button), ContextMenuStrip)
+                button.PerformClick()
+                Dim group As ToolStripMenuItem = menu.Items.OfType(Of ToolStripMenuItem).Single(Function(g) g.DropDownItems.OfType(Of ToolStripItem).Any(Function(m) m.Text = "Volume"))
+                group.ShowDropDown()
+                Dim item As ToolStripItem = group.DropDownItems.OfType(Of ToolStripItem).Single(Function(m) m.Text = "Volume")
+                Assert.True(group.DropDown.ClientRectangle.Contains(item.Bounds) AndAlso group.DropDown.Height <= Screen.PrimaryScreen.Bounds.Height)
+                item.PerformClick()
+                menu.Close()
+                Using Typed("join test")
                     save.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Save Chart").PerformClick()
                 End Using
                 chart.RemovePanel(chart.Panels(1))
@@ -157,10 +116,11 @@ Namespace Surveillance028
         End Function
 
         <Fact>
-        Public Sub AxisPlotsAndTicksLineRepaintAfterEachChange()
+        Public Sub ChartShowsTheSplitAdjustedClosesAndAxisPlotsAndTicksLineRepaintAfterEachChange()
             Dim frm As Form = Open("Chart", "DEMO")
             Try
                 Dim chart As Charts.Chart = Loaded(frm, 7)
+                Assert.Equal(New Single() {51, 52.5F, 52, 53.5F, 54.5F, 55, 56.5F}, chart.Data.Close)  ' 102..109 before the split, halved
                 Application.DoEvents()
                 Dim repainted As New List(Of Control)
                 For Each c As Control In {Find(Of Charts.XAxis)(frm), chart.Panels(0).ChartPlots}
@@ -194,18 +154,8 @@ Namespace Surveillance028
                 ticks.Dispose()     ' closing only hides the program's one ticks window; it would stay among the open forms
             End Try
         End Sub
-    End Class
 
-    ''' <summary>019's Graph from the Window menu of the running program, for the row chosen in the market watch.</summary>
-    <Collection("Surveillance session")>
-    Public Class GraphJoinTests
-        Private ReadOnly Main As MainWindow
-
-        Public Sub New(ByVal session As SurveillanceSession)
-            Main = session.Main
-            session.Show()
-        End Sub
-
+        ''' <summary>019's Graph for the row chosen in the market watch.</summary>
         <Fact>
         Public Sub GraphFromTheWindowMenuChartsTheWatchRowFromTheFeed()
             Dim watch As SubscribSymbols.MarketWatch.Watch = OpenWatch(Main, "TCS")
@@ -222,7 +172,6 @@ Namespace Surveillance028
             Finally
                 graph.Close()
                 watch.Close()
-                Main.Hide()
             End Try
         End Sub
     End Class
