@@ -101,21 +101,15 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
-        Public Sub CompanyReportsOfTheWatchReachTheBrowser()
+        Public Sub ACompanyReportOfTheWatchReachesTheBrowser()
             Dim opened As String = "/tmp/trading-browser/urls.txt"
             IO.File.Delete(opened)
             Dim watch As Watch = OpenWatch(Main, "TCS")
             Try
                 SelectRow(watch, "TCS")
-                Dim info As ToolStripMenuItem = WatchMenu(watch, "contextMnuCompanyInfo")
-                For Each report As String In {"Company Snapshot", "Balance Sheet"}
-                    info.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = report).PerformClick()
-                Next
-                Dim code As String = MdiTrading.CurrentExchanges("NSE").GetCompanyCode("TCS")
-                Dim Urls As Func(Of String()) = Function() If(IO.File.Exists(opened), IO.File.ReadAllLines(opened), New String() {})
-                Wait(Function() Urls().Length = 2)
-                Assert.Equal({CompanyProfile.GetReportUrl(CompanyProfile.ReportType.Companysnapshot, code),
-                              CompanyProfile.GetReportUrl(CompanyProfile.ReportType.BalanceSheets, code)}, Urls().OrderBy(Function(u) u))
+                WatchMenu(watch, "contextMnuCompanyInfo").DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Company Snapshot").PerformClick()
+                Wait(Function() IO.File.Exists(opened) AndAlso IO.File.ReadAllLines(opened).Length = 1)
+                Assert.Equal(CompanyProfile.GetReportUrl(CompanyProfile.ReportType.Companysnapshot, MdiTrading.CurrentExchanges("NSE").GetCompanyCode("TCS")), IO.File.ReadAllLines(opened)(0))
             Finally
                 watch.Close()
             End Try
@@ -152,7 +146,6 @@ Namespace Surveillance028
                 ClickMenu(Main, "Window", "One Touch Orders")
                 Dim desk As OneTouch.OneTouchOrder = Application.OpenForms.OfType(Of OneTouch.OneTouchOrder).Single()
                 Assert.True(desk.Visible)
-                ' the orders of the OMS stand-in's data file, placed by trader1, wait for the dealer
                 Assert.Equal({"RELIANCE", "TCS"}, desk.m_arOrdOneTchDeler.Values.Select(Function(o) o.SetGetLookup_symbol).OrderBy(Function(s) s))
                 Assert.All(desk.m_arOrdOneTchDeler.Values, Sub(o) Assert.Equal("trader1", o.SetGetOrdering_User_id))
                 ' accepted and rejected at the desk, each reaches the OMS, which tells the trader

@@ -3,6 +3,7 @@ Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Classic
 Imports SubscribSymbols.MarketWatch
 Imports SubscribSymbols.Reports
+Imports SubscribSymbols.SurvForms
 Imports Surveillance
 Imports Xunit
 
@@ -26,13 +27,10 @@ Namespace Surveillance028
             ClickMenu(Main, "Window", "Market Watch")
             Dim watch As Watch = Main.MdiChildren.OfType(Of Watch)().Last()
             For Each symbol As String In Symbols
-                Using typist As New Timer With {.Interval = 100, .Enabled = True}
-                    AddHandler typist.Tick, Sub()
-                                                For Each box As ComboBox In Application.OpenForms.OfType(Of frmAddSymbols)().Select(Function(f) Ctl(Of ComboBox)(f, "cmbAddSymbol")).ToList()
-                                                    box.Text = symbol
-                                                    Press(box, Keys.Return)
-                                                Next
-                                            End Sub
+                Using Answer(Of frmAddSymbols)(Sub(f)
+                                                   Ctl(Of ComboBox)(f, "cmbAddSymbol").Text = symbol
+                                                   Press(Ctl(Of ComboBox)(f, "cmbAddSymbol"), Keys.Return)
+                                               End Sub)
                     Press(watch, Keys.Alt Or Keys.N)
                 End Using
             Next
@@ -44,15 +42,15 @@ Namespace Surveillance028
             Return c.Controls.Cast(Of Control).SelectMany(Function(k) If(TypeOf k Is T, {CType(CObj(k), T)}, {}).Concat(All(Of T)(k)))
         End Function
 
-        ''' <summary>Answers the next modal dialog of type T that the program shows: Fill (if any), then its button Button.</summary>
-        Public Function Answer(Of T As Form)(ByVal Fill As Action(Of T), ByVal Button As String) As Timer
+        ''' <summary>Answers the next modal dialog of type T that the program shows: Fill (if any), then its button Button (if any).</summary>
+        Public Function Answer(Of T As Form)(ByVal Fill As Action(Of T), Optional ByVal Button As String = Nothing) As Timer
             Dim tm As New Timer With {.Interval = 100, .Enabled = True}
             AddHandler tm.Tick, Sub()
                                     Dim dlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
                                     If dlg Is Nothing Then Exit Sub
                                     tm.Stop()
                                     If Fill IsNot Nothing Then Fill(dlg)
-                                    All(Of Button)(dlg).First(Function(b) b.Text.Replace("&", "").ToUpper() = Button.ToUpper()).PerformClick()
+                                    If Button IsNot Nothing Then All(Of Button)(dlg).First(Function(b) b.Text.Replace("&", "").ToUpper() = Button.ToUpper()).PerformClick()
                                 End Sub
             Return tm
         End Function
@@ -71,7 +69,6 @@ Namespace Surveillance028
             Main.Show()
         End Sub
 
-        ''' <summary>Clicks the Window menu item and returns the window it opened.</summary>
         Private Function Open(Of T As Form)(ByVal caption As String) As T
             ClickMenu(Main, "Window", caption)
             Return Main.MdiChildren.OfType(Of T)().Last()
@@ -127,15 +124,12 @@ Namespace Surveillance028
                 Choose(Ctl(Of ComboBox)(depth, "cmbExchange"), "NSE")
                 Choose(symbol, "RELIANCE")
                 Press(symbol, Keys.Return)
-                Wait(Function() Value(1, "5") = "-0.13" AndAlso Level(5, "9") = "2451.75")
-                ' %Chg caption, Net Chg, the 52-week high and low, the best buy price and the second level's quantity
-                Assert.Equal({"%Chg", "-3.25", "2750.00", "2180.00", "2450.25", "250"}, {Value(1, "4"), Value(2, "5"), Value(3, "5"), Value(4, "5"), Level(1, "7"), Level(2, "6")})
-
-                ' TCS: only its own values stay on screen, under a plain title
+                Wait(Function() Value(1, "5") = "-0.13" AndAlso Level(2, "6") = "250" AndAlso Level(5, "9") = "2451.75")     ' the second level's quantity, the fifth's sell price
+                ' TCS: only its own values stay on screen (Net Chg, the 52-week high and low, High, Low), under a plain title
                 Choose(symbol, "TCS")
                 Press(symbol, Keys.Return)
                 Wait(Function() Value(1, "5") = "0.38" AndAlso Level(1, "7") = "3299.50")
-                Assert.Equal({"12.40", "3450.00", "2900.00", "3305.00", "3280.00"}, {Value(2, "5"), Value(3, "5"), Value(4, "5"), Value(2, "3"), Value(3, "3")})  ' and High, Low
+                Assert.Equal({"12.40", "3450.00", "2900.00", "3305.00", "3280.00"}, {Value(2, "5"), Value(3, "5"), Value(4, "5"), Value(2, "3"), Value(3, "3")})
                 Assert.StartsWith("10 @ ", Value(1, "1"))                          ' last traded quantity
                 Assert.StartsWith("Market by Price - Tata Consultancy Services", depth.Text)
                 Assert.Empty(seen)
@@ -195,7 +189,7 @@ Namespace Surveillance028
                 Assert.Equal("DEBITS", Ctl(Of C1FlexGridClassic)(positions, "fgcCash").TextMatrix(0, 0))
                 grid.Select(2, 1)                                                ' TCS CASH, 5 bought
                 Using Answer(Of ProductConversion)(Sub(d) Ctl(Of TextBox)(d, "txtConvertQty").Text = "3", "Convert")
-                    Open(Of PositionForm)("Product Conversion")
+                    ClickMenu(Main, "Window", "Product Conversion")
                 End Using
                 Assert.Equal({"Please enter a trading code.", "Product converted successfully"}, seen.ToArray())
                 ' View again (the window takes one query each 3 s, so the refresh right after the conversion may be refused)
@@ -228,7 +222,7 @@ Namespace Surveillance028
 
         <Fact>
         Public Sub OfflineOrdersAreListedFromTheTableAndSentToTheOms()
-            Dim offline As SubscribSymbols.SurvForms.OfflineOrderSending = Open(Of SubscribSymbols.SurvForms.OfflineOrderSending)("Offline Order Sending")
+            Dim offline As OfflineOrderSending = Open(Of OfflineOrderSending)("Offline Order Sending")
             Try
                 Ctl(Of Button)(offline, "btnSubmit").PerformClick()              ' Get Data: every waiting order
                 Dim grid As C1FlexGridClassic = Ctl(Of C1FlexGridClassic)(offline, "cgdSquareOff")

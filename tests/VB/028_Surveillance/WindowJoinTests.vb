@@ -7,11 +7,10 @@ Namespace Surveillance028
     ''' <summary>
     ''' The chart windows of the Window menu in the running program, for the symbol typed into its
     ''' prompt, loading from the chart data stand-in (stubs/chart-server: DEMO, token 101, a 1:2
-    ''' split on 2020-06-08, three intraday records; TCS, token 102, three days).
+    ''' split on 2020-06-08, three intraday records; TCS, token 102, none).
     ''' </summary>
     <Collection("Surveillance session")>
     Public Class WindowJoinTests
-        Implements IDisposable
         Private ReadOnly Main As MainWindow
 
         Public Sub New(ByVal session As SurveillanceSession)
@@ -19,26 +18,21 @@ Namespace Surveillance028
             Main.Show()
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Main.Hide()
-        End Sub
-
         Private Shared Function Find(Of T As Control)(ByVal c As Control) As T
             Return All(Of T)(c).FirstOrDefault()
-        End Function
-
-        ''' <summary>Answers the program's next dialog: Text into its text box, then OK.</summary>
-        Private Shared Function Typed(ByVal Text As String) As Timer
-            Return Answer(Of Form)(Sub(f) Find(Of TextBox)(f).Text = Text, "OK")
         End Function
 
         ''' <summary>Window, then Item, for the symbol typed into the program's prompt; the window it opens.</summary>
         Private Function Open(ByVal Item As String, ByVal Symbol As String) As Form
             Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
-            Using Typed(Symbol)
+            Using Answer(Of Form)(Sub(f) Find(Of TextBox)(f).Text = Symbol, "OK")
                 ClickMenu(Main, "Window", Item)
             End Using
             Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not before.Contains(f))
+        End Function
+
+        Private Shared Function ItemOf(ByVal Items As ToolStripItemCollection, ByVal Text As String) As ToolStripMenuItem
+            Return Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = Text)
         End Function
 
         Private Shared Function Loaded(ByVal frm As Form, ByVal Bars As Integer) As Charts.Chart
@@ -53,9 +47,8 @@ Namespace Surveillance028
             Try
                 Dim viewer As FlipChart.ChartViewer = Find(Of FlipChart.ChartViewer)(flipWindow)
                 Wait(Function() TypeOf viewer.Chart.Data Is FlipChartSymbol AndAlso viewer.Chart.Data.Close.Length = 3)
-                Dim indicators As ToolStripMenuItem = viewer.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Indicators")
                 Using Answer(Of Form)(Nothing, "OK")     ' the indicator's settings, as they are
-                    indicators.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Volume").PerformClick()
+                    ItemOf(ItemOf(viewer.ContextMenuStrip.Items, "Indicators").DropDownItems, "Volume").PerformClick()
                 End Using
                 Application.DoEvents()
                 Dim volume As Charts.Plot = viewer.Chart.Panels(1).ChartPlots.Plots(0)
@@ -82,14 +75,13 @@ Namespace Surveillance028
                 Assert.True(group.DropDown.ClientRectangle.Contains(item.Bounds) AndAlso group.DropDown.Height <= Screen.PrimaryScreen.Bounds.Height)
                 item.PerformClick()
                 menu.Close()
-                Using Typed("join test")
-                    save.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Save Chart").PerformClick()
+                Using Answer(Of Form)(Sub(f) Find(Of TextBox)(f).Text = "join test", "OK")
+                    ItemOf(save.DropDownItems, "Save Chart").PerformClick()
                 End Using
                 chart.RemovePanel(chart.Panels(1))
 
                 save.ShowDropDown()
-                Dim load As ToolStripMenuItem = save.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Load Chart")
-                load.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "join test").PerformClick()
+                ItemOf(ItemOf(save.DropDownItems, "Load Chart").DropDownItems, "join test").PerformClick()
                 Application.DoEvents()
                 Assert.Equal(2, chart.Panels.Count)
                 Dim volume As Charts.Plot = chart.Panels(1).ChartPlots.Plots(0)
@@ -133,7 +125,7 @@ Namespace Surveillance028
                 Assert.Equal(New Single() {53, 57}, {bars.Minimum, bars.Maximum})
                 Assert.Equal(20200605, Charts.ChartTime.YYYYMMDD(chart.TimeScale(chart.Start)))
                 repainted.Clear()
-                Find(Of ToolStrip)(frm).Items.OfType(Of ToolStripDropDownButton).First().DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Weekly").PerformClick()
+                ItemOf(Find(Of ToolStrip)(frm).Items.OfType(Of ToolStripDropDownButton).First().DropDownItems, "Weekly").PerformClick()
                 Assert.Equal(2, repainted.Distinct().Count())
             Finally
                 frm.Close()
@@ -155,7 +147,6 @@ Namespace Surveillance028
             End Try
         End Sub
 
-        ''' <summary>019's Graph for the row chosen in the market watch.</summary>
         <Fact>
         Public Sub GraphFromTheWindowMenuChartsTheWatchRowFromTheFeed()
             Dim watch As SubscribSymbols.MarketWatch.Watch = OpenWatch(Main, "TCS")
