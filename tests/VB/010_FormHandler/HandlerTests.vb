@@ -12,11 +12,8 @@ Public Class HandlerTests
 
     <Fact>
     Public Sub AuditTrailSettingsAreSavedAndTheirSaveShowsInTheAuditReport()
-        Dim seen As New List(Of String)
-        Dim t As Timer = Answerer(seen)
-        Dim main As MainWindow = StartProgram("admin", "admin")
-        Dim bar As Surveillance.EventHandler = main.objEventHandler
-        Try
+        InProgram(Sub(main, seen)
+            Dim bar As Surveillance.EventHandler = main.objEventHandler
             ClickMenu(main, "Window", "Audit Trail Settings")
             Dim settings As Form = main.MdiChildren.First(Function(f) f.Name = "frmAuditTrailSettings")
             ClickToolbar(bar.tsBtnAdd)
@@ -38,11 +35,7 @@ Public Class HandlerTests
             project.Expand()
             tree.SelectedNode = project.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Audit Trail Settings")
             Assert.Contains(Ctl(Of ListView)(report, "lvwList").Items.Cast(Of ListViewItem), Function(i) i.Text = "admin" AndAlso i.SubItems(2).Text = "Add")
-        Finally
-            t.Dispose()
-            CloseMain(main)
-            Sql("DELETE FROM AuditTrailSettings WHERE CompanyId=1")
-        End Try
+        End Sub, "DELETE FROM AuditTrailSettings WHERE CompanyId=1")
     End Sub
 
     ''' <summary>Answers the colour dialog with its base colour Pick (clicked), then OK.</summary>
@@ -59,11 +52,8 @@ Public Class HandlerTests
     <Fact>
     Public Sub ColourSettingsApplyToAReopenedScreenAndAfterANewStart()
         Sql("DELETE FROM UserFormSettings WHERE UserCode='admin'")
-        Dim seen As New List(Of String)
-        Dim t As Timer = Answerer(seen)
-        Dim dialog As Timer = PickColour(Color.Yellow)
-        Dim main As MainWindow = StartProgram("admin", "admin")
-        Try
+        InProgram(Sub(main, seen)
+            PickColour(Color.Yellow)
             ClickMenu(main, "Window", "Colour Settings")
             Dim colour As Form = main.MdiChildren.First(Function(f) f.Name = "frmColour")
             Dim at As Point = colour.PointToScreen(New Point(5, 5))            ' its right click (WM_CONTEXTMENU), then Back Colour
@@ -75,26 +65,17 @@ Public Class HandlerTests
             Ctl(Of Button)(colour, "cmdClose").PerformClick()
             ClickMenu(main, "Master", "User Settings")
             Assert.Equal(Color.Yellow.ToArgb(), Surveillance.EventHandler.objfrmAdminModule.BackColor.ToArgb())
-            CloseMain(main)
-
-            main = StartProgram("admin", "admin")
+        End Sub)
+        InProgram(Sub(main, seen)
             ClickMenu(main, "Master", "User Settings")
             Assert.Equal(Color.Yellow.ToArgb(), Surveillance.EventHandler.objfrmAdminModule.BackColor.ToArgb())
-        Finally
-            dialog.Dispose()
-            t.Dispose()
-            CloseMain(main)
-            Sql("DELETE FROM UserFormSettings WHERE UserCode='admin'")
-        End Try
+        End Sub, "DELETE FROM UserFormSettings WHERE UserCode='admin'")
     End Sub
 
     <Fact>
     Public Sub UnlockScreenListsLockedModulesAndUnlocksTheTickedOne()
         Sql("REPLACE INTO ModuleLock VALUES (1105,1,'otheruser',42,NOW())")
-        Dim seen As New List(Of String)
-        Dim t As Timer = Answerer(seen)
-        Dim main As MainWindow = StartProgram("admin", "admin")
-        Try
+        InProgram(Sub(main, seen)
             ClickMenu(main, "Window", "Unlock Screens")
             Dim frm As Form = main.MdiChildren.First(Function(f) f.Name = "frmUnlockModule")
             Dim grd As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic = Ctl(Of C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)(frm, "grdUnlock")
@@ -105,9 +86,6 @@ Public Class HandlerTests
             Ctl(Of Button)(frm, "cmdSave").PerformClick()
             Assert.Equal({"Successfully unlocked"}, seen)
             Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM ModuleLock WHERE ModuleId=1105")))
-        Finally
-            t.Dispose()
-            CloseMain(main)
-        End Try
+        End Sub)
     End Sub
 End Class

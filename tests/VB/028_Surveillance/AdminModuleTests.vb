@@ -38,11 +38,8 @@ Namespace Surveillance028
             Sql("INSERT INTO Users (UserCode,UserName,RoleId,ParentUserCode,Location,EmailId,ClientType) VALUES " &
                 "('T12ZM','ZONE ONE',20,NULL,'MUMBAI','z@x.in','CLI-RETAIL'),('T12RM','REGION ONE',30,'T12ZM','MUMBAI','r@x.in','CLI-RETAIL')," &
                 "('T12BM','BRANCH ONE',40,'T12RM','MUMBAI','b@x.in','CLI-RETAIL')")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Dim bar As EventHandler = main.objEventHandler
-            Try
+            InProgram(Sub(main, seen)
+                Dim bar As EventHandler = main.objEventHandler
                 ClickMenu(main, "Master", "User Settings")
                 Dim frm As frmAdminModule = EventHandler.objfrmAdminModule
                 ' Add with no node chosen: nothing to add under, the screen stays as it is.
@@ -59,9 +56,8 @@ Namespace Surveillance028
                 ClickToolbar(bar.tsBtnAdd)
                 Field(Of TextBox)(frm, "txtUserCode").Text = "T12DL"
                 Field(Of TextBox)(frm, "txtUserName").Text = "NEW DEALER"
-                Dim pick As Timer = InSearch(Sub(f, g) PickRow(f, g, 0, "MUMBAI"))
+                InSearch(Sub(f, g) PickRow(f, g, 0, "MUMBAI"))
                 Field(Of Button)(frm, "cmdLocation").PerformClick()
-                pick.Dispose()
                 Assert.Equal("MUMBAI", Field(Of TextBox)(frm, "txtLocation").Text)
                 Assert.Empty(seen)
                 Field(Of TextBox)(frm, "txtEmail").Text = "dealer@x.in"
@@ -101,19 +97,14 @@ Namespace Surveillance028
                 Assert.Single(seen)
                 Assert.Contains("UserName", seen(0))
                 Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM Users WHERE UserCode='T12D2'")))
-            Finally
-                t.Dispose()
-                CloseMain(main)
-                Sql("DELETE FROM Users WHERE UserCode LIKE 'T12%'")
-            End Try
+            End Sub, "DELETE FROM Users WHERE UserCode LIKE 'T12%'")
         End Sub
 
         <Fact>
         Public Sub ToolbarFindLoadsThePickedUserWhichKeepsItsRoleOnModify()
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Dim bar As EventHandler = main.objEventHandler
-            Dim t As Timer = InSearch(Sub(f, g) PickRow(f, g, 0, "trader1"))
-            Try
+            InProgram(Sub(main, seen)
+                Dim bar As EventHandler = main.objEventHandler
+                InSearch(Sub(f, g) PickRow(f, g, 0, "trader1"))
                 ClickMenu(main, "Master", "User Settings")
                 Dim frm As frmAdminModule = EventHandler.objfrmAdminModule
                 ClickToolbar(bar.tsBtnFind)
@@ -125,11 +116,8 @@ Namespace Surveillance028
                 ClickToolbar(bar.tsBtnClose)
                 Assert.True(frm.IsDisposed)
                 Assert.Null(EventHandler.objfrmAdminModule)
-            Finally
-                t.Dispose()
-                CloseMain(main)
-                Sql("UPDATE Users SET City=NULL WHERE UserCode='trader1'")
-            End Try
+                Assert.Empty(seen)
+            End Sub, "UPDATE Users SET City=NULL WHERE UserCode='trader1'")
         End Sub
     End Class
 End Namespace

@@ -23,10 +23,7 @@ Namespace Surveillance028
         <Fact>
         Public Sub RmsOmsGeneralAndSettingsPagesAreSavedAndReadBack()
             Sql("UPDATE RMSSettings SET KeyValue = '09:15:00' WHERE KeyName = 'AUTOSQUAREOFFSTARTTIME'")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
                 Dim frm As FlipAppSettings = Open(main)
                 Dim tree As TreeView = Ctl(Of TreeView)(frm, "tvitems")
                 Dim interval As Integer = If(Ctl(Of TextBox)(frm, "txtPlottingInterval").Text = "7", 8, 7)
@@ -60,20 +57,14 @@ Namespace Surveillance028
                 Assert.Equal(banned, Ctl(Of CheckBox)(frm, "chkTradinginFAOBanned").Checked)
                 Assert.True(Ctl(Of CheckBox)(frm, "chkincludeMTM").Checked)
                 Assert.True(Ctl(Of RadioButton)(frm, "rbRMS").Checked)
-            Finally
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub BasketMappingNeedsAMarginTypeIsSavedAndReadBack()
             Sql("DELETE FROM BasketMappings WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
             Sql("DELETE FROM BasketMappingKeyValues WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
                 Dim frm As FlipAppSettings = Open(main)
                 Dim tree As TreeView = Ctl(Of TreeView)(frm, "tvitems")
                 tree.SelectedNode = tree.Nodes(0).Nodes("NodeOMS")
@@ -100,10 +91,7 @@ Namespace Surveillance028
                 Assert.Equal("DEFAULT", frm.cgd_basketmapping(1, "BasketName"))
                 Assert.Equal("2.5", frm.cgdkeyvalue(1, "Value"))
                 Assert.True(Ctl(Of CheckBox)(frm, "chkSelectSpan").Checked)
-            Finally
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub)
         End Sub
     End Class
 End Namespace

@@ -15,11 +15,8 @@ Namespace Surveillance028
         <InlineData("dealer1", "dealer1pw")>
         <InlineData("trader1", "trader1pw")>
         Public Sub DealerAndTraderSeeTheirMenusAndOpenUserSettingsViewOnly(ByVal User As String, ByVal Password As String)
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram(User, Password)
-            Dim menus As EventHandler = main.objEventHandler
-            Try
+            InProgram(Sub(main, seen)
+                Dim menus As EventHandler = main.objEventHandler
                 Assert.Equal("VIEW", gCommModule.gsAccessRights)
                 Assert.False(menus.ObjToolStripMenuCompany.Available)
                 Assert.False(menus.ObjToolStripMenuSecurity.Available)
@@ -29,10 +26,7 @@ Namespace Surveillance028
                 Assert.NotNull(EventHandler.objfrmAdminModule)
                 Assert.False(menus.tsBtnAdd.Enabled)
                 Assert.Empty(seen)
-            Finally
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub, User:=User, Password:=Password)
         End Sub
     End Class
 End Namespace

@@ -39,21 +39,18 @@ Namespace Surveillance028
             Sql("REPLACE INTO SecuritySector VALUES (25, 'T25 SECTOR')")
             Sql("REPLACE INTO SecuritySubSector VALUES (250, 'T25 SUBSECTOR', 25)")
             Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, SecurityName, Series, InstrumentType, SectorCode, SubSectorCode) VALUES ('NSE', '92501', 'T25SEC', 'Old name', 'EQ', 'EQ', 25, 250), ('NSE', '92502', 'T25OTHER', 'Other', 'EQ', 'EQ', 25, 250)")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
             Dim listed As List(Of String) = Nothing                  ' the security codes the last search window listed
             Dim Codes As Func(Of DataGridView, List(Of String)) = Function(g) g.Rows.Cast(Of DataGridViewRow).Skip(1).Select(Function(r) CStr(r.Cells(2).Value)).ToList()
-            ' Find: the security code typed into the filter row (Enter), then the security's row and Select
-            Dim pick As Timer = InSearch(Sub(f, g)
-                                             g.Rows(0).Cells(2).Value = "T25S"
-                                             g.CurrentCell = g.Rows(0).Cells(2)
-                                             GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(g, {New KeyEventArgs(Keys.Enter)})
-                                             listed = Codes(g)
-                                             PickRow(f, g, 1, "92501")
-                                         End Sub)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Dim bar As EventHandler = main.objEventHandler
-            Try
+            InProgram(Sub(main, seen)
+                Dim bar As EventHandler = main.objEventHandler
+                ' Find: the security code typed into the filter row (Enter), then the security's row and Select
+                InSearch(Sub(f, g)
+                             g.Rows(0).Cells(2).Value = "T25S"
+                             g.CurrentCell = g.Rows(0).Cells(2)
+                             GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(g, {New KeyEventArgs(Keys.Enter)})
+                             listed = Codes(g)
+                             PickRow(f, g, 1, "92501")
+                         End Sub)
                 Dim frm As frmSecurity = Open(main)
                 ClickToolbar(bar.tsBtnFind)
                 Assert.Equal({"T25SEC"}, listed)
@@ -71,19 +68,15 @@ Namespace Surveillance028
                 frm = Open(main, "tpgMultiSecurityUpdation")
                 Ctl(Of ComboBox)(frm, "cmbVenue").SelectedItem = "NSE"
                 For Each search As Action In {Sub() Ctl(Of Button)(frm, "cmdSecurity").PerformClick(), Sub() ClickToolbar(bar.tsBtnFind)}
-                    pick = InSearch(Sub(f, g)
-                                        listed = Codes(g)
-                                        f.Close()
-                                    End Sub)
+                    InSearch(Sub(f, g)
+                                 listed = Codes(g)
+                                 f.Close()
+                             End Sub)
                     search()
                     Assert.Contains("T25OTHER", listed)
                 Next
                 Assert.Single(seen)                                  ' no box (the SQL error of a left-over filter)
-            Finally
-                pick.Dispose()
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub)
         End Sub
 
         <Fact>
@@ -91,11 +84,8 @@ Namespace Surveillance028
             Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('NSE', '92511', 'T25A', 'EQ', 'EQ', 0.1, 0.2, 0.05), ('NSE', '92512', 'T25B', 'EQ', 'EQ', 0.12, 0, 0), ('NSE', '92513', 'T25C', 'EQ', 'EQ', 0.14, 0.3, 0)")
             Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t25-security.xls")
             IO.File.Delete(file)
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim dialog As Timer = SaveAs(file)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
+                SaveAs(file)
                 Dim frm As frmSecurity = Open(main, "tpgMultiSecurityUpdation")
                 Ctl(Of ComboBox)(frm, "cmbVenue").SelectedItem = "NSE"
                 Ctl(Of Button)(frm, "cmdView").PerformClick()
@@ -117,20 +107,13 @@ Namespace Surveillance028
                 g.ContextMenuStrip.Items("mnuCopyToExcel").PerformClick()
                 Dim rows As List(Of String) = ReadSheet(file)
                 Assert.Contains(rows, Function(r) r.Contains("NSE" & vbTab & "T25B" & vbTab & "92512"))
-            Finally
-                dialog.Dispose()
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub MarginSaveNeedsATickedRowThenSendsTheEditedMargin()
             Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, ScripMgn) VALUES ('NSE', '92521', 'T25MGN', 'EQ', 'EQ', 0.2)")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
                 Dim frm As frmSecurity = Open(main, "tpgMarginUpdation")
                 Dim instrument = Ctl(Of Panel)(frm, "pnltop").Controls.OfType(Of SubscribSymbols.UserCtrlAddInstrument)().First()
                 instrument.cmbExchange.SelectedItem = "NSE"
@@ -150,20 +133,14 @@ Namespace Surveillance028
                 Assert.Equal("Updated", g(1, "Status"))
                 Assert.Contains("VenueScripCode=''92521''", LastLog("SECUPD"))
                 Assert.Contains("INTRADAYMARGIN=''0.3''", LastLog("SECUPD"))
-            Finally
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub AllowedDeniedSecurityIsStoredForTheLocationAndReadBack()
             Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType) VALUES ('NSE', '92531', 'T25DEN', 'EQ', 'EQ')")
             Sql("DELETE FROM WithdrawnSecurity WHERE VenueCode = 'NSE' AND DataValue = 'MUMBAI'")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
                 Dim frm As frmSecurity = Open(main, "tpgAllowdeniedsecuritytrading")
                 Ctl(Of ComboBox)(frm, "cmbVenue1").SelectedItem = "NSE"
                 Ctl(Of RadioButton)(frm, "radLocation").Checked = True
@@ -181,19 +158,13 @@ Namespace Surveillance028
                 g.Rows = 1
                 Ctl(Of ListBox)(frm, "ListBox2").SelectedItem = "MUMBAI"
                 Assert.Equal("T25DEN", g(RowOf(g, "Venuescripcode", "92531"), "Securitycode"))
-            Finally
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub CurrencyOpenPositionStoresTheMaximumExposureAndClearsTheOmsCache()
             Sql("REPLACE INTO UnderScripMaxExposure (VenueCode, Symbol, MaxExposure, ExposureUsed) VALUES ('NSE', 'T25CUR', 1000, 100)")
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
                 Dim frm As frmSecurity = Open(main, "tpgcurrencyopenposition")
                 Ctl(Of TextBox)(frm, "txtVenueCode").Text = "NSE"
                 Ctl(Of TextBox)(frm, "txtSecuritycode").Text = "T25CUR"
@@ -212,10 +183,7 @@ Namespace Surveillance028
                 Assert.Equal("Success Currency open position", LastLog("CLRCACHE"))
                 Ctl(Of Button)(frm, "btnGetData").PerformClick()
                 Assert.Equal(2400D, CDec(g(1, "RemainingExp")))
-            Finally
-                t.Dispose()
-                CloseMain(main)
-            End Try
+            End Sub)
         End Sub
     End Class
 End Namespace

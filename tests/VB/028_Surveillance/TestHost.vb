@@ -18,22 +18,30 @@ Namespace Surveillance028
             Return CType(frm.Controls.Find(name, True)(0), T)
         End Function
 
-        ''' <summary>Answers each message box the code opens (Yes where it asks) and keeps its text.</summary>
-        Public Function Answerer(ByVal seen As List(Of String)) As Timer
+        Private ReadOnly Timers As New List(Of Timer)
+
+        ''' <summary>Runs Tick every 100 ms on the window's thread until disposed, at the latest when the InProgram it runs in ends.</summary>
+        Public Function Every(ByVal Tick As Action) As Timer
             Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms
-                                       If f.GetType().Name.Contains("MessageBox") Then
-                                           Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-                                           seen.Add(CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
-                                           Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
-                                           If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
+            AddHandler t.Tick, Sub() Tick()
+            Timers.Add(t)
             t.Start()
             Return t
+        End Function
+
+        ''' <summary>Answers each message box the code opens (Yes where it asks) and keeps its text.</summary>
+        Public Function Answerer(ByVal seen As List(Of String)) As Timer
+            Return Every(Sub()
+                             For Each f As Form In Application.OpenForms
+                                 If f.GetType().Name.Contains("MessageBox") Then
+                                     Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                                     seen.Add(CStr(f.GetType().GetField("msgbox_text", flags).GetValue(f)))
+                                     Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                     If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
+                                     Exit For
+                                 End If
+                             Next
+                         End Sub)
         End Function
 
         ''' <summary>Runs the message loop until Done holds (10 s at most), then asserts it.</summary>
@@ -63,6 +71,24 @@ Namespace Surveillance028
             Xunit.Assert.True(main.StartSession(User, Password))
             Return main
         End Function
+
+        ''' <summary>
+        ''' Runs Act in the program started as User, each message box answered (its text in seen); then stops the
+        ''' timers started, ends the program (CloseMain) and runs the SQL After.
+        ''' </summary>
+        Public Sub InProgram(ByVal Act As Action(Of MainWindow, List(Of String)), Optional ByVal After As String = Nothing, Optional ByVal User As String = "admin", Optional ByVal Password As String = "admin")
+            Dim seen As New List(Of String)
+            Answerer(seen)
+            Dim main As MainWindow = StartProgram(User, Password)
+            Try
+                Act(main, seen)
+            Finally
+                Timers.ForEach(Sub(t) t.Dispose())
+                Timers.Clear()
+                CloseMain(main)
+                If After IsNot Nothing Then Sql(After)
+            End Try
+        End Sub
 
         ''' <summary>Clicks the main window's menu item at Path, by captions without their "&amp;" ("Master", "User Settings").</summary>
         Public Sub ClickMenu(ByVal main As Form, ByVal ParamArray Path() As String)
@@ -115,14 +141,13 @@ Namespace Surveillance028
 
         ''' <summary>Once 026's search window is open, Act on it and its list (row 0 the filter row), from a timer.</summary>
         Public Function InSearch(ByVal Act As Action(Of Form, DataGridView)) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   Dim f As Form = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
-                                   If f Is Nothing Then Exit Sub
-                                   t.Stop()
-                                   Act(f, f.Controls.OfType(Of DataGridView)().First())
-                               End Sub
-            t.Start()
+            Dim t As Timer = Nothing
+            t = Every(Sub()
+                          Dim f As Form = Application.OpenForms.OfType(Of SEARCH.frmSearch)().FirstOrDefault()
+                          If f Is Nothing Then Exit Sub
+                          t.Stop()
+                          Act(f, f.Controls.OfType(Of DataGridView)().First())
+                      End Sub)
             Return t
         End Function
 
@@ -134,13 +159,10 @@ Namespace Surveillance028
 
         ''' <summary>Acts on the common dialog (Mono's: SaveFileDialog, ColorDialog...) that the program shows, from a timer.</summary>
         Public Function InDialog(ByVal Act As Action(Of CommonDialog)) As Timer
-            Dim t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d.GetType().Name = "DialogForm" AndAlso d.Visible)
-                                   If f IsNot Nothing Then Act(CType(f.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), CommonDialog))
-                               End Sub
-            t.Start()
-            Return t
+            Return Every(Sub()
+                             Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d.GetType().Name = "DialogForm" AndAlso d.Visible)
+                             If f IsNot Nothing Then Act(CType(f.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), CommonDialog))
+                         End Sub)
         End Function
 
         ''' <summary>Answers the program's save-file dialog with FileName.</summary>
