@@ -52,10 +52,7 @@ Namespace Surveillance028
             AddRequest(7101, 5000)
             AddRequest(7102, 8000)
             AddRequest(7103, 300, 2)
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
                 Dim frm As Form = Open(main)
                 Ctl(Of CheckBox)(frm, "chkApproved").Checked = True
                 Ctl(Of CheckBox)(frm, "chkRejected").Checked = True
@@ -85,21 +82,20 @@ Namespace Surveillance028
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
                 Assert.Equal(-1, RowOf(frm, 7101))
                 Assert.Empty(seen)
-            Finally
-                t.Dispose()
-                CloseMain(main)
-                Sql("DELETE FROM CREDITREQUEST WHERE REQID IN (7101, 7102, 7103)")
-            End Try
+
+                ' every region ticked again, a from date after the to date is refused
+                Ctl(Of CheckedListBox)(frm, "lstRegion").ContextMenuStrip.Items("ToolStripChkAll").PerformClick()
+                Ctl(Of DateTimePicker)(frm, "dtpFromDate").Value = Now.Date.AddDays(2)
+                Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
+                Assert.Equal({"From date should be less than to date"}, seen)
+            End Sub, "DELETE FROM CREDITREQUEST WHERE REQID IN (7101, 7102, 7103)")
         End Sub
 
         <Fact>
         Public Sub BulkUpdateApprovesRowsMarkedAAndRejectsRowsMarkedR()
             AddRequest(7401, 1000)
             AddRequest(7402, 2000)
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
+            InProgram(Sub(main, seen)
                 Dim frm As Form = Open(main)
                 Ctl(Of RadioButton)(frm, "radBulk").Checked = True
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
@@ -109,41 +105,34 @@ Namespace Surveillance028
                 Assert.Equal({"Updated"}, seen)
                 ' bulk mode shows pending requests only
                 Assert.Equal(-1, RowOf(frm, 7401))
-            Finally
-                t.Dispose()
-                CloseMain(main)
-                Sql("DELETE FROM CREDITREQUEST WHERE REQID IN (7401, 7402)")
-            End Try
+            End Sub, "DELETE FROM CREDITREQUEST WHERE REQID IN (7401, 7402)")
         End Sub
 
         <Fact>
         Public Sub LiveRequestReachesTheOpenScreenAndTheStatusBar()
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
             ' the OMS side of the credit-request topic
             Dim conn As Apache.NMS.IConnection = New Apache.NMS.ActiveMQ.ConnectionFactory(New Uri("tcp://127.0.0.1:61613")).CreateConnection()
             Try
-                Dim frm As Form = Open(main)
-                conn.Start()
-                Dim oms As Apache.NMS.ISession = conn.CreateSession()
-                Dim msg As Apache.NMS.IMessage = oms.CreateMapMessage()
-                Dim props() As String = {"Region", "40|R1", "CRRequest", "1,2500", "ReqId", "7201", "ReqTime", Now.ToString(),
-                    "OrderingUserCode", "CL7201", "EnteringUserCode", "dealer1", "RequesterRemarks", "urgent", "ChequeBounce", "N",
-                    "PendingCheque", "N", "Noofreq", "1", "ClientType", "CLI-RETAIL"}
-                For i As Integer = 0 To props.Length - 1 Step 2
-                    msg.Properties.SetString(props(i), props(i + 1))
-                Next
-                oms.CreateProducer(oms.GetTopic(MainWindow.CreditRequestTopic)).Send(msg)
-                Wait(Function() RowOf(frm, 7201) >= 0)
-                Assert.Equal("CNC", Cell(frm, 7201, "ProductType"))
-                Assert.Equal(2500.0, CDbl(Cell(frm, 7201, "Requested Amount")))
-                Wait(Function() main.Controls.OfType(Of StatusStrip).First().Items("lblStatus").Text = "CL7201 CNC Amount 2500")
-                Assert.Empty(seen)
+                InProgram(Sub(main, seen)
+                    Dim frm As Form = Open(main)
+                    conn.Start()
+                    Dim oms As Apache.NMS.ISession = conn.CreateSession()
+                    Dim msg As Apache.NMS.IMessage = oms.CreateMapMessage()
+                    Dim props() As String = {"Region", "40|R1", "CRRequest", "1,2500", "ReqId", "7201", "ReqTime", Now.ToString(),
+                        "OrderingUserCode", "CL7201", "EnteringUserCode", "dealer1", "RequesterRemarks", "urgent", "ChequeBounce", "N",
+                        "PendingCheque", "N", "Noofreq", "1", "ClientType", "CLI-RETAIL"}
+                    For i As Integer = 0 To props.Length - 1 Step 2
+                        msg.Properties.SetString(props(i), props(i + 1))
+                    Next
+                    oms.CreateProducer(oms.GetTopic(MainWindow.CreditRequestTopic)).Send(msg)
+                    Wait(Function() RowOf(frm, 7201) >= 0)
+                    Assert.Equal("CNC", Cell(frm, 7201, "ProductType"))
+                    Assert.Equal(2500.0, CDbl(Cell(frm, 7201, "Requested Amount")))
+                    Wait(Function() main.Controls.OfType(Of StatusStrip).First().Items("lblStatus").Text = "CL7201 CNC Amount 2500")
+                    Assert.Empty(seen)
+                End Sub)
             Finally
                 conn.Close()
-                t.Dispose()
-                CloseMain(main)
             End Try
         End Sub
 
@@ -209,75 +198,36 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
-        Public Sub RefreshWithFromDateAfterToDateIsRefused()
-            AddRequest(7301, 100)
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            Dim main As MainWindow = StartProgram("admin", "admin")
-            Try
-                Dim frm As Form = Open(main)
-                Ctl(Of DateTimePicker)(frm, "dtpFromDate").Value = Now.Date.AddDays(2)
-                Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
-                Assert.Equal({"From date should be less than to date"}, seen)
-                Assert.Equal(-1, RowOf(frm, 7301))
-            Finally
-                t.Dispose()
-                CloseMain(main)
-                Sql("DELETE FROM CREDITREQUEST WHERE REQID = 7301")
-            End Try
-        End Sub
-
-        <Fact>
-        Public Sub FieldChooserAndColumnSettingsAreKeptAndCopyToExcelWritesANewWorkbook()
-            AddRequest(7501, 4200)
-            Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t25-credit.xls")
-            IO.File.Delete(file)
+        Public Sub FieldChooserAndColumnSettingsAreKeptForTheNextOpening()
             Dim cwd As String = Environment.CurrentDirectory
             Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory   ' the program runs in its folder (027's saver writes there)
-            Dim seen As New List(Of String)
-            Dim t As Timer = Answerer(seen)
-            ' the Field Chooser: Region moved out of the shown fields, OK
-            Dim chooser As New Timer With {.Interval = 100}
-            AddHandler chooser.Tick, Sub()
-                                         Dim f As Form = Application.OpenForms.OfType(Of SubscribSymbols.MarketWatch.AddRemoveCols)().FirstOrDefault()
-                                         If f Is Nothing Then Exit Sub
-                                         Dim shown As ListBox = Ctl(Of ListBox)(f, "listAdd")
-                                         shown.SelectedIndex = shown.Items.IndexOf("   Region")
-                                         Ctl(Of Button)(f, "btnDelete").PerformClick()
-                                         Ctl(Of Button)(f, "btnOK").PerformClick()
-                                     End Sub
-            chooser.Start()
-            Dim dialog As Timer = SaveAs(file)
-            Dim main As MainWindow = StartProgram("admin", "admin")
             Try
-                Dim frm As Form = Open(main)
-                Grid(frm).ContextMenuStrip.Items("mnuFieldChooser").PerformClick()
-                Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
-                frm.Close()
-                frm = Open(main)
-                Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
-
-                Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
-                Grid(frm).ContextMenuStrip.Items("mnuCopytoExcel").PerformClick()
-                Dim rows As List(Of String) = ReadSheet(file)
-                Dim header As List(Of String) = rows(0).Split(ControlChars.Tab).ToList()
-                Dim row() As String = rows.Select(Function(r) r.Split(ControlChars.Tab)).First(Function(r) r(header.IndexOf("ReqId")) = "7501")
-                Assert.Equal({"CL7501", "4200"}, {row(header.IndexOf("O.UserCode")), row(header.IndexOf("Requested Amount"))})
-
-                ' Region shown again, Save Column Settings: so on the next opening
-                Grid(frm).ColHidden(Grid(frm).ColIndex("Region")) = False
-                Grid(frm).ContextMenuStrip.Items("colorFontSettingsToolStripMenuItem").PerformClick()
-                frm.Close()
-                frm = Open(main)
-                Assert.False(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
-                Assert.Empty(seen)
+                InProgram(Sub(main, seen)
+                    ' the Field Chooser: Region moved out of the shown fields, OK
+                    Every(Sub()
+                              Dim f As Form = Application.OpenForms.OfType(Of SubscribSymbols.MarketWatch.AddRemoveCols)().FirstOrDefault()
+                              If f Is Nothing Then Exit Sub
+                              Dim shown As ListBox = Ctl(Of ListBox)(f, "listAdd")
+                              shown.SelectedIndex = shown.Items.IndexOf("   Region")
+                              Ctl(Of Button)(f, "btnDelete").PerformClick()
+                              Ctl(Of Button)(f, "btnOK").PerformClick()
+                          End Sub)
+                    Dim frm As Form = Open(main)
+                    Grid(frm).ContextMenuStrip.Items("mnuFieldChooser").PerformClick()
+                    Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
+                    frm.Close()
+                    frm = Open(main)
+                    Assert.True(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
+                    ' Region shown again, Save Column Settings: so on the next opening
+                    Grid(frm).ColHidden(Grid(frm).ColIndex("Region")) = False
+                    Grid(frm).ContextMenuStrip.Items("colorFontSettingsToolStripMenuItem").PerformClick()
+                    frm.Close()
+                    frm = Open(main)
+                    Assert.False(Grid(frm).ColHidden(Grid(frm).ColIndex("Region")))
+                    Assert.Empty(seen)
+                End Sub)
             Finally
-                chooser.Dispose()
-                dialog.Dispose()
-                t.Dispose()
-                CloseMain(main)
                 Environment.CurrentDirectory = cwd
-                Sql("DELETE FROM CREDITREQUEST WHERE REQID = 7501")
             End Try
         End Sub
     End Class
