@@ -80,12 +80,17 @@ Namespace Surveillance028
                 Assert.Contains("3300.00", SurveillanceSession.Status(Main))
                 Assert.StartsWith("Last Traded Price of ", SurveillanceSession.Status(Main))     ' the alert's caption
                 ' and its title, with the text in the program's log
-                Dim log As String = Surveillance.Logging.Logger.GetNewLogFilename()
-                Wait(Function()
-                         Using r As New IO.StreamReader(New IO.FileStream(log, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
-                             Return r.ReadToEnd().Contains("Alert : Last Traded Price of ")
-                         End Using
-                     End Function)
+                ' (the file the program's logger took at its start; the code spells its folder "log" and "Log", which a
+                ' case-sensitive file system may keep as two folders)
+                Dim log As String = CStr(GetType(Surveillance.Logging.Logger).GetField("strLogFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(gCommModule.pLogger)).Replace("\", "/")
+                Dim folder As String = IO.Path.GetDirectoryName(log)
+                Dim logs As String() = {log, IO.Path.Combine(folder.Remove(folder.Length - 3) & "Log", IO.Path.GetFileName(log))}
+                Wait(Function() logs.Any(Function(f)
+                                             If Not IO.File.Exists(f) Then Return False
+                                             Using r As New IO.StreamReader(New IO.FileStream(f, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                                                 Return r.ReadToEnd().Contains("Alert : Last Traded Price of ")
+                                             End Using
+                                         End Function))
                 ' RELIANCE's 2451.00 only reaches its level: over the next rounds of the feed nothing else fires
                 For i As Integer = 0 To 150
                     Application.DoEvents()
