@@ -144,7 +144,7 @@ Namespace Surveillance028
             Dim ticker As Form = Open(Of IndexMdi)("Index Ticker")
             Try
                 Dim labels As ToolStripItemCollection = Main.Controls.OfType(Of StatusStrip).First().Items
-                Wait(Function() labels(2).Text = "18350.20")
+                Wait(Function() labels(2).Text = "18350.20" AndAlso labels(3).Text <> "")
                 Assert.Equal({"NIFTY", "0.42"}, {labels(1).Text, labels(3).Text})     ' the feed's percent change
             Finally
                 ticker.Close()
