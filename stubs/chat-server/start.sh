@@ -8,11 +8,12 @@ export MONO_IOMAP=all
 PIDFILE=/tmp/chat-server/chat-server.pid
 LOG=/tmp/chat-server/chat-server.log
 mkdir -p /tmp/chat-server
+running() { [ -f $PIDFILE ] && grep -q ChatServer.exe /proc/$(cat $PIDFILE)/cmdline 2>/dev/null; }
 if [ "$1" = "stop" ]; then
-  [ -f $PIDFILE ] && grep -q ChatServer.exe /proc/$(cat $PIDFILE)/cmdline 2>/dev/null && kill $(cat $PIDFILE)
+  running && kill $(cat $PIDFILE)
   rm -f $PIDFILE; exit 0
 fi
-if [ -f $PIDFILE ] && grep -q ChatServer.exe /proc/$(cat $PIDFILE)/cmdline 2>/dev/null; then exit 0; fi
+if running; then exit 0; fi
 : > $LOG
 nohup mono bin/ChatServer.exe tcp://127.0.0.1:61613 >> $LOG 2>&1 &
 echo $! > $PIDFILE
