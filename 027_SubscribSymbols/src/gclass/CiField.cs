@@ -254,7 +254,7 @@ namespace SubscribSymbols.gclass
         /// </summary>
         public enum CiFieldNameType
         {
-            FID_TROTPRICE = 10, FID_ACVOL = 19
+            FID_TROTPRICE = 10, FID_ACVOL = 17
         }
 
         /// <summary>

@@ -5,7 +5,7 @@ namespace SubscribSymbols
     /// </summary>
     public enum FidList
     {
-        BID_PRICE = 7, ASK_PRICE = 9, LTP = 10, PCT_CHANGE = 11, NETCHANGE = 12, LAST_PRICE = 16, AVERAGE_PRICE = 21, OPEN_INTEREST = 23
+        BID_PRICE = 7, ASK_PRICE = 9, LTP = 10, NETCHANGE = 11, PCT_CHANGE = 12, LAST_PRICE = 16, AVERAGE_PRICE = 18, OPEN_INTEREST = 28
     }
 
     /// <summary>

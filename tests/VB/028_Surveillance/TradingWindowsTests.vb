@@ -124,13 +124,18 @@ Namespace Surveillance028
                 Choose(Ctl(Of ComboBox)(depth, "cmbExchange"), "NSE")
                 Choose(symbol, "RELIANCE")
                 Press(symbol, Keys.Return)
+                ' ATP, TTQty, TTVal, Close and PrvC beside their labels, the depth's TBQty and TSQty: the feed's fields 18, 17, 19, 21, 16, 23, 24
+                Dim Totals = Function() {Value(3, "1"), Value(4, "1"), Value(5, "1"), Value(4, "3"), Value(5, "3"), Level(6, "6"), Level(6, "8")}
                 Wait(Function() Value(1, "5") = "-0.13" AndAlso Level(2, "6") = "250" AndAlso Level(5, "9") = "2451.75")     ' the second level's quantity, the fifth's sell price
+                Assert.Equal({"2448.60", "98000", "239962800.00", "2450.30", "2453.75", "41000", "38500"}, Totals())
                 ' TCS: only its own values stay on screen (Net Chg, the 52-week high and low, High, Low), under a plain title
                 Choose(symbol, "TCS")
                 Press(symbol, Keys.Return)
                 Wait(Function() Value(1, "5") = "0.38" AndAlso Level(1, "7") = "3299.50")
                 Assert.Equal({"12.40", "3450.00", "2900.00", "3305.00", "3280.00"}, {Value(2, "5"), Value(3, "5"), Value(4, "5"), Value(2, "3"), Value(3, "3")})
                 Assert.StartsWith("10 @ ", Value(1, "1"))                          ' last traded quantity
+                Assert.Equal({"3296.40", "412017036.00", "3298.20", "3288.60", "29500", "31200"}, Totals().Where(Function(v, i) i <> 1))
+                Assert.Contains(Totals()(1), {"124990", "125000"})                 ' TTQty, before and after the next trade
                 Assert.StartsWith("Market by Price - Tata Consultancy Services", depth.Text)
                 Assert.Empty(seen)
             Finally
