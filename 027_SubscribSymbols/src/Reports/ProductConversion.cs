@@ -82,9 +82,10 @@ namespace SubscribSymbols.Reports
             txtProduct.Text = Prdinfo.SetGetProduct_type.ToString();
             cmbConvertionTypes.Items.Clear();
             lblConvertQty.Text = lblConvertQty.Text + "(" + ProductName + ")";
-            // The current product is left out of the targets. A product type other than these
-            // three leaves the combo empty, so Convert only shows "Please select a conversion
-            // type".
+            // The current product is left out of the targets. INTRADAY is MARGIN's number (2)
+            // read back under its other name, so it gets MARGIN's targets. A product type other
+            // than these leaves the combo empty, so Convert only shows "Please select a
+            // conversion type".
             switch (Prdinfo.SetGetProduct_type.ToString())
             {
                 case "CASH":
@@ -96,6 +97,7 @@ namespace SubscribSymbols.Reports
                     cmbConvertionTypes.Items.Add("MARGIN");
                     break;
                 case "MARGIN":
+                case "INTRADAY":
                     cmbConvertionTypes.Items.Add("CASH");
                     cmbConvertionTypes.Items.Add("BTST");
                     break;

@@ -165,7 +165,7 @@ Namespace Surveillance028
 
         ''' <summary>
         ''' The positions of trader1 from the OMS stand-in's data file (stubs/oms-server/positions.txt), valued
-        ''' at the feed's last price; a product conversion of a row reaches the OMS and shows in the next View.
+        ''' at the feed's last price; a CASH row's and an INTRADAY row's product conversions reach the OMS and show in the next View.
         ''' </summary>
         <Fact>
         Public Sub PositionsShowTheOmsPositionsAndConvertARow()
@@ -191,13 +191,21 @@ Namespace Surveillance028
                 Using Answer(Of ProductConversion)(Sub(d) Ctl(Of TextBox)(d, "txtConvertQty").Text = "3", "Convert")
                     ClickMenu(Main, "Window", "Product Conversion")
                 End Using
-                Assert.Equal({"Please enter a trading code.", "Product converted successfully"}, seen.ToArray())
+                grid.Select(1, 1)                                                ' RELIANCE INTRADAY, 6 open: 2 to CASH
+                Using Answer(Of ProductConversion)(Sub(d)
+                                                       Choose(Ctl(Of ComboBox)(d, "cmbConvertionTypes"), "CASH")
+                                                       Ctl(Of TextBox)(d, "txtConvertQty").Text = "2"
+                                                   End Sub, "Convert")
+                    ClickMenu(Main, "Window", "Product Conversion")
+                End Using
+                Assert.Equal({"Please enter a trading code.", "Product converted successfully", "Product converted successfully"}, seen.ToArray())
                 ' View again (the window takes one query each 3 s, so the refresh right after the conversion may be refused)
                 Wait(Function()
                          view.PerformClick()
-                         Return grid.Rows = 4
+                         Return grid.Rows = 5
                      End Function)
                 Assert.Equal({"2", "3"}, {Cell(2, "totbqty"), Cell(3, "Recvbqty")})
+                Assert.Equal({"2", "RELIANCE", "CASH", "2"}, {Cell(1, "convertedbqty"), Cell(4, "SecurityName"), Cell(4, "ProductType"), Cell(4, "Recvbqty")})
             Finally
                 boxes.Stop()
                 positions.Close()
