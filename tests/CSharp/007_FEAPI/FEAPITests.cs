@@ -39,7 +39,25 @@ namespace Tests
             Monitor.Wait( Updates, 200 );
           }
       }
-      public void Clear() { lock ( Updates ) Updates.Clear(); }
+      public void Clear() { lock ( Updates ) { Updates.Clear(); Threads.Clear(); } }
+    }
+
+    static bool WaitFor( Func<bool> done )
+    {
+      for ( DateTime end = DateTime.Now.AddSeconds( 15 ); !done(); Thread.Sleep( 20 ) )
+        if ( DateTime.Now > end ) return false;
+      return true;
+    }
+
+    // The feed loops over its updates with one RELIANCE update between two TCS ones and the other way round:
+    // once c listens to on, three of its updates come (the image sent on the subscribe and two of the loop)
+    // and no update of off follows the first of them.
+    static void OnlyAfter( Client c, string on, string off )
+    {
+      Func<MDSMsg, string> subject = u => (string)u.getField( 76 ).GetFirstElement();
+      Assert.True( WaitFor( () => { lock ( c.Updates ) return c.Updates.Count( u => subject( u ) == on ) >= 3; } ) );
+      lock ( c.Updates )
+        Assert.DoesNotContain( c.Updates.Skip( c.Updates.FindIndex( u => subject( u ) == on ) ), u => subject( u ) == off );
     }
 
     static string Def { get { return Path.Combine( Path.GetDirectoryName( typeof( Config ).Assembly.Location ), "Config", "FIELDS.DEF" ); } }
@@ -98,20 +116,15 @@ namespace Tests
         c.ListenSubject = "1.0.1.TCS";
         c.RemoveSubject = "1.0.1.RELIANCE";
         Request( s, SubscriptionReqType.SubcribeUnsubscribe, c );
-        Thread.Sleep( 500 );
-        c.Clear();
-        Thread.Sleep( 2500 );
-        lock ( c.Updates )
-        {
-          Assert.NotEmpty( c.Updates );
-          Assert.All( c.Updates, u => Assert.Equal( "1.0.1.TCS", u.getField( 76 ).GetFirstElement() ) );
-        }
+        OnlyAfter( c, "1.0.1.TCS", "1.0.1.RELIANCE" );
         c.RemoveSubject = "1.0.1.TCS";
         Request( s, SubscriptionReqType.SingleUnsubscribe, c );
         Assert.False( s.SubscriptionPoolState().ContainsKey( "1.0.1.TCS" ) );
-        Thread.Sleep( 500 );
+        // listening to RELIANCE again, no TCS update comes between its updates
         c.Clear();
-        Assert.Null( c.WaitFor( 76, 2000 ) );
+        c.ListenSubject = "1.0.1.RELIANCE";
+        Request( s, SubscriptionReqType.SingleSubscribe, c );
+        OnlyAfter( c, "1.0.1.RELIANCE", "1.0.1.TCS" );
 
         // request/reply: a snapshot of the subject, or an error for one the feed does not know
         Client r = new Client { ListenSubject = "2.0.0.NIFTY" };
@@ -179,16 +192,18 @@ namespace Tests
         m.addField( 10, 12.5 );
         byte[] frame = new CodecImp().encodeData( m );
         using ( UdpClient u = new UdpClient() ) u.Send( frame, frame.Length, new IPEndPoint( IPAddress.Loopback, port ) );
-        Thread.Sleep( 1000 );
-        // ...and is handed to the first subscriber inside subscribe, on the caller's thread
-        Client c = new Client { ListenSubject = "7.7.7.UDP" };
-        Request( s, SubscriptionReqType.SingleSubscribe, c );
-        lock ( c.Updates )
+        // ...and is handed to the first subscriber inside subscribe, on the caller's thread (until the reader
+        // has cached it, a subscriber gets nothing there and drops the subject again)
+        Client c = new Client { ListenSubject = "7.7.7.UDP", RemoveSubject = "7.7.7.UDP" };
+        Assert.True( WaitFor( () =>
         {
-          Assert.NotEmpty( c.Updates );
-          Assert.Equal( Thread.CurrentThread.ManagedThreadId, c.Threads[0] );
-          Assert.Equal( 12.5, c.Updates[0].getField( 10 ).GetFirstElement() );
-        }
+          c.Clear();
+          Request( s, SubscriptionReqType.SingleSubscribe, c );
+          lock ( c.Updates ) if ( c.Threads.Count > 0 && c.Threads[0] == Thread.CurrentThread.ManagedThreadId ) return true;
+          Request( s, SubscriptionReqType.SingleUnsubscribe, c );
+          return false;
+        } ) );
+        lock ( c.Updates ) Assert.Equal( 12.5, c.Updates[0].getField( 10 ).GetFirstElement() );
       } );
     }
 

@@ -43,7 +43,7 @@ namespace Tests
       tb.OnMessageRecived += m => seenByB.Enqueue( m );
       tb.subscribe( "LANDENIX.STATUS", b );
       tb.SendStatus( b, "LANDENIX.STATUS", LoginStatus.Login );
-      Thread.Sleep( 500 );
+      Assert.True( WaitFor( () => tb.GetInitialDataFromServer( a, "LANDENIX.SERVERREQ" ).FriendsList == b + ":Y" ) );
 
       ChatList chat = new ChatList();
       chat.OnMessageRecived += t => { };
