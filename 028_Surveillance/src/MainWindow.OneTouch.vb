@@ -1,4 +1,3 @@
-Imports System.Drawing
 Imports OMSMessagingAPI
 Imports OMSMessagingAPI.Exceptions
 Imports OMSMessagingAPI.Messages

@@ -1,5 +1,3 @@
-Imports DBTransactionFrameWork
-
 ''' <summary>
 ''' Events of the user administration screen that no code joined, written as their names and the
 ''' program call for: opening (form handler, rights, grids, tree and lists), focus inside the main

@@ -1,5 +1,4 @@
 Imports Apache.NMS
-Imports DBTransactionFrameWork
 Imports System.Text.RegularExpressions
 
 ''' <summary>
