@@ -51,13 +51,17 @@ namespace Tests
 
     // The feed loops over its updates with one RELIANCE update between two TCS ones and the other way round:
     // once c listens to on, three of its updates come (the image sent on the subscribe and two of the loop)
-    // and no update of off follows the first of them.
+    // and no update of off follows the second of them (the image may come on the caller's thread while the
+    // feed's thread still hands on an update of off it had begun; the loop's come on the feed's thread, in order).
     static void OnlyAfter( Client c, string on, string off )
     {
       Func<MDSMsg, string> subject = u => (string)u.getField( 76 ).GetFirstElement();
       Assert.True( WaitFor( () => { lock ( c.Updates ) return c.Updates.Count( u => subject( u ) == on ) >= 3; } ) );
       lock ( c.Updates )
-        Assert.DoesNotContain( c.Updates.Skip( c.Updates.FindIndex( u => subject( u ) == on ) ), u => subject( u ) == off );
+      {
+        int second = c.Updates.FindIndex( c.Updates.FindIndex( u => subject( u ) == on ) + 1, u => subject( u ) == on );
+        Assert.DoesNotContain( c.Updates.Skip( second ), u => subject( u ) == off );
+      }
     }
 
     static string Def { get { return Path.Combine( Path.GetDirectoryName( typeof( Config ).Assembly.Location ), "Config", "FIELDS.DEF" ); } }
