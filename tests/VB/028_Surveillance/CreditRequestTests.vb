@@ -138,8 +138,9 @@ Namespace Surveillance028
 
         ''' <summary>
         ''' Transactions -> Live Updation: the buying power that the OMS pushes to the program's session
-        ''' (BPUPD) when a dealer's own front end (dealer1) places an order and converts a product; once closed, the
-        ''' screen opens again on the next push.
+        ''' (BPUPD) when a dealer's own front end (dealer1) places an order and converts a product. The first push
+        ''' opens it over User Settings, whose toolbar and Edit items are back once User Settings is clicked; once
+        ''' closed, the screen opens again on the next push.
         ''' </summary>
         <Fact>
         Public Sub LiveUpdationShowsTheBuyingPowerThatTheOmsPushes()
@@ -161,7 +162,11 @@ Namespace Surveillance028
                 login.setLoginPassword("dealer1pw")
                 login.setChannel(4)
                 Dim key As String = trader.login(login).getDTOHeader().getSessionKey()
-                ClickMenu(main, "Transactions", "Live Updation")
+                ClickMenu(main, "Master", "User Settings")
+                Dim edit As ToolStripMenuItem = main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Edit")
+                Dim bar As EventHandler = main.objEventHandler
+                Dim Buttons = Function() String.Join(",", New ToolStripItem() {bar.tsBtnAdd, bar.tsBtnModify, bar.tsBtnDelete, bar.tsBtnFind}.Concat(edit.DropDownItems.OfType(Of ToolStripItem)).Select(Function(b) b.Enabled))
+                Dim screens As String = Buttons()
                 ' dealer1 buys 2 TCS INTRADAY at 3300
                 Dim order = factory.getNewOrderDTO()
                 order.getDTOHeader().setLoginID("dealer1")
@@ -172,6 +177,10 @@ Namespace Surveillance028
                 order.setQty(2) : order.setPrice(3300)
                 Dim transID As Long = CType(trader.placeOrder(order), OMSMessagingAPI.Messages.Order.Response.NewOrderResponseDTO).getTransID()
                 Wait(Function() BP("INTRADAY") IsNot Nothing)
+                Assert.Same(EventHandler.objfrmLiveUpdation, main.ActiveMdiChild)
+                EventHandler.objfrmAdminModule.Activate()                        ' a click into User Settings
+                Assert.True(bar.tsBtnAdd.Enabled)
+                Assert.Equal(screens, Buttons())
                 Dim intraday As Double = CDbl(BP("INTRADAY"))
                 ' one TCS of dealer1's INTRADAY position (sold at 3310, stubs/oms-server/positions.txt) converted to CASH
                 Dim conversion = factory.getProductTypeConversionRequestDTO()
