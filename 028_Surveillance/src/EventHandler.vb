@@ -1142,8 +1142,9 @@ Public Class EventHandler
                 objfrmAdminModule.MdiParent = ParentForm
                 objfrmAdminModule.Show()
             Else
-                ' BringToFront does not change WindowState, so a minimized window stays minimized.
-                objfrmAdminModule.BringToFront()
+                ' Activate raises the open one as the active screen, so its toolbar and Edit items come back
+                ' (under Mono BringToFront alone raises it but leaves it inactive).
+                objfrmAdminModule.Activate()
             End If
         End If
     End Sub
@@ -1280,7 +1281,7 @@ Public Class EventHandler
                     objfrmSecurity.MdiParent = ParentForm
                     objfrmSecurity.Show()
                 Else
-                    objfrmSecurity.BringToFront()
+                    objfrmSecurity.Activate()            ' as User Settings: raised as the active screen
                 End If
             End If
         Catch ex As Exception

@@ -139,7 +139,7 @@ Namespace Surveillance028
         ''' <summary>
         ''' Transactions -> Live Updation: the buying power that the OMS pushes to the program's session
         ''' (BPUPD) when a dealer's own front end (dealer1) places an order and converts a product. The first push
-        ''' opens it over User Settings, whose toolbar and Edit items are back once User Settings is clicked; once
+        ''' opens it over User Settings, whose toolbar and Edit items are back once its menu item raises it again; once
         ''' closed, the screen opens again on the next push.
         ''' </summary>
         <Fact>
@@ -178,7 +178,7 @@ Namespace Surveillance028
                 Dim transID As Long = CType(trader.placeOrder(order), OMSMessagingAPI.Messages.Order.Response.NewOrderResponseDTO).getTransID()
                 Wait(Function() BP("INTRADAY") IsNot Nothing)
                 Assert.Same(EventHandler.objfrmLiveUpdation, main.ActiveMdiChild)
-                EventHandler.objfrmAdminModule.Activate()                        ' a click into User Settings
+                ClickMenu(main, "Master", "User Settings")                       ' back to the open User Settings
                 Assert.True(bar.tsBtnAdd.Enabled)
                 Assert.Equal(screens, Buttons())
                 Dim intraday As Double = CDbl(BP("INTRADAY"))
