@@ -93,16 +93,15 @@ Partial Public Class MainWindow
 
     ''' <summary>022's buddy list, logged in as the program's user on the network of Config/ChatSettings.xml (once; again after Quit).</summary>
     Private Sub OpenChat()
-        If objChat IsNot Nothing AndAlso Not objChat.IsDisposed Then
-            objChat.Show()
-            objChat.Activate()
-            Exit Sub
+        If objChat Is Nothing OrElse objChat.IsDisposed Then
+            Dim settings As New Xml.XmlDocument
+            settings.Load(IO.Path.Combine(ProgramPath, "Config", "ChatSettings.xml"))
+            Dim network As String = settings.SelectSingleNode("/ChatSettings/Network").InnerText
+            objChat = New PellaRa.PellaRa()
+            AddHandler objChat.OnMessageRecived, Sub(ReqType As Integer) objChat = Nothing
+            objChat.SetInitialData(gsTitle, gsUser, network, IO.Path.Combine(ProgramPath, "log"), ProgramPath)
         End If
-        Dim settings As New Xml.XmlDocument
-        settings.Load(IO.Path.Combine(ProgramPath, "Config", "ChatSettings.xml"))
-        Dim network As String = settings.SelectSingleNode("/ChatSettings/Network").InnerText
-        objChat = New PellaRa.PellaRa()
-        AddHandler objChat.OnMessageRecived, Sub(ReqType As Integer) objChat = Nothing
-        objChat.SetInitialData(gsTitle, gsUser, network, IO.Path.Combine(ProgramPath, "log"), ProgramPath)
+        objChat.Show()
+        objChat.Activate()
     End Sub
 End Class

@@ -42,6 +42,16 @@ Partial Public Class MainWindow
 
     Public Sub New()
         InitializeComponent()
+        AddHandler Controls.OfType(Of MdiClient)().Single().ControlRemoved, AddressOf MdiChildRemoved
+    End Sub
+
+    ''' <summary>
+    ''' Live Updation disposes itself while it closes; under Mono the screen left in front is then not activated
+    ''' (Windows activates it), so 010's Handler never gave User Settings or Security their toolbar back. Where the
+    ''' front screen is active already, Activate does nothing.
+    ''' </summary>
+    Private Sub MdiChildRemoved(ByVal sender As Object, ByVal e As ControlEventArgs)
+        If ActiveMdiChild IsNot Nothing Then ActiveMdiChild.Activate()
     End Sub
 
 #Region "Start-up"

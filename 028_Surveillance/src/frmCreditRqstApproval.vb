@@ -111,6 +111,8 @@ Partial Public Class frmCreditRqstApproval
                 cmbProductType.Enabled = False
                 Lblproducttype.Visible = False
             End If
+            ' The screen opens in Single mode: the View group is shown, the Bulk group that lies over it hidden.
+            radBulk_CheckedChanged(radBulk, EventArgs.Empty)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message.ToString & " :: " & ex.Source & " ::" & "Sub frmCreditRqstApproval_Load... ", gCommModule.gsTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)

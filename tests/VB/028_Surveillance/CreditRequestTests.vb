@@ -97,6 +97,7 @@ Namespace Surveillance028
             AddRequest(7402, 2000)
             InProgram(Sub(main, seen)
                 Dim frm As Form = Open(main)
+                Assert.Equal({True, False}, {Ctl(Of GroupBox)(frm, "grpViewStatus").Visible, Ctl(Of GroupBox)(frm, "grbBulk").Visible})   ' opens in Single mode
                 Ctl(Of RadioButton)(frm, "radBulk").Checked = True
                 Ctl(Of Button)(frm, "cmdRefresh").PerformClick()
                 Grid(frm).SetData(RowOf(frm, 7402), Grid(frm).ColIndex("BulkUpdate"), "R")
@@ -140,7 +141,7 @@ Namespace Surveillance028
         ''' Transactions -> Live Updation: the buying power that the OMS pushes to the program's session
         ''' (BPUPD) when a dealer's own front end (dealer1) places an order and converts a product. The first push
         ''' opens it over User Settings, whose toolbar and Edit items are back once its menu item raises it again; once
-        ''' closed, the screen opens again on the next push.
+        ''' closed, the screen opens again on the next push, and closed again it gives User Settings its items back.
         ''' </summary>
         <Fact>
         Public Sub LiveUpdationShowsTheBuyingPowerThatTheOmsPushes()
@@ -200,6 +201,8 @@ Namespace Surveillance028
                 cancel.setTransID(transID)
                 trader.cancelOrder(cancel)
                 Wait(Function() BP("INTRADAY") IsNot Nothing AndAlso CDbl(BP("INTRADAY")) = intraday + 3310 + 6600)
+                EventHandler.objfrmLiveUpdation.Close()                        ' User Settings is the active screen again
+                Assert.Equal(screens, Buttons())
             Finally
                 CType(trader, OMSMessagingAPI.Services.OMSServiceProvider).getTransporter().close()
                 CloseMain(main)

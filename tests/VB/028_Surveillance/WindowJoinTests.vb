@@ -165,5 +165,18 @@ Namespace Surveillance028
                 watch.Close()
             End Try
         End Sub
+
+        <Fact>
+        Public Sub ChatFromTheWindowMenuShowsTheBuddyList()
+            Using Answer(Of Form)(Nothing, "No")     ' the chat server's question whether to register the user
+                ClickMenu(Main, "Window", "Chat")
+            End Using
+            Dim list As PellaRa.PellaRa = Application.OpenForms.OfType(Of PellaRa.PellaRa)().Single()
+            Try
+                Assert.True(list.Visible)
+            Finally
+                list.Close()     ' hides the list
+            End Try
+        End Sub
     End Class
 End Namespace
