@@ -31,7 +31,7 @@ for t in Tests.CSharp Tests.VB; do
   done
   pkill -P $pid 2>/dev/null; kill $pid 2>/dev/null; pkill -f "xunit.console.exe $PWD/bin/$t.dll" 2>/dev/null
   grep -E "\[FAIL\]" -A12 "$log" | grep -v "^\s*at (wrapper\|^\s*at System.Reflection" | head -60
-  grep -q "^  Finished:    $t" "$log" || { echo "$t did not finish"; rc=1; }
+  grep -q "^  Finished:    $t" "$log" || { echo "$t did not finish; the end of its log:"; tail -40 "$log"; rc=1; }
   tot=$(grep -c "\[FINISHED\]" "$log"); f=$(grep -c "\[FAIL\]" "$log")
   echo "$t: $tot run, $f failed"
   passed=$((passed+tot-f)); failed=$((failed+f))

@@ -196,6 +196,14 @@ Namespace Surveillance028
             FormHandler.Handler.CacheUserRights = New DataTable      ' 010 caches one user's rights per process
             FormHandler.Handler.EnableAuditTrail = False
             FormHandler.FormAppearance.bSetColor = False            ' and reads the user's colours once
+            ' the feed's session outlives the program in this process and the next start's login starts one more poll
+            ' timer on it: stopped as the process's end stops it (two make each other reconnect, and a reconnect that
+            ' disposes the timer while the other ticks ends the process)
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            For Each feed As FEAPI.Session In CType(GetType(FEAPI.SessionManager).GetField("sessionMap", flags).GetValue(FEAPI.SessionManager.getInstance()), IDictionary(Of String, FEAPI.Session)).Values
+                Dim handler As Object = GetType(FEAPI.Session).GetField("dataHandle", flags).GetValue(feed)
+                CType(handler.GetType().GetField("ConnectionPollTimer", flags).GetValue(handler), Threading.Timer)?.Change(-1, -1)
+            Next
             For Each screen As Reflection.FieldInfo In GetType(EventHandler).GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public)
                 If TypeOf screen.GetValue(Nothing) Is Form Then
                     CType(screen.GetValue(Nothing), Form).Dispose()

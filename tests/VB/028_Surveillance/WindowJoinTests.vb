@@ -175,7 +175,7 @@ Namespace Surveillance028
             Try
                 Assert.True(list.Visible)
             Finally
-                list.Close()     ' hides the list
+                list.Dispose()     ' as the program's end: its Close only hides it, and a later test's windows would find it open
             End Try
         End Sub
     End Class
