@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Events of the user administration screen that no code joined, written as their names and the
 ''' program call for: opening (form handler, rights, grids, tree and lists), focus inside the main
-''' window, disposal, the tree's Add and Delete items, the form handler's add, modify, save and main
+''' window, disposal, the tree's Add and Delete items, the form handler's add, modify, delete, save and main
 ''' search of a user, and the tree's database calls (rename, unique name, move) through gCommModule.IDB.
 ''' </summary>
 Partial Public Class frmAdminModule
@@ -60,19 +60,29 @@ Partial Public Class frmAdminModule
     ''' </summary>
     Private Sub mnuDeleteUser_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteUser.Click, mnuDelete.Click
         If Not TypeOf sender.Tag Is String Then Exit Sub
-        Dim lUserCode As String = CStr(sender.Tag)
+        DeleteUser(CStr(sender.Tag), lobjActive)
+    End Sub
+
+    ''' <summary>The toolbar's Delete: the same delete for the user the screen shows; No cancels, so the screen keeps it.</summary>
+    Private Sub Handler_Delete(ByVal sender As Object, ByVal e As FormHandler.EventArgs) Handles Handler.Delete
+        e.Cancel = Not DeleteUser(txtUserCode.Text, lobjEditNode)
+    End Sub
+
+    ''' <summary>Asks, deletes the user, tells the OMS and takes lobjNode out of the tree where it is the user's; True when deleted.</summary>
+    Private Function DeleteUser(ByVal lUserCode As String, ByVal lobjNode As TreeNode) As Boolean
         Try
-            If MessageBox.Show("Do you want to delete the user " & lUserCode & " ?", gsTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then Exit Sub
+            If MessageBox.Show("Do you want to delete the user " & lUserCode & " ?", gsTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then Return False
             Dim cmd As New DBCommand
             cmd.SPName = "SPDELETEUSER"
             cmd.AddParam("p_UserCode", lUserCode, DbType.String)
             gCommModule.IDB.Execute(cmd)
             SendModifyMsgToOms(lUserCode, "", "USERS")
-            If lobjActive IsNot Nothing AndAlso lobjActive.Text.ToUpper = lUserCode Then lobjActive.Remove()
+            If lobjNode IsNot Nothing AndAlso lobjNode.Text.ToUpper = lUserCode Then lobjNode.Remove()
+            Return True
         Catch ex As Exception
             Message.Message.HandleError(ex)
         End Try
-    End Sub
+    End Function
 
     ''' <summary>"Add &lt;role&gt;" on a user node: a new user under it.</summary>
     Private Sub mnuAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAdd.Click

@@ -8,7 +8,7 @@ Namespace Surveillance028
     ''' User Settings (frmAdminModule) from the program's Master menu, with the program's toolbar,
     ''' against MariaDB (db/12_user_admin.sql): Add with no node chosen, a dealer added under a branch
     ''' (its location picked), modified and deleted from its right-click item, a required field left
-    ''' empty, a user found with Find and modified, the screen closed.
+    ''' empty, a user found with Find and deleted from the toolbar, a user found with Find and modified, the screen closed.
     ''' </summary>
     Public Class AdminModuleTests
 
@@ -97,6 +97,23 @@ Namespace Surveillance028
                 Assert.Single(seen)
                 Assert.Contains("UserName", seen(0))
                 Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM Users WHERE UserCode='T12D2'")))
+            End Sub, "DELETE FROM Users WHERE UserCode LIKE 'T12%'")
+        End Sub
+
+        <Fact>
+        Public Sub ToolbarDeleteDeletesTheFoundUserAsTheTreeItemDoes()
+            Sql("DELETE FROM Users WHERE UserCode LIKE 'T12%'")
+            Sql("INSERT INTO Users (UserCode,UserName,RoleId,ParentUserCode,Location,EmailId,ClientType) VALUES ('T12TD','TO DELETE',50,NULL,'MUMBAI','d@x.in','CLI-RETAIL')")
+            InProgram(Sub(main, seen)
+                Dim bar As EventHandler = main.objEventHandler
+                InSearch(Sub(f, g) PickRow(f, g, 0, "T12TD"))
+                ClickMenu(main, "Master", "User Settings")
+                ClickToolbar(bar.tsBtnFind)
+                Dim before As Integer = OmsAdmin().Count
+                ClickToolbar(bar.tsBtnDelete)
+                Assert.Contains("Do you want to delete the user T12TD ?", seen)
+                Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM Users WHERE UserCode='T12TD'")))
+                Wait(Function() OmsAdmin().Skip(before).Contains("OMS.CONFIG CLRCACHE USERS"))
             End Sub, "DELETE FROM Users WHERE UserCode LIKE 'T12%'")
         End Sub
 
