@@ -2606,16 +2606,37 @@ namespace SubscribSymbols.MarketWatch
         #endregion
 
         #region Save Screen Layout in  Context Menu
+        /// <summary>
+        /// Saves every market watch open in the host (its MDI children).
+        /// </summary>
         private void On_SaveAllWsp_Click(object sender, EventArgs e)
         {
+            Dictionary<string, Watch> workspaces = new Dictionary<string, Watch>();
+            foreach (Form frm in this.MdiParent.MdiChildren)
+            {
+                if (frm is Watch)
+                    workspaces.Add(workspaces.Count.ToString(), (Watch)frm);
+            }
+            frmMain.SaveWorkSpaces(ref workspaces);
         }
 
+        /// <summary>
+        /// Opens one more, empty watch in the same host.
+        /// </summary>
         private void On_contxtCustomWsp_Click(object sender, EventArgs e)
         {
+            Watch frmWatch = new Watch(frmMain);
+            frmWatch.MdiParent = this.MdiParent;
+            frmWatch.Show();
         }
 
+        /// <summary>
+        /// Takes the saved watches out of the workspace file; this watch stays as it is.
+        /// </summary>
         private void On_contxtmnuDelete_Click(object sender, EventArgs e)
         {
+            frmMain.m_saveRestore.Clear("Watch");
+            frmMain.m_saveRestore.m_xmlDoc.Save(frmMain.m_FileName);
         }
         #endregion
 

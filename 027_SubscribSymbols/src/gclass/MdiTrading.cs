@@ -404,10 +404,18 @@ namespace SubscribSymbols.gclass
 
        
 
+        /// <summary>
+        /// The first watch saved in m_FileName, its rows subscribed once it is shown, or a new
+        /// empty watch where none is saved.
+        /// </summary>
         public SubscribSymbols.MarketWatch.Watch LoadWorkspaces()
         {
-            SubscribSymbols.MarketWatch.Watch objWatch = new SubscribSymbols.MarketWatch.Watch(this);
-
+            System.Collections.ArrayList forms = new System.Collections.ArrayList();
+            m_saveRestore.Loads(ref forms);
+            if (forms.Count == 0)
+                return new SubscribSymbols.MarketWatch.Watch(this);
+            SubscribSymbols.MarketWatch.Watch objWatch = (SubscribSymbols.MarketWatch.Watch)forms[0];
+            objWatch.Load += delegate { objWatch.InitialSubscribe(); };
             return objWatch; 
         }
 

@@ -110,6 +110,28 @@ Namespace Surveillance028
             End Try
         End Sub
 
+        ''' <summary>A watch saved with Save All Workspaces comes back, with its prices, from the next Window > Market Watch; Delete Workspace takes it out again.</summary>
+        <Fact>
+        Public Sub MarketWatchSavedComesBackOnTheNextOpening()
+            Dim cwd As String = Environment.CurrentDirectory
+            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory   ' the program runs in its folder (027 saves the workspaces there)
+            Dim watch As Watch = OpenWatch(Main, "TCS")
+            Try
+                watch.fgcMarketAll.ContextMenuStrip.Items("contxtSaveAllWsp").PerformClick()
+                watch.Close()
+                watch = OpenWatch(Main)
+                Dim grid As C1FlexGridClassic = watch.fgcMarketAll
+                Assert.Equal(2, grid.Rows)
+                Assert.Equal("TCS", grid.TextMatrix(1, grid.ColumnCollection.IndexOf("symbolMarketAll")))
+                Wait(Function() grid.TextMatrix(1, grid.ColumnCollection.IndexOf("7")) = "3299.50")
+            Finally
+                watch.fgcMarketAll.ContextMenuStrip.Items("contxtmnuDelete").PerformClick()
+                watch.Close()
+                IO.File.Delete("WorkspaceDetails.xml")
+                Environment.CurrentDirectory = cwd
+            End Try
+        End Sub
+
         ''' <summary>Market Depth for RELIANCE, then switched to TCS, from its Exchange and Symbol boxes and Enter.</summary>
         <Fact>
         Public Sub MarketDepthShowsTheLevelsAndYearRangeOfTheSymbolChosen()
