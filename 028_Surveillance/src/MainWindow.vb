@@ -542,8 +542,16 @@ Partial Public Class MainWindow
         SetMdiStatusMsg(StatusMsg)
     End Sub
 
-    ''' <summary>Sends the order to the OMS as a new order and shows the OMS's answer.</summary>
+    ''' <summary>
+    ''' The quick order window: shows the order handed over and asks its quantity, then sends it to the OMS as a new
+    ''' order and shows the OMS's answer; Cancel or an empty answer sends nothing.
+    ''' </summary>
     Public Sub SetOrderDetais(ByVal p_OrderInfoDetails As OrderDetails) Implements IPluginHost.SetOrderDetais
+        Dim o As OrderDetails = p_OrderInfoDetails, side As String = CType(o.SetGetBuy_sell, FieldType.BuySellValues).ToString()
+        Dim qty As String = InputBox(String.Format("{0} {1} {2}, {3}, {4}{6}client {5}, at market{6}Quantity:", side, o.SetGetLookup_symbol, o.SetGetSeries,
+                                                   o.SetGetExchange, CType(o.SetGetProduct_type, FieldType.ProductTypeValue), o.SetGetOrdering_client_id, vbLf), gsTitle & " - " & side).Trim()
+        If qty = "" Then Exit Sub
+        o.SetGetQty = qty
         Dim response As ResponceDto = sendOrderInfoDetails(p_OrderInfoDetails, "NEW")
         Dim msg As New MsgStruct
         msg.Msg = If(response Is Nothing, "OMS not responding", If(response.ErrorCode = 0, "Order sent", response.Message))

@@ -9,8 +9,8 @@
 // dealer's accept or reject on OMS.OTO.ORD.REQ (a map message, 023's one-touch mapper) settles it.
 // The one-touch orders of onetouch.txt beside the users file (placed by traders' front ends outside
 // this project) wait for a dealer from the start. The positions of positions.txt beside it (clients'
-// trades done outside, and their buying power limits) answer the positions report (method 29, its
-// BPDet, Cash and Intraday tables), the buying power drill-down (30) and product conversions, which
+// trades done outside, holdings and their buying power limits) answer the positions report (method 29, its
+// BPDet, Cash, Intraday and InHand tables), the buying power drill-down (30) and product conversions, which
 // move quantity from one product to another (kept and listed by method 27, cancellable). Each change
 // of a client's buying power of a product (an order's block, a conversion) is pushed to every
 // session as a BPUPD map message on OMS.SURV.RES.<login>, the topic 023's subscribeToService takes.
@@ -82,6 +82,8 @@ namespace OmsServer
         readonly List<Position> positions = new List<Position>();
         // Buying power limits: client, product, source, amount (booked in the file's order).
         readonly List<string[]> limits = new List<string[]>();
+        // Holdings (stock in hand): client, exchange, symbol, HOLDING, quantity, average rate.
+        readonly List<string[]> holdings = new List<string[]>();
         readonly List<Conversion> conversions = new List<Conversion>();
         // The buying power last pushed (BPUPD), by client and product.
         readonly Dictionary<string, double> pushedBP = new Dictionary<string, double>();
@@ -158,7 +160,8 @@ namespace OmsServer
         }
 
         // Positions, one a line: client exchange symbol product BUY|SELL qty price (a trade of the day),
-        // or client LIMIT product source amount (buying power of the product from that source).
+        // client LIMIT product source amount (buying power of the product from that source), or
+        // client exchange symbol HOLDING qty avgrate (stock in hand).
         void LoadPositions(string file)
         {
             if (!File.Exists(file)) return;
@@ -168,6 +171,7 @@ namespace OmsServer
                 string[] parts = line.Split(new[] { ' ', '\t' }, StringSplitOptions.RemoveEmptyEntries);
                 if (parts.Length < 5 || parts[0].StartsWith("#")) continue;
                 if (parts[1] == "LIMIT") { limits.Add(parts); continue; }
+                if (parts[3] == "HOLDING") { holdings.Add(parts); continue; }
                 Position position = FindPosition(parts[0], parts[1], parts[2], (int)Enum.Parse(typeof(ProductTypeValue), parts[3]), true);
                 int side = parts[4] == "SELL" ? 1 : 0;
                 double qty = double.Parse(parts[5], inv);
@@ -724,7 +728,8 @@ namespace OmsServer
         // product (Intraday, with the quantities its open orders here still wait for, and the
         // security's ISIN, market lot, units, strike and last price known here, its closing rate, from
         // the symbol list; price and general multipliers 1; nothing booked apart from the day's
-        // values), its buying power per product (Cash) and its purchases, sales and deposits (BPDet, one row).
+        // values), its holdings (InHand, valued at the closing rate, with the symbol list's values as for
+        // Intraday), its buying power per product (Cash) and its purchases, sales and deposits (BPDet, one row).
         DataTable[] Portfolio(string client, string venue)
         {
             DataTable intraday = Table("Intraday", 3, "VenueCode", "VenueScripCode", "ISIN", "ProductType", "BoughtQty", "SoldQty", "BuyValNew", "SellValNew",
@@ -751,6 +756,16 @@ namespace OmsServer
                 bought[kind] += p.Val[0];
                 sold[kind] += p.Val[1];
             }
+            DataTable inHand = Table("InHand", 3, "VenueCode", "VenueScripCode", "ISIN", "ProductType", "AvailableNetQty", "DpQty", "AvgRate", "CLOSINGRATE",
+                "LastTradePrice", "LOTSIZE", "Units", "PRICENUM", "PRICEDEN", "GENNUM", "GENDEN", "PledgeQty", "MTFQty", "Unsettled", "IntradayBuy", "IntradaySell");
+            foreach (string[] h in holdings)
+            {
+                if (!IsClient(h[0], client) || (venue != "" && h[1] != venue)) continue;
+                Dictionary<string, string> listed = Listed(h[1], h[2]);
+                double qty = double.Parse(h[4], System.Globalization.CultureInfo.InvariantCulture), close = Number(listed, "ClosingRate", 0);
+                inHand.Rows.Add(h[1], h[2], listed.ContainsKey("ISIN") ? listed["ISIN"] : "", (int)ProductTypeValue.CASH, qty, qty,
+                    double.Parse(h[5], System.Globalization.CultureInfo.InvariantCulture), close, close, Number(listed, "MarketLot", 1), Number(listed, "Units", 1), 1, 1, 1, 1, 0, 0, 0, 0, 0);
+            }
             DataTable cash = Table("Cash", 1, "PRODUCTNAME", "InitialBP", "BPUsed", "BPRemaining");
             double deposit = 0;
             foreach (string[] limit in limits)
@@ -769,7 +784,7 @@ namespace OmsServer
             }
             DataTable details = Table("BPDet", 0, "DEPOSIT", "CashPurchase", "CashSales", "MarginPurchase", "MarginSales");
             details.Rows.Add(deposit, bought[0], sold[0], bought[1], sold[1]);
-            return new[] { intraday, cash, details };
+            return new[] { intraday, inHand, cash, details };
         }
 
         // The buying power drill-down (method 30) of a client's product: one column per source of

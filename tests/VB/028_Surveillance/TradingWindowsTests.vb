@@ -239,6 +239,53 @@ Namespace Surveillance028
             End Try
         End Sub
 
+        ''' <summary>trader1's holding of the OMS stand-in's positions.txt in Stock In Hand, valued at the feed's last price.</summary>
+        <Fact>
+        Public Sub PositionsShowTheOmsHoldingsInStockInHand()
+            Dim positions As PositionForm = Open(Of PositionForm)("Positions")
+            Try
+                Ctl(Of ComboBox)(positions, "cmbTradeCode").Text = "trader1"
+                Ctl(Of Button)(positions, "btnSearch").PerformClick()
+                Dim grid As C1FlexGridClassic = positions.fgcTradePosition
+                Dim Cell = Function(c As String) grid.GetData(1, c).ToString()
+                Assert.Equal(2, grid.Rows)
+                Assert.Equal({"TCS", "CASH", "20", "3150.00", "INE467B01029"}, {Cell("SecurityName"), Cell("ProductType"), Cell("AvailableNetQty"), Cell("AvgRate"), Cell("ISIN")})
+                Wait(Function() {"66020.00", "65995.00"}.Contains(Cell("MktVal")))     ' 20 at 3301.00 or 3299.75
+            Finally
+                positions.Close()
+            End Try
+        End Sub
+
+        ''' <summary>Buy on an Intraday row asks the quantity of the order shown; 2 sends a buy of 2 that the OMS accepts and keeps pending.</summary>
+        <Fact>
+        Public Sub PositionsBuyFromARowSendsTheQuantityAsked()
+            Dim positions As PositionForm = Open(Of PositionForm)("Positions")
+            Try
+                Dim view As Button = Ctl(Of Button)(positions, "btnSearch")
+                Ctl(Of ComboBox)(positions, "cmbTradeCode").Text = "trader1"
+                view.PerformClick()
+                Dim grid As C1FlexGridClassic = positions.fgcIntradayPosition
+                Dim pending As Double = Val(grid.GetData(1, "PendingBoughtQty"))
+                grid.Select(1, 1)                                                ' RELIANCE INTRADAY, the grid clicked
+                grid.Focus()
+                Dim prompt As String = Nothing
+                Using Answer(Of Form)(Sub(d)
+                                          prompt = All(Of Label)(d).First().Text
+                                          All(Of TextBox)(d).First().Text = "2"
+                                      End Sub, "OK")
+                    grid.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "Buy").PerformClick()
+                End Using
+                Assert.Equal("BUY RELIANCE EQ, NSE, INTRADAY" & vbLf & "client TRADER1, at market" & vbLf & "Quantity:", prompt)
+                Assert.Equal("Order sent", Main.Controls.OfType(Of StatusStrip).First().Items("lblStatus").Text)
+                Wait(Function()
+                         view.PerformClick()
+                         Return Val(grid.GetData(1, "PendingBoughtQty")) = pending + 2
+                     End Function)
+            Finally
+                positions.Close()
+            End Try
+        End Sub
+
         <Fact>
         Public Sub DailyMemberLimitShowsAndKeepsTheFeedsLimits()
             Dim limits As DailyMemberLimit = Open(Of DailyMemberLimit)("Daily Member Limit")
