@@ -1673,6 +1673,7 @@ namespace SubscribSymbols.Reports
 
         private void On_StkinHand_FieldChooser_Click(object sender, EventArgs e)
         {
+            new SubscribSymbols.MarketWatch.AddRemoveCols().AddColumnToList(stockinhand, ref fgcTradePosition, ref m_WidthDictStkInHand, new SubscribSymbols.SaveRestore.SaveAndRestore3());
         }
 
 
@@ -1682,6 +1683,7 @@ namespace SubscribSymbols.Reports
 
         private void On_Inraday_FieldChooser_Click(object sender, EventArgs e)
         {
+            new SubscribSymbols.MarketWatch.AddRemoveCols().AddColumnToList(intraday, ref fgcIntradayPosition, ref m_WidthDictIntaday, new SubscribSymbols.SaveRestore.SaveAndRestore3());
         }
 
         private void On_Intraday_SaveColumn_Click(object sender, EventArgs e)

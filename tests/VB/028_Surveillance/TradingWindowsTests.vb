@@ -319,5 +319,36 @@ Namespace Surveillance028
                 offline.Close()
             End Try
         End Sub
+
+        ''' <summary>Positions' Field Chooser on each grid lists the grid's columns; one moved out is hidden on OK, moved back shown again.</summary>
+        <Fact>
+        Public Sub PositionsFieldChooserHidesAndShowsAColumnOfEachGrid()
+            Dim positions As PositionForm = Open(Of PositionForm)("Positions")
+            Dim cwd As String = Environment.CurrentDirectory
+            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory   ' the program's folder, where 027's saver writes
+            Dim kept As Byte() = If(IO.File.Exists("FormDetails.xml"), IO.File.ReadAllBytes("FormDetails.xml"), Nothing)
+            Try
+                For Each grid As C1FlexGridClassic In {positions.fgcIntradayPosition, positions.fgcTradePosition}
+                    Dim col As Integer = grid.ColIndex("SecurityName"), caption As String = "   " & grid.TextMatrix(0, col)
+                    For Each hide As Boolean In {True, False}
+                        Dim listed As New List(Of String)
+                        Using Answer(Of AddRemoveCols)(Sub(d)
+                                                           listed.AddRange(Ctl(Of ListBox)(d, "listAdd").Items.Cast(Of String).Concat(Ctl(Of ListBox)(d, "listDelete").Items.Cast(Of String)))
+                                                           Dim from As ListBox = Ctl(Of ListBox)(d, If(hide, "listAdd", "listDelete"))
+                                                           from.SelectedIndex = from.Items.IndexOf(caption)
+                                                           Ctl(Of Button)(d, If(hide, "btnDelete", "btnAdd")).PerformClick()
+                                                       End Sub, "OK")
+                            grid.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "Field Chooser").PerformClick()
+                        End Using
+                        Assert.Equal(Enumerable.Range(0, grid.Cols).Select(Function(c) "   " & grid.TextMatrix(0, c)).Where(Function(t) t <> "   ").OrderBy(Function(t) t), listed.OrderBy(Function(t) t))
+                        Assert.Equal(hide, grid.ColHidden(col))
+                    Next
+                Next
+            Finally
+                If kept Is Nothing Then IO.File.Delete("FormDetails.xml") Else IO.File.WriteAllBytes("FormDetails.xml", kept)
+                Environment.CurrentDirectory = cwd
+                positions.Close()
+            End Try
+        End Sub
     End Class
 End Namespace
