@@ -325,8 +325,8 @@ Namespace Surveillance028
         Public Sub PositionsFieldChooserHidesAndShowsAColumnOfEachGrid()
             Dim positions As PositionForm = Open(Of PositionForm)("Positions")
             Dim cwd As String = Environment.CurrentDirectory
-            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory   ' the program's folder, where 027's saver writes
-            Dim kept As Byte() = If(IO.File.Exists("FormDetails.xml"), IO.File.ReadAllBytes("FormDetails.xml"), Nothing)
+            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory   ' the program's folder, where 027's saver keeps its file
+            Dim kept As Byte() = If(IO.File.Exists("FormInformation"), IO.File.ReadAllBytes("FormInformation"), Nothing)
             Try
                 For Each grid As C1FlexGridClassic In {positions.fgcIntradayPosition, positions.fgcTradePosition}
                     Dim col As Integer = grid.ColIndex("SecurityName"), caption As String = "   " & grid.TextMatrix(0, col)
@@ -345,7 +345,7 @@ Namespace Surveillance028
                     Next
                 Next
             Finally
-                If kept Is Nothing Then IO.File.Delete("FormDetails.xml") Else IO.File.WriteAllBytes("FormDetails.xml", kept)
+                If kept Is Nothing Then IO.File.Delete("FormInformation") Else IO.File.WriteAllBytes("FormInformation", kept)
                 Environment.CurrentDirectory = cwd
                 positions.Close()
             End Try
