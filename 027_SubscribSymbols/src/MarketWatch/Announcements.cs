@@ -127,7 +127,7 @@ namespace SubscribSymbols.MarketWatch
             }
         }
 
-        private void ExporttoExcel(C1FlexGridClassic fgcGrid)
+        internal static void ExporttoExcel(C1FlexGridClassic fgcGrid)
         {
             string fileName = "";
             SaveFileDialog dialog = new SaveFileDialog {
@@ -288,7 +288,7 @@ namespace SubscribSymbols.MarketWatch
 
         private void On_Export_Click(object sender, EventArgs e)
         {
-            this.ExporttoExcel(this.fgcAnnouncements);
+            ExporttoExcel(this.fgcAnnouncements);
         }
 
         protected override bool ProcessCmdKey(ref Message msg, Keys keyData)

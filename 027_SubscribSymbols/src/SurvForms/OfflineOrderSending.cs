@@ -597,20 +597,7 @@ namespace SubscribSymbols.SurvForms
 
         private void mnuExportExcel_Click(object sender, EventArgs e)
         {
-            SaveFileDialog dialog = new SaveFileDialog {
-                AddExtension = true,
-                CheckPathExists = true,
-                Filter = "Excel Workbooks (*.xls) | *.xls",
-                OverwritePrompt = true,
-                Title = "Save Excel Formatted Report"
-            };
-            // Cancel returns without saving.
-            if (dialog.ShowDialog() == DialogResult.OK)
-            {
-                this.cgdSquareOff.SaveExcel(dialog.FileName, "Sheet1", C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells);
-            }
-            // The save dialog can change the working directory.
-            Environment.CurrentDirectory = MdiTrading.AppPath;
+            SubscribSymbols.MarketWatch.Announcements.ExporttoExcel(this.cgdSquareOff);
         }
 
         /// <summary>
