@@ -77,6 +77,9 @@ namespace Tests.LorvaNor
 
         private void ShowEod(DateTime from, DateTime to)
         {
+            // As on the program's UI thread, the service's replies come back on this thread (under the
+            // runner's own context they come on pool threads and two replies draw the chart at once).
+            System.Threading.SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             Ctl<RadioButton>("m_endofDay").Checked = true;
             Ctl<DateTimePicker>("fromdateTimePicker").Value = from;
             Ctl<DateTimePicker>("todateTimePicker").Value = to;
