@@ -23,7 +23,7 @@ namespace CA
       Times t = new Times();
       t.start=start;
       t.end=end;
-      list[venue].Add( date, t );
+      list[venue][date] = t;
     }
 
     public static bool VenueIsValid( int venue )
