@@ -98,6 +98,7 @@ namespace ChartControls
                     if (nbars > max)
                         nbars = max;
                     pos = max - nbars;
+                    lastPeriods = periods;
                 }
                 EnableControls();
             }
