@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Threading;
 
 namespace Charts {	
@@ -417,7 +418,8 @@ namespace Charts {
 		public 
 		void FireUpdates(bool intra) {
 			if(!intra)
-				daily.Compact();
+				lock(this)
+					daily.Compact();
 			DataControl c = GetHandle();
 			// Invoke can fail while the control is being created or torn down; up to three tries,
 			// 200 ms apart.
@@ -605,7 +607,7 @@ namespace Charts {
 		float parse(string p) {
 			if(string.IsNullOrEmpty(p))
 				return 0;
-			return float.Parse(p);
+			return float.Parse(p, CultureInfo.InvariantCulture);
 		}
 	}
 }
