@@ -83,7 +83,7 @@ namespace Charts
 
             int y = 0;
             hit = -1;
-            for (int i = panels.Count, j = 0; j < i; j++) {
+            for (int i = panels.Count - 1, j = 0; j < i; j++) {
                 y += panels[j].Height;
                 if (y <= e.Y && e.Y < y + 2) {
                     hit = j;
