@@ -177,7 +177,7 @@ public class CycleLine : Note
 	    if( dp != 0 )
 	    {
 	        if( hp > 0 )
-		        period = periodx + dp;
+		        period = hitp < po ? periodx - dp : periodx + dp;
 		    else
 		    {
 		        dp += XPosition(dtx);
