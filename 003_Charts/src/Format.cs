@@ -46,11 +46,11 @@ namespace Charts
 		
 		/// <summary>
 		/// Handles %s, %d, %f and %%; %e, unknown codes and a trailing '%' print nothing, and a
-		/// missing argument prints '?'. Output past 200 chars overruns the buffer.
+		/// missing argument prints '?'. The buffer is sized from the format and the arguments.
 		/// </summary>
 		public static string printf(string fmt,params object[] args)
 		{
-			char[] b=new char[200];
+			char[] b=new char[Capacity(fmt,args)];
 			int p=0;
 			int q=0;
 			for(int i=0;i<fmt.Length;i++)
@@ -97,6 +97,20 @@ namespace Charts
 			return new string(b,0,p);
 		}
 		
+		private static int Capacity(string fmt,object[] args)
+		{
+			int n=fmt.Length;
+			if(args!=null)
+			{
+				foreach(object o in args)
+				{
+					string s=o is float ? Value((float)o) : (o==null ? null : o.ToString());
+					n+=(s==null?0:s.Length)+1;
+				}
+			}
+			return n;
+		}
+
 		private static int Append(char[] b,int p,string s)
 		{
 			if(s==null) b[p++]='?';
