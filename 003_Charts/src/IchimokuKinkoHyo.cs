@@ -212,9 +212,11 @@ namespace Charts {
 			// Returns 1 when parameters changed, 0 when only colors changed, 2 when nothing
 			// changed and -1 when the dialog is cancelled.
 			if(editor.Edit("Ichimoku", items)) {
-				if(param.ApplyChanges())
+				bool paramChanged = param.ApplyChanges();
+				bool styleChanged = style.ApplyChanges();
+				if(paramChanged)
 					return 1;
-				else if(style.ApplyChanges())
+				else if(styleChanged)
 					return 0;
 				else
 					return 2;
