@@ -116,8 +116,8 @@ namespace Charts
 			// dividing by zero.
 			if(x2 == x1)
 			{
-				if(y2 < y1)d.DrawLine(x1, y1, x2, d.Height, color);
-				else d.DrawLine(x1, y1, x2, 0, color);
+				if(y2 < y1)d.DrawLine(x1, y1, x2, 0, color);
+				else d.DrawLine(x1, y1, x2, d.Height, color);
 				return;
 			}
 			float sl = y2 - y1;
