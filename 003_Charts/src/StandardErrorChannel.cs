@@ -101,7 +101,7 @@ namespace Charts
          if (extend.BooleanValue)
          {
             // A hit on any of the three lines, middle, top or bottom, selects the channel.
-            return hitRay(px[0], py[0], px[1], py[1], x, y) || hitRay(px[0], yt[0], px[1], yt[1], x, y) || hitRay(px[0], yb[0], px[1], yb[1], x, y);
+            return hitRay(px[j], py[j], px[j ^ 1], py[j ^ 1], x, y) || hitRay(px[j], yt[j], px[j ^ 1], yt[j ^ 1], x, y) || hitRay(px[j], yb[j], px[j ^ 1], yb[j ^ 1], x, y);
          }
          else
             return (hitLine(px[0], py[0], px[1], py[1], x, y) || hitLine(px[0], yt[0], px[1], yt[1], x, y) || hitLine(px[0], yb[0], px[1], yb[1], x, y));
