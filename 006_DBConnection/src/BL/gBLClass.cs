@@ -44,13 +44,13 @@ namespace DBConnection.BL
         }
 
         /// <summary>
-        /// The grid gets one row per product, and the first product in enumeration order is never
-        /// written, so row 0 stays as the grid's own header row.
+        /// The grid gets one row per product, written from row 1, so row 0 stays as the grid's
+        /// own header row.
         /// </summary>
         public static void FillProductsGrid(ref C1FlexGridClassic CgdProduct)
         {
-            CgdProduct.Rows = gsProduts.Count;
-            int Row = 0;
+            CgdProduct.Rows = gsProduts.Count + 1;
+            int Row = 1;
             foreach (KeyValuePair<string, int> kvp in gsProduts)
             {
                 if (Row != 0)
