@@ -43,10 +43,16 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TIFFCD", param.p_tiffCD, System.Data.DbType.String);
 
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            // Put back straight after the call so later calls through IDB_Prev use CommonPackage.
-            // If GetDT throws, this line is skipped and the schema stays on PrevPackage.
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                // Put back straight after the call so later calls through IDB_Prev use CommonPackage.
+                // This runs even if GetDT throws, so the schema does not stay on PrevPackage.
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             // The table name is set before conversion so callers can find the table by this name.
             Dt.TableName = "SPORDBOOK";
             return GridFilHelper.ConvertEnumToVal(Dt);
@@ -63,9 +69,15 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
 
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPORDDETAILS";
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
             return GridFilHelper.ConvertObjectToString(Dt);
       
         }
@@ -121,9 +133,15 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
 
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPOMSORDERLOG";
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
             DataSet Ds = GridFilHelper.ConvertEnumToVal(Dt);
             // The table is looked up by the name set above, so both names must stay the same.
             return Ds.Tables["SPOMSORDERLOG"];
@@ -139,8 +157,14 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_MESSAGETYPE", param.p_msgType, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPMESSAGELOGRPT";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -155,8 +179,14 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_USERCODE", param.p_userCode, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPAUTHENTICATIONREPORT";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -180,8 +210,14 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
 
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPPRODUCTCONVSTATUS";
             return GridFilHelper.ConvertEnumToVal(Dt);    
             
@@ -197,8 +233,14 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_USERCODE", param.p_userCode, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            Dt = gModule.IDB_Prev.GetDT(DbCmd); 
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPIBP";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -217,8 +259,14 @@ namespace DBConnection.Class
             DbCmd.AddParam("p_BANKTYPE", param.p_msgType, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            Dt = gModule.IDB_Prev.GetDT(DbCmd); 
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPBANKTRANSFERDET";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -244,8 +292,14 @@ namespace DBConnection.Class
             DbCmd.AddParam("p_LangID", gModule.IDB_Prev.LangId, System.Data.DbType.Int16);
             DbCmd.AddParam("p_FromDate", param.p_frmDateDt, System.Data.DbType.DateTime);
             DbCmd.AddParam("p_ToDate", param.p_toDateDt, System.Data.DbType.DateTime);
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "spGetCreditReqDetails";
             DataSet Ds = GridFilHelper.ConvertEnumToVal(Dt);
             
@@ -286,9 +340,15 @@ namespace DBConnection.Class
             DbCmd.AddParam("p_StrikePrice", 0, System.Data.DbType.Int16);
             
 
-            Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            try
+            {
+                Dt = gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
             Dt.TableName = "SPOFFLINEORDBOOK";
-            gModule.IDB_Prev.Schema = gModule.CommonPackage;
             return GridFilHelper.ConvertEnumToVal(Dt);
         }
         
