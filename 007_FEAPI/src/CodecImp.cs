@@ -121,8 +121,9 @@ namespace FEAPI
                             }
                   }
                 }
-                catch
+                catch (Exception ex)
                 {
+                    throw new Exception("Codec deserialisation Exception", ex);
                 }
 
                 // A repeated ID appends to the same field, which rebuilds multi-valued fields that
