@@ -1,4 +1,5 @@
 using System;
+using System.Reflection;
 
 namespace FEAPI.Common
 {
@@ -22,10 +23,10 @@ namespace FEAPI.Common
         public static DictionaryFieldType getFieldName(int value)
         {
             
-            foreach (DictionaryFieldType objDictmsgValue in Enum.GetValues(typeof(DictionaryFieldType)))
+            foreach (FieldInfo objField in typeof(DictionaryFieldType).GetFields(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Static))
             {
-
-                if (objDictmsgValue.value() == value)
+                DictionaryFieldType objDictmsgValue = objField.GetValue(null) as DictionaryFieldType;
+                if (objDictmsgValue != null && objDictmsgValue.value() == value)
                 {
                     return objDictmsgValue;
                 }
