@@ -65,9 +65,8 @@ namespace FEAPI.Connections
         {
             try
             {
-                // Integer division truncates before the conversion to double. For example, 2500 ms
-                // becomes 2 seconds, and anything under 1000 becomes 0.
-                double rvTimeOut = oConfig.MessageTimeOut / 1000;
+                // Converts the timeout from milliseconds to seconds, keeping the fractional part.
+                double rvTimeOut = oConfig.MessageTimeOut / 1000.0;
                 TIBCO.Rendezvous.Environment.Open();
                 oTransport = new TIBCO.Rendezvous.NetTransport(oConfig.RvServiceName, oConfig.RvNetworkName, oConfig.RvDaemonName);
 
@@ -134,7 +133,7 @@ namespace FEAPI.Connections
             {
                     byte[] b = new byte[buffer.Length - 4];
                     Buffer.BlockCopy(buffer, 4, b, 0, (b.Length));
-                    // The same integer truncation applies here. The value is not used by Send.
+                    // Integer division truncates here. The value is not used by Send.
                     double rvTimeOut = timeout / 1000;
 
                     TIBCO.Rendezvous.Message msg = new TIBCO.Rendezvous.Message();
