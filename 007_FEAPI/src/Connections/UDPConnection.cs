@@ -117,6 +117,15 @@ namespace FEAPI.Connections
             catch (SocketException seex)
             {
                 Logger.Error("Exception UDP ReceiveCallback. SocketErrorCode:{0} Message:{1} StackTrace:{2}",seex.SocketErrorCode, seex.Message, seex.StackTrace);
+                try
+                {
+                    StateObject so = (StateObject)ar.AsyncState;
+                    so.WorkSocket.BeginReceive(so.byteBuffer, 0, so.byteBuffer.Length, SocketFlags.None, new AsyncCallback(ReceiveCallback), so);
+                }
+                catch (Exception rex)
+                {
+                    Logger.Error("Exception restarting UDP receive Message:{0}", rex.Message);
+                }
             }
             catch (Exception ex)
             {
