@@ -247,6 +247,7 @@ namespace FEAPI
                                 // ReenableConnectionPollTimer stays false, because a successful
                                 // login starts a new timer through StartPolling.
                                 DoReconnecting();
+                                break;
                             }
                             else
                             {
@@ -292,7 +293,14 @@ namespace FEAPI
                 if (ReenableConnectionPollTimer)
                 {
                     //enable the timer
-                    ConnectionPollTimer.Change(oConfig.InActivityPollInterval, oConfig.InActivityPollInterval);
+                    try
+                    {
+                        ConnectionPollTimer.Change(oConfig.InActivityPollInterval, oConfig.InActivityPollInterval);
+                    }
+                    catch (ObjectDisposedException)
+                    {
+                        Logger.Info("Connection poll timer already disposed; not re-enabled.");
+                    }
                 }
             }
         }
@@ -495,7 +503,7 @@ namespace FEAPI
                     }
                 }
 
-                returnMsg = new MDSMsg();
+                returnMsg = null;
                 // The check comes after the record manager has been updated, so local pool state
                 // changes even when nothing is sent.
                 if (!bConnectedMDS)
@@ -768,7 +776,7 @@ namespace FEAPI
                         }
                     }
 
-                    returnMsgTemp = new MDSMsg();
+                    returnMsgTemp = null;
                     if (!bConnectedMDS)
                     {
                         return Util.RequestFailedMessage(ErrorCodes.SESSION_NOTCONNECTED,"Session not connected to MDS");
