@@ -184,15 +184,13 @@ namespace FEAPI
                         Offset = 0;
                         Offset = FillRemainBuffer(DequeBuffer);
                     }
-                    // If the leftover plus one packet still exceeds 65535 bytes, the partial data
-                    // is dropped and the stream loses its framing.
+                    // If the leftover plus one packet still exceeds the buffer, the buffer is
+                    // enlarged so the partial data is kept.
                     if (Offset + packet.Buffer.Length > DequeBuffer.Length)
                     {
-                        remainbuffer = new byte[0];
-                        Logger.Error("Deque buffer overflow. Offset:{0} packet.Buffer.Length:{1}",
-                            Offset,
-                            packet.Buffer.Length);
-                        throw new Exception("Deque buffer overflow");
+                        byte[] largerBuffer = new byte[Offset + packet.Buffer.Length];
+                        Buffer.BlockCopy(DequeBuffer, 0, largerBuffer, 0, Offset);
+                        DequeBuffer = largerBuffer;
                     }
                     Buffer.BlockCopy(packet.Buffer, 0, DequeBuffer, Offset, packet.Buffer.Length);
                     Offset += packet.Buffer.Length;
