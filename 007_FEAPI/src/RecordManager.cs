@@ -80,10 +80,16 @@ namespace FEAPI
 
         internal void StartNetworkMsgCacheQueueReader()
         {
-            // The flag keeps Start from being called twice on the same thread, which would throw.
+            // The flag keeps a second reader from starting while one runs. A thread cannot be
+            // started twice, so a reader that was stopped is replaced by a new thread.
             if (!bQueueReaderRunning)
             {
                 bQueueReaderRunning = true;
+                if ((inputQueueThread.ThreadState & ThreadState.Unstarted) == 0)
+                {
+                    inputQueueThread = new Thread(new ThreadStart(QueueReader));
+                    inputQueueThread.IsBackground = true;
+                }
                 inputQueueThread.Start();
             }
         }
