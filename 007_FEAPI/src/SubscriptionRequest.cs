@@ -36,14 +36,13 @@ namespace FEAPI
         public bool LogThisRequest { get => bLogThisRequest; set => bLogThisRequest = value; }
 
         /// <summary>
-        /// Entries are keyed by ListenSubject, even for unsubscribe types. An item that only has
-        /// RemoveSubject gets a null key and Dictionary.Add throws.
+        /// Entries are keyed by ListenSubject, or by RemoveSubject when ListenSubject is null.
         /// </summary>
         public void Add(IRecordUpdateClient item)
         {
             if (ValidateEntry(item))
             {
-                Add(item, item.ListenSubject);
+                Add(item, item.ListenSubject ?? item.RemoveSubject);
             }
 
         }
