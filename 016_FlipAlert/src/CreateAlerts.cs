@@ -40,24 +40,30 @@ namespace Flip_Alert
                 if (objCreatAlert.SetGetAlertFid == pField.p_Fid && !(objCreatAlert.SetGetAlertStop) && (!objCreatAlert.SetGetAlertShow))
                 {
 
-                    // For a Watch alert tied to another form this returns from the whole method,
-                    // so alerts after it in the dictionary are not checked for this update either.
+                    // A Watch alert tied to another form is skipped, and the alerts after it in
+                    // the dictionary are still checked for this update.
                     if (objCreatAlert.SetGetWorkSpaceType.Equals("Watch") && (objCreatAlert.SetGetWatch != Cirec.frm))
                     {
 
-                        return;
+                        continue;
 
                     }
 
+
+                    decimal decFieldValue;
+                    if (!Decimal.TryParse(pField.p_Data.ToString(), out decFieldValue))
+                    {
+                        continue;
+                    }
 
                     // Conditions are "E" (equal), "G" (greater) and "L" (less). Any other code
                     // never fires.
                     switch (objCreatAlert.SetGetAlertcondition)
                     {
                         case "E":
-                            // Decimal.Parse throws on field data that is not numeric, which ends
-                            // the check for every remaining alert.
-                            if (Decimal.Parse(pField.p_Data.ToString()) == objCreatAlert.SetGetAlertValue)
+                            // Field data that is not numeric is skipped above, so only this
+                            // alert is passed over.
+                            if (decFieldValue == objCreatAlert.SetGetAlertValue)
                             {
 
                                 // Show and Stop are set before the message and icon are built,
@@ -76,7 +82,7 @@ namespace Flip_Alert
                             break;
 
                         case "G":
-                            if (Decimal.Parse(pField.p_Data.ToString()) > objCreatAlert.SetGetAlertValue)
+                            if (decFieldValue > objCreatAlert.SetGetAlertValue)
                             {
 
                                 objCreatAlert.SetGetAlertShow = true;
@@ -92,7 +98,7 @@ namespace Flip_Alert
 
 
                         case "L":
-                            if (Decimal.Parse(pField.p_Data.ToString()) < objCreatAlert.SetGetAlertValue)
+                            if (decFieldValue < objCreatAlert.SetGetAlertValue)
                             {
 
                                 objCreatAlert.SetGetAlertShow = true;
