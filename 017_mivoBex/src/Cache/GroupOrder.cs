@@ -48,11 +48,11 @@ namespace mivoBex.Cache
             {
                 dt_group = dt_details.Tables[1];
                 dt_users = dt_details.Tables[2];
-                // Both DELETE statements run immediately. The INSERT statements are queued and
-                // only run together at the end. If the batch fails, the tables are already
-                // emptied.
+                // Both DELETE statements and the INSERT statements are queued and only run
+                // together at the end.
+                commands.Clear();
                 command = new OleDbCommand("DELETE FROM CLIENTGROUPMAPPING");
-                database.executeCommand(command);
+                commands.Add(command);
                 foreach (DataRow row1 in dt_users.Rows)
                 {
                     command = new OleDbCommand(
@@ -67,7 +67,7 @@ namespace mivoBex.Cache
                     commands.Add(command);
                 }
                 command = new OleDbCommand("DELETE FROM GROUPMASTER");
-                database.executeCommand(command);
+                commands.Add(command);
                 foreach (DataRow row in dt_group.Rows)
                 {
                     command = new OleDbCommand(
