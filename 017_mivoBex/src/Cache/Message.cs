@@ -75,14 +75,12 @@ namespace mivoBex.Cache
                         // ThreadInterruptedException in the catch below.
                         Thread.Sleep(-1);
                     }
-                    // The item is only peeked here. It is dequeued after a successful insert, so a
-                    // failed write stays at the head and is retried on the next pass, and queue
-                    // order is preserved.
+                    // The item is only peeked here. It is dequeued after the insert attempt; a
+                    // failed write is logged by insertMessageToDatabase and dropped, so later items
+                    // are not held back, and queue order is preserved.
                     MsgStruct msgData = MessageQ.Peek();
-                    if (insertMessageToDatabase(msgData))
-                    {
-                        MessageQ.Dequeue();
-                    }
+                    insertMessageToDatabase(msgData);
+                    MessageQ.Dequeue();
                     Monitor.Exit(MessageQ);
 
                 }
@@ -119,6 +117,7 @@ namespace mivoBex.Cache
                 else
                 {
                     messageQProcessorThread = new Thread(MessageQProcessor);
+                    messageQProcessorThread.IsBackground = true;
                     messageQProcessorThread.Start();
                 }
 
@@ -132,8 +131,7 @@ namespace mivoBex.Cache
         }
 
         /// <summary>
-        /// Returns false instead of throwing, which is how MessageQProcessor decides whether to
-        /// dequeue.
+        /// Returns false instead of throwing; MessageQProcessor dequeues the item either way.
         /// </summary>
         private bool insertMessageToDatabase(MsgStruct msg)
         {
@@ -340,8 +338,7 @@ namespace mivoBex.Cache
                 cmd.Parameters.AddWithValue("@VENUESCRIPCODE", cmtStruct.VenueScripCode);
                 cmd.Parameters.AddWithValue("@INSTRUMENTTYPE", cmtStruct.InstrumentType);
                 cmd.Parameters.AddWithValue("@STRIKEPRICE", cmtStruct.StrikePrice);
-                string strDT1 = dt1.Month + "/" + dt1.Day + "/" + dt1.Year + " " + dt1.ToLongTimeString();
-                cmd.Parameters.AddWithValue("@LASTUPDATEDON", OleDbType.Date).Value = strDT1;
+                cmd.Parameters.Add("@LASTUPDATEDON", OleDbType.Date).Value = dt1;
                 cmd.Parameters.AddWithValue("@VALIDUPTO", cmtStruct.ValidUpto);
                 cmd.Parameters.AddWithValue("@BUYSELL", cmtStruct.BuyOrSell);
                 cmd.Parameters.AddWithValue("@SEQUENCENO", cmtStruct.SequenceNo);
@@ -684,14 +681,14 @@ namespace mivoBex.Cache
                 // message type is "0".
                 if (objOrderfilter.SetGetExchange == "ALL" && objOrderfilter.SetGetMessageType.ToString() == "0")
                 {
-                    cmd.CommandText = "SELECT * FROM (SELECT ";
+                    cmd.CommandText = "SELECT * FROM (SELECT * FROM (SELECT ";
                     if (objOrderfilter.SetGetTotalRecords > 0)
                     {
                         // TOP is applied to each half of the union separately, so up to twice that
                         // many rows can come back before the outer ORDER BY.
                         cmd.CommandText += " TOP " + objOrderfilter.SetGetTotalRecords;
                     }
-                    cmd.CommandText += " MessageTime as [Time],Message,'' as UserCode,'' as EUser,'' as Venue,'' as Product,'' as BuyORSell,'' as Symbol,'' as ScripCode,'' as Series,'' as ExpirationDate,'' as Style,'' as CallPut,'' as StrikePrice,'' as Quantity,'' as Price,'' as Channel,'' as TransId FROM Message UNION ALL SELECT ";
+                    cmd.CommandText += " MessageTime as [Time],Message,'' as UserCode,'' as EUser,'' as Venue,'' as Product,'' as BuyORSell,'' as Symbol,'' as ScripCode,'' as Series,'' as ExpirationDate,'' as Style,'' as CallPut,'' as StrikePrice,'' as Quantity,'' as Price,'' as Channel,'' as TransId FROM Message ORDER BY MessageTime DESC) UNION ALL SELECT * FROM (SELECT ";
 
                     if (objOrderfilter.SetGetTotalRecords > 0)
                     {
@@ -699,7 +696,7 @@ namespace mivoBex.Cache
                     }
                     // The outer query sorts the combined rows by the aliased Time column, newest
                     // first.
-                    cmd.CommandText += " LASTUPDATEDON as [Time],REMARKS as Message,OrderingUsercode AS UserCode, Enteringusercode AS EUser , VenueCode as Venue,producttype as Product,BuyORSell ,SecurityCode as Symbol ,VenueScripCode as ScripCode ,Series,ExpirationDate  ,Style,CallPut,StrikePrice,Quantity,Price,Channel,TransId FROM   messagelog)a where a.Message is not null ORDER BY a.Time DESC ";
+                    cmd.CommandText += " LASTUPDATEDON as [Time],REMARKS as Message,OrderingUsercode AS UserCode, Enteringusercode AS EUser , VenueCode as Venue,producttype as Product,BuyORSell ,SecurityCode as Symbol ,VenueScripCode as ScripCode ,Series,ExpirationDate  ,Style,CallPut,StrikePrice,Quantity,Price,Channel,TransId FROM   messagelog ORDER BY LASTUPDATEDON DESC))a where a.Message is not null ORDER BY a.Time DESC ";
                  
                 }
                 dt = database.getDataTable(cmd);
