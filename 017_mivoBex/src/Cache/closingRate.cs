@@ -46,9 +46,13 @@ namespace mivoBex.Cache
                         Thread.Sleep(Timeout.Infinite);
                     }
 
-                    // Peeks without taking the lock. The item leaves the queue only after a
+                    // Peeks under the lock. The item leaves the queue only after a
                     // successful write, so a failed write is retried on the next pass.
-                    scripLTPrice ltPriceProber = scripLTpriceQ.Peek();
+                    scripLTPrice ltPriceProber;
+                    lock (scripLTpriceQ)
+                    {
+                        ltPriceProber = scripLTpriceQ.Peek();
+                    }
 
                     if(updateClosingRateToDatabase(ltPriceProber))
                     {
@@ -81,7 +85,7 @@ namespace mivoBex.Cache
                 Monitor.Exit(scripLTpriceQ);
 
                 // Wakes the sleeping worker. If the worker has never run or has died, a new one is
-                // started. That new thread is not set as a background thread.
+                // started as a background thread.
                 if (LTpriceQProcessorThread.IsAlive)
                 {
                     LTpriceQProcessorThread.Interrupt();
@@ -89,6 +93,7 @@ namespace mivoBex.Cache
                 else
                 {
                     LTpriceQProcessorThread = new Thread(new ThreadStart(LTpriceQProcessor));
+                    LTpriceQProcessorThread.IsBackground = true;
                     LTpriceQProcessorThread.Start();
                 }
             }
@@ -181,6 +186,7 @@ namespace mivoBex.Cache
                 else
                 {
                     LTpriceQProcessorThread = new Thread(new ThreadStart(LTpriceQProcessor));
+                    LTpriceQProcessorThread.IsBackground = true;
                     LTpriceQProcessorThread.Start();
                 }
             }
