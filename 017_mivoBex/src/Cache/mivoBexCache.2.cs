@@ -206,10 +206,12 @@ namespace mivoBex.Cache
                     {
                         command.Parameters.AddWithValue("@CLIENTSUBTYPE", (row["CLIENTSUBTYPE"] == null ? "" : row["CLIENTSUBTYPE"].ToString()));
                     }
+                    else { command.Parameters.AddWithValue("@CLIENTSUBTYPE", ""); }
                     if (dtDealerClient.Columns.Contains("EMAILID"))
                     {
                         command.Parameters.AddWithValue("@EMAILID", (row["EMAILID"] == null ? "" : row["EMAILID"].ToString()));
                     }
+                    else { command.Parameters.AddWithValue("@EMAILID", ""); }
 
 
                     Cmdlist.Add(command);
