@@ -266,11 +266,20 @@ namespace mivoBex.Cache
                 {
                     dbcmd.Parameters.AddWithValue("@PRICE", a_OrdInfo.SetGetPrice.ToString());
                 }
+                else
+                {
+                    dbcmd.Parameters.AddWithValue("@PRICE", "");
+                }
 
                 dbcmd.Parameters.AddWithValue("@PRICECONDITION", a_OrdInfo.SetGetPrice_cond.ToString());
                 if (a_OrdInfo.SetGetTime_cond != null)
                 {
                     dbcmd.Parameters.AddWithValue("@TIMECOND", a_OrdInfo.SetGetTime_cond);
+                    dbcmd.Parameters.AddWithValue("@IOC", a_OrdInfo.SetGetbIOC.ToString());
+                }
+                else
+                {
+                    dbcmd.Parameters.AddWithValue("@TIMECOND", "");
                     dbcmd.Parameters.AddWithValue("@IOC", a_OrdInfo.SetGetbIOC.ToString());
                 }
                 if (a_OrdInfo.SetGetDiscQty != null)
