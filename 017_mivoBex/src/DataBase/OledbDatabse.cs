@@ -166,9 +166,8 @@ namespace mivoBex.DataBase
                 command.CommandTimeout = commandTimeOut;
                 newScalar = command.ExecuteScalar();
             }
-            // No row gives -1. A DBNull value turns into "" through ToString, so Int64.Parse
-            // throws FormatException for it.
-            if (newScalar == null)
+            // No row or a DBNull value gives -1.
+            if (newScalar == null || newScalar == System.DBNull.Value)
                 return -1;
             else
                 return Int64.Parse(newScalar.ToString());
@@ -316,6 +315,8 @@ namespace mivoBex.DataBase
             string strlocalPath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\\" + "tempaccessdb_"+ dbName + ".mdb";
             try
             {
+                if (database_filename == null)
+                    database_filename = new OleDbConnectionStringBuilder(connection_string).DataSource;
                 mivoBex.FBLogging.Logger.WriteLog("Before compacting Compacting :" + database_filename + " ,strlocalPath =  " + strlocalPath);
                 // JRO CompactDatabase fails if the destination file already exists.
                 if (File.Exists(strlocalPath))
@@ -329,10 +330,10 @@ namespace mivoBex.DataBase
                 // Compacting requires that no connection holds the source file open. Readers from
                 // getDataReader that are still open count.
                 JetEngine.GetType().InvokeMember("CompactDatabase", BindingFlags.InvokeMethod, null, JetEngine, args);
-                // The original is removed only after the compacted copy exists. If Move then
-                // fails, the temp file holds the only copy of the data.
-                File.Delete(database_filename);
-                File.Move(strlocalPath, database_filename);
+                // The compacted copy overwrites the original, and the temp file is removed only
+                // after that copy succeeds.
+                File.Copy(strlocalPath, database_filename, true);
+                File.Delete(strlocalPath);
                 // This runs only on the success path; when an exception occurs the COM object is
                 // left to finalization.
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(JetEngine);
