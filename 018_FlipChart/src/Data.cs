@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Globalization;
 using System.Threading;
 using Charts;
 namespace FlipChart
@@ -82,6 +83,8 @@ namespace FlipChart
             bool bDisposed = false;
             lock (this)
                 bDisposed = this.disposed;
+            if (e.Error != null)
+                System.Diagnostics.Trace.WriteLine(e.Error);
             // Callbacks are dropped after cancel or dispose, so a replaced symbol never draws.
             if ((!loader.CancellationPending) && (!bDisposed))
                 sym.DataReady();
@@ -241,10 +244,10 @@ namespace FlipChart
             int dt = mkDate(a[0]);
             // The small offset of 0.00005 keeps values like 12.35 from showing as 12.3499 when
             // rounded to four places.
-            float o = float.Parse(a[1]) + 0.00005f;
-            float h = float.Parse(a[2]) + 0.00005f;
-            float l = float.Parse(a[3]) + 0.00005f;
-            float c = float.Parse(a[4]) + 0.00005f;
+            float o = float.Parse(a[1], CultureInfo.InvariantCulture) + 0.00005f;
+            float h = float.Parse(a[2], CultureInfo.InvariantCulture) + 0.00005f;
+            float l = float.Parse(a[3], CultureInfo.InvariantCulture) + 0.00005f;
+            float c = float.Parse(a[4], CultureInfo.InvariantCulture) + 0.00005f;
 
             string v = a[5];
             // Volume may carry a decimal part, so it is cut at the point before int.Parse.
