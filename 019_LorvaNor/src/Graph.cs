@@ -419,7 +419,7 @@ namespace LorvaNor
                 else
                 {
                     scrip = e.Result;
-                    indexMove = e.Result;
+                    indexMove = null;
                     DrawEOD();
                 }
             }
