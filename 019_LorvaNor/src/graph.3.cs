@@ -27,6 +27,7 @@ namespace LorvaNor
         {
             // The prompt is prefilled with a suggested series name, which depends on whether
             // end-of-day or intraday data is shown.
+            f.closed = false;
             if (m_endofDay.Checked)
                 f.textBox.Text = m_stockchart.Symbol + ".close";
             else
@@ -46,6 +47,7 @@ namespace LorvaNor
             // The shared input box is used here as a plain prompt, so its text box is hidden.
             // Every exit path below restores the text box and the title because later handlers
             // rely on them.
+            f.closed = false;
             f.textBox.Visible = false;
             f.Text = MdiTrading.resources.GetString("message233");
             f.show(MdiTrading.resources.GetString("message234"));
@@ -94,7 +96,16 @@ namespace LorvaNor
             int wickwidth = 0;
             f.textBox.Text = "1";
             // The prompt is prefilled with "1", and the answer is parsed as an integer.
-            wickwidth = int.Parse(f.show(MdiTrading.resources.GetString("message237")));
+            try
+            {
+                wickwidth = int.Parse(f.show(MdiTrading.resources.GetString("message237")));
+            }
+            catch
+            {
+                if (!f.closed)
+                    MessageBox.Show(MdiTrading.resources.GetString("message78"), MdiTrading.resources.GetString(MdiTrading.AppName), MessageBoxButtons.OK, MessageBoxIcon.Hand, MessageBoxDefaultButton.Button1, MdiTrading.msgOptions);
+                return;
+            }
             if (f.closed)
                 return;
             // Widths outside 1 to 5 fall back to 1. For example, 8 becomes 1.
@@ -125,10 +136,10 @@ namespace LorvaNor
             m_stockchart.set_SeriesType(m_Symbol + ".high", SeriesType.StockLine);
             m_stockchart.set_SeriesType(m_Symbol + ".low", SeriesType.StockLine);
             m_stockchart.set_SeriesType(m_Symbol + ".close", SeriesType.StockLine);
-            m_stockchart.set_SeriesType(m_Symbol + "-Bench mark.open",SeriesType.StockLine);
-            m_stockchart.set_SeriesType(m_Symbol + "-Bench mark.high",SeriesType.StockLine);
-            m_stockchart.set_SeriesType(m_Symbol + "-Bench mark.low",SeriesType.StockLine);
-            m_stockchart.set_SeriesType(m_Symbol + "-Bench mark.close",SeriesType.StockLine);
+            m_stockchart.set_SeriesType(m_Index + "-Bench mark.open",SeriesType.StockLine);
+            m_stockchart.set_SeriesType(m_Index + "-Bench mark.high",SeriesType.StockLine);
+            m_stockchart.set_SeriesType(m_Index + "-Bench mark.low",SeriesType.StockLine);
+            m_stockchart.set_SeriesType(m_Index + "-Bench mark.close",SeriesType.StockLine);
             m_stockchart.Update();
         }
 
@@ -466,13 +477,13 @@ namespace LorvaNor
                 m_stockchart.RemoveSeries(item.Text + " DI+");
                 m_stockchart.RemoveSeries(item.Text + " DI-");
             }
-            else if (s.StartsWith("Directional Movement System0"))
+            else if (s.TrimEnd("0123456789".ToCharArray()) == "Directional Movement System")
             {
                 m_stockchart.RemoveSeries(item.Text);
                 m_stockchart.RemoveSeries(item.Text + " DI+");
                 m_stockchart.RemoveSeries(item.Text + " DI-");
             }
-            else if (s.StartsWith("MACD0"))
+            else if (s.TrimEnd("0123456789".ToCharArray()) == "MACD")
             {
                 m_stockchart.RemoveSeries(item.Text);
                 m_stockchart.RemoveSeries(item.Text + " Signal");
