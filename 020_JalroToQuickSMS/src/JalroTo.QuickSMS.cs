@@ -434,7 +434,7 @@ namespace JalroTo.QuickSMS
                 {
                     req.Proxy = WebRequest.GetSystemWebProxy();
                 }
-                resp = (HttpWebResponse)req.GetResponse();
+                using (resp = (HttpWebResponse)req.GetResponse())
                 switch (resp.StatusCode)
                 {
                     case HttpStatusCode.OK:
