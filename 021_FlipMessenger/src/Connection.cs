@@ -61,10 +61,11 @@ namespace FlipMessenger
             if (!file.Exists)
             {
 
-                // A missing file is created with an empty Exchanges root before loading so that
-                // Load below has something to read.
+                // A missing file is created with an Exchanges root holding an empty Exchanges node
+                // before loading so that Load below has something to read.
                 m_fstream = new FileStream(m_Exchanges, FileMode.Create, FileAccess.ReadWrite, FileShare.ReadWrite);
                 XmlNode root = m_xmlDocExg.CreateElement("Exchanges");
+                root.AppendChild(m_xmlDocExg.CreateElement("Exchanges"));
                 m_xmlDocExg.PrependChild(root);
                 m_xmlDocExg.Save(m_fstream);
                 m_fstream.Close();
@@ -83,12 +84,14 @@ namespace FlipMessenger
             catch (Exception )
             {
                 // On a load failure the in-memory document gets a fresh root and overwrites the
-                // file. If the document already holds a root, PrependChild throws and escapes the
-                // constructor.
-                XmlNode root = m_xmlDocExg.CreateElement("Exchanges");
-                m_xmlDocExg.PrependChild(root);
-                m_xmlDocExg.Save(m_Exchanges);
-                m_xmlDocExg.Load(m_Exchanges);
+                // file. A document that already holds a root is kept as it is.
+                if (m_xmlDocExg.DocumentElement == null)
+                {
+                    XmlNode root = m_xmlDocExg.CreateElement("Exchanges");
+                    m_xmlDocExg.PrependChild(root);
+                    m_xmlDocExg.Save(m_Exchanges);
+                    m_xmlDocExg.Load(m_Exchanges);
+                }
                 m_ExgxmlRoot = m_xmlDocExg.DocumentElement;
             }
 
@@ -128,10 +131,13 @@ namespace FlipMessenger
                     
                     // Any load failure, including a missing or malformed file, replaces the
                     // settings file with an empty Settings root, discarding its previous content.
-                    XmlNode root = m_xmlDoc.CreateElement("Settings");
-                    m_xmlDoc.PrependChild(root);
-                    m_xmlDoc.Save(m_FileName);
-                    m_xmlDoc.Load(m_FileName);
+                    if (m_xmlDoc.DocumentElement == null)
+                    {
+                        XmlNode root = m_xmlDoc.CreateElement("Settings");
+                        m_xmlDoc.PrependChild(root);
+                        m_xmlDoc.Save(m_FileName);
+                        m_xmlDoc.Load(m_FileName);
+                    }
                     
                     m_xmlRoot = m_xmlDoc.DocumentElement;
                 }
@@ -325,8 +331,7 @@ namespace FlipMessenger
             bool NSECD = false;
             bool OPTCUR = false;
             // Venues are expected two levels deep, under /Exchanges/Exchanges. A file created by
-            // LoadFile has only the outer root, so this list is empty and no default venues are
-            // added.
+            // LoadFile starts with an empty inner node, so the default venues are added to it.
             XmlNodeList nodelist = Doc.SelectNodes("/Exchanges/Exchanges/Venue");
             if (nodelist != null)
             {
