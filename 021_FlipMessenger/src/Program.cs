@@ -26,6 +26,10 @@ namespace FlipMessenger
         {
             bool blnWritePermission;
             mt = new Mutex(true, "Messanger", out blnWritePermission);
+            if (!blnWritePermission)
+            {
+                return;
+            }
             
             
             
