@@ -60,7 +60,7 @@ namespace FlipMessenger
                     do
                     {
                         Line = CommandStringsReader.ReadLine();
-                        if ((Line[0].Equals('#')))
+                        if (Line != null && Line.StartsWith("#"))
                         {
                             temp1 = Line.Split('|');
 
@@ -308,7 +308,7 @@ namespace FlipMessenger
                         {
                             StreamReader CommandStringsReader = new StreamReader(FilePath);
                             string Line = CommandStringsReader.ReadLine();
-                            string[] temp1 = Line.Split('|');
+                            string[] temp1 = (Line ?? "").Split('|');
                             if (temp1.Length>3)
                             {
                                 if (!temp1[3].Equals("1"))
