@@ -725,6 +725,8 @@ namespace FlipMessenger
              {
                  gpsbuysell.Enabled = false;
                  gpboxVenue.Enabled = false;
+                 str_SelExg = "";
+                 str_SelInstType = "";
                  cmbVenue.SelectedIndex = -1;
                  cmbInstType.SelectedIndex = -1;
                  cmbSymbol.SelectedIndex = -1;
@@ -748,9 +750,9 @@ namespace FlipMessenger
          }
          /// <summary>
          /// This only runs when the selected venue differs from str_SelExg, which stops the many
-         /// SelectedIndexChanged handlers calling it from reloading everything again. Clearing the
-         /// venue does not reset str_SelExg, so choosing the same venue again afterwards reloads
-         /// nothing.
+         /// SelectedIndexChanged handlers calling it from reloading everything again. Only
+         /// unchecking watch creation resets str_SelExg; clearing the venue otherwise leaves it, so
+         /// choosing the same venue again afterwards reloads nothing.
          /// </summary>
          private void ChangeExchange()
          {
@@ -1141,7 +1143,8 @@ namespace FlipMessenger
         {
             // This throws if cmbOptType is empty, for example for non-option types, where
             // ChangeInst_Type cleared it.
-            cmbOptType.SelectedIndex = 0;
+            if (cmbOptType.SelectedIndex < 0)
+                cmbOptType.SelectedIndex = 0;
         }
 
         private void cmbStrike_SelectedIndexChanged(object sender, EventArgs e)
