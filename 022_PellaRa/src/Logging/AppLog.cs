@@ -91,7 +91,7 @@ namespace Logging
         public static String GetNewLogFilename()
         {
             // LogPath ends in "ChatLog.txt" with no trailing separator, so this directory is
-            // created under that name and the file name below is joined straight onto it.
+            // created under that name and the file name below is placed inside it.
             String LogPath = PellaRa.PellaRa.LogPath + "\\ChatLog.txt";
 
             DirectoryInfo TheDir = new DirectoryInfo(LogPath);
@@ -109,7 +109,7 @@ namespace Logging
             }
 
             // One file per calendar day, named with "dd-MM-yyyy".
-            String NewFileName = LogPath + "CHAT " + DateTime.Now.ToString("dd-MM-yyyy") + ".log";
+            String NewFileName = Path.Combine(LogPath, "CHAT " + DateTime.Now.ToString("dd-MM-yyyy") + ".log");
             return NewFileName;
         }
 
