@@ -219,6 +219,7 @@ namespace PellaRa
             Message.Properties.SetInt("ReqType", (int)RequestType.ChatMessage);
             Message.NMSReplyTo = this.replyDestination;           
             producer.Send(Message);
+            producer.Close();
         }
 
         public void AddFriend(string userId, string topic)
