@@ -214,11 +214,14 @@ namespace PellaRa
                 }
                 if (MsgType == 5)
                 {
-                    increment = 0;
-                    DefautlIcon = this.Icon;
-                    timer1.Stop();
-                    timer1.Enabled = false;
-                    BlinkIcon();
+                    this.BeginInvoke((MethodInvoker)delegate
+                    {
+                        increment = 0;
+                        DefautlIcon = this.Icon;
+                        timer1.Stop();
+                        timer1.Enabled = false;
+                        BlinkIcon();
+                    });
                     string msgTime = "";
                     string msg = "";
                     if (message.Properties.Contains("Message"))
@@ -377,7 +380,7 @@ namespace PellaRa
                 ListViewItem emp = new ListViewItem();
                 emp.ImageIndex = 0;
                 emp.Text = Usercode;
-                if (!lstChatList.Items.Contains(emp))
+                if (!ChatDictionary.ContainsKey(Usercode))
                 {
                     lstChatList.Items.Insert(0, emp);
                     ChatDictionary.Add(Usercode, LoginStatus.Login); 
