@@ -62,11 +62,14 @@ namespace PellaRa
             catch (Exception e)
             {
                 // create file if doesnt exist
-                XmlNode xno = m_xmlDoc.CreateElement("ChatSettings");
-                m_xmlDoc.PrependChild(xno);
+                if (m_xmlDoc.DocumentElement == null)
+                {
+                    XmlNode xno = m_xmlDoc.CreateElement("ChatSettings");
+                    m_xmlDoc.PrependChild(xno);
 
-                m_xmlDoc.Save(m_FileName);
-                m_xmlDoc.Load(m_FileName);
+                    m_xmlDoc.Save(m_FileName);
+                    m_xmlDoc.Load(m_FileName);
+                }
                 m_xmlRoot = m_xmlDoc.DocumentElement;
             }
         }
@@ -157,8 +160,8 @@ namespace PellaRa
 
                 }
 
-                // Only the removal is saved here. The new Members branch reaches the file on a
-                // later save, such as the one in SetServerIP or CloseFile.
+                // The removal is saved here, and the new Members branch is saved once it has been
+                // appended below.
                 m_xmlDoc.Save(m_FileName);
 
                 XmlNodeList xnl = m_xmlDoc.SelectNodes("/ChatSettings");
@@ -179,6 +182,8 @@ namespace PellaRa
                     // only.
                     break;//end loop
                 }
+
+                m_xmlDoc.Save(m_FileName);
 
             }
         }
