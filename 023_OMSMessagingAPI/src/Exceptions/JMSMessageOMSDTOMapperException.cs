@@ -9,7 +9,7 @@ namespace OMSMessagingAPI.Exceptions
         {
         }
 
-        public JMSMessageOMSDTOMapperException(string msg)
+        public JMSMessageOMSDTOMapperException(string msg) : base(msg)
         {
         }
 
@@ -18,12 +18,12 @@ namespace OMSMessagingAPI.Exceptions
            this.setErrorCode(errorCode);
         }
 
-        public JMSMessageOMSDTOMapperException(int errorCode, String msg)
+        public JMSMessageOMSDTOMapperException(int errorCode, String msg) : base(msg)
         {
             this.setErrorCode(errorCode);
         }
 
-        public JMSMessageOMSDTOMapperException(int errorCode, int errorCategory, String msg)
+        public JMSMessageOMSDTOMapperException(int errorCode, int errorCategory, String msg) : base(msg)
         {
             this.setErrorCategory(errorCategory);
             this.setErrorCode(errorCode);
