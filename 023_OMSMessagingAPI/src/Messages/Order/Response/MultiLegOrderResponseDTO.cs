@@ -35,9 +35,8 @@ namespace OMSMessagingAPI.Messages.Order.Response
         public MultiLegOrderResponseDTO()
         {
             OMSDTOHeader omsDTOHeader = new OMSDTOHeader();
-            // new DateTime() is DateTime.MinValue, not the current time, so this header's creation
-            // time carries no clock value.
-            omsDTOHeader.setCreationTime(new DateTime());
+            // The header's creation time is taken from the current clock value.
+            omsDTOHeader.setCreationTime(DateTime.Now);
             omsDTOHeader.setMessageType(MessageTypes.getMessageType(MessageType.MULTI_LEG_ORDER_RESPONSE));
             this.setDTOHeader(omsDTOHeader);
             // Starts as an empty list so setOrderLeg can add legs without a prior setOrderLegs
