@@ -93,7 +93,7 @@ namespace OMSMessagingAPI.Messages.Order.request
                         "Invalid Buy or Sell Value");
             }
 
-            if (getSymbol() == null && getSymbol().Trim() == "")
+            if (getSymbol() == null || getSymbol().Trim() == "")
             {
                 throw new FrontEndException(
                         OMSFrontEndErrorCode
