@@ -37,8 +37,7 @@ namespace OMSMessagingAPI
 
         /// <summary>
         /// The first '#'-separated part of the subscribe topics becomes the LoginID filter.
-        /// topicName is checked but never stored, so getTopicName() returns null for topics built
-        /// here.
+        /// topicName is checked and stored.
         /// </summary>
         public OMSTopic(AuthenticationResponseDTO objSubscribe, String topicName)
         {
@@ -52,6 +51,7 @@ namespace OMSMessagingAPI
                 throw new FrontEndException(OMSFrontEndErrorCode.getErrorCode(OMSFrontEndErrorCodes.TOPIC_NAME_CAN_NOT_BE_NULL), ErrorCategory.getErrorCategory(ErrorCategorys.FRONT_END_EXCEPTION), "Topicname can not be null");
             }
 
+            this.topicName = topicName;
             filterMap = new Hashtable();
 
             put(Key, Value);
