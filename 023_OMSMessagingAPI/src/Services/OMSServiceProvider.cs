@@ -580,13 +580,16 @@ namespace OMSMessagingAPI.Services
         }
 
         /// <summary>
-        /// Fire-and-forget: no reply is awaited. When encoding is off nothing at all is sent and no
-        /// error is raised.
+        /// Fire-and-forget: no reply is awaited.
         /// </summary>
         public void placeOneTouchOrder(OneTouchRequestDTO otrOrdDTO)
         {
             otrOrdDTO.validate();
             if (omsConfig.isEncoding())
+            {
+                transporter.request(otrReqTopic, otrOrdDTO);
+            }
+            else
             {
                 transporter.request(otrReqTopic, otrOrdDTO);
             }
