@@ -227,6 +227,8 @@ namespace OMSMessagingAPI.Transport
             try
             {
                 object dicValue;
+                lock (subscriberRegistry)
+                {
                 foreach (KeyValuePair<string, object> dictentry in subscriberRegistry)
                 {
                     dicValue = (object)dictentry;
@@ -241,6 +243,7 @@ namespace OMSMessagingAPI.Transport
                     }
                 }
                 subscriberRegistry.Clear();
+                }
             }
             catch (Exception e)
             {
@@ -260,7 +263,11 @@ namespace OMSMessagingAPI.Transport
                 // The entry is the monitor object that a requestReply call stored under its
                 // correlation ID. If the ID is unknown or null, the indexer throws and the outer
                 // empty catch drops the message.
-                Object monitor = subscriberRegistry[msg.NMSCorrelationID];
+                Object monitor;
+                lock (subscriberRegistry)
+                {
+                    monitor = subscriberRegistry[msg.NMSCorrelationID];
+                }
 
                 lock (monitor)
                 {
@@ -270,10 +277,11 @@ namespace OMSMessagingAPI.Transport
                         // The reply is handed over by overwriting the waiting caller's monitor
                         // entry with the message itself. The caller reads this same registry after
                         // its Wait returns.
-                        subscriberRegistry[msg.NMSCorrelationID] = msg;
-                        // This records the ID of the most recent reply. The requestReply overloads
-                        // read and remove the registry entry under this field, not under the ID
-                        // they sent.
+                        lock (subscriberRegistry)
+                        {
+                            subscriberRegistry[msg.NMSCorrelationID] = msg;
+                        }
+                        // This records the ID of the most recent reply.
                         correlationID1 = msg.NMSCorrelationID;
                         Monitor.Pulse(monitor);
                         Monitor.Exit(monitor);
@@ -402,7 +410,10 @@ namespace OMSMessagingAPI.Transport
                     // The monitor is registered before Send so that a fast reply already finds its
                     // entry. Dictionary.Add throws ArgumentException if the same correlation ID is
                     // already registered.
-                    subscriberRegistry.Add(correlationID, monitor);
+                    lock (subscriberRegistry)
+                    {
+                        subscriberRegistry.Add(correlationID, monitor);
+                    }
                     producer.Send(message);
                     timeout = 0;
                     // The long is narrowed through TryParse. A value above int.MaxValue, for
@@ -418,11 +429,15 @@ namespace OMSMessagingAPI.Transport
                     catch (ThreadInterruptedException)
                     {
                     }
-                    // This lookup uses the last delivered reply's ID. If no reply has arrived
-                    // since the start, the key is absent and the indexer throws before the null
-                    // check below.
-                    response = (IMessage)(subscriberRegistry[correlationID1]);
-                    subscriberRegistry.Remove(correlationID1);
+                    // This lookup uses the ID sent with this request. If no reply has arrived,
+                    // the entry is still the monitor and response is null.
+                    lock (subscriberRegistry)
+                    {
+                        Object entry;
+                        subscriberRegistry.TryGetValue(correlationID, out entry);
+                        response = entry as IMessage;
+                        subscriberRegistry.Remove(correlationID);
+                    }
                     if (response == null)
                     {
                         Logger.WriteLog("Error  :No reply from server in requestReply() FrontEndAMQTransporter");
@@ -549,7 +564,13 @@ namespace OMSMessagingAPI.Transport
                         catch (Exception e)
                         {
                             Logger.WriteLog("Error  :Exception in requestReply() FrontEndAMQTransporter on updating dictonary distActiveConnection:" + e.Message + ", Stack Trace:" + e.StackTrace);
-                            Monitor.Exit(distActiveConnection);
+                            try
+                            {
+                                Monitor.Exit(distActiveConnection);
+                            }
+                            catch
+                            {
+                            }
                         }
                     }
 
@@ -656,6 +677,13 @@ namespace OMSMessagingAPI.Transport
             {
                 isException = true;
                 Logger.WriteLog("Error  :Exception in requestReply() FrontEndAMQTransporter for Surveillance Updations:" + e.Message + ", Stack Trace:" + e.StackTrace);
+                try
+                {
+                    Monitor.Exit(SessionQueue);
+                }
+                catch
+                {
+                }
                 throw e;
             }
 
@@ -704,13 +732,16 @@ namespace OMSMessagingAPI.Transport
                     responseQueue = SenidingQueue;
 
                     producer = session.CreateProducer(destination);
-                    subscriberRegistry.Add(this.correlationID, monitor);
+                    lock (subscriberRegistry)
+                    {
+                        subscriberRegistry.Add(correlationID, monitor);
+                    }
                     objActiveMQMapMessage.NMSReplyTo = responseQueue;
                     producer.DeliveryMode = MsgDeliveryMode.NonPersistent;
                     producer.Send(objActiveMQMapMessage);
 
-                    // Without EnableReply the method returns null at once. The monitor stays
-                    // registered in subscriberRegistry and is still held.
+                    // Without EnableReply the method returns null at once, after removing its
+                    // registry entry and releasing the monitor.
                     if (objRequestProperties.EnableReply)
                     {
                         int timeout = 0;
@@ -721,11 +752,16 @@ namespace OMSMessagingAPI.Transport
                         }
                         catch (ThreadInterruptedException)
                         { }
-                        response = (IMessage)(subscriberRegistry[correlationID1]);
+                        Object entry;
+                        lock (subscriberRegistry)
+                        {
+                            entry = subscriberRegistry[correlationID];
+                            subscriberRegistry.Remove(correlationID);
+                        }
+                        response = (IMessage)entry;
                         // A reply that is not a map message fails this cast and is reported as a
                         // FrontEndException.
                         MessageMap obmessageMap = messageMapper.SetActiveMqAdminResponce((IMapMessage)response);
-                        subscriberRegistry.Remove(correlationID1);
                         try
                         {
                             Monitor.Exit(monitor);
@@ -734,6 +770,11 @@ namespace OMSMessagingAPI.Transport
                         { }
                         return obmessageMap;
                     }
+                    lock (subscriberRegistry)
+                    {
+                        subscriberRegistry.Remove(correlationID);
+                    }
+                    Monitor.Exit(monitor);
                     return null;
                 }
                 catch (InvalidCastException jmsex)
@@ -1385,6 +1426,10 @@ namespace OMSMessagingAPI.Transport
                 Logger.WriteLog("Error  :Exception in request():" + ex.Message + ", Stack Trace:" + ex.StackTrace);
                 throw new FrontEndException("request Error" + ex.Message);
             }
+            finally
+            {
+                session.Close();
+            }
         }
 
         public void request(String topicName, Object objMsg)
@@ -1455,9 +1500,11 @@ namespace OMSMessagingAPI.Transport
             ISession session = null;
 
           
-                // Monitor.Enter here is outside any try, so a failure while building the session
-                // keeps SessionQueue locked.
+                // Monitor.Exit is in a finally, so a failure while building the session still
+                // releases SessionQueue.
                 Monitor.Enter(SessionQueue);
+                try
+                {
 
                 if (SessionQueue.Count == 0)
                 {
@@ -1474,7 +1521,11 @@ namespace OMSMessagingAPI.Transport
                 }
 
                 activeMqManager = (ActiveMqManager)(SessionQueue.Dequeue());
-                Monitor.Exit(SessionQueue);
+                }
+                finally
+                {
+                    Monitor.Exit(SessionQueue);
+                }
 
                 session = activeMqManager.SetGetAmqSession;
                 ActiveMQTextMessage objActiveMQTextMessage = (ActiveMQTextMessage)session.CreateTextMessage();
@@ -1501,7 +1552,10 @@ namespace OMSMessagingAPI.Transport
 
 
                         this.correlationID = correlationID;
-                        subscriberRegistry.Add(this.correlationID, monitor);
+                        lock (subscriberRegistry)
+                        {
+                            subscriberRegistry.Add(this.correlationID, monitor);
+                        }
                         objActiveMQTextMessage.NMSReplyTo = responseQueue;
 
                         producer.DeliveryMode = MsgDeliveryMode.NonPersistent;
@@ -1523,9 +1577,15 @@ namespace OMSMessagingAPI.Transport
                             { }
                         }
 
-                        response = (IMessage)(subscriberRegistry[correlationID1]);
+                        lock (subscriberRegistry)
+                        {
+                            response = subscriberRegistry[correlationID] as IMessage;
+                        }
                         AMQMessageOMSDTOMapper requestMapper1 = AMQMessageOMSDTOMapper.getInstance();
-                        subscriberRegistry.Remove(correlationID1);
+                        lock (subscriberRegistry)
+                        {
+                            subscriberRegistry.Remove(correlationID);
+                        }
                     
                     Monitor.Exit(monitor);
                     return requestMapper1.getMSGDTO(response);
