@@ -283,9 +283,10 @@ namespace OMSMessagingAPI.Util
             }
             catch (NMSException e)
             {
-                // The NMS exception is written to the console and the partly filled response is
-                // still returned, so callers cannot tell a failure from an empty reply.
+                // The NMS exception is written to the console and then rethrown, so callers can
+                // tell a failure from an empty reply.
                 Console.Write(e.Message);
+                throw;
             }
             return repResponse;
         }
@@ -498,7 +499,7 @@ namespace OMSMessagingAPI.Util
                 for (int iCounter = 0; iCounter < methods.Length; iCounter++)
                 {
                     methName = methods[iCounter].Name;
-                    if (methName.Substring(0, 6) == "setMsgType")
+                    if (methName.Substring(0, 6) == "setMsg")
                     {
 
                         methName = methName.Substring(3);
