@@ -31,8 +31,7 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 			msgSize = 0;
 		}
 		/// <summary>
-		/// These only reset msgSize. Neither one clears buffData, so encoded bytes build up across
-		/// messages.
+		/// These only reset msgSize. Neither one clears buffData; flushBuffer empties it.
 		/// </summary>
 		public void FASTStartEncode()
 		{
@@ -327,7 +326,11 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 			}
 			else
 			{
-				return 0;
+				byte[] skip = new byte[1];
+				while (decodeBytes(skip, 1, 0, (System.IO.Stream)input) < 0)
+				{
+				}
+				return -offset;
 			}
 		}
 
@@ -491,7 +494,7 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 			// The value is scaled by 1,000,000 to a fixed six decimal places. Example: 12.5
 			// becomes 12500000. Parsing goes through the current culture, so it round-trips on the
 			// same machine only.
-			decimal tempDouble = Decimal.Parse(value.ToString());
+			decimal tempDouble = Decimal.Parse(value.ToString(), System.Globalization.NumberStyles.Float);
 			decimal tempPrecision=new decimal(1000000);
 			return encodeSignedInteger(Convert.ToInt64((tempDouble * tempPrecision)));
 
@@ -553,8 +556,7 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 		}
 
 		/// <summary>
-		/// Copies the accumulated bytes out. Flush does not empty a MemoryStream, so later calls
-		/// copy the same bytes again.
+		/// Copies the accumulated bytes out, then empties the buffer for the next message.
 		/// </summary>
 		public void flushBuffer(System.IO.MemoryStream ou)
 		{
@@ -562,6 +564,7 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 			ou.Write(data, 0, data.Length);
 			
 			buffData.Flush();
+			buffData.SetLength(0);
 		}
 	}
 }
