@@ -11,7 +11,7 @@ namespace OMSMessagingAPI.Util
         /// start-up date; a process running past midnight keeps writing to the earlier day's file
         /// until LogFilePath or LogFileFolder is set again.
         /// </summary>
-        protected static String strLogFilePath = new Uri(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath.Replace("\\OMSMessagingAPI.DLL", "") +
+        protected static String strLogFilePath = Path.GetDirectoryName(new Uri(System.Reflection.Assembly.GetExecutingAssembly().CodeBase).LocalPath) +
                                                                   "\\log\\" + "OMSFEAPI_" +
                                                                   DateTime.Now.Date.ToString("dd-MM-yyyy") + ".txt";
 
