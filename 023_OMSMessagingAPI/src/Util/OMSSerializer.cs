@@ -23,11 +23,15 @@ namespace OMSMessagingAPI.Util
             int arrayCounter = 1;
             try
             {
-                // The first element is the field count or message id and is written bare, with no
-                // key or type before it; the decoder reads it back as the number of fields that
-                // follow.
-                fastEncodeDecode.encodeUnsignedInteger((int)messageMap[0]);
-                // Index 0 is already written, so fields start at key 1; the array index is the
+                // The number of non-null fields is written first and bare, with no key or type
+                // before it; the decoder reads it back as the number of fields that follow.
+                int fieldCount = 0;
+                for (int i = 1; i < messageMap.Length; i++)
+                {
+                    if (messageMap[i] != null) fieldCount++;
+                }
+                fastEncodeDecode.encodeUnsignedInteger(fieldCount);
+                // Index 0 is not a field, so fields start at key 1; the array index is the
                 // wire key.
                 for (; arrayCounter < messageMap.Length; arrayCounter++)
                 {
