@@ -517,9 +517,9 @@ namespace OneTouch
 
         /// <summary>
         /// Entry point for live order messages. While a pending-order query is running
-        /// (b_IsQueryActive), messages are queued and handled on a worker thread, so they are
-        /// applied only after the query result has filled the grid. Otherwise they are handled at
-        /// once on the calling thread.
+        /// (b_IsQueryActive), messages are queued and passed by a worker thread to the UI thread,
+        /// so they are applied only after the query result has filled the grid. Otherwise they are
+        /// handled at once on the calling thread.
         /// </summary>
         public void UpdateOneTchOrd(OrderStatusDTO StatusDTO)
         {
@@ -542,12 +542,14 @@ namespace OneTouch
                         else
                         {
                             OnetouchOrderThread = new Thread(new ThreadStart(DeQOnetouchOrders));
+                            OnetouchOrderThread.IsBackground = true;
                             OnetouchOrderThread.Start();
                         }
                     }
                     else
                     {
                         OnetouchOrderThread = new Thread(new ThreadStart(DeQOnetouchOrders));
+                        OnetouchOrderThread.IsBackground = true;
                         OnetouchOrderThread.Start();
                     }
                 }
@@ -564,14 +566,19 @@ namespace OneTouch
 
         /// <summary>
         /// Worker loop that drains OnetouchOrderQ. It sleeps with an infinite timeout until
-        /// UpdateOneTchOrd interrupts it, then handles items in arrival order until the queue is
-        /// empty. The loop never exits, so the thread lives as long as the process.
+        /// UpdateOneTchOrd interrupts it, then hands items to the UI thread in arrival order until
+        /// the queue is empty. The loop never exits, so the thread lives as long as the process.
         /// </summary>
         private void DeQOnetouchOrders()
         {
             while (true)
             {
-                if (OnetouchOrderQ.Count < 1)
+                int nQCount;
+                lock (OnetouchOrderQ)
+                {
+                    nQCount = OnetouchOrderQ.Count;
+                }
+                if (nQCount < 1)
                 {
                     try
                     {
@@ -582,16 +589,12 @@ namespace OneTouch
                         continue;
                     }
                 }
-                // The item is only peeked here and is dequeued only after UpdateOnetouchOrders
-                // returns true. An item that fails stays at the head and is tried again on the
-                // next pass, so later items are never handled ahead of it.
-                OrderStatusDTO StatusDTO = OnetouchOrderQ.Peek();
-                if (UpdateOnetouchOrders(StatusDTO))
-                {
-                    Monitor.Enter(OnetouchOrderQ);
-                    OnetouchOrderQ.Dequeue();
-                    Monitor.Exit(OnetouchOrderQ);
-                }
+                // The item is taken from the queue and handed to the UI thread in arrival order,
+                // where UpdateOnetouchOrders runs. An item that fails is not tried again.
+                Monitor.Enter(OnetouchOrderQ);
+                OrderStatusDTO StatusDTO = OnetouchOrderQ.Dequeue();
+                Monitor.Exit(OnetouchOrderQ);
+                BeginInvoke(new DoOrderUpdateDelegate(UpdateOnetouchOrders), new object[] { StatusDTO });
             }
 
         }
@@ -658,10 +661,9 @@ namespace OneTouch
                     Ordinfo.SetGetbIOC = CheckOrdInfoUpdation(Ordinfo.SetGetbIOC, StatusDTO.getIoc());
                     Ordinfo.SetGetAnywhereTrade = CheckOrdInfoUpdation(Ordinfo.SetGetAnywhereTrade, StatusDTO.getAnywhereOrder());
 
-                    // The row is found by transaction ID alone, not by leg, so the first grid row
-                    // with that ID receives the update. Nothing is redrawn when no row matches
-                    // (-1).
-                    int Rowsel = GetRowIndex(nTransId);
+                    // The row is found by transaction ID and leg number. Nothing is redrawn when
+                    // no row matches (-1).
+                    int Rowsel = GetRowIndex(nTransId, nLeg_No);
                     if (Rowsel > 0)
                     {
                         FillOrderStatusData(Ordinfo, Rowsel, false);
@@ -729,8 +731,7 @@ namespace OneTouch
             }
             catch
             {
-                // A failed message only shows this box and returns false. On the worker thread,
-                // that keeps the message at the head of the queue.
+                // A failed message only shows this box and returns false.
                 MessageBox.Show("One touch order window updation exception", "One touch order Updation", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
@@ -778,6 +779,8 @@ namespace OneTouch
         /// <param name="RowNo"></param>
         /// <param name="b_Createnew"></param>
         private delegate void DoStatusUpdateDelegate(OrderInfo Ordinfo, Int32 RowNo, bool b_Createnew);
+
+        private delegate bool DoOrderUpdateDelegate(OrderStatusDTO StatusDTO);
         /// <summary>
         /// Set data to flex
         /// </summary>
@@ -899,18 +902,22 @@ namespace OneTouch
         }
 
         /// <summary>
-        /// Get Row index based transno
+        /// Get Row index based transno and leg no
         /// </summary>
         /// <param name="TransNo"></param>
+        /// <param name="LegNo"></param>
         /// <returns></returns>
-        private int GetRowIndex(long TransNo)
+        private int GetRowIndex(long TransNo, int LegNo)
         {
             long nTransId;
+            int nLegNo;
             int Tranno_col = fgcOneTchDealer.ColumnCollection.IndexOf("transNO");
+            int Legno_col = fgcOneTchDealer.ColumnCollection.IndexOf("legNo");
             for (int i = 1; i < fgcOneTchDealer.Rows; i++)
             {
                 Int64.TryParse(fgcOneTchDealer.GetData(i, Tranno_col).ToString(), out nTransId);
-                if (nTransId == TransNo)
+                Int32.TryParse(fgcOneTchDealer.GetData(i, Legno_col).ToString(), out nLegNo);
+                if (nTransId == TransNo && nLegNo == LegNo)
                 {
                     return i;
                 }
