@@ -135,6 +135,7 @@ namespace OneTouchLogging
                     // A new worker starts only when none is alive, so at most one thread writes
                     // from this instance.
                     LogMsgQThread = new System.Threading.Thread(WriteLogLine);
+                    LogMsgQThread.IsBackground = true;
                     LogMsgQThread.Start();
                 }
             }
