@@ -70,9 +70,6 @@ namespace SEARCH
                 else
                 {
                     HistoryTable = dsHistory.Tables[sKey];
-                    // The table is taken out and added back below, so the set never holds two
-                    // tables with the same name.
-                    dsHistory.Tables.Remove(sKey);
 
                     foreach (DataRow dtrow in HistoryTable.Rows)
                     {
@@ -107,6 +104,10 @@ namespace SEARCH
                 HistoryTable.Rows.InsertAt(newrow, 0);
                 // The name must equal the key, because lookups use Tables[key].
                 HistoryTable.TableName = sKey;
+                // The table is taken out just before it is added back, so the set never holds two
+                // tables with the same name.
+                if (dsHistory.Tables.Contains(sKey))
+                    dsHistory.Tables.Remove(sKey);
                 //  Add the new Datatable to the History Dataset
                 dsHistory.Tables.Add(HistoryTable);
 
