@@ -40,7 +40,8 @@ namespace SEARCH
             logc.SummaryColumnIndexes = null;
             logc.CompanyAddress = null;
             logc.CreateExcel(ref ds, "B2", true, "");
-            // The result is never set, so this always returns false whether or not the export ran.
+            _result = true;
+            // Returns true once the export has run.
             return _result;
         }
     }
