@@ -505,8 +505,11 @@ namespace SubscribSymbols.MarketWatch
 
                 // Non-watch grids are saved with no watch grid. CloseFile follows every Save.
                 C1FlexGridClassic watchGrid = null;
-                saveandrestre.Save(formName, flxClassic, watchGrid, false);
-                saveandrestre.CloseFile();
+                if (saveandrestre != null)
+                {
+                    saveandrestre.Save(formName, flxClassic, watchGrid, false);
+                    saveandrestre.CloseFile();
+                }
             }
             Close();
 
