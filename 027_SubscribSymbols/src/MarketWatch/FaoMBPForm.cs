@@ -640,10 +640,8 @@ namespace SubscribSymbols.MarketWatch
                     cmbExchange.Focus();
                     return;
                 }
-                // Subscribe runs before the combos are filled. The change handlers compare each
-                // selection with m_record, and they find it already matching, so they do not reset
-                // the new display.
-                Subscribe(Exchange, InsType, Symbol, ExpDate, StrikePrice, OptType,series);
+                // Subscribe runs after the combos are filled, so a reset made by the change
+                // handlers while they cascade is followed by a fresh subscription.
                 fgcFaoSymbols.SetData(1, "Exg", Exchange);
                 fgcFaoSymbols.SetData(1, "symbol", Symbol);
                 fgcFaoSymbols.SetData(1, "instType", InsType);
@@ -702,6 +700,7 @@ namespace SubscribSymbols.MarketWatch
                     cmbSymbol.SelectedItem = Symbol;
                     cmbSeries.SelectedItem = series;
                 }
+                Subscribe(Exchange, InsType, Symbol, ExpDate, StrikePrice, OptType,series);
                 cmbSymbol.Focus();
             }
         }
@@ -730,7 +729,6 @@ namespace SubscribSymbols.MarketWatch
             {
                 return;
             }
-            Subscribe(Exchange, InsType, Symbol, ExpDate, StrikePrice, OptType, series);
             fgcFaoSymbols.SetData(1, "Exg", Exchange);
             fgcFaoSymbols.SetData(1, "symbol", Symbol);
             fgcFaoSymbols.SetData(1, "instType", InsType);
@@ -784,6 +782,7 @@ namespace SubscribSymbols.MarketWatch
                 cmbSymbol.SelectedItem = Symbol;
                 cmbSeries.SelectedItem = series;
             }
+            Subscribe(Exchange, InsType, Symbol, ExpDate, StrikePrice, OptType, series);
             cmbSymbol.Focus();
         }
 
@@ -1142,8 +1141,8 @@ namespace SubscribSymbols.MarketWatch
                 }
 
                 // b_AfterLoad guards the reset so that it happens only when the new selection
-                // differs from the subscribed record. LoadInitialData calls Subscribe before it
-                // sets the combos, so its own selections never clear the display they just filled.
+                // differs from the subscribed record. LoadInitialData calls Subscribe after it
+                // sets the combos, so a reset made by its own selections is followed by a new subscription.
                 if (b_AfterLoad && m_record.p_instType != cmbInstType.SelectedItem.ToString())
                 {
                     ResetFAOMBPContent();
@@ -1487,7 +1486,7 @@ namespace SubscribSymbols.MarketWatch
                             {
                                 strSubSector = curSym.SubSector.ToString();
                             }
-                            string cur_str = expDate.Substring(2, 3).ToString().ToUpper() + expDate.Substring(5, 2).ToString();
+                            string cur_str = expDate.Length >= 7 ? expDate.Substring(2, 3).ToString().ToUpper() + expDate.Substring(5, 2).ToString() : "";
                             // The title is symbol + expiry + " " + either "FUT" or strike + option
                             // type. For example, "ABC", an expiry E, "100" and "CE" give "ABCE
                             // 100CE", with no separator between the symbol and the expiry.
