@@ -34,7 +34,9 @@ namespace SubscribSymbols.MarketWatch
             {
                 // "All" and entries starting with "Order" get no feed record, but they can still
                 // get a message list below.
-                if (!item.Equals(@"All") && (!item.StartsWith("Order")))
+                if (!item.Equals(@"All") && (!item.StartsWith("Order"))
+                    && (item.Equals(@"MktPointer-Cash") || item.Equals(@"MktPointer-Comm")
+                        || item.Equals(@"Admin-Message") || MdiTrading.CurrentExchanges.ContainsKey(item)))
                 {
                     CiRecord pRecord = new CiRecord();
                     pRecord.SetDisplayForm(this);
@@ -65,8 +67,8 @@ namespace SubscribSymbols.MarketWatch
                     }
                     else
                     {
-                        // If the item is not a current exchange, the helper from an earlier item
-                        // is reused, or it is still null when no earlier item set it.
+                        // Only current exchanges reach this point, so the item's own helper is
+                        // used.
                         if (MdiTrading.CurrentExchanges.ContainsKey(item))
                         {
                             pExchangeHelper = MdiTrading.CurrentExchanges[item];
