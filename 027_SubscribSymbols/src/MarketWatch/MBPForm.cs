@@ -404,8 +404,8 @@ namespace SubscribSymbols.MarketWatch
         #region validation
         /// <summary>
         /// Shows a symbol chosen elsewhere. Subscribe runs first so that m_record already holds the
-        /// new values. The combo change handlers compare against m_record, so filling the combos
-        /// afterwards does not reset the data just subscribed. An unknown exchange or a null
+        /// new values. Resets from the combo change handlers are held off while the combos are
+        /// filled, so the data just subscribed is kept. An unknown exchange or a null
         /// argument does nothing.
         /// </summary>
         public void LoadInitialData(SelectedSymbol a_SelectedSymbol)
@@ -446,6 +446,8 @@ namespace SubscribSymbols.MarketWatch
                 fgcFaoSymbols.SetData(1, "expDate", strExpDate);
                 fgcFaoSymbols.SetData(1, "strikePrice", strStrike);
                 fgcFaoSymbols.SetData(1, "optType", strOptType);
+                bool afterLoad = b_AfterLoad;
+                b_AfterLoad = false;
                 cmbExchange.SelectedItem = strExchange;
                 if (a_ExgHelper.SetGetExgType.Equals("FO"))
                 {
@@ -505,6 +507,7 @@ namespace SubscribSymbols.MarketWatch
                     a_ExgHelper.SetScripCodeCombo(ref cmbScripcode);
                     cmbScripcode.Text = sScripcode;
                 }
+                b_AfterLoad = afterLoad;
                 cmbSymbol.Focus();
             }
 
@@ -547,6 +550,8 @@ namespace SubscribSymbols.MarketWatch
             fgcFaoSymbols.SetData(1, "expDate", strExpDate);
             fgcFaoSymbols.SetData(1, "strikePrice", strStrike);
             fgcFaoSymbols.SetData(1, "optType", strOptType);
+            bool afterLoad = b_AfterLoad;
+            b_AfterLoad = false;
             cmbExchange.SelectedItem = strExchange;
 
             if (a_ExgHelper.SetGetExgType.Equals("FO"))
@@ -597,6 +602,7 @@ namespace SubscribSymbols.MarketWatch
 
                 cmbSeries.SelectedItem = strSeries;
             }
+            b_AfterLoad = afterLoad;
             cmbSymbol.Focus();
         }
 
