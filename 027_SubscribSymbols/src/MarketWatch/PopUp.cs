@@ -110,13 +110,13 @@ namespace SubscribSymbols.MarketWatch
             this.fgcWatchPopUp.set_MergeRow(12, true);
             this.fgcWatchPopUp.set_MergeRow(13, true);
             this.fgcWatchPopUp.set_MergeRow(14, true);
-            // These label ranges cover columns 0 and 1 whatever the language. LanguageChange moves
-            // them for Arabic.
-            this.rng10 = this.fgcWatchPopUp.GetCellRange(10, 0, 10, 1);
-            this.rng11 = this.fgcWatchPopUp.GetCellRange(11, 0, 11, 1);
-            this.rng12 = this.fgcWatchPopUp.GetCellRange(12, 0, 12, 1);
-            this.rng13 = this.fgcWatchPopUp.GetCellRange(13, 0, 13, 1);
-            this.rng14 = this.fgcWatchPopUp.GetCellRange(14, 0, 14, 1);
+            // These label ranges cover columns 0 and 1, or 2 and 3 for Arabic. LanguageChange moves
+            // them when the language changes.
+            this.rng10 = this.fgcWatchPopUp.GetCellRange(10, MdiTrading.Arabic ? 2 : 0, 10, MdiTrading.Arabic ? 3 : 1);
+            this.rng11 = this.fgcWatchPopUp.GetCellRange(11, MdiTrading.Arabic ? 2 : 0, 11, MdiTrading.Arabic ? 3 : 1);
+            this.rng12 = this.fgcWatchPopUp.GetCellRange(12, MdiTrading.Arabic ? 2 : 0, 12, MdiTrading.Arabic ? 3 : 1);
+            this.rng13 = this.fgcWatchPopUp.GetCellRange(13, MdiTrading.Arabic ? 2 : 0, 13, MdiTrading.Arabic ? 3 : 1);
+            this.rng14 = this.fgcWatchPopUp.GetCellRange(14, MdiTrading.Arabic ? 2 : 0, 14, MdiTrading.Arabic ? 3 : 1);
 
             SetPopup();
         }
