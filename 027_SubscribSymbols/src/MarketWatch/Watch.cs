@@ -948,9 +948,9 @@ namespace SubscribSymbols.MarketWatch
                     }
                     else
                     {
-                        // An unknown exchange ends the whole method, including the batch
-                        // subscription below.
-                        return;
+                        // An unknown exchange skips only this symbol. The batch subscription
+                        // below still goes out.
+                        continue;
                     }
                     SubscribSymbols.gclass.CiRecord ciRec = new SubscribSymbols.gclass.CiRecord(Symbol.strSymbol);
                     ciRec.p_Exchange = strExg;
@@ -1127,7 +1127,7 @@ namespace SubscribSymbols.MarketWatch
                     // width.
                     popx = workingArea.Width - popx;
                 }
-                windowpopup.Location = new Point(popx + 10, popy);
+                windowpopup.Location = this.PointToClient(new Point(popx + 10, popy));
                 windowpopup.BringToFront();
                 windowpopup.Show();
                 // The record is found through the row's Key cell, not the row number, since rows
