@@ -184,10 +184,10 @@ namespace SubscribSymbols.MarketWatch
             if (splitPanel == 1)
             {
                 splitter.Orientation = splitOrnt;
-                // Distance and width are set to 1000 whatever splitDst and splitWidth hold, so the
-                // passed sizes do not reach the control here.
-                splitter.SplitterDistance = 1000;
-                splitter.Width = 1000;
+                // The passed width is applied first, so the passed distance is set on a splitter
+                // that already has its new size.
+                splitter.Width = splitWidth;
+                splitter.SplitterDistance = splitDst;
             }
 
             if (frm != null)
@@ -778,6 +778,8 @@ namespace SubscribSymbols.MarketWatch
                     // joined together.
                     if (GetVal(rw, "STYLE", dTable).ToString() != "") { rec.strOptType += rw["STYLE"].ToString(); }
                     if(GetVal(rw, "SERIES", dTable).ToString() != "") { rec.strSeries = rw["SERIES"].ToString(); }
+                    strExchange = GetVal(rw, "VENUECODE", dTable).ToString();
+                    strStarts = GetVal(rw, "SECURITYCODE", dTable).ToString();
                     if (SubscribSymbols.gclass.MdiTrading.CurrentExchanges.ContainsKey(strExchange))
                     {
                         exchHelper = SubscribSymbols.gclass.MdiTrading.CurrentExchanges[strExchange];
