@@ -979,8 +979,12 @@ namespace SubscribSymbols.Order
                         Thread.Sleep(Timeout.Infinite);
                     }
                     Monitor.Enter(m_QueueOrderInfo);
-                    OrderInfo n_QueueData = m_QueueOrderInfo.Dequeue();
+                    OrderInfo n_QueueData = m_QueueOrderInfo.Count > 0 ? m_QueueOrderInfo.Dequeue() : null;
                     Monitor.Exit(m_QueueOrderInfo);
+                    if (n_QueueData == null)
+                    {
+                        continue;
+                    }
                     MdiTrading.pLogger.WriteLine(LogType.Info, "Thread Id " + Thread.CurrentThread.GetHashCode());
                     SendOrdertoOMS(n_QueueData);
                 }
@@ -1015,7 +1019,7 @@ namespace SubscribSymbols.Order
                 }
                 if (HandleThread != null && HandleThread.IsAlive)
                 {
-                    if (HandleThread.ThreadState == ThreadState.WaitSleepJoin)
+                    if (HandleThread.ThreadState == ThreadState.WaitSleepJoin || HandleThread.ThreadState == ThreadState.Running)
                     {
                         HandleThread.Interrupt();
                     }
@@ -1109,10 +1113,13 @@ namespace SubscribSymbols.Order
                     if (m_QueueBulkOrderInfo.Count > 0)
                     {
                         Monitor.Enter(m_QueueBulkOrderInfo);
-                        OrderInfo queueData = m_QueueBulkOrderInfo.Dequeue();
+                        OrderInfo queueData = m_QueueBulkOrderInfo.Count > 0 ? m_QueueBulkOrderInfo.Dequeue() : null;
                         Monitor.Exit(m_QueueBulkOrderInfo);
-                        MdiTrading.pLogger.WriteLine(LogType.Info, "BulkOrder Thread  Id " + Thread.CurrentThread.GetHashCode());
-                        SendOrdertoOMS(queueData);
+                        if (queueData != null)
+                        {
+                            MdiTrading.pLogger.WriteLine(LogType.Info, "BulkOrder Thread  Id " + Thread.CurrentThread.GetHashCode());
+                            SendOrdertoOMS(queueData);
+                        }
                     }
                     // This worker sends at most one queued order per wake-up and then sleeps until
                     // interrupted again. Each bulk order therefore needs its own Interrupt from
@@ -1184,8 +1191,12 @@ namespace SubscribSymbols.Order
                         Thread.Sleep(Timeout.Infinite);
                     }
                     Monitor.Enter(m_QueueBulkCancelOrderInfo);
-                    OrderInfo queueData = m_QueueBulkCancelOrderInfo.Dequeue();
+                    OrderInfo queueData = m_QueueBulkCancelOrderInfo.Count > 0 ? m_QueueBulkCancelOrderInfo.Dequeue() : null;
                     Monitor.Exit(m_QueueBulkCancelOrderInfo);
+                    if (queueData == null)
+                    {
+                        continue;
+                    }
                     MdiTrading.pLogger.WriteLine(LogType.Info, "BulkOrder Thread  Id " + Thread.CurrentThread.GetHashCode());
                     SendOrdertoOMS(queueData);
                 }
