@@ -1313,7 +1313,7 @@ namespace SubscribSymbols.Reports
                     else
                     {
                         totalMTM = netval + mytmValue1;
-                        netPL = totalMTM;
+                        netPL = totalMTM + bookedPL;
                     }
                     if (a_rec.p_ShowAlert == false)
                     {
