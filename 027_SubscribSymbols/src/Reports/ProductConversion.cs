@@ -795,6 +795,7 @@ namespace SubscribSymbols.Reports
             this.fgcProdConversion.TabIndex = 1;
             this.fgcProdConversion.TreeColor = System.Drawing.Color.DarkGray;
             this.fgcProdConversion.BeforeMouseDown += new C1.Win.C1FlexGrid.BeforeMouseDownEventHandler(this.fgcProdConversion_BeforeMouseDown);
+            this.fgcProdConversion.ContextMenuStrip = this.contextMenuStrip1;
             // 
             // contextMenuStrip1
             // 
