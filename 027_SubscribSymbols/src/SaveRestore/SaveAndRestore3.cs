@@ -237,7 +237,7 @@ namespace SubscribSymbols.SaveRestore
 
                                                 if (isVisible)
                                                     width.Add(Width);
-                                                Columns.Add(colName, isVisible);
+                                                Columns[colName] = isVisible;
                                             }
                                         }
                                     }
@@ -772,7 +772,8 @@ namespace SubscribSymbols.SaveRestore
                                     doc.RemoveChild(root);
                             }
                             root = null;
-                            root = m_xmlDoc.SelectSingleNode("/FormInformation/FormColumnDetails[@Name='" + classname + "']" + "/ColumnDetails[@Name='" + c1FlexGrid1.Name + "']");
+                            if (c1FlexGrid1 != null)
+                                root = m_xmlDoc.SelectSingleNode("/FormInformation/FormColumnDetails[@Name='" + classname + "']" + "/ColumnDetails[@Name='" + c1FlexGrid1.Name + "']");
                             if (root != null)
                             {
                                 String flexname = root.Attributes.GetNamedItem("Name").Value;
@@ -782,7 +783,8 @@ namespace SubscribSymbols.SaveRestore
                             
 
                             InitColumn(m_xmlDoc, c1FlexGrid, formName, isMBPRestore,doc);
-                            InitColumn(m_xmlDoc, c1FlexGrid1, formName, isMBPRestore, doc);
+                            if (c1FlexGrid1 != null)
+                                InitColumn(m_xmlDoc, c1FlexGrid1, formName, isMBPRestore, doc);
                         }
                     }
                     if (found.Equals(bool.Parse("False")))
