@@ -192,7 +192,7 @@ namespace SubscribSymbols.SaveRestore
             {
 
                 string wrkSpcName = pWrkSpc.m_wrkSpcName;
-                XmlNode wrkSpcNode = m_xmlDoc.SelectSingleNode("/WorkspaceInformation/View Type[@Name='" + wrkSpcName + "']");
+                XmlNode wrkSpcNode = m_xmlDoc.SelectSingleNode("/WorkspaceInformation/View[@Type='" + wrkSpcName + "']");
 
                 if (wrkSpcNode != null)
                 {
@@ -203,7 +203,7 @@ namespace SubscribSymbols.SaveRestore
                     pWrkSpc.m_bCustomWsp = customWsp;
                 }
                 int watchIndex = 0;
-                XmlNodeList nodeList = m_xmlDoc.SelectNodes("/WorkspaceInformation");
+                XmlNodeList nodeList = m_xmlDoc.SelectNodes("/WorkspaceInformation/View");
                 foreach (XmlNode node in nodeList)
                 {
                     if (node.Name == "View" && node.Attributes.GetNamedItem("Type") != null)
