@@ -189,8 +189,9 @@ namespace SubscribSymbols.SurvForms
                 objDbCommandNew.AddParam("P_SellLimit", Sell, DbType.Double);
                 objTable = IDB.GetDT(objDbCommandNew);
             }
-            catch (Exception)
+            catch (Exception e1)
             {
+                MessageBox.Show(e1.Message.ToString(), "FLIP_Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Hand);
             }
             return objTable;
         }
