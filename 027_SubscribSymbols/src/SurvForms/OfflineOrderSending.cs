@@ -468,10 +468,11 @@ namespace SubscribSymbols.SurvForms
                 {
                     if (this.RequestQueue.Count < 1)
                     {
-                        // Sleep(-1) blocks with no timeout. The handler wakes only when
-                        // AddingToQueue calls Interrupt, which raises ThreadInterruptedException
-                        // here; the catch below swallows it and the while loop runs again.
-                        Thread.Sleep(-1);
+                        // Sleeps for threadDelay, then reaches the completion check below.
+                        // AddingToQueue may cut the pause short with Interrupt, which raises
+                        // ThreadInterruptedException here; the catch below swallows it and the
+                        // while loop runs again.
+                        Thread.Sleep(this.threadDelay);
                     }
                     else
                     {
@@ -550,9 +551,12 @@ namespace SubscribSymbols.SurvForms
                     // Same lock as the Enqueue in AddingToQueue, which runs on the UI thread while
                     // workers dequeue.
                     Monitor.Enter(this.RequestQueue);
-                    DataRow dr = this.RequestQueue.Dequeue();
+                    DataRow dr = this.RequestQueue.Count > 0 ? this.RequestQueue.Dequeue() : null;
                     Monitor.Exit(this.RequestQueue);
-                    this.NewOrderToOms(dr);
+                    if (dr != null)
+                    {
+                        this.NewOrderToOms(dr);
+                    }
                 }
                 Thread.Sleep(-1);
             }
@@ -577,7 +581,7 @@ namespace SubscribSymbols.SurvForms
                 index = 0;
                 while (index <= (this.threadCount - 1))
                 {
-                    if (this.WorkerThread[index].IsAlive)
+                    if ((this.WorkerThread[index] != null) && this.WorkerThread[index].IsAlive)
                     {
                         this.WorkerThread[index].Abort();
                     }
