@@ -178,7 +178,7 @@ namespace SubscribSymbols.gclass
                 {
                     fileInLine = ssymbols.ReadLine();
 
-                    if (fileInLine[0] == '#') continue;
+                    if (fileInLine.Length == 0 || fileInLine[0] == '#') continue;
                     if (fileInLine[0] == '@') continue;
 
                     nNewSymbol = new Symbol();
