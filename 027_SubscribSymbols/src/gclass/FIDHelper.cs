@@ -45,9 +45,9 @@ namespace SubscribSymbols.gclass
                     meubuffer = strfile.ReadLine();
                     while (meubuffer != null)
                     {
-                        // Blank lines throw here and abandon the rest of the file; '#' marks a
+                        // Blank lines are skipped; '#' marks a
                         // comment line.
-                        if (meubuffer[0] != '#')
+                        if (meubuffer.Length > 0 && meubuffer[0] != '#')
                         {
                             // Tab-separated with the type in the third column, e.g.
                             // "22\tBID\tNUMERIC" gives FID 22 mapped to 1.
