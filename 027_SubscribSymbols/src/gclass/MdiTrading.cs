@@ -257,9 +257,10 @@ namespace SubscribSymbols.gclass
 
                     // Each symbol list has a pipe-separated header, and the fourth field must be
                     // exactly "1" for the list to be kept. A header with fewer than four fields
-                    // counts as a mismatch. An empty file makes ReadLine return null, so Split
-                    // throws.
-                    string[] headerFields = objReader.ReadLine().Split('|');
+                    // counts as a mismatch. An empty file has no header and also counts as a
+                    // mismatch.
+                    string headerLine = objReader.ReadLine();
+                    string[] headerFields = headerLine == null ? new string[0] : headerLine.Split('|');
                     if (headerFields.Length > 3)
                     {
                         if (!headerFields[3].Equals("1"))
