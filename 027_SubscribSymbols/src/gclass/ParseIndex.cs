@@ -35,9 +35,9 @@ namespace SubscribSymbols.gclass
                 while (!m_StreamReader.EndOfStream)
                 {
                     mstrLine = m_StreamReader.ReadLine();
-                    // An empty line makes mstrLine[0] throw, which ends parsing at that point;
+                    // Empty lines are skipped;
                     // lines starting with '#' are comments.
-                    if (mstrLine[0] != '#')
+                    if (mstrLine.Length > 0 && mstrLine[0] != '#')
                     {
                         // Each line must hold at least three '|' fields (exchange|index|subject);
                         // fewer throws, extra fields are ignored.
