@@ -102,9 +102,8 @@ namespace TickCharts {
 		private String format(float v) {
 			int scale = (int)Math.Pow(10, nfrac);
 			v *= scale;
-			v += 0.5f;
-			int n = (int)v;
-			String s = "" + n / scale;
+			int n = (int)(Math.Abs(v) + 0.5f);
+			String s = (v < 0 && n > 0 ? "-" : "") + n / scale;
 			if (nfrac > 0) {
 				s += ".";
 				n = n % scale + scale;
