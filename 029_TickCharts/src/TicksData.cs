@@ -151,7 +151,7 @@ public class TicksData {
 				}
 			}
 			else if (c=='#') {
-				c = (char) b[p++];
+				c = (p < max) ? (char) b[p++] : '\0';
 				if (c=='T') {
 					if (p+4 <= max) {
 						updateSeq();
