@@ -141,6 +141,7 @@ public class TradesTable : Table, TableModel {
 	private string display(int row, int id) {
 		// in reverse order
 		int irow = data.Count - row - 1;
+		if (irow < 0) return "";
 		
 		switch (id) {
 		case TIME:
