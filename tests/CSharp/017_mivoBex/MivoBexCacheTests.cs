@@ -118,5 +118,18 @@ namespace Tests.MivoBex
             Assert.Equal(40, Convert.ToInt32(position["BOUGHTQTY"]));
             Assert.Equal(10000, Convert.ToDouble(position["BUYVALNEW"]), 3);
         }
+
+        [Fact]
+        public void AllUsersIntradayPositionListsEachUserWithTrades()
+        {
+            cache.orderStatus.EnteringUserCode = "D01";
+            Assert.True(cache.orderStatus.updateToLocalDatabase(Reply(3, 0, 0)));
+            Assert.True(cache.orderStatus.updateToLocalDatabase(Reply(5, 40, 250)));
+
+            var all = cache.GetAllIntraDayPosition("", "", 0);
+            Assert.Equal(0, all.getDTOHeader().getErrorCode());
+            DataRow user = all.getDataset().Tables[0].Rows.Cast<DataRow>().Single();
+            Assert.Equal("C001", user["ORDERINGUSERCODE"]);
+        }
     }
 }
