@@ -198,14 +198,17 @@ namespace Tests.FlipMessenger
                     seen.AddRange(Send(form, "Nifty future"));
                     Pick(form, "cmbInstType", "OPTIDX");        // NIFTY 31Dec2026 24000 CE
                     seen.AddRange(Send(form, "Nifty call"));
+                    Pick(form, "cmbOptType", "PE");             // the put, kept when the strike box is left
+                    typeof(Control).GetMethod("OnLeave", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(Ctl<ComboBox>(form, "cmbStrike"), new object[] { EventArgs.Empty });
+                    seen.AddRange(Send(form, "Nifty put"));
                     Pick(form, "cmbVenue", "MCX");              // FUTCOM GOLD, then CRUDEOIL 19Jan2027
                     Pick(form, "cmbSymbol", "CRUDEOIL");
                     seen.AddRange(Send(form, "Crude oil"));
                 });
-                Assert.Equal(new[] { "Settings saved successfully.", "Please enter the message", "Message insert successfully", "" }.Concat(Enumerable.Repeat("Message insert successfully", 4)), seen);
+                Assert.Equal(new[] { "Settings saved successfully.", "Please enter the message", "Message insert successfully", "" }.Concat(Enumerable.Repeat("Message insert successfully", 5)), seen);
                 Assert.Equal(new[] { text, "Buy now |admin|NSE|RELIANCE|BUY| ", "Nifty future |admin|NSEFO|35001| | ",
-                    "Nifty call |admin|NSEFO|42001| | ", "Crude oil |admin|MCX|222| | " },
-                    Enumerable.Range(0, 5).Select(i => ((ITextMessage)traders.Receive(TimeSpan.FromSeconds(10))).Text.Replace("ROBIN says: ", "")));
+                    "Nifty call |admin|NSEFO|42001| | ", "Nifty put |admin|NSEFO|42002| | ", "Crude oil |admin|MCX|222| | " },
+                    Enumerable.Range(0, 6).Select(i => ((ITextMessage)traders.Receive(TimeSpan.FromSeconds(10))).Text.Replace("ROBIN says: ", "")));
             }
             finally
             {
