@@ -56,9 +56,8 @@ namespace OMSMessagingAPI.Messages.Order.Response
         public SmartPlusOrderResponseDTO()
         {
             OMSDTOHeader header = new OMSDTOHeader();
-            // new DateTime() is DateTime.MinValue, not the current time, so this header's creation
-            // time stays at the minimum value unless a caller overwrites it.
-            header.setCreationTime(new DateTime());
+            // The header's creation time is taken from the current clock value.
+            header.setCreationTime(DateTime.Now);
             header.setMessageType(MessageTypes.getMessageType(MessageType.SMARTPLUS_ORDER_RESPONSE));
             setDTOHeader(header);
 
