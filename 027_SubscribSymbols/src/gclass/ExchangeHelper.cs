@@ -520,11 +520,11 @@ namespace SubscribSymbols.gclass
                 }
                 
                 // Uses the same skip rules as SetISINDataTable: '#', '@' and '~' lines are not
-                // data, and an empty line ends the load.
+                // data. Empty lines are skipped.
                 while (!sr.EndOfStream)
                 {
                     sVar = sr.ReadLine();
-                    if (sVar[0] != '#' && sVar[0] != '@' && sVar[0] != '~')
+                    if (sVar.Length > 0 && sVar[0] != '#' && sVar[0] != '@' && sVar[0] != '~')
                     {
                         sVars = sVar.Split(',');
                         DtSymbol.Rows.Add(sVars);
