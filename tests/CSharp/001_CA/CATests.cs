@@ -86,5 +86,14 @@ namespace Tests
       Assert.Equal( new string[] { "60101|20080105|B|1|2|x", "60101|20090310|S|1|5|x", "60101|20080105|B|1|2|x" }, lines );
       Assert.Equal( 3, File.ReadAllLines( cadir + "/Times.txt" ).Length );
     }
+
+    [Fact]
+    public void RepeatedVenueAndDateKeepsLoadingTimes()
+    {
+      // two default-date ("-") records of one venue, as a times file may list them
+      Times.Add( 63, 0, 33300, 55800 );
+      Times.Add( 63, 0, 36000, 54000 );
+      Assert.Equal( 36000, Times.StartTime( 63, 20090310 ) );
+    }
   }
 }
