@@ -1,4 +1,4 @@
-' Written for the build: DBWebservice is declared nowhere in the first commit. 010 (Handler.4,
+' Written for the build: DBWebservice is declared nowhere in the first commit. 010 (Handler.LayoutAndAccessRights.vb,
 ' frmAudit) uses it as the IDBOperation of a web service whose URL is its ConnectionString; it
 ' hands each call on to the SOAP client WebService.Service.
 Imports OMSServiceHelper
