@@ -15,7 +15,7 @@ Imports CheckBoxComboBox
 Partial Public Class frmAdminModule
     Inherits System.Windows.Forms.Form
 
-    ' Handler is declared once, WithEvents, in FrmAdminModule.6.vb: Private Property Handler() As FormHandler.Handler
+    ' Handler is declared once, WithEvents, in frmAdminModule.HandlerAndInputKeys.vb: Private Property Handler() As FormHandler.Handler
 
 
     Private Sub tvwUsers_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvwUsers.AfterLabelEdit

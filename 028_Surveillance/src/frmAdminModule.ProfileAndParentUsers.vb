@@ -22,7 +22,7 @@ Partial Public Class frmAdminModule
     Dim MaxOrdValue As Double = 0
     Dim MaxOrdQty As Long = 0
     Dim UserCode As String = ""
-    ' Handler is declared once, WithEvents, in FrmAdminModule.6.vb: Private Property Handler As Handler = New Handler
+    ' Handler is declared once, WithEvents, in frmAdminModule.HandlerAndInputKeys.vb: Private Property Handler As Handler = New Handler
     Dim strCondition As String = ""
     Dim Type As Boolean = False
     Dim EnableOption As Boolean = False
