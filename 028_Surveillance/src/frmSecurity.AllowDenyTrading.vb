@@ -8,7 +8,7 @@ Partial Public Class frmSecurity
     Friend WithEvents txtSecuritycode As System.Windows.Forms.TextBox
     Friend WithEvents txtVenueCode As System.Windows.Forms.TextBox
 
-    ' Handler is declared once, WithEvents, in frmSecurity.2.vb: Private Property Handler As FormHandler.Handler
+    ' Handler is declared once, WithEvents, in frmSecurity.SearchAndSave.vb: Private Property Handler As FormHandler.Handler
 
 
     Private Sub saveDenedSymbolInfo()
