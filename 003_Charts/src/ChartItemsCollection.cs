@@ -48,7 +48,6 @@ namespace Charts
 			if (p>=n) return false;
 			int j=0;
 			T[] list=new T[n-1];
-			j=0;
 			for (int i=0;i<n;i++) if (i!=p) list[j++]=items[i];
 			items=list;
 			return true;
