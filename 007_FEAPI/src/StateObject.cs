@@ -18,7 +18,7 @@ namespace FEAPI
         /// <summary>
         /// A byte buffer that keeps track of the number of bytes that have been read so far. if the byte buffer is not complete it keeps track of that as well.
         /// </summary>
-        public byte[] byteBuffer = new byte[65535];
+        public byte[] byteBuffer = new byte[BUFFER_SIZE];
 
         /// <summary>
         /// WebRequest used to read and send Http messages
