@@ -181,7 +181,6 @@ namespace FEAPI
                     if (Offset + packet.Buffer.Length > DequeBuffer.Length)
                     {
                         ProcessMessage(DequeBuffer, Offset);
-                        Offset = 0;
                         Offset = FillRemainBuffer(DequeBuffer);
                     }
                     // If the leftover plus one packet still exceeds the buffer, the buffer is
