@@ -1043,7 +1043,6 @@ Public Class frmAudit
             grdLog = Nothing
         Next
 
-        cmdbutton = New Button
         cmdbutton = CreateButton()
         ' 502 / 2 + 130 puts the button at x = 381, near the right edge.
         cmdbutton.Left = (frm.Width / 2) + 130
