@@ -229,10 +229,7 @@ namespace FEAPI
                         pingMsg.addField(MDSFields.SESSION_KEY, session.getSessionId());
                         pingMsg.addField(MDSFields.SEND_SUBJECT, "0.0.0.1");
 
-                        bool TempSendRequestResult = false;
-                        TempSendRequestResult = SendRequest(pingMsg, oConfig.MessageTimeOut);
-
-                        if (TempSendRequestResult)
+                        if (SendRequest(pingMsg, oConfig.MessageTimeOut))
                         {
                             bSuccessfulPing = true;
                             Logger.Info("Client Ping message send Success. Waiting for MDS Heart Beat.");
@@ -547,9 +544,7 @@ namespace FEAPI
                     }
                     Logger.Info("MDS Request message logged. " + msg.MsgToString());
 
-                    bool TempSendRequestResult = false;
-                    TempSendRequestResult = SendRequest(msg, timeout);
-                    if (!TempSendRequestResult)
+                    if (!SendRequest(msg, timeout))
                     {
                         returnMsg = Util.RequestFailedMessage(ErrorCodes.SENDREQUEST_FAILED,"Unable to send request to MDS server");
                     }
@@ -719,9 +714,7 @@ namespace FEAPI
                     }
                     Logger.Info("MDS Request message logged. " + msg.MsgToString());
 
-                    bool TempSendRequestResult = false;
-                    TempSendRequestResult = SendRequest(msg, timeout);
-                    if (!TempSendRequestResult)
+                    if (!SendRequest(msg, timeout))
                     {
                         returnMsg = Util.RequestFailedMessage(ErrorCodes.SENDREQUEST_FAILED,"Unable to send request to MDS server");
                     }
@@ -820,9 +813,7 @@ namespace FEAPI
                         }
                         Logger.Info("MDS Request message logged. " + msg.MsgToString());
 
-                        bool TempSendRequestResult = false;
-                        TempSendRequestResult = SendRequest(msg, timeout);
-                        if (!TempSendRequestResult)
+                        if (!SendRequest(msg, timeout))
                         {
                             returnMsgTemp = Util.RequestFailedMessage(ErrorCodes.SENDREQUEST_FAILED,"Unable to send request to MDS server");
                         }
