@@ -70,10 +70,10 @@ namespace mivoBex.Cache
                     if (MessageQ.Count < 1)
                     {
                         Monitor.Exit(MessageQ);
-                        // A timeout of -1 sleeps with no limit. The thread only wakes when
+                        // Timeout.Infinite sleeps with no limit. The thread only wakes when
                         // insertMessage calls Interrupt, which surfaces as
                         // ThreadInterruptedException in the catch below.
-                        Thread.Sleep(-1);
+                        Thread.Sleep(Timeout.Infinite);
                     }
                     // The item is only peeked here. It is dequeued after the insert attempt; a
                     // failed write is logged by insertMessageToDatabase and dropped, so later items
