@@ -715,10 +715,8 @@ namespace mivoBex.Cache
         {
             try
             {
-                OleDbCommand cmd = new OleDbCommand();
-
                 Logger.WriteLog("Info: Bulk loading to messagelog started");
-                cmd = new OleDbCommand(@"INSERT INTO MESSAGELOG(SERIALNO,LASTUPDATEDON,REMARKS,MESSAGETYPE,BUYORSELL,QUANTITY,ENTERINGUSERCODE,ORDERINGUSERCODE,ORDERTYPE,PRODUCTTYPE,
+                OleDbCommand cmd = new OleDbCommand(@"INSERT INTO MESSAGELOG(SERIALNO,LASTUPDATEDON,REMARKS,MESSAGETYPE,BUYORSELL,QUANTITY,ENTERINGUSERCODE,ORDERINGUSERCODE,ORDERTYPE,PRODUCTTYPE,
                         INSTRUMENTTYPE,VENUESCRIPCODE,VENUECODE,SERIES,EXPIRATIONDATE,PROCLIENT,FILTERTYPE,STYLE,CALLPUT,SECURITYCODE,ERRORCODE,ERRORCATEGORY,CHANNEL,SESSIONKEY,TRANSID,EVENTID,PRICE,STRIKEPRICE) select * from " + path + "");
                 database.executeCommand(cmd);
                 Logger.WriteLog("Info: Bulk loading to messagelog completed");
@@ -794,7 +792,6 @@ namespace mivoBex.Cache
             long serialno = 0;
             try
             {
-                string currentday = DateTime.Now.ToString("dd/MM/yyyy");
                 OleDbCommand cmd = new OleDbCommand("SELECT MAX(SERIALNO) FROM MESSAGELOG ");
                 serialno = database.getSingleLong(cmd);
             }
