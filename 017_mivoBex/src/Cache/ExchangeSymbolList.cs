@@ -12,9 +12,6 @@ namespace mivoBex.Cache
     /// </summary>
     public class ExchangeSymbolList
     {
-        /// <summary>
-        /// The major and minor backing fields are swapped by the properties below.
-        /// </summary>
         private string strVenue, strMajorFileversion, strMinorFileversion;
         private DataTable dtsymbols;
         List<string> tradetoTrade = new List<string>();
@@ -30,16 +27,14 @@ namespace mivoBex.Cache
 
         public string MajorFileVersion
         {
-            // MajorFileVersion reads and writes the minor field, and MinorFileVersion the major
-            // one. Both still round-trip, so existing callers depend on this pairing.
-            get { return strMinorFileversion; }
-            set { strMinorFileversion = value; }
+            get { return strMajorFileversion; }
+            set { strMajorFileversion = value; }
         }
 
         public string MinorFileVersion
         {
-            get { return strMajorFileversion; }
-            set { strMajorFileversion = value; }
+            get { return strMinorFileversion; }
+            set { strMinorFileversion = value; }
         }
 
         public DataTable symbols
