@@ -404,8 +404,7 @@ namespace JalroTo.QuickSMS
                 WebResponse res = req.GetResponse();
                 sendStream = res.GetResponseStream();
                 System.IO.StreamReader sr = new System.IO.StreamReader(sendStream);
-                string retString = sr.ReadToEnd();
-                responseText = retString;
+                responseText = sr.ReadToEnd();
                 sr.Close();
                 sendStream.Close();
                 res.Close();
@@ -422,10 +421,9 @@ namespace JalroTo.QuickSMS
             string responseText = "";
             try
             {
-                HttpWebRequest req = null;
+                HttpWebRequest req = (HttpWebRequest)WebRequest.Create(url);
                 HttpWebResponse resp = null;
 
-                req = (HttpWebRequest)WebRequest.Create(url);
                 if (this.useProxy)
                 {
                     req.Proxy = proxy;
