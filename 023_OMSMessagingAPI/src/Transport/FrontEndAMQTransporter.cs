@@ -231,7 +231,7 @@ namespace OMSMessagingAPI.Transport
                 {
                 foreach (KeyValuePair<string, object> dictentry in subscriberRegistry)
                 {
-                    dicValue = (object)dictentry;
+                    dicValue = dictentry;
 
                     try
                     {
@@ -881,7 +881,7 @@ namespace OMSMessagingAPI.Transport
 
                 try
                 {
-                    destination = (ITopic)(session.GetTopic(omsTopic.getTopicName()));
+                    destination = session.GetTopic(omsTopic.getTopicName());
                     listener = session.CreateConsumer(destination);
 
                     listener.Listener += new MessageListener(OnMessageReceived);
@@ -897,7 +897,7 @@ namespace OMSMessagingAPI.Transport
                         this.subscriberTopicRegistry.Add(omsTopic, omsMessageLst);
                     }                    
 
-                    destination = (ITopic)(session.GetTopic(riskTopic.getTopicName()));
+                    destination = session.GetTopic(riskTopic.getTopicName());
                     riskListener = session.CreateConsumer(destination);
                     riskListener.Listener += new MessageListener(OnMessageReceived);
 
@@ -912,7 +912,7 @@ namespace OMSMessagingAPI.Transport
                         this.subscriberTopicRegistry.Add(riskTopic, omsMessageLst);
                     }                    
 
-                    destination = (ITopic)(session.GetTopic(rmsTopic.getTopicName()));
+                    destination = session.GetTopic(rmsTopic.getTopicName());
                     rmsListener = session.CreateConsumer(destination);
                     rmsListener.Listener += new MessageListener(OnMessageReceived);
 
@@ -928,7 +928,7 @@ namespace OMSMessagingAPI.Transport
                     }                    
 
 
-                    destination = (ITopic)(session.GetTopic(rmsStatusTopic.getTopicName()));
+                    destination = session.GetTopic(rmsStatusTopic.getTopicName());
                     rmsstatusListener = session.CreateConsumer(destination);
                     rmsstatusListener.Listener += new MessageListener(OnMessageReceived);
 
@@ -944,7 +944,7 @@ namespace OMSMessagingAPI.Transport
                     }
                   
 
-                    destination = (ITopic)(session.GetTopic(generalTopic.getTopicName()));
+                    destination = session.GetTopic(generalTopic.getTopicName());
                     generalListener = session.CreateConsumer(destination);
                     generalListener.Listener += new MessageListener(OnMessageReceived);
 

@@ -210,7 +210,7 @@ namespace OMSMessagingAPI.Util
                         IDictionary map = reportMessage.Properties.GetDictionary("Body");
                         if (map.Count > 0)
                         {
-                            string body = (string)(map["D"]).ToString();
+                            string body = (map["D"]).ToString();
                             // The body is a text block split on carriage returns. Line 0 holds the
                             // record count, query id and query subject, line 1 holds the column
                             // names, and every later line is one data row. Fields inside a line

@@ -361,7 +361,7 @@ namespace OMSMessagingAPI.Util
                                     // Each entry is mapped as a full message by mapToDTO, so it
                                     // must carry its own header in slot 50.
                                     OMSDTO tempNestedOutDTO = mapToDTO((Object[])inOMSDTO);
-                                    nestedOutDTO.Add((OMSDTO)tempNestedOutDTO);
+                                    nestedOutDTO.Add(tempNestedOutDTO);
                                 }
                                 param.SetValue(nestedOutDTO, 0);
                             }

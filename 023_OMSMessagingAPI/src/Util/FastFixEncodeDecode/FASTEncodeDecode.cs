@@ -319,7 +319,7 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 		//decodes
 		public int decodeString(byte[] buf)
 		{
-			int offset = decodeBytes(buf, buf.Length, 0, (System.IO.Stream)input);
+			int offset = decodeBytes(buf, buf.Length, 0, input);
 			if (offset >= 0)
 			{
 				return offset;
@@ -327,7 +327,7 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 			else
 			{
 				byte[] skip = new byte[1];
-				while (decodeBytes(skip, 1, 0, (System.IO.Stream)input) < 0)
+				while (decodeBytes(skip, 1, 0, input) < 0)
 				{
 				}
 				return -offset;
@@ -423,7 +423,7 @@ namespace OMSMessagingAPI.Util.FastFixEncodeDecode
 			{
 				// Resumes at the previous count after doubling the buffer, so integers longer than
 				// 10 bytes are still read whole.
-				count = decodeBytes(buf, buf.Length, - (count), (System.IO.Stream)input);
+				count = decodeBytes(buf, buf.Length, - (count), input);
 				if (count < 0)
 				{
 					buf = increaseBuffer(buf, - (count));

@@ -17,7 +17,7 @@ namespace OMSMessagingAPI.Messages.Order.request
             MSGDTOHeader dtoHeader = new MSGDTOHeader();
 
             dtoHeader
-                    .setMsgType(((MessageTypeTadawul)MessageTypeTadawul.OrderStatusRequest).ToString());
+                    .setMsgType(MessageTypeTadawul.OrderStatusRequest.ToString());
 
             setDTOHeader(dtoHeader);
         }
