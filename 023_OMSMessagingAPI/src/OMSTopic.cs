@@ -214,8 +214,7 @@ namespace OMSMessagingAPI
         /// </summary>
         public override int GetHashCode()
         {
-            int result = 0;
-            result = (loginID == null ? 0 : loginID.GetHashCode());
+            int result = (loginID == null ? 0 : loginID.GetHashCode());
             return result;
         }
     }

@@ -172,8 +172,7 @@ namespace OMSMessagingAPI.Util
                         IDictionary map = reportMessage.Properties.GetDictionary("Body");
                         if (map.Count > 0)
                         {
-                            DataSet ds = new DataSet();
-                            ds = XmlDatasetConverter.XmltoDataset((map["D"]).ToString());
+                            DataSet ds = XmlDatasetConverter.XmltoDataset((map["D"]).ToString());
                             // For type 1 the body's own error code replaces the message-level one.
                             // It is read from the second item of the first row of the first table,
                             // so the XML must produce at least one table with one row of two or

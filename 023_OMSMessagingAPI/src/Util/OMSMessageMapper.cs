@@ -345,8 +345,7 @@ namespace OMSMessagingAPI.Util
                                     Object messageType1 = inOMSDTO[MESSAGE_TYPE];
                                     String fullyQualifiedClassName = (String)DTOStore[(int)messageType1];
                                     nt = assembly.GetType(fullyQualifiedClassName, true);
-                                    RepeatingType tempNestedOutDTO = null;
-                                    tempNestedOutDTO = Activator.CreateInstance(nt, true) as RepeatingType;
+                                    RepeatingType tempNestedOutDTO = Activator.CreateInstance(nt, true) as RepeatingType;
                                     generateDTO(inOMSDTO, tempNestedOutDTO);
                                     nestedOutDTO.Add(tempNestedOutDTO);
                                 }
