@@ -167,10 +167,9 @@ namespace SEARCH
                 if (_SearchInfo.UserSearchData == null)
                 {
                    
-                    DBTransactionFrameWork.DBCommand oSearchCommand = new DBTransactionFrameWork.DBCommand();
                     // Works on a clone so the added parameters do not pile up on the caller's
                     // command across searches.
-                    oSearchCommand = (DBTransactionFrameWork.DBCommand)_SearchInfo.SearchCommand.Clone();
+                    DBTransactionFrameWork.DBCommand oSearchCommand = (DBTransactionFrameWork.DBCommand)_SearchInfo.SearchCommand.Clone();
 
                     // The first parameter's value is the history key; the command must have at
                     // least one parameter.

@@ -21,7 +21,6 @@ namespace SEARCH
             DataTable dtr;
             DataView dv = (DataView)dtg.DataSource;
             ds = new DataSet();
-            dtr = new DataTable();
             dtr = dv.Table.Copy();
             // Row 0 is dropped because FetchDataFromSource inserts the user's filter row at index
             // 0; an empty table throws here.
