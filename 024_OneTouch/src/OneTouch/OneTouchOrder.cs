@@ -531,7 +531,7 @@ namespace OneTouch
                     OnetouchOrderQ.Enqueue(StatusDTO);
                     Monitor.Exit(OnetouchOrderQ);
                     // A single worker thread is kept. If it is alive, it is blocked in
-                    // Thread.Sleep(-1), and Interrupt wakes it. If it has never started or has
+                    // Thread.Sleep(Timeout.Infinite), and Interrupt wakes it. If it has never started or has
                     // ended, a new one is created.
                     if (OnetouchOrderThread != null)
                     {
@@ -582,7 +582,7 @@ namespace OneTouch
                 {
                     try
                     {
-                        Thread.Sleep(-1);
+                        Thread.Sleep(Timeout.Infinite);
                     }
                     catch (ThreadInterruptedException)
                     {
