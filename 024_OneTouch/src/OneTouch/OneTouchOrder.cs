@@ -464,8 +464,8 @@ namespace OneTouch
                     // text. For example, trans 12 and leg 3 give "123". RemoveRow and
                     // Accept/Reject rebuild the same key from the grid's transNO and legNo cells,
                     // so all of these places must agree on the format.
-                    string b_TransNo = nTransId.ToString().Trim() + nLeg_No.ToString().Trim();
-                    if (!m_arOrdOneTchDeler.ContainsKey(b_TransNo))
+                    string sOrderKey = nTransId.ToString().Trim() + nLeg_No.ToString().Trim();
+                    if (!m_arOrdOneTchDeler.ContainsKey(sOrderKey))
                     {
                         Ordinfo = new OrderInfo();
                         Ordinfo.SetGetTransID = nTransId;
@@ -504,7 +504,7 @@ namespace OneTouch
                         Ordinfo.SetGetbIOC = CheckOrdInfoUpdation(Ordinfo.SetGetbIOC, statusDto.getIoc());
                         Ordinfo.SetGetAnywhereTrade = CheckOrdInfoUpdation(Ordinfo.SetGetAnywhereTrade, statusDto.getAnywhereOrder());
 
-                        m_arOrdOneTchDeler.Add(b_TransNo, Ordinfo);
+                        m_arOrdOneTchDeler.Add(sOrderKey, Ordinfo);
                         FillOrderStatusData(Ordinfo, 1, true);
                     }
                 }
@@ -608,7 +608,7 @@ namespace OneTouch
         {
             long nTransId = StatusDTO.getTransID();
             int nLeg_No = StatusDTO.getLegNO();
-            string b_TransNo = nTransId.ToString().Trim() + nLeg_No.ToString().Trim();
+            string sOrderKey = nTransId.ToString().Trim() + nLeg_No.ToString().Trim();
             // Messages are expected to arrive in serial order. A gap means some were missed, so
             // the range from the last handled serial to this one is fetched and merged without
             // clearing the grid. For example, PrvSerialNo 40 with an incoming serial of 43
@@ -622,9 +622,9 @@ namespace OneTouch
             OrderInfo Ordinfo;
             try
             {
-                if (m_arOrdOneTchDeler.ContainsKey(b_TransNo))
+                if (m_arOrdOneTchDeler.ContainsKey(sOrderKey))
                 {
-                    Ordinfo = m_arOrdOneTchDeler[b_TransNo];
+                    Ordinfo = m_arOrdOneTchDeler[sOrderKey];
                     Ordinfo.SetGetTransID = nTransId;
                     Ordinfo.SetGetLegNo = nLeg_No;
                     Ordinfo.SetGetOTOslNo = StatusDTO.getOrdReqSerialNo();
@@ -708,7 +708,7 @@ namespace OneTouch
                     Ordinfo.SetGetbIOC = CheckOrdInfoUpdation(Ordinfo.SetGetbIOC, StatusDTO.getIoc());
                     Ordinfo.SetGetAnywhereTrade = CheckOrdInfoUpdation(Ordinfo.SetGetAnywhereTrade, StatusDTO.getAnywhereOrder());
 
-                    m_arOrdOneTchDeler.Add(b_TransNo, Ordinfo);
+                    m_arOrdOneTchDeler.Add(sOrderKey, Ordinfo);
                     FillOrderStatusData(Ordinfo, 1, true);
                 }
                 OneTouchMsgReceiveAcceptLog("Receive One Touch order ", Ordinfo);
@@ -942,13 +942,13 @@ namespace OneTouch
 
         private string GetLegNo()
         {
-            string sTransId = "";
+            string sLegNo = "";
 
             if (fgcOneTchDealer.Rows > 1 && fgcOneTchDealer.Row > 0)
             {
-                sTransId = fgcOneTchDealer.GetData(fgcOneTchDealer.Row, "legNo").ToString().Trim();
+                sLegNo = fgcOneTchDealer.GetData(fgcOneTchDealer.Row, "legNo").ToString().Trim();
             }
-            return sTransId;
+            return sLegNo;
         }
 
         /// <summary>
