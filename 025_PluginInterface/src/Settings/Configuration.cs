@@ -109,7 +109,7 @@ namespace PluginInterface.Settings
         /// <summary>
         /// true if selected outlook relay
         /// </summary>
-        private bool strOutlookFlag = false;
+        private bool bOutlookFlag = false;
 
         /// <summary>
         /// Stores send mail address.
@@ -139,8 +139,8 @@ namespace PluginInterface.Settings
         /// </summary>
         public bool OutlookFlag
         {
-            get { return strOutlookFlag; }
-            set { strOutlookFlag = value; }
+            get { return bOutlookFlag; }
+            set { bOutlookFlag = value; }
         }
 
         /// <summary>
