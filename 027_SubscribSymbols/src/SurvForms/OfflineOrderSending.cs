@@ -477,7 +477,6 @@ namespace SubscribSymbols.SurvForms
                     else
                     {
                         int index = 0;
-                        index = 0;
                         // Walks the worker slots in order and acts on one slot per pass. It wakes
                         // the first live worker that is sleeping, or starts a new thread in the
                         // first empty or finished slot. If every worker is alive and busy, this
@@ -578,7 +577,6 @@ namespace SubscribSymbols.SurvForms
             {
                 this.rowCountOrder = 0;
                 int index = 0;
-                index = 0;
                 while (index <= (this.threadCount - 1))
                 {
                     if ((this.WorkerThread[index] != null) && this.WorkerThread[index].IsAlive)
