@@ -557,7 +557,7 @@ namespace SubscribSymbols.SurvForms
                         this.NewOrderToOms(dr);
                     }
                 }
-                Thread.Sleep(-1);
+                Thread.Sleep(Timeout.Infinite);
             }
             catch (ThreadInterruptedException)
             {
