@@ -46,7 +46,6 @@ namespace SubscribSymbols.gclass
                     config.RemoteEndPort = remPort;
                     config.NetworkCacheScavengePercentage = 10;
                     string stRvParams = "";
-                    stRvParams = "";
 
                     // The RV settings expect three parts split by '-', in the order daemon,
                     // service, network. A string with fewer parts makes the index lookups below
