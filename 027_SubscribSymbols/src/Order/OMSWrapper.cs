@@ -292,10 +292,7 @@ namespace SubscribSymbols.Order
                             }
                             break;
                         case (int)OrderType.Cancel_Order:
-                            // The second factory call replaces the first DTO, so only the second
-                            // one is filled and sent.
                             CancelOrderDTO CancelOrder = lobjDTOFactory.getCancelOrderDTO();
-                            CancelOrder = lobjDTOFactory.getCancelOrderDTO();
                             CancelOrder.getDTOHeader().setSessionKey(MdiTrading.OmsSesssionKey);
                             CancelOrder.getDTOHeader().setLoginID(n_OrderInfoAll.SetGetLogin_id);
                             CancelOrder.setTransID(n_OrderInfoAll.SetGetTransID);
