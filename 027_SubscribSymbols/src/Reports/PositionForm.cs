@@ -1050,7 +1050,7 @@ namespace SubscribSymbols.Reports
         public FEAPICiRecord GetMarketRatefrmMDS(SelectedSymbol a_Symbol, string strExchange, string strScripcode)
         {
             FEAPICiRecord rec = new FEAPICiRecord();
-            FEAPICiField field = new FEAPICiField(Convert.ToInt32(10));
+            FEAPICiField field = new FEAPICiField(10);
             rec.Add(10, ref field, (int)FieldState.ForeGround);
             field = new FEAPICiField(72);
             rec.Add(72, ref field, (int)FieldState.ForeGround);

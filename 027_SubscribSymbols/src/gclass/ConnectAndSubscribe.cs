@@ -33,7 +33,7 @@ namespace SubscribSymbols.gclass
 				config.Param = " ";
 				config.HostNameOrAddress = address;
 				string[] rvParams;
-				int timeOut = Convert.ToInt32(20);
+				int timeOut = 20;
 
 
 				// Parsing ignores case and surrounding spaces, so "tcp " selects TCP. An unknown
