@@ -632,7 +632,7 @@ namespace SubscribSymbols.MarketWatch
                 ExchangeHelper exhelper;
                 if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
                 {
-                    exhelper = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                    exhelper = MdiTrading.CurrentExchanges[Exchange];
                     nPrecision = exhelper.GetPrecision();
                 }
                 else
@@ -722,7 +722,7 @@ namespace SubscribSymbols.MarketWatch
             ExchangeHelper exhelper;
             if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
             {
-                exhelper = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                exhelper = MdiTrading.CurrentExchanges[Exchange];
                 nPrecision = exhelper.GetPrecision();
             }
             else
@@ -923,7 +923,7 @@ namespace SubscribSymbols.MarketWatch
                 ExchangeHelper curExchange;
                 if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
                 {
-                    curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                    curExchange = MdiTrading.CurrentExchanges[Exchange];
                 }
 
                 else
@@ -952,7 +952,7 @@ namespace SubscribSymbols.MarketWatch
             String Symbol = cmbSymbol.SelectedItem.ToString();
             if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
             {
-                exhelper = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                exhelper = MdiTrading.CurrentExchanges[Exchange];
             }
 
             else
@@ -981,7 +981,7 @@ namespace SubscribSymbols.MarketWatch
                 ExchangeHelper curExchange;
                 if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
                 {
-                    curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                    curExchange = MdiTrading.CurrentExchanges[Exchange];
                 }
 
                 else
@@ -1016,7 +1016,7 @@ namespace SubscribSymbols.MarketWatch
             String Symbol = cmbSymbol.SelectedItem.ToString();
             if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
             {
-                curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                curExchange = MdiTrading.CurrentExchanges[Exchange];
             }
             if (cmbInstType.SelectedItem != null && cmbSymbol.SelectedItem != null)
             {
@@ -1048,7 +1048,7 @@ namespace SubscribSymbols.MarketWatch
             ExchangeHelper curExchange = null;
             if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
             {
-                curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                curExchange = MdiTrading.CurrentExchanges[Exchange];
             }
 
             List<double> a_DoubleStrk = new List<double>();
@@ -1161,7 +1161,7 @@ namespace SubscribSymbols.MarketWatch
             ExchangeHelper curExchange;
             if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
             {
-                curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                curExchange = MdiTrading.CurrentExchanges[Exchange];
             }
 
             else
@@ -1373,7 +1373,7 @@ namespace SubscribSymbols.MarketWatch
             ExchangeHelper curExchange;
             if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
             {
-                curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                curExchange = MdiTrading.CurrentExchanges[Exchange];
             }
 
             else
@@ -1448,7 +1448,7 @@ namespace SubscribSymbols.MarketWatch
                         ExchangeHelper curExchange;
                         if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
                         {
-                            curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                            curExchange = MdiTrading.CurrentExchanges[Exchange];
                         }
 
                         else
@@ -2119,7 +2119,7 @@ namespace SubscribSymbols.MarketWatch
                 Exchange = cmbExchange.SelectedItem.ToString();
                 if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
                 {
-                    exh = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                    exh = MdiTrading.CurrentExchanges[Exchange];
                     cmbInstType.Items.Clear();
                     foreach (String tmp in exh.SetGetSegments)
                     {
@@ -2142,7 +2142,7 @@ namespace SubscribSymbols.MarketWatch
                 ExchangeHelper curExchange;
                 if (MdiTrading.CurrentExchanges.ContainsKey(Exchange))
                 {
-                    curExchange = (ExchangeHelper)MdiTrading.CurrentExchanges[Exchange];
+                    curExchange = MdiTrading.CurrentExchanges[Exchange];
                     nPrecision = curExchange.GetPrecision();
                 }
 

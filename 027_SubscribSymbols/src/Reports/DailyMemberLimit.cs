@@ -234,7 +234,7 @@ namespace SubscribSymbols.Reports
             }
             else
             {
-                this.a_ExgHelper = (ExchangeHelper) MdiTrading.CurrentExchanges[a_strExg];
+                this.a_ExgHelper = MdiTrading.CurrentExchanges[a_strExg];
             }
           
             
@@ -270,7 +270,7 @@ namespace SubscribSymbols.Reports
             }
             else
             {
-                this.a_ExgHelper = (ExchangeHelper)MdiTrading.CurrentExchanges[a_strExg];
+                this.a_ExgHelper = MdiTrading.CurrentExchanges[a_strExg];
             }
 
 
