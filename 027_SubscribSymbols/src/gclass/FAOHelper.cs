@@ -277,23 +277,23 @@ namespace SubscribSymbols.gclass
         public void GetSymbolList(string instType, ref List<string> a_List)
         {
             if (instType == "FUTIDX")
-                a_List = (List<string>)m_FUTIDXSymbols;
+                a_List = m_FUTIDXSymbols;
             else if (instType == "FUTSTK")
-                a_List = (List<string>)m_FUTSTKSymbols;
+                a_List = m_FUTSTKSymbols;
             else if (instType == "OPTIDX")
-                a_List = (List<string>)m_OPTIDXSymbols;
+                a_List = m_OPTIDXSymbols;
             else if (instType == "OPTSTK")
-                a_List = (List<string>)m_OPTSTKSymbols;
+                a_List = m_OPTSTKSymbols;
             else if (instType == "FUTCOM")
-                a_List = (List<string>)m_FUTCOMSymbols;
+                a_List = m_FUTCOMSymbols;
             else if (instType == "COMDTY")
-                a_List = (List<string>)m_COMDTYSymbols;
+                a_List = m_COMDTYSymbols;
             else if (instType == "FUTCUR")
-                a_List = (List<string>)m_CurrencySymbols;
+                a_List = m_CurrencySymbols;
             else if (instType == "FUTIRD")
-                a_List = (List<string>)m_IRDCurrencySymbols;
+                a_List = m_IRDCurrencySymbols;
             else if (instType == "FUT")
-                a_List = (List<string>)m_FUTMCXSX;
+                a_List = m_FUTMCXSX;
 
         }
 
@@ -309,19 +309,19 @@ namespace SubscribSymbols.gclass
 
 
             if (instType == "FUTIDX")
-                a_List = (List<string>)m_FUTIDXSymbols;
+                a_List = m_FUTIDXSymbols;
             else if (instType == "OPTIDX")
-                a_List = (List<string>)m_OPTIDXSymbols;
+                a_List = m_OPTIDXSymbols;
             else if (instType == "FUTCOM")
-                a_List = (List<string>)m_FUTCOMSymbols;
+                a_List = m_FUTCOMSymbols;
             else if (instType == "COMDTY")
-                a_List = (List<string>)m_COMDTYSymbols;
+                a_List = m_COMDTYSymbols;
             else if (instType == "FUTCUR")
-                a_List = (List<string>)m_CurrencySymbols;
+                a_List = m_CurrencySymbols;
             else if (instType == "FUTIRD")
-                a_List = (List<string>)m_IRDCurrencySymbols;
+                a_List = m_IRDCurrencySymbols;
             else if (instType == "FUT")
-                a_List = (List<string>)m_FUTMCXSX;
+                a_List = m_FUTMCXSX;
 
             // sector type updates
             tempFutstk.Clear();
@@ -339,7 +339,7 @@ namespace SubscribSymbols.gclass
                         {
                             tempFutstk.Add(a_filtSymbol.m_securityCode);
                         }
-                        a_List = (List<string>)tempFutstk;
+                        a_List = tempFutstk;
                     }
                     if (instType == "OPTSTK")
                     {
@@ -347,7 +347,7 @@ namespace SubscribSymbols.gclass
                         {
                             tempOptstk.Add(a_filtSymbol.m_securityCode);
                         }
-                        a_List = (List<string>)tempOptstk;
+                        a_List = tempOptstk;
                     }
                 }
             }
