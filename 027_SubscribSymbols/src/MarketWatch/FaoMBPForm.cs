@@ -1754,7 +1754,7 @@ namespace SubscribSymbols.MarketWatch
             foreach (int fid in a_arrMbpList.Keys)
             {
                 b_IsMbpInitialData = false;
-                a_array = (ArrayList)a_arrMbpList[fid];
+                a_array = a_arrMbpList[fid];
                 colForFid = fgcMBPFAO.ColumnCollection.IndexOf(fid.ToString());
                 if (colForFid > -1)
                 {

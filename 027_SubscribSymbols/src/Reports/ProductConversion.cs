@@ -303,7 +303,7 @@ namespace SubscribSymbols.Reports
                     ConversionReqmsgDTO.setSecurityCode(this.txtSymbol.Text);
                     ConversionReqmsgDTO.setVenueCode(this.txtExchange.Text);
                     ConversionReqmsgDTO.setVenueScripCode(Prdinfo.SetGetScripCode);
-                    ConversionReqmsgDTO.setQty((double)convertedQty);
+                    ConversionReqmsgDTO.setQty(convertedQty);
                     ConversionReqmsgDTO.setFromProductType((int)Prdinfo.SetGetProduct_type);
                     // The codes sent here must be ProductTypeValue values, because the error
                     // branch for 2919 casts getToProductType() back to that enum to name the
