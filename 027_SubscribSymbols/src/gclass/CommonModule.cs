@@ -14,14 +14,13 @@ namespace SubscribSymbols
         public static object GetVal(DataRow rw, string fieldName, DataTable OrdDataTable)
         {
             object strReturnVal = null;
-            string strTmpVal = "";
 
             if (OrdDataTable.Columns.Contains(fieldName) == true && rw[fieldName] != System.DBNull.Value)
             {
                 strReturnVal = rw[fieldName];
             }
             else
-                strReturnVal = strTmpVal;
+                strReturnVal = "";
             return strReturnVal;
         }
 
