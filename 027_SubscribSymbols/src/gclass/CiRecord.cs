@@ -620,18 +620,18 @@ namespace SubscribSymbols.gclass
                         {
                             if (m_arField.ContainsKey(13) && m_arField.ContainsKey(42))
                             {
-                                double nOpenpr = (double)this.GetFieldByFid(13).p_Data;
-                                double nMktWidth = (double)this.GetFieldByFid(42).p_Data;
-                                if ((nOpenpr > nMktWidth) || nMktWidth == 0)
+                                double highPrice = (double)this.GetFieldByFid(13).p_Data;
+                                double high52Week = (double)this.GetFieldByFid(42).p_Data;
+                                if ((highPrice > high52Week) || high52Week == 0)
                                 {
                                     GetFieldByFid(42).p_Data = GetFieldByFid(13).p_Data;
                                 }
                             }
                             if (m_arField.ContainsKey(14) && m_arField.ContainsKey(43))
                             {
-                                double nWpr = (double)this.GetFieldByFid(14).p_Data;
-                                double wpr = (double)this.GetFieldByFid(43).p_Data;
-                                if ((nWpr > 0 && nWpr < wpr) || (wpr==0))
+                                double lowPrice = (double)this.GetFieldByFid(14).p_Data;
+                                double low52Week = (double)this.GetFieldByFid(43).p_Data;
+                                if ((lowPrice > 0 && lowPrice < low52Week) || (low52Week==0))
                                 {
                                     GetFieldByFid(43).p_Data = GetFieldByFid(14).p_Data;
                                 }

@@ -408,9 +408,9 @@ namespace SubscribSymbols.gclass
                         // must be boxed doubles.
                         if (this.m_arField.ContainsKey(13) && this.m_arField.ContainsKey(0x2a))
                         {
-                            double p_Data = (double) this.GetFieldByFid(13).p_Data;
-                            double num5 = (double) this.GetFieldByFid(0x2a).p_Data;
-                            if ((p_Data > num5) || (num5 == 0.0))
+                            double highPrice = (double) this.GetFieldByFid(13).p_Data;
+                            double high52Week = (double) this.GetFieldByFid(0x2a).p_Data;
+                            if ((highPrice > high52Week) || (high52Week == 0.0))
                             {
                                 this.GetFieldByFid(0x2a).p_Data = this.GetFieldByFid(13).p_Data;
                             }
@@ -420,9 +420,9 @@ namespace SubscribSymbols.gclass
                         // of 50, 48 and then 0 leave it at 48.
                         if (this.m_arField.ContainsKey(14) && this.m_arField.ContainsKey(0x2b))
                         {
-                            double num6 = (double) this.GetFieldByFid(14).p_Data;
-                            double num7 = (double) this.GetFieldByFid(0x2b).p_Data;
-                            if (((num6 > 0.0) && (num6 < num7)) || (num7 == 0.0))
+                            double lowPrice = (double) this.GetFieldByFid(14).p_Data;
+                            double low52Week = (double) this.GetFieldByFid(0x2b).p_Data;
+                            if (((lowPrice > 0.0) && (lowPrice < low52Week)) || (low52Week == 0.0))
                             {
                                 this.GetFieldByFid(0x2b).p_Data = this.GetFieldByFid(14).p_Data;
                             }
