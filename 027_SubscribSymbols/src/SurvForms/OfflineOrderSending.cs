@@ -267,8 +267,6 @@ namespace SubscribSymbols.SurvForms
                 int num = -1;
                 
                 OrderInfo info = new OrderInfo();
-                string text = dr["SECURITYCODE"].ToString();
-                string str7 = dr["SERIES"].ToString();
                 // "B" maps to 1; every other value, including blank, maps to 2.
                 if (dr["BuyorSell"].ToString() == "B")
                 {
