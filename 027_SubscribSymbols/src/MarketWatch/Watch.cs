@@ -934,7 +934,6 @@ namespace SubscribSymbols.MarketWatch
                     }
                 }
             }
-            SubscribSymbols.gclass.RecordUpdater pUpdate1;
             {
                 FEAPI.SubscriptionRequest m_subscriptionRequest = new FEAPI.SubscriptionRequest(FEAPI.SubscriptionReqType.BatchSubscribe);
                 foreach (SubscribSymbols.gclass.SelectedSymbol Symbol in List_arSymbols)

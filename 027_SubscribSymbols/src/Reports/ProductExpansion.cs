@@ -111,7 +111,6 @@ namespace SubscribSymbols.Reports
                     {
                         // Starts at 1 because column 0 holds the field name.
                         int i = 1;
-                        double BPUsed = 0;
                         fgcProductExpansion.AddItem("");
                         int lastrow = fgcProductExpansion.Rows - 1;
                         // ToTitleCase leaves words in all capitals as they are, so the caption is
