@@ -62,7 +62,7 @@ namespace TickCharts {
 			return s;
 		}
 		public static String TimeString(uint time) {
-			time = time % (24 * 3600); // one day
+			time = time % secsperday;
 			uint h = time / 3600 + 100;
 			uint m = (time % 3600) / 60 + 100;
 			uint s = time % 60 + 100;
