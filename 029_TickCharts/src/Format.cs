@@ -28,8 +28,8 @@ namespace TickCharts {
 				sign = "-";
 			}
 			// Treats v as hundredths: -1234 gives "-12.34".
-			int n = (int)(v % 100) + 100;
-			v = (int)(v / 100);
+			int n = v % 100 + 100;
+			v = v / 100;
 			sign = sign + v + "." + n.ToString().Substring(1);
 			return sign;
 		}
