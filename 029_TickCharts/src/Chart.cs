@@ -22,7 +22,7 @@ namespace TickCharts {
 			price.SetBounds(0, 0, w, priceH);
 			volume.SetBounds(0, priceH, w, volH);
 			// Axis is 50 pixels narrower, which leaves room for the y-axis labels.
-			xaxis.SetBounds(0, h - footer, w - 50, 16);
+			xaxis.SetBounds(0, h - footer, w - 50, footer);
 			redraw();
 		}
 		protected override void paint(Graphics g) {
