@@ -8,8 +8,6 @@ Public Class RMSDBReports
     Public Function GetBlokUsers(RptPara As DBConnection.Class.RptParameter) As DataTable
         Dim objData As New Data.DataTable
         Dim objSQL As New DBTransactionFrameWork.DBCommand
-        Dim objKeyCode As New DBTransactionFrameWork.DBTransactInfo
-        Dim objMessageCode As New DBTransactionFrameWork.DBKeyResult
 
         Dim strSchemaCode As String = gCommModule.IDB.Schema
         ' The schema is a property of the shared gCommModule.IDB object, so the procedure name is
@@ -35,8 +33,6 @@ Public Class RMSDBReports
     Public Function SPSecurityExpoLimit(RptPara As DBConnection.Class.RptParameter) As DataTable
         Dim objData As New Data.DataTable
         Dim objSQL As New DBTransactionFrameWork.DBCommand
-        Dim objKeyCode As New DBTransactionFrameWork.DBTransactInfo
-        Dim objMessageCode As New DBTransactionFrameWork.DBKeyResult
 
         Dim strSchemaCode As String = gCommModule.IDB.Schema
 
@@ -58,8 +54,6 @@ Public Class RMSDBReports
     Public Function sp_GETDEALERMTMLIMIT(RptPara As DBConnection.Class.RptParameter) As DataTable
         Dim objData As New Data.DataTable
         Dim objSQL As New DBTransactionFrameWork.DBCommand
-        Dim objKeyCode As New DBTransactionFrameWork.DBTransactInfo
-        Dim objMessageCode As New DBTransactionFrameWork.DBKeyResult
 
         Dim strSchemaCode As String = gCommModule.IDB.Schema
 
