@@ -161,10 +161,9 @@ Public Class OMSAdminMsgDTO
             'For client Activation.
             If dto.getMessageType = "ACTDLR" Then
 
-                ' These fields go out only for ACTDLR. GProxyFlag and BTSTAllowed are sent as ints
-                ' via CInt, so a value that cannot convert throws and nothing further is set.
+                ' These fields go out only for ACTDLR. GProxyFlag and BTSTAllowed are sent as ints.
                 If Not IsNothing(dto.getGProxyFlag) Then
-                    mapMessage.Properties.SetInt("GProxyFlag", CInt(dto.getGProxyFlag))
+                    mapMessage.Properties.SetInt("GProxyFlag", dto.getGProxyFlag)
                 End If
 
                 If Not IsNothing(dto.getOrderPermission) Then
@@ -176,7 +175,7 @@ Public Class OMSAdminMsgDTO
                 End If
 
                 If Not IsNothing(dto.getBTSTAllowed) Then
-                    mapMessage.Properties.SetInt("BTSTAllowed", CInt(dto.getBTSTAllowed))
+                    mapMessage.Properties.SetInt("BTSTAllowed", dto.getBTSTAllowed)
                 End If
 
                 If Not IsNothing(dto.getMgnFundingAllowed) Then
@@ -206,7 +205,7 @@ Public Class OMSAdminMsgDTO
 
                 If Not IsNothing(dto.getFfm) Then
                     ' Ffm is sent as an int. CrFactor and SpanRequired are sent as strings.
-                    mapMessage.Properties.SetInt("Ffm", CInt(dto.getFfm))
+                    mapMessage.Properties.SetInt("Ffm", dto.getFfm)
                 End If
 
                 If Not IsNothing(dto.getCrFactor) Then
@@ -237,7 +236,7 @@ Public Class OMSAdminMsgDTO
 
                 If Not IsNothing(dto.getOfflineOrdSendMode) Then
                     ' OfflineOrdSendMode is sent as an int, while OmsStatus is sent as a string.
-                    mapMessage.Properties.SetInt("OfflineOrdSendMode", CInt(dto.getOfflineOrdSendMode))
+                    mapMessage.Properties.SetInt("OfflineOrdSendMode", dto.getOfflineOrdSendMode)
                 End If
 
                 If Not IsNothing(dto.getOmsStatus) Then
