@@ -312,7 +312,6 @@ Public Class EventHandler
         End With
 
         ObjToolStripMenuTransactions = New ToolStripMenuItem
-        ObjToolStripMenuTransactions = New ToolStripMenuItem
         With ObjToolStripMenuTransactions
             .Name = "Transactions"
             .Text = "Transactions"
