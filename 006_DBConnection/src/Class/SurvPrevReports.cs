@@ -19,6 +19,23 @@ namespace DBConnection.Class
         }
 
         /// <summary>
+        /// Runs the procedure and puts the schema back straight after the call, so later calls
+        /// through IDB_Prev use CommonPackage. This runs even if GetDT throws, so the schema does
+        /// not stay on PrevPackage.
+        /// </summary>
+        private DataTable GetDTInPrevPackage(DBCommand DbCmd)
+        {
+            try
+            {
+                return gModule.IDB_Prev.GetDT(DbCmd);
+            }
+            finally
+            {
+                gModule.IDB_Prev.Schema = gModule.CommonPackage;
+            }
+        }
+
+        /// <summary>
         /// Returns a DataSet because ConvertEnumToVal wraps the table; the table inside is named
         /// "SPORDBOOK".
         /// </summary>
@@ -43,16 +60,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TIFFCD", param.p_tiffCD, System.Data.DbType.String);
 
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                // Put back straight after the call so later calls through IDB_Prev use CommonPackage.
-                // This runs even if GetDT throws, so the schema does not stay on PrevPackage.
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             // The table name is set before conversion so callers can find the table by this name.
             Dt.TableName = "SPORDBOOK";
             return GridFilHelper.ConvertEnumToVal(Dt);
@@ -69,14 +77,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
 
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPORDDETAILS";
             return GridFilHelper.ConvertObjectToString(Dt);
       
@@ -133,14 +134,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
 
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPOMSORDERLOG";
             DataSet Ds = GridFilHelper.ConvertEnumToVal(Dt);
             // The table is looked up by the name set above, so both names must stay the same.
@@ -157,14 +151,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_MESSAGETYPE", param.p_msgType, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPMESSAGELOGRPT";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -179,14 +166,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_USERCODE", param.p_userCode, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPAUTHENTICATIONREPORT";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -210,14 +190,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
 
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPPRODUCTCONVSTATUS";
             return GridFilHelper.ConvertEnumToVal(Dt);    
             
@@ -233,14 +206,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("P_USERCODE", param.p_userCode, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPIBP";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -259,14 +225,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("p_BANKTYPE", param.p_msgType, System.Data.DbType.String);
             DbCmd.AddParam("P_FROMDATE", param.p_fromDate, System.Data.DbType.String);
             DbCmd.AddParam("P_TODATE", param.p_toDate, System.Data.DbType.String);
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPBANKTRANSFERDET";
             return GridFilHelper.ConvertObjectToString(Dt);
         }
@@ -292,14 +251,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("p_LangID", gModule.IDB_Prev.LangId, System.Data.DbType.Int16);
             DbCmd.AddParam("p_FromDate", param.p_frmDateDt, System.Data.DbType.DateTime);
             DbCmd.AddParam("p_ToDate", param.p_toDateDt, System.Data.DbType.DateTime);
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "spGetCreditReqDetails";
             DataSet Ds = GridFilHelper.ConvertEnumToVal(Dt);
             
@@ -340,14 +292,7 @@ namespace DBConnection.Class
             DbCmd.AddParam("p_StrikePrice", 0, System.Data.DbType.Int16);
             
 
-            try
-            {
-                Dt = gModule.IDB_Prev.GetDT(DbCmd);
-            }
-            finally
-            {
-                gModule.IDB_Prev.Schema = gModule.CommonPackage;
-            }
+            Dt = GetDTInPrevPackage(DbCmd);
             Dt.TableName = "SPOFFLINEORDBOOK";
             return GridFilHelper.ConvertEnumToVal(Dt);
         }
