@@ -1580,12 +1580,9 @@ namespace OMSMessagingAPI.Transport
                         lock (subscriberRegistry)
                         {
                             response = subscriberRegistry[correlationID] as IMessage;
-                        }
-                        AMQMessageOMSDTOMapper requestMapper1 = AMQMessageOMSDTOMapper.getInstance();
-                        lock (subscriberRegistry)
-                        {
                             subscriberRegistry.Remove(correlationID);
                         }
+                        AMQMessageOMSDTOMapper requestMapper1 = AMQMessageOMSDTOMapper.getInstance();
                     
                     Monitor.Exit(monitor);
                     return requestMapper1.getMSGDTO(response);
