@@ -112,11 +112,12 @@ namespace SubscribSymbols.MarketWatch
             this.fgcWatchPopUp.set_MergeRow(14, true);
             // These label ranges cover columns 0 and 1, or 2 and 3 for Arabic. LanguageChange moves
             // them when the language changes.
-            this.rng10 = this.fgcWatchPopUp.GetCellRange(10, MdiTrading.Arabic ? 2 : 0, 10, MdiTrading.Arabic ? 3 : 1);
-            this.rng11 = this.fgcWatchPopUp.GetCellRange(11, MdiTrading.Arabic ? 2 : 0, 11, MdiTrading.Arabic ? 3 : 1);
-            this.rng12 = this.fgcWatchPopUp.GetCellRange(12, MdiTrading.Arabic ? 2 : 0, 12, MdiTrading.Arabic ? 3 : 1);
-            this.rng13 = this.fgcWatchPopUp.GetCellRange(13, MdiTrading.Arabic ? 2 : 0, 13, MdiTrading.Arabic ? 3 : 1);
-            this.rng14 = this.fgcWatchPopUp.GetCellRange(14, MdiTrading.Arabic ? 2 : 0, 14, MdiTrading.Arabic ? 3 : 1);
+            int labelCol = MdiTrading.Arabic ? 2 : 0;
+            this.rng10 = this.fgcWatchPopUp.GetCellRange(10, labelCol, 10, labelCol + 1);
+            this.rng11 = this.fgcWatchPopUp.GetCellRange(11, labelCol, 11, labelCol + 1);
+            this.rng12 = this.fgcWatchPopUp.GetCellRange(12, labelCol, 12, labelCol + 1);
+            this.rng13 = this.fgcWatchPopUp.GetCellRange(13, labelCol, 13, labelCol + 1);
+            this.rng14 = this.fgcWatchPopUp.GetCellRange(14, labelCol, 14, labelCol + 1);
 
             SetPopup();
         }
