@@ -9,14 +9,10 @@ Public Class AutoUpdaterDLL
         'overloaded
     End Sub
 
-    ''' <summary>
-    ''' Dots are stripped and the digits parsed, so "1.2.3" is kept as "123" and leading zeros drop
-    ''' ("01.0" becomes "10"). Empty or non-digit input throws when parsing.
-    ''' </summary>
     Public Sub New(ByVal lsServerVersion As String, ByVal lsLocalVersion As String)
 
-        ServerVer = CType(Long.Parse(Replace(lsServerVersion, ".", "")), String)
-        LocalVer = CType(Long.Parse(Replace(lsLocalVersion, ".", "")), String)
+        ServerVer = lsServerVersion
+        LocalVer = lsLocalVersion
 
 
     End Sub
@@ -40,18 +36,26 @@ Public Class AutoUpdaterDLL
     End Property
 
     ''' <summary>
-    ''' Compares the versions as whole numbers with dots removed, so "1.2.10" gives 1210 against
-    ''' "1.3" giving 13. Returns False when the server number is not greater.
+    ''' Compares the versions part by part between the dots, so "1.2.10" is older than "1.3"; missing
+    ''' parts count as 0. Returns False when the server number is not greater.
     ''' </summary>
     Public Function UpdateRequired() As Boolean
         Dim lsServerVersion, lsLocalVersion As Long 'Converts the versions into base 10 numbers.
-        lsServerVersion = CType(Long.Parse(Replace(ServerVer, ".", "")), Long)
-        lsLocalVersion = CType(Long.Parse(Replace(LocalVer, ".", "")), Long)
+        Dim lsServerParts() As String = ServerVer.Split("."c)
+        Dim lsLocalParts() As String = LocalVer.Split("."c)
 
+        For i As Integer = 0 To Math.Max(lsServerParts.Length, lsLocalParts.Length) - 1
+            lsServerVersion = If(i < lsServerParts.Length, Long.Parse(lsServerParts(i)), 0L)
+            lsLocalVersion = If(i < lsLocalParts.Length, Long.Parse(lsLocalParts(i)), 0L)
 
-        If lsServerVersion > lsLocalVersion Then
-            Return True
-        End If
+            If lsServerVersion > lsLocalVersion Then
+                Return True
+            End If
+            If lsServerVersion < lsLocalVersion Then
+                Return False
+            End If
+        Next
+        Return False
     End Function
 
     Public Function UpdateXml(ByVal LocalUpdateXMLPath As String)
@@ -73,8 +77,7 @@ Public Class AutoUpdaterDLL
                 If ds.Tables.Contains("AutoUpdater") Then
 
                     If ds.Tables("AutoUpdater").Rows.Count > 0 Then
-                        ' Only the first AutoUpdater row is changed. A version set through the
-                        ' constructor is saved without its dots.
+                        ' Only the first AutoUpdater row is changed.
                         ds.Tables("AutoUpdater").Rows(0)("AutoUpdaterVersion") = ServerVer 'serverversion
                         ds.AcceptChanges()
                         'Write out the dataset to an XML file in the application folder
