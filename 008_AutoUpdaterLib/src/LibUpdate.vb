@@ -277,7 +277,7 @@ Partial Public Class LibUpdate
                     oRequest = Nothing
                     Return True
                 Catch ex1 As Exception
-                    Errorlog(ex)
+                    Errorlog(ex1)
                 End Try
                 oRequest = Nothing
                 Return False
@@ -296,7 +296,7 @@ Partial Public Class LibUpdate
                 End If
                 oWrite.WriteLine("net use """ & Replace(lsMid, """", "") & """ " & "/user:""" & Replace(lsNetworkUsername, """", "") & """ """ & Replace(lsNetworkPassword, """", "") & """")
                 oWrite.Close()
-                Shell(String.Concat(App, "\Network.bat"), AppWinStyle.MinimizedFocus)
+                Shell(String.Concat(App, "\Network.bat"), AppWinStyle.MinimizedFocus, True)
                 oFile = Nothing
                 oWrite = Nothing
                 Return True
@@ -305,6 +305,8 @@ Partial Public Class LibUpdate
                 oWrite = Nothing
                 Errorlog(ex)
                 Return False
+            Finally
+                If File.Exists(App & "\Network.bat") Then File.Delete(App & "\Network.bat")
             End Try
         End If
 
@@ -465,7 +467,7 @@ Partial Public Class LibUpdate
 
                 'Now will check ScriptSql version and if version is high then we will auto update
                 If SqlScript = True Then
-                    If (CInt(SVerSplit(3).Replace(".", "").Trim) > CInt(CVerExe(3).Replace(".", "").Trim)) Then
+                    If New AutoUpdaterDLL(SVerSplit(3), CVerExe(3)).UpdateRequired Then
                         If UpdateCheckStatus = "UpdateNow" Then
                             CallSlashScreen()
                             If lbNetworkCopy = False Then
@@ -545,14 +547,14 @@ Partial Public Class LibUpdate
                 CVerExe(0) = SVerSplit(0) 'New ExeVersion Set in string
             End If
             If SqlScript = True Then
-                If strSqlScriptVersion = "Success" Or ErrorStatus = "False" Or ErrorStatus = "" Then
+                If strSqlScriptVersion = "Success" AndAlso (ErrorStatus = "False" Or ErrorStatus = "") Then
                     ExtaractDownloads(ExeUpgrade, SqlScriptLocalZipFile)
                     CVerExe(3) = SVerSplit(3) 'New DBVersion Set in string
                 End If
             End If
 
             If SurPermision = True Then
-                If strPluginVersion = "Success" Or ErrorStatus = "False" Or ErrorStatus = "" Then
+                If strPluginVersion = "Success" AndAlso (ErrorStatus = "False" Or ErrorStatus = "") Then
                     Errorlog("Starting plugin ExtaractDownloads")
                     ExtaractDownloads(ExeUpgrade, PluginLocalZipFile)
                     CVerExe(CVerExe.Length - 1) = SVerSplit(SVerSplit.Length - 1)
@@ -701,7 +703,7 @@ Partial Public Class LibUpdate
         Try
             thread.Abort()
             frm.Close()
-            ShowSlashStatus = True
+            ShowSlashStatus = False
         Catch ex As Exception
             Errorlog(ex)
         End Try
@@ -758,6 +760,9 @@ Partial Public Class LibUpdate
                 Dim exeVersion As DataRow() = updates.Tables("Updater").Select("ExeName='" & Replace(ExeName, "'", "''") & "'")
                 For Each row In exeVersion
                     strContent = row.Item("ExeVersion") + "|" + row.Item("DllVersion") + "|" + row.Item("ReportVersion")
+                    If SqlScript = True Then
+                        strContent = (strContent & "|") + row.Item("DBVersion")
+                    End If
                     If SurPermision = True Then
                         If updates.Tables("Updater").Columns.Contains("PluginVersion") Then
                             If (Not row.Item("PluginVersion") Is Nothing And row.Item("PluginVersion") <> "") And SurPermision = True Then
@@ -792,7 +797,6 @@ Partial Public Class LibUpdate
                     End If
 
                     If SqlScript = True Then
-                        strContent = (strContent & "|") + row.Item("DBVersion")
                         SqlScriptZipURL = ZipPath & row.Item("ScriptZipName")
                         SqlScriptLocalZipFile = row.Item("ScriptZipName")
                     End If
@@ -872,7 +876,7 @@ Partial Public Class LibUpdate
     Public Sub ExtaractDownloads(ByVal downloaded As Boolean, ByVal LocalZipFile As String)
         Errorlog("ExtaractDownloads - " & LocalZipFile)
         If downloaded Then
-            Dim oZipFile = New ZipFile(LocalZipFile)
+            Dim oZipFile = New ZipFile(If(lbNetworkCopy, GetBslash(LocalExeDir) & LocalZipFile, LocalZipFile))
             Dim e As System.Collections.IEnumerator
             Dim input As IO.Stream
             e = oZipFile.GetEnumerator
@@ -914,9 +918,9 @@ Partial Public Class LibUpdate
 
     Public Sub Download(ByVal Url As String, ByVal FileName As String)
 
+        Dim oState As State = New State()
         Try
             Url = CleanUrl(Url, False)
-            Dim oState As State = New State()
             If System.IO.File.Exists(GetBslash(LocalExeDir) & FileName) Then
                 System.IO.File.SetAttributes(GetBslash(LocalExeDir) & FileName, System.IO.FileAttributes.Normal)
             End If
@@ -932,6 +936,7 @@ Partial Public Class LibUpdate
             oState.InputStream.BeginRead(oState.Data, 0, oState.Data.Length, New AsyncCallback(AddressOf GotData), oState)
             ev.WaitOne()
         Catch ex As Exception
+            If oState.OutputStream IsNot Nothing Then oState.OutputStream.Close()
             MsgBox("Unable To Download The File From Server: DownloadUrl: " & Url & ex.ToString, MsgBoxStyle.Critical, Message)
             ErrorStatus = "True"
             Errorlog(ex)
@@ -954,16 +959,28 @@ Partial Public Class LibUpdate
 
     Private Sub GotData(ByVal ar As IAsyncResult)
         Dim oState As State = CType(ar.AsyncState, State)
-        Dim iBytesRead As Integer = oState.InputStream.EndRead(ar)
-        If iBytesRead > 0 Then
-            oState.OutputStream.Write(oState.Data, 0, iBytesRead)
-            oState.InputStream.BeginRead(oState.Data, 0, oState.Data.Length, New AsyncCallback(AddressOf GotData), oState)
-        Else
-            oState.OutputStream.Close()
-            If Not oState.DontCloseInputStream AndAlso oState.InputStream IsNot Nothing Then oState.InputStream.Close()
-            If Not oState.Response Is Nothing Then oState.Response.Close()
+        Try
+            Dim iBytesRead As Integer = oState.InputStream.EndRead(ar)
+            If iBytesRead > 0 Then
+                oState.OutputStream.Write(oState.Data, 0, iBytesRead)
+                oState.InputStream.BeginRead(oState.Data, 0, oState.Data.Length, New AsyncCallback(AddressOf GotData), oState)
+            Else
+                oState.OutputStream.Close()
+                If Not oState.DontCloseInputStream AndAlso oState.InputStream IsNot Nothing Then oState.InputStream.Close()
+                If Not oState.Response Is Nothing Then oState.Response.Close()
+                ev.Set()
+            End If
+        Catch ex As Exception
+            ErrorStatus = "True"
+            Try
+                If oState.OutputStream IsNot Nothing Then oState.OutputStream.Close()
+                If Not oState.DontCloseInputStream AndAlso oState.InputStream IsNot Nothing Then oState.InputStream.Close()
+                If Not oState.Response Is Nothing Then oState.Response.Close()
+                Errorlog(ex)
+            Catch
+            End Try
             ev.Set()
-        End If
+        End Try
     End Sub
 
 
@@ -1047,7 +1064,7 @@ Partial Public Class LibUpdate
             End If
             System.IO.File.Copy(Url, GetBslash(LocalExeDir) & FileName, True)
         Catch ex As Exception
-            MsgBox("Unable To Download The File From Server: DownloadUrl:" & ExeZipURL & ex.ToString, MsgBoxStyle.Critical, Message)
+            MsgBox("Unable To Download The File From Server: DownloadUrl:" & Url & ex.ToString, MsgBoxStyle.Critical, Message)
             Errorlog(ex)
             ErrorStatus = "True"
         End Try
