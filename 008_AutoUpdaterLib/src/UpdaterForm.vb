@@ -43,7 +43,7 @@ Public Class UpdaterForm
         Try
             System.Diagnostics.Process.Start("IExplore.exe", ReleaseUrl)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
