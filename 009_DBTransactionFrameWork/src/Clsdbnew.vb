@@ -34,7 +34,7 @@ Public Class MYSQLLog
                     For ksCount = 0 To objKeyValue.Count - 1
                         ' Every alias is checked against every parameter, so the pass costs
                         ' parameters times keys comparisons.
-                        If objParam.Value.ToUpper = objKeyValue(ksCount).AliasName.ToUpper Then
+                        If TypeOf objParam.Value Is String AndAlso objParam.Value.ToUpper = objKeyValue(ksCount).AliasName.ToUpper Then
                             objParam.Value = objKeyValue(ksCount).KeyValue
                         End If
                     Next
@@ -122,7 +122,7 @@ Public Class MYSQLLog
                 Return objKeyResult
             Catch ex As Exception
                 ' Undoes the keys, the commands and the log row together.
-                objTransaction.Rollback()
+                If objTransaction IsNot Nothing Then objTransaction.Rollback()
                 Throw New DBException(1000, ex.Message)
 
             End Try
@@ -163,7 +163,7 @@ Public Class MYSQLLog
         Command.Parameters.Add(Param)
 
         Param = New MySqlParameter
-        Param.DbType = DbType.Int16
+        Param.DbType = DbType.Int32
         Param.ParameterName = "@Length"
         Param.Value = ms.Length
         Command.Parameters.Add(Param)
@@ -191,6 +191,7 @@ Public Class MYSQLLog
             Command.Connection = DBCon
             Command.CommandText = DBCommand
             Command.ExecuteNonQuery()
+            Command.CommandType = CommandType.StoredProcedure
             CreateLog(Command, DBCommand, 3)
             objTrasaction.Commit()
         Catch ex As Exception
@@ -241,7 +242,7 @@ Public Class OracleLog
             If objCmdPrm Is Nothing = False Then
                 For Each objParam In objCmdPrm
                     For ksCount = 0 To objKeyValue.Count - 1
-                        If objParam.Value.ToUpper = objKeyValue(ksCount).AliasName.ToUpper Then
+                        If TypeOf objParam.Value Is String AndAlso objParam.Value.ToUpper = objKeyValue(ksCount).AliasName.ToUpper Then
                             objParam.Value = objKeyValue(ksCount).KeyValue
                         End If
                     Next
@@ -313,7 +314,7 @@ Public Class OracleLog
                 objKeyResult.Result = DBKeyResult.ExecuteResult.Success
                 Return objKeyResult
             Catch ex As Exception
-                objTransaction.Rollback()
+                If objTransaction IsNot Nothing Then objTransaction.Rollback()
                 Throw New DBException(1000, ex.Message)
 
             End Try
@@ -345,7 +346,7 @@ Public Class OracleLog
         Command.Parameters.Add(Param)
 
         Param = New OracleParameter
-        Param.DbType = DbType.Int16
+        Param.DbType = DbType.Int32
         Param.ParameterName = "@Length"
         Param.Value = ms.Length
         Command.Parameters.Add(Param)
@@ -369,6 +370,7 @@ Public Class OracleLog
             Command.Connection = DBCon
             Command.CommandText = DBCommand
             Command.ExecuteNonQuery()
+            Command.CommandType = CommandType.StoredProcedure
             ' The logged value is the SQL text that was passed in.
             CreateLog(Command, DBCommand, 3)
             objTrasaction.Commit()
