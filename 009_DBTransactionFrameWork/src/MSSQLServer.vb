@@ -30,8 +30,10 @@ Public Class SQLServer
             ' GetConnection throws when the open fails, so a failed connect surfaces as an
             ' exception rather than False.
             If Connection.State <> ConnectionState.Open Then
+                Connection.Close()
                 Return False
             End If
+            Connection.Close()
             Return True
         End Get
     End Property
@@ -225,7 +227,7 @@ Public Class SQLServer
         Finally
 
             ' Close connection
-            cmCommand.Connection.Close()
+            cnConnection.Close()
 
         End Try
     End Function
@@ -250,7 +252,8 @@ Public Class SQLServer
                                                     And SQLParam.SqlDbType <> SqlDbType.Decimal) _
                                                     AndAlso Not IsArray(SQLParam.Value) _
                                                     AndAlso Not IsNumeric(SQLParam.Value) _
-                                                    AndAlso SQLParam.Value.ToUpper = DbKeyArry.Item(Iterate).AliasName.ToUpper Then
+                                                    AndAlso TypeOf SQLParam.Value Is String _
+                                                    AndAlso CStr(SQLParam.Value).ToUpper = DbKeyArry.Item(Iterate).AliasName.ToUpper Then
                         SQLParam.Value = DbKeyArry.Item(Iterate).KeyValue
                     End If
                 Next
@@ -270,7 +273,7 @@ Public Class SQLServer
 
         Dim SqlParam As SqlParameter
         For Each SqlParam In Command.Parameters
-            SqlString += "@" & SqlParam.ParameterName & "="
+            SqlString += IIf(SqlParam.ParameterName.StartsWith("@"), "", "@") & SqlParam.ParameterName & "="
             Select Case SqlParam.DbType
                 Case DbType.DateTime, DbType.Date
                     If IsDate(SqlParam.Value) Then
@@ -427,9 +430,15 @@ Public Class SQLServer
         cmCommand = CreateCommand(DBCommand)
         If DBCommand.Debug Then DisplayData(cmCommand)
         cmCommand.Connection = GetConnection()
-        cmCommand.CommandType = CommandType.StoredProcedure
-        retLong = cmCommand.ExecuteScalar()
-        cmCommand.Connection.Close()
+        Try
+            cmCommand.CommandType = CommandType.StoredProcedure
+            Dim Scalar As Object = cmCommand.ExecuteScalar()
+            If Not IsDBNull(Scalar) Then
+                retLong = Scalar
+            End If
+        Finally
+            cmCommand.Connection.Close()
+        End Try
         Return retLong
     End Function
 
@@ -439,10 +448,13 @@ Public Class SQLServer
         cmCommand = CreateCommand(DBCommand)
         If DBCommand.Debug Then DisplayData(cmCommand)
         cmCommand.Connection = GetConnection()
-        cmCommand.CommandType = CommandType.StoredProcedure
-        ' Concatenating with "" turns both no row and a NULL value into an empty string.
-        retString = cmCommand.ExecuteScalar() & ""
-        cmCommand.Connection.Close()
+        Try
+            cmCommand.CommandType = CommandType.StoredProcedure
+            ' Concatenating with "" turns both no row and a NULL value into an empty string.
+            retString = cmCommand.ExecuteScalar() & ""
+        Finally
+            cmCommand.Connection.Close()
+        End Try
 
         Return retString & ""
     End Function
