@@ -20,10 +20,9 @@ Public Class Oracle
             ' GetConnection calls Open, so an unreachable server makes this getter throw
             ' rather than return False.
             Dim Connection As Data.OracleClient.OracleConnection = GetConnection()
-            If Connection.State <> ConnectionState.Open Then
-                Return False
-            End If
-            Return True
+            Dim bOpen As Boolean = (Connection.State = ConnectionState.Open)
+            Connection.Close()
+            Return bOpen
         End Get
     End Property
 
@@ -223,6 +222,7 @@ Public Class Oracle
         Try
             ' False skips the output cursors, since this call reads no result.
             oCommand = CreateCommand(DBCommand, False)
+            oCommand.CommandType = CommandType.StoredProcedure
             oCommand.Transaction = Transaction
             oCommand.Connection = Connection
 
@@ -241,7 +241,7 @@ Public Class Oracle
         Catch ex As Exception
             Throw New DBException(2000, ex.Message)
         Finally
-            oCommand.Connection.Close()
+            Connection.Close()
         End Try
     End Function
 
@@ -270,7 +270,7 @@ Public Class Oracle
                             If Param.Value.GetType.Equals(System.Type.GetType("System.Char")) Then
                                 Continue For
                             End If
-                            If Param.Value.ToUpper = lstKeyValue(iCnt).AliasName.ToUpper Then
+                            If TypeOf Param.Value Is String AndAlso CStr(Param.Value).ToUpper = lstKeyValue(iCnt).AliasName.ToUpper Then
                                 Param.Value = lstKeyValue(iCnt).KeyValue
                             End If
                         End If
@@ -298,8 +298,8 @@ Public Class Oracle
 
     ''' <summary>
     ''' Generates keys, then runs every command with the keys filled in, all in one transaction.
-    ''' Any failure rolls back the key generation as well. Oracle errors keep their code; other
-    ''' errors become 2000.
+    ''' Any failure rolls back the key generation as well. Every error, an Oracle error too, reaches
+    ''' the caller as 2000 with its message, as on the other databases.
     ''' </summary>
     Public Overridable Function Execute(ByVal DBTransactInfo As DBTransactInfo) As DBKeyResult Implements IDBOperation.Execute
         Dim Transaction As Data.OracleClient.OracleTransaction
@@ -414,11 +414,11 @@ Public Class Oracle
 
     'Returns the first value of the first row
     Public Function GetSingleLong(ByVal DBCommand As DBCommand) As Long Implements IDBOperation.GetSingleLong
-        ' No rows gives 0. A null first value becomes "", and converting "" to Long throws.
+        ' No rows or a null first value gives 0.
         Dim dt As DataTable = GetDT(DBCommand)
         Dim strValue As Long = 0
         If dt Is Nothing = False Then
-            If dt.Rows.Count > 0 Then
+            If dt.Rows.Count > 0 AndAlso Not IsDBNull(dt.Rows(0)(0)) Then
                 strValue = dt.Rows(0)(0) & ""
             End If
         End If
@@ -482,6 +482,7 @@ Public Class Oracle
             Using Connection As Data.OracleClient.OracleConnection = GetConnection()
                 Command = CreateCommand(DBCommand)
                 Command.Connection = Connection
+                Command.CommandType = CommandType.StoredProcedure
                 If DBCommand.Debug Then
                     DisplayData(Command)
                 End If
