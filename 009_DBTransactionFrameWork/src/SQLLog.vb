@@ -20,7 +20,7 @@ Public Class SQLLog
                 For Each DBCommandParam In DBCommandParams
                     Dim intYear As Short
                     For intYear = 0 To lstKeyValue.Count - 1
-                        If DBCommandParam.Value.ToUpper = lstKeyValue(intYear).AliasName.ToUpper Then
+                        If TypeOf DBCommandParam.Value Is String AndAlso DBCommandParam.Value.ToUpper = lstKeyValue(intYear).AliasName.ToUpper Then
                             DBCommandParam.Value = lstKeyValue(intYear).KeyValue
                         End If
                     Next
@@ -99,7 +99,7 @@ Public Class SQLLog
                 Return DBKeyResult
             Catch ex As Exception
                 ' Any failure, including the log insert, rolls back and is rethrown as 1000.
-                Transaction.Rollback()
+                If Not Transaction Is Nothing Then Transaction.Rollback()
                 Throw New DBException(1000, ex.Message)
             End Try
         Catch ex As Exception
@@ -135,7 +135,7 @@ Public Class SQLLog
         Command.Parameters.Add(Param)
 
         Param = New SqlParameter
-        Param.DbType = DbType.Int16
+        Param.DbType = DbType.Int32
         Param.ParameterName = "@Length"
         Param.Value = CommandStream.Length
         Command.Parameters.Add(Param)
@@ -157,6 +157,7 @@ Public Class SQLLog
             Command.Connection = Connection
             Command.CommandText = DBCommand
             Command.ExecuteNonQuery()
+            Command.CommandType = CommandType.StoredProcedure
             ' Type 3 marks raw SQL text.
             CreateLog(Command, DBCommand, 3)
             Transaction.Commit()
