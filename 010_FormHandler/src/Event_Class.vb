@@ -162,6 +162,7 @@ Public Class CrystalReport
     ''' here on the calling thread; data is filled even when the message box reports a failure.
     ''' </summary>
     Friend Sub LoadReport(ByVal lbSendMail As Boolean, ByVal frmMain As Windows.Forms.Form)
+        If IsNothing(pdCRDataSources) Then NewReport()
         If ReportFileLoaded = False Then
             If IsNothing(ptReportLoadThread) = False Then ptReportLoadThread.Abort()
             LoadReportFile()
