@@ -56,7 +56,7 @@ Partial Public Class Handler
         Dim strLangText As String
         For Each objSubControl In objItem.Controls
             objSubControl.RightToLeft = RightToLeft.Inherit
-            strLangText = Lang.getValue(objSubControl.AccessibleName & "") & "".Trim
+            strLangText = (Lang.getValue(objSubControl.AccessibleName & "") & "").Trim
             objSubControl.Text = IIf(strLangText = "", objSubControl.text, strLangText)
             ' This is late-bound, so controls without the property raise an error that On Error
             ' Resume Next skips.
