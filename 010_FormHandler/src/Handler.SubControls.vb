@@ -335,7 +335,7 @@ Partial Public Class Handler
                             Case ControlOperations.ClearMyData
                                 C.Enabled = True
                                 If C.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList Then
-                                    C.SelectedItem = -1
+                                    C.SelectedIndex = -1
 
                                 Else
                                     C.Text = ""
@@ -555,8 +555,8 @@ Partial Public Class Handler
                                     If objCtrl.FixedRows = 0 Then iRowRun = 0
                                     'If the last row is blank
                                     Try
-                                        If objCtrl.item(objCtrl.Rows - 1, 0) & "" = "" Then
-                                            iRowFrom = objCtrl.Rows - 1
+                                        If objCtrl.item(objCtrl.Rows - 1, objCtrl.FixedCols) & "" = "" Then
+                                            iRowFrom = objCtrl.Rows - 2
                                         End If
                                     Catch ex As Exception
                                         iRowFrom = objCtrl.Rows - 2
@@ -740,27 +740,27 @@ Partial Public Class Handler
                                     End If
                                     Dim iRowRun As Short
                                     Dim iRowFrom As Short
-                                    iRowFrom = objCtrl.Rows - 1
+                                    iRowFrom = objCtrl.Rows.Count - 1
                                     iRowRun = 1
-                                    If objCtrl.FixedRows = 0 Then iRowRun = 0
+                                    If objCtrl.Rows.Fixed = 0 Then iRowRun = 0
                                     'If the last row is blank
                                     Try
-                                        If objCtrl.item(objCtrl.Rows - 1, 0) & "" = "" Then
-                                            iRowFrom = objCtrl.Rows - 1
+                                        If objCtrl.item(objCtrl.Rows.Count - 1, objCtrl.Cols.Fixed) & "" = "" Then
+                                            iRowFrom = objCtrl.Rows.Count - 2
                                         End If
                                     Catch ex As Exception
-                                        iRowFrom = objCtrl.Rows - 2
+                                        iRowFrom = objCtrl.Rows.Count - 2
                                     End Try
 
                                     Dim iRow As Short
                                     Dim iColNo As Short
                                     Dim sDataType As String
                                     For iRow = iRowRun To iRowFrom
-                                        For iColNo = objCtrl.FixedCols To objCtrl.Cols - 1
-                                            If objCtrl.ColumnCollection(iColNo).datatype Is Nothing Then
+                                        For iColNo = objCtrl.Cols.Fixed To objCtrl.Cols.Count - 1
+                                            If objCtrl.Cols(iColNo).datatype Is Nothing Then
                                                 sDataType = ""
                                             Else
-                                                sDataType = CStr(objCtrl.ColumnCollection(iColNo).datatype.ToString)
+                                                sDataType = CStr(objCtrl.Cols(iColNo).datatype.ToString)
                                             End If
                                             lDBCommand = New DBCommand()
                                             With lDBCommand
@@ -769,13 +769,13 @@ Partial Public Class Handler
                                                 .AddLanguageInSP = False
                                                 .AddParam("LogID", "##LogID##", DbType.Int64)
                                                 .AddParam("GridName", objCtrl.name().ToString & "", DbType.String)
-                                                .AddParam("ColumnName", objCtrl.ColumnCollection(iColNo).Name & "", DbType.String)
+                                                .AddParam("ColumnName", objCtrl.Cols(iColNo).Name & "", DbType.String)
                                                 If objCtrl.item(iRow, iColNo) IsNot Nothing And Not IsDBNull(objCtrl.item(iRow, iColNo)) Then
                                                     .AddParam("ColumnData", CStr(objCtrl.item(iRow, iColNo).ToString) & "", DbType.String)
                                                 Else
                                                     .AddParam("ColumnData", "", DbType.String)
                                                 End If
-                                                .AddParam("Visible", IIf(objCtrl.ColumnCollection(iColNo).visible = True, 1, 0), DbType.Int64)
+                                                .AddParam("Visible", IIf(objCtrl.Cols(iColNo).visible = True, 1, 0), DbType.Int64)
                                                 .AddParam("GridRow", iRow, DbType.Int64)
                                                 .AddParam("GridCol", iColNo, DbType.Int64)
                                                 .AddParam("DataType", sDataType & "", DbType.String)
