@@ -394,12 +394,14 @@ Partial Public Class Handler
     End Property
 
     Public Sub GetAccessRights(ByVal Form As Object)
-        sProjectName = Form.ParentForm.sProjectName
+        If Form.ParentForm IsNot Nothing Then
+            sProjectName = Form.ParentForm.sProjectName
+        End If
         ' The handle is kept for the form log in spUserRights and for FormHandle in LockModule.
         lHandle = CType(Form.Handle, IntPtr)
         ' Only when rights were read is the form unlocked; a False result leaves the controls as
         ' they were.
-        If Not GetAccessRights(Form.Text.ToString() & "", Form.AccessibleName.ToString() & "") Then
+        If Not GetAccessRights(Form.Text.ToString() & "", Form.AccessibleName & "") Then
             Exit Sub
         Else
             CaptureControls(Form, ControlOperations.Unlock)
