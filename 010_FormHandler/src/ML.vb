@@ -67,6 +67,7 @@ Public Class frmUnlockModule
                 ' Appending "" turns an empty cell into an empty string so the blank row compares
                 ' as "" and is not sent.
                 If grdUnlock(my_cnt, "Unlock") = True And (grdUnlock(my_cnt, "ModuleName") & "") <> "" Then
+                    Command = New DBTransactionFrameWork.DBCommand
                     With Command
                         .SPName = "spUnlockModuleByAdmin"
                         .AddParam("moduleid", grdUnlock(my_cnt, "ModuleId"), DbType.Int64)
