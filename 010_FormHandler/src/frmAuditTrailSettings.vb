@@ -35,7 +35,7 @@ Public Class frmAuditTrailSettings
                 .AddParam("server", IIf(Me.rdbLocalserver.Checked = True, txtserver.Text.Trim, ""), DbType.String)
                 .AddParam("database", IIf(Me.rdbLocalserver.Checked = True, txtDataBase.Text.Trim, ""), DbType.String)
                 .AddParam("userid", IIf(Me.rdbLocalserver.Checked = True, txtuserid.Text.Trim, ""), DbType.String)
-                .AddParam("password", IIf(Me.rdbLocalserver.Checked = True, txtpassword.Text.Trim, ""), DbType.String)
+                .AddParam("password", IIf(Me.rdbLocalserver.Checked = True, txtpassword.Text, ""), DbType.String)
                 ' The driver is stored lowercased, as "sql server" or "oracle", in either mode.
                 .AddParam("DBDriver", cboDbDriver.Text.ToLower.Trim, DbType.String)
                 ' Val reads leading digits only, for example "1521" gives 1521, "15ab" gives 15
