@@ -1,10 +1,10 @@
 Imports Microsoft.Office.Core
 
 ''' <summary>
-''' Builds one worksheet per DataTable in a new Excel instance through COM. Several fields keep
-''' their values between calls: FindSummaryCol fills lArrSummaryColumns and the merged-heading loop
-''' advances ColumnHeadingStart, so a reused instance carries both into the next sheet and the next
-''' call.
+''' Builds one worksheet per DataTable in a new Excel instance through COM. When no summary indexes
+''' are given, FindSummaryCol fills lArrSummaryColumns for each sheet and it is cleared after the
+''' sheets are built; the merged-heading loop advances ColumnHeadingStart and restores it after
+''' each sheet.
 ''' </summary>
 Public Class CTExcel
 
@@ -301,6 +301,8 @@ Public Class CTExcel
         ' table.
         lObjMyBooks = lObjMyExcel.Workbooks.Add
 
+        Dim lbFindSummary As Boolean = lArrSummaryColumns Is Nothing
+
         'Adding Sheets to the WorkBook
         For p = 0 To lObjDataSet.Tables.Count - 1
 
@@ -359,9 +361,10 @@ Public Class CTExcel
 
 
             'In case of  Summary column were not given
-            If Me.SummaryColumnIndexes Is Nothing Then
-                ' This fills the field itself, so later sheets and later calls reuse the columns
-                ' found for this first table.
+            If lbFindSummary Then
+                ' This fills the field itself, so it is cleared first and found again for each
+                ' table.
+                lArrSummaryColumns = Nothing
                 FindSummaryCol(lObjDataSet.Tables(p), lColCount)
             End If
 
@@ -374,9 +377,11 @@ Public Class CTExcel
 
                 ' Every summary column starts as an empty string. DiplayExcel appends one " +
                 ' SUM(...)" per group, and columns still empty are skipped at the grand total.
-                For i = 0 To lArrSummaryColumns.Length - 1
-                    lHTGrandTotal.Add(lArrSummaryColumns(i), "")
-                Next
+                If Not lArrSummaryColumns Is Nothing Then
+                    For i = 0 To lArrSummaryColumns.Length - 1
+                        lHTGrandTotal.Add(lArrSummaryColumns(i), "")
+                    Next
+                End If
             End If
 
             If (lArrSummaryColumns Is Nothing) = False Then
@@ -395,7 +400,9 @@ Public Class CTExcel
                     lObjExcleRange = lObjMySheets.Range(lObjMySheets.Cells((k + 1), (j + i)), lObjMySheets.Cells((k + lRowCount), (j + i)))
                     ' Rows(0) is read only to fix the array type, but it requires the table to
                     ' have at least one row.
-                    lObjExcleRange.Value2 = CreateArray(lObjDataSet.Tables(p).Rows(0).Item(i), lObjDataSet.Tables(p), i)                  'Grid Data
+                    If lRowCount > 0 Then
+                        lObjExcleRange.Value2 = CreateArray(lObjDataSet.Tables(p).Rows(0).Item(i), lObjDataSet.Tables(p), i)                  'Grid Data
+                    End If
 
                     If UCase(lObjDataSet.Tables(p).Columns(i).DataType.ToString) = "SYSTEM.DATETIME" Then
                         lObjExcleRange.NumberFormat = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
@@ -488,7 +495,7 @@ Public Class CTExcel
                     End If
                 Next
 
-                lObjExcleRange = lObjMySheets.Range(lObjMySheets.Cells((k + lRowCount + 1), j), lObjMySheets.Cells((k + lRowCount + 1), (j + lColCount - 1))) 'Formatting Boeder Grand TOtal
+                lObjExcleRange = lObjMySheets.Range(lObjMySheets.Cells((CurrentRow + 1), j), lObjMySheets.Cells((CurrentRow + 1), (j + lColCount - 1))) 'Formatting Boeder Grand TOtal
                 Try
                     lObjExcleRange.BorderAround(1, xlBorder, -4105)
                     lObjMySheets.Cells(CurrentRow + 1, j) = "Grand Total"
@@ -566,8 +573,8 @@ Public Class CTExcel
                     End If
 
                     MergeColSt = MergeColSt + (MergeColCnt - 1) + 1
-                    ' ColumnHeadingStart is a public field and is not reset, so the next sheet or
-                    ' call continues from where this one stopped.
+                    ' ColumnHeadingStart is a public field; it is restored from HeaderColStart
+                    ' after the loop.
                     ColumnHeadingStart = ColumnHeadingStart + (MergeColCnt)
                     lObjExcleRange.Font.Bold = True
                     lObjExcleRange.HorizontalAlignment = -4108
@@ -577,6 +584,7 @@ Public Class CTExcel
                         Exit For
                     End If
                 Next
+                ColumnHeadingStart = HeaderColStart
             End If
 
             Try
@@ -592,7 +600,7 @@ Public Class CTExcel
                             Output(0, i) = Mid(Output(0, i), 1, WordCntRemovedFromLeft).ToUpper
 
                         ElseIf WordCntRemovedFromRight > 0 Then
-                            Output(0, i) = Mid(Output(0, i), Len(Output(0, i)) - WordCntRemovedFromRight, Len(Output(0, i))).ToUpper
+                            Output(0, i) = Mid(Output(0, i), Len(Output(0, i)) - WordCntRemovedFromRight + 1, Len(Output(0, i))).ToUpper
                         ElseIf WordStartFromLeft > 0 Then
                             Output(0, i) = Mid(Output(0, i), WordStartFromLeft + 1, Len(Output(0, i))).ToUpper
                         ElseIf WordStartFromRight > 0 Then
@@ -653,12 +661,13 @@ Public Class CTExcel
             Dim wWidth As Integer
             Dim rHeight As Integer
             Dim rInt As Integer = 15
+            Dim lAddLen As Integer = 0
+            If Not lArrCompanyAdd Is Nothing Then lAddLen = lArrCompanyAdd.Length
 
 
             If Not lReportTitle Is Nothing Then
-                ' Title and description rows are placed using lArrCompanyAdd.Length, so they need
-                ' CompanyAddress set.
-                lObjExcleRange = lObjMySheets.Range(lObjMySheets.Cells(lStartIndex + lArrCompanyAdd.Length, j), lObjMySheets.Cells(lStartIndex + lArrCompanyAdd.Length, j + lColCount - 1))
+                ' Title and description rows are placed below the company address lines, if any.
+                lObjExcleRange = lObjMySheets.Range(lObjMySheets.Cells(lStartIndex + lAddLen, j), lObjMySheets.Cells(lStartIndex + lAddLen, j + lColCount - 1))
                 lObjExcleRange.Columns.Merge()
                 lObjExcleRange.BorderAround(1, xlBorder, -4105)
                 lObjExcleRange.Font.Bold = True
@@ -684,7 +693,7 @@ Public Class CTExcel
             rHeight = 0
             rInt = 15
             If Not lReportDesc Is Nothing Then
-                lObjExcleRange = lObjMySheets.Range(lObjMySheets.Cells(lStartIndex + lArrCompanyAdd.Length + IIf(lReportTitle Is Nothing, 0, 1), j), lObjMySheets.Cells(lStartIndex + lArrCompanyAdd.Length + 1, j + lColCount - 1))
+                lObjExcleRange = lObjMySheets.Range(lObjMySheets.Cells(lStartIndex + lAddLen + IIf(lReportTitle Is Nothing, 0, 1), j), lObjMySheets.Cells(lStartIndex + lAddLen + IIf(lReportTitle Is Nothing, 0, 1), j + lColCount - 1))
                 lObjExcleRange.BorderAround(1, xlBorder, -4105)
                 lObjExcleRange.Font.Bold = True
 
@@ -735,6 +744,10 @@ Public Class CTExcel
 
         Next
 
+        If lbFindSummary Then
+            lArrSummaryColumns = Nothing
+        End If
+
         If lbShowReport = True Then
             ' Excel stays open and is left to the user.
             lObjMyExcel.Visible = True
@@ -752,7 +765,8 @@ Public Class CTExcel
 
                 If sName = "" Then
                     If filedlg.ShowDialog() <> DialogResult.OK Then
-
+                        lObjMyBooks.Close(False)
+                        lObjMyExcel.Quit()
                         Exit Sub
                     End If
                     sName = filedlg.FileName
