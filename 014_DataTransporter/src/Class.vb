@@ -301,6 +301,7 @@ Public Class SQLDB
             For Each lObjRequest As DataRequest In lArrListRequest
                 If lObjRequest.RequestType = "Query" Then
                     lObjDA = New SqlDataAdapter(lObjRequest.RequestQry, Me.lObjConnection)
+                    lObjDA.SelectCommand.Transaction = Me.lObjTrans
                     ' Query results in a batch go into a local dataset that is not returned.
                     lObjDA.Fill(lObjDS, "Table")
                     lObjDA.Dispose()
@@ -312,12 +313,11 @@ Public Class SQLDB
                     lObjCmd.CommandText = lObjRequest.Header
                     lObjCmd.CommandType = CommandType.StoredProcedure
                     SqlCommandBuilder.DeriveParameters(lObjCmd)
-                    ' Moves onto the first value before the loop reads Current.
+                    ' Moves onto the first value.
                     lObjEnumerator.MoveNext()
-                    ' Values go, in the order the Hashtable enumerates them, to parameters
-                    ' starting at 1, past the return value at index 0.
+                    ' Hashtable key k goes to parameter k+1, past the return value at index 0.
                     For lii As Integer = 1 To lObjRequest.pobjParamValue.Count Step 1
-                        lObjCmd.Parameters(lii).Value = lObjEnumerator.Current
+                        lObjCmd.Parameters(lii).Value = lObjRequest.pobjParamValue(lii - 1)
                         lObjEnumerator.MoveNext()
                     Next
                     lObjCmd.ExecuteNonQuery()
