@@ -16,8 +16,7 @@ Public Class ActiveMqManager
 
         ' The counter is shared by every instance and starts at 0, so the first holder gets number
         ' 1 and the second gets 2.
-        System.Threading.Interlocked.Increment(ActiveMqManagerId)
-        ActiveMQusedID = ActiveMqManagerId
+        ActiveMQusedID = System.Threading.Interlocked.Increment(ActiveMqManagerId)
 
     End Sub
 
