@@ -2547,6 +2547,7 @@ Public Class EventHandler
 
         '' Handling the Enabling of ShortCut MenuItems
 
+        If gCommModule.DiableMenu Is Nothing Then Exit Sub
         '' Handling for Master
         If gCommModule.DiableMenu.Contains("Master") Then
             ' Shortcuts are addressed by position, in the order the constructor adds them: index 0
