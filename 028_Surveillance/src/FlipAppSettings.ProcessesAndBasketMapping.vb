@@ -75,24 +75,29 @@ Partial Public Class FlipAppSettings
                     '15-Oct-2012 -BasketDeleting,BasketChange In CLR Cache
                     Dim MapMssg As Apache.NMS.IMapMessage
                     Dim MapRplyMssg As Apache.NMS.IMessage
-                    ' The order system is asked to clear its SecurityCltPdtWise cache so it stops
-                    ' using the deleted basket.
-                    MapMssg = session.CreateMapMessage
-                    MapMssg.Properties.SetString("MessageType", "CLRCACHE")
-                    MapMssg.Properties.SetString("TableName", "SecurityCltPdtWise")
-                    MapMssg.Properties.SetString("UserCode", gsUser)
-                    MapMssg.Properties.SetString("VenueCode", "")
-                    ' The third argument is the wait passed to ActiveMqRequestReply. No reply
-                    ' within it gives Nothing.
-                    MapRplyMssg = gCommModule.ActiveMqRequestReply("OMS.CONFIG", MapMssg, 20)
-                    ' The database delete has already happened at this point. A missing reply is
-                    ' logged as a failure but is not rolled back.
-                    If IsNothing(MapRplyMssg) Then
-                        InsertLog("BASKETDELETING", "CLR CACHE BASKET DELETE", "Failed", "No Response from OMS,DB Updated Successfully")
-                        MessageBox.Show("No Response from OMS,DB Updated Successfully", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    Else
-                        InsertLog("BASKETDELETING", "CLR CACHE BASKET DELETE", "Success", "BASKET DELETING Updated")
-                    End If
+                    Try
+                        ' The order system is asked to clear its SecurityCltPdtWise cache so it stops
+                        ' using the deleted basket.
+                        MapMssg = session.CreateMapMessage
+                        MapMssg.Properties.SetString("MessageType", "CLRCACHE")
+                        MapMssg.Properties.SetString("TableName", "SecurityCltPdtWise")
+                        MapMssg.Properties.SetString("UserCode", gsUser)
+                        MapMssg.Properties.SetString("VenueCode", "")
+                        ' The third argument is the wait passed to ActiveMqRequestReply. No reply
+                        ' within it gives Nothing.
+                        MapRplyMssg = gCommModule.ActiveMqRequestReply("OMS.CONFIG", MapMssg, 20)
+                        ' The database delete has already happened at this point. A missing reply is
+                        ' logged as a failure but is not rolled back.
+                        If IsNothing(MapRplyMssg) Then
+                            InsertLog("BASKETDELETING", "CLR CACHE BASKET DELETE", "Failed", "No Response from OMS,DB Updated Successfully")
+                            MessageBox.Show("No Response from OMS,DB Updated Successfully", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Else
+                            InsertLog("BASKETDELETING", "CLR CACHE BASKET DELETE", "Success", "BASKET DELETING Updated")
+                        End If
+                    Catch ex As Exception
+                        InsertLog("BASKETDELETING", "CLR CACHE BASKET DELETE", "Failed", "OMS message not sent,DB Updated Successfully")
+                        MessageBox.Show("OMS message not sent,DB Updated Successfully", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    End Try
                     Try
                         ' SelectedValue can be Nothing after the refill, for example when the list
                         ' is empty. The empty catch then keeps the previous id.
@@ -373,7 +378,6 @@ Partial Public Class FlipAppSettings
             Dim drpValue As Decimal
             Dim Keyname As String
             Dim Productname As String
-            Dim RowIndex As Integer
             ' Setting Rows to 1 keeps only the header before the baskets are added again.
             cgd_basketmapping.Rows = 1
             For Each row As DataRow In getbasket.Rows
@@ -387,7 +391,6 @@ Partial Public Class FlipAppSettings
             ' The rows are laid out by product first. Stored values are then matched by Name, so
             ' stored keys with no row for this product are ignored.
             addkeyvaluegridrows(Productname)
-            RowIndex = 1
             For Each rowkey As DataRow In getkeyvalue.Rows
                 For j As Integer = 1 To cgdkeyvalue.Rows - 1
                     Keyname = cgdkeyvalue.Item(j, "Name")
@@ -406,7 +409,7 @@ Partial Public Class FlipAppSettings
                         End If
 
                         If rowkey("KEYNAME").Equals("BROKERAGEFACTOR") Then
-                            brokfactorrow = RowIndex
+                            brokfactorrow = j
                             ' TryParse sets drpValue to 0 when it fails, so an empty or
                             ' non-numeric value selects index 0 and no earlier key's value carries
                             ' over.
@@ -456,7 +459,7 @@ Partial Public Class FlipAppSettings
             getsetprocesses()
             EnableFlatChkbox()
         Catch ex As Exception
-
+            IDB.Schema = "FLIP_SURVEILLANCE"
         End Try
     End Sub
 
