@@ -72,7 +72,8 @@ Partial Public Class FlipAppSettings
             Next
 
         Catch ex As Exception
-
+            gCommModule.IDB.Schema = "FLIP_SURVEILLANCE"
+            HandleExecption(ex.Message)
         End Try
 
     End Sub
@@ -102,6 +103,7 @@ Partial Public Class FlipAppSettings
 
             System.Windows.Forms.MessageBox.Show("Process mapping saved successfully", "Flip Surveillance", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
         Catch ex As Exception
+            gCommModule.IDB.Schema = "FLIP_SURVEILLANCE"
             System.Windows.Forms.MessageBox.Show("Process mapping failed. " & ex.Message, "Flip Surveillance", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
         End Try
 
@@ -255,13 +257,14 @@ Partial Public Class FlipAppSettings
             ' the send fails nothing is written and no log entry is made.
             If SendToRMS(objmsg, lobjmap) = True Then
                 Try
+                    Dim updated As Boolean
                     If blockval = 0 Then
-                        UpdateRMSDB("D", 1)
-                    Else : UpdateRMSDB("I", 1)
+                        updated = UpdateRMSDB("D", 1)
+                    Else : updated = UpdateRMSDB("I", 1)
                     End If
                     ' The log keeps the code as typed, not uppercased: "ab12" blocked gives
                     ' "Usercode= ab12 Block= 1", while the message carried "AB12".
-                    gCommModule.InsertRMSSettingsLog("DAILY", "Usercode= " & txtusercode.Text & " Block= " + flag, "SUCESS", "Setting User")
+                    If updated Then gCommModule.InsertRMSSettingsLog("DAILY", "Usercode= " & txtusercode.Text & " Block= " + flag, "SUCESS", "Setting User")
                 Catch ex As Exception
                     MsgBox(ex.Message.ToString(), MsgBoxStyle.Information, gsTitle)
                 End Try
@@ -630,6 +633,7 @@ Partial Public Class FlipAppSettings
         Dim frmavailablefieldsforrms As New frmRMSavailablechooser(Me, dictkeyvalue)
         frmavailablefieldsforrms.BringToFront()
         frmavailablefieldsforrms.ShowDialog()
+        frmavailablefieldsforrms.Dispose()
     End Sub
 
 
