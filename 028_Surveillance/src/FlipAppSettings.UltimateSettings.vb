@@ -124,7 +124,7 @@ Partial Public Class FlipAppSettings
             logTest(data)
             Dim getResult As DataTable = getUltimateData("SET", data)
             ' Success means the first cell of the first row equals "1". An empty result counts as
-            ' a failure. Exceptions are logged only, so the user sees no message in that case.
+            ' a failure. Exceptions are logged and also reported to the user as a failure.
             If getResult.Rows.Count > 0 Then
                 If getResult.Rows(0).Item(0) = "1" Then
                     MsgBox("Updated Successfully", vbInformation, gsTitle)
@@ -136,6 +136,7 @@ Partial Public Class FlipAppSettings
             End If
         Catch ex As Exception
             pLogger.WriteLine(Logging.LogType.Error, "Error in saveUltimateSettings:" & ex.Message & ex.StackTrace.ToString())
+            MsgBox("Updated Failed", vbCritical, "Error")
         End Try
     End Sub
 
