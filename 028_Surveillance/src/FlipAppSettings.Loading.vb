@@ -20,8 +20,8 @@ Partial Public Class FlipAppSettings
         Try
             basketcreationloading()
             BackgroundWorker1 = New System.ComponentModel.BackgroundWorker()
-            ' DoWork runs RMSTabloading on a worker thread, at the same time as the rest of this
-            ' method.
+            ' DoWork hands RMSTabloading to the UI thread, which runs it once this method has
+            ' returned.
             BackgroundWorker1.RunWorkerAsync()
 
             Dim Search As New DataTable
@@ -147,7 +147,7 @@ Partial Public Class FlipAppSettings
 
     End Sub
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        RMSTabloading()
+        Me.Invoke(New MethodInvoker(AddressOf RMSTabloading))
     End Sub
 
     Private Sub loadformula()
@@ -187,7 +187,7 @@ Partial Public Class FlipAppSettings
                 End Select
             Next
         Catch ex As Exception
-
+            gCommModule.pLogger.WriteLine(Surveillance.Logging.LogType.Error, "Error in loadformula:" + ex.Message)
         Finally
             gCommModule.IDB.Schema = "FLIP_SURVEILLANCE"
         End Try
@@ -245,12 +245,12 @@ Partial Public Class FlipAppSettings
     End Sub
 
     Private Sub OMSTabloading()
-        ' Failures are swallowed with no message, so the general fields stay blank.
+        ' Failures show a message, and the general fields stay blank.
         Try
             'Getting the general tab data
             loadgeneralsettings()
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString, MsgBoxStyle.Information, gCommModule.gsTitle)
         End Try
     End Sub
 #Region "RMS Settings Code"
@@ -331,9 +331,8 @@ Partial Public Class FlipAppSettings
                                 Dim products() As String = pair.Split(":")
                                 If exch(1) = products(1) Then
                                     cgdAutoSquareofftimings.SetData(rowcnt, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Product"), products(0))
-                                Else
-                                    cgdAutoSquareofftimings.SetData(rowcnt, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Categorytype"), exch(2))
                                 End If
+                                cgdAutoSquareofftimings.SetData(rowcnt, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Categorytype"), exch(2))
                             Next
                             ' The counter moves only when a row is added. Row 0 is the header, so
                             ' rowcnt stays equal to the row AddItem just created.
@@ -434,7 +433,7 @@ Partial Public Class FlipAppSettings
             For Each r As DataRow In Search.Rows
 
                 ' The key is KEYNAME plus "|" plus MESSAGEFORMATTORMS. A duplicate pair throws,
-                ' and OMSTabloading swallows that, so no field is filled.
+                ' and OMSTabloading shows its message, so no field is filled.
                 dictRMSKeyValues.Add(r("KEYNAME").ToString.Trim + "|" + r("MESSAGEFORMATTORMS"), r("KEYVALUE").ToString.Trim)
 
             Next
