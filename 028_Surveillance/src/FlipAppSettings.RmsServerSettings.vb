@@ -361,7 +361,7 @@ Partial Public Class FlipAppSettings
     ''' <summary>
     ''' When the new row's Exchange is empty or Nothing, the Product, Productid and Categorytype
     ''' drop-down lists are cleared. ComboList is a column setting, so this affects every row, not
-    ''' just the new one.
+    ''' just the new one, except the lists fillproducts gave a row of its own.
     ''' </summary>
     Private Sub cgdAutoSquareofftimings_AfterAddRow(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdAutoSquareofftimings.AfterAddRow
         If Not cgdAutoSquareofftimings.GetData(e.Row, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Exchange")) = Nothing Then

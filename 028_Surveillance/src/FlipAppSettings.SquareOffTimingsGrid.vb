@@ -30,13 +30,15 @@ Partial Public Class FlipAppSettings
             strproductname = strproductname.Remove(strproductname.Length - 1)
             productid = productid.Remove(productid.Length - 1)
 
-            ' ComboList is set on the whole column, so every row's Product and Productid lists
-            ' follow the exchange picked last.
+            ' ComboList is set on the whole column and on this row's cells, so a row keeps the
+            ' Product, Productid and Categorytype lists of its own exchange when another row changes exchange.
             Dim col1 As C1.Win.C1FlexGrid.Column = cgdAutoSquareofftimings.ColumnCollection(cgdAutoSquareofftimings.ColumnCollection.IndexOf("Product"))
             col1.ComboList = strproductname
+            cgdAutoSquareofftimings.GetCellRange(row, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Product")).StyleNew.ComboList = strproductname
 
             Dim col2 As C1.Win.C1FlexGrid.Column = cgdAutoSquareofftimings.ColumnCollection(cgdAutoSquareofftimings.ColumnCollection.IndexOf("Productid"))
             col2.ComboList = productid
+            cgdAutoSquareofftimings.GetCellRange(row, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Productid")).StyleNew.ComboList = productid
 
 
             Dim column As C1.Win.C1FlexGrid.Column = cgdAutoSquareofftimings.ColumnCollection(cgdAutoSquareofftimings.ColumnCollection.IndexOf("Categorytype"))
@@ -58,6 +60,7 @@ Partial Public Class FlipAppSettings
             End If
             ' For an empty exchange cmt stays "", which clears the category list.
             column.ComboList = cmt
+            cgdAutoSquareofftimings.GetCellRange(row, cgdAutoSquareofftimings.ColumnCollection.IndexOf("Categorytype")).StyleNew.ComboList = cmt
         Catch ex As Exception
 
         End Try
