@@ -159,6 +159,7 @@ Partial Public Class FlipAppSettings
                         Catch ex As Exception
                             gCommModule.HandleExecption(ex.Message)
                         Finally
+                            gCommModule.IDB.Schema = strsschemaa.TrimEnd("_"c, "."c)
 
                         End Try
                     End If
@@ -302,7 +303,7 @@ Partial Public Class FlipAppSettings
                         Next
 
                     Else
-                        If arykey.Length = 1 Then
+                        If arykey.Length = 1 AndAlso dictkeyvalue.ContainsKey(strkey) Then
                             val += "+" + dictkeyvalue(strkey)
                         End If
                     End If
