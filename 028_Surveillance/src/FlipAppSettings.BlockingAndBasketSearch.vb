@@ -335,6 +335,7 @@ Partial Public Class FlipAppSettings
             cgdseclist.ColumnCollection(5).Visible = False
             cgdseclist.ColumnCollection(3).AllowEditing = False
         Catch ex As Exception
+            MsgBox(ex.Message.ToString(), MsgBoxStyle.Information, gsTitle)
         End Try
     End Sub
 
