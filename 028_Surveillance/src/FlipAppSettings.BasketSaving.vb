@@ -111,6 +111,7 @@ Partial Public Class FlipAppSettings
             FillBasketData(iDT)
         Catch ex As Exception
             IDB.Schema = "FLIP_SURVEILLANCE"
+            MessageBox.Show("Basket loading failed", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
         End Try
 
     End Sub
@@ -119,7 +120,7 @@ Partial Public Class FlipAppSettings
     ''' </summary>
     Private Sub FillBasketData(ByVal basketdata As DataTable)
         Try
-            Dim margin As String
+            Dim margin As String = ""
             cgdbasketsecuritylst.Rows = 1
             For Each row As DataRow In basketdata.Rows
                 Dim r1 = cgdbasketsecuritylst.AddItem("")
@@ -133,7 +134,7 @@ Partial Public Class FlipAppSettings
                 r1("SecurityCode") = row("SecurityCode") & ""
                 ' Only the MARGINFLAG of the last row read is kept. "1" checks the scrip-margin
                 ' box; any other value clears it.
-                margin = CType(row("MARGINFLAG"), String)
+                margin = row("MARGINFLAG") & ""
             Next
             If margin.Equals("1") Then
                 chk_scripmgn.Checked = True
@@ -141,7 +142,7 @@ Partial Public Class FlipAppSettings
                 chk_scripmgn.Checked = False
             End If
         Catch ex As Exception
-
+            MessageBox.Show("Basket loading failed", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
         End Try
 
     End Sub
@@ -210,13 +211,18 @@ Partial Public Class FlipAppSettings
                 IDB.Schema = "FLIP_SURVEILLANCE"
                 ' Every returned row is reported. Any FLAG other than "SUCCESS" is shown to the
                 ' user as the message.
+                Dim mapsavefailed As Boolean = False
                 For Each row As DataRow In iDT.Rows
                     If row("FLAG") = "SUCCESS" Then
                         MessageBox.Show("Basket saved successfully", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     Else
+                        mapsavefailed = True
                         MessageBox.Show(row("FLAG"), "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     End If
                 Next
+                If mapsavefailed Then
+                    Exit Sub
+                End If
                 If chkModifyprocess.Checked = True Then
                     Saveprocesses()
                 End If
@@ -288,7 +294,7 @@ Partial Public Class FlipAppSettings
                 Exit Sub
             End If
             ' "<<New basket>>" is the placeholder entry and is refused as a basket name.
-            If cmb_basket.Text = "" Or cmb_basket.Text = "<<New basket>>" Then
+            If cmb_basket.Text.Trim() = "" Or cmb_basket.Text = "<<New basket>>" Then
                 MessageBox.Show("Please specify the name of basket", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 Exit Sub
             End If
