@@ -225,6 +225,7 @@ Partial Public Class frmAdminModule
                     MsgBox("Please select an image File to upload ...", MsgBoxStyle.Information)
                 Else
                     Dim ServerImage As Bitmap = New Bitmap(FLName)
+                    ServerImage.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -251,7 +252,7 @@ Partial Public Class frmAdminModule
                 objDS = IDB.GetDS(oDBC)
                 FillDetails(objDS, True)
             Catch ex As Exception
-
+                HandleExecption(ex.Message & " :: " & ex.Source & " ::Sub btnApply_Click... ")
             End Try
 
         Else
@@ -302,7 +303,7 @@ Partial Public Class frmAdminModule
                 Next
             End If
         Catch ex As Exception
-
+            HandleExecption(ex.Message & " :: " & ex.Source & " ::Function AddOtherParents... ")
         End Try
     End Function
 
