@@ -115,9 +115,8 @@ Public Class Logger
 
         Try
 
-            Threading.Monitor.Enter(WritelogQ)
+            SyncLock WritelogQ
             WritelogQ.Enqueue(m)
-            Threading.Monitor.Exit(WritelogQ)
 
             ' A live worker is sleeping or busy. Interrupt wakes it, or makes its next Sleep throw
             ' at once, so it picks up the new message.
@@ -129,7 +128,9 @@ Public Class Logger
             End If
 
             LogMsgQThread = New Threading.Thread(AddressOf WriteLogLine)
+            LogMsgQThread.IsBackground = True
             LogMsgQThread.Start()
+            End SyncLock
         Catch ex As Exception
             MessageBox.Show(ex.StackTrace.ToString)
         End Try
@@ -138,13 +139,18 @@ Public Class Logger
     Public Sub WriteLogLine()
         Do
             Try
-                If WritelogQ.Count < 1 Then
+                Dim isEmpty As Boolean
+                SyncLock WritelogQ
+                    isEmpty = WritelogQ.Count < 1
+                End SyncLock
+                If isEmpty Then
                     ' Sleeps until WriteLine interrupts it; the resulting
                     ' ThreadInterruptedException is caught and the loop starts over.
                     Threading.Thread.Sleep(System.Threading.Timeout.Infinite)
                 End If
                 ' Peek rather than Dequeue, so a message whose write fails stays at the head and
                 ' is retried on the next pass.
+                SyncLock WritelogQ
                 Dim m As LogMsg = WritelogQ.Peek
                 Dim dt As Date = DateTime.Now.Add(dtNow)
                 ' The time uses a 12-hour clock with AM/PM and no date; the date comes only from
@@ -162,10 +168,9 @@ Public Class Logger
                 msg &= m.L_Msg
 
                 If _writelog(msg) = True Then
-                    Threading.Monitor.Enter(WritelogQ)
                     WritelogQ.Dequeue()
-                    Threading.Monitor.Exit(WritelogQ)
                 End If
+                End SyncLock
             Catch ex As Threading.ThreadInterruptedException
 
             Catch ex As Exception
