@@ -113,14 +113,15 @@ Public Class SurvLogger
         Try
             SyncLock WritelogQ
                 WritelogQ.Enqueue(log)
-            End SyncLock
 
-            If LogMsgQThread IsNot Nothing AndAlso LogMsgQThread.IsAlive Then
-                LogMsgQThread.Interrupt()
-            Else
-                LogMsgQThread = New Thread(AddressOf Me.WriteLogLine)
-                LogMsgQThread.Start()
-            End If
+                If LogMsgQThread IsNot Nothing AndAlso LogMsgQThread.IsAlive Then
+                    LogMsgQThread.Interrupt()
+                Else
+                    LogMsgQThread = New Thread(AddressOf Me.WriteLogLine)
+                    LogMsgQThread.IsBackground = True
+                    LogMsgQThread.Start()
+                End If
+            End SyncLock
 
         Catch ex As Exception
             MessageBox.Show(ex.StackTrace.ToString())
@@ -134,11 +135,17 @@ Public Class SurvLogger
     Public Sub WriteLogLine()
         While (True)
             Try
-                If WritelogQ.Count < 1 Then
+                Dim isEmpty As Boolean
+                SyncLock WritelogQ
+                    isEmpty = WritelogQ.Count < 1
+                End SyncLock
+                If isEmpty Then
                     Thread.Sleep(Timeout.Infinite)
                 End If
 
-                Dim log As SurvLogMsg = WritelogQ.Peek()
+                Dim log As SurvLogMsg
+                SyncLock WritelogQ
+                    log = WritelogQ.Peek()
 
                 ' The time is taken when the line is written, not when it was queued. It uses a
                 ' 12-hour clock with AM/PM.
@@ -159,10 +166,9 @@ Public Class SurvLogger
                 strTime += log.L_Msg
 
                 If _writelog(strTime) = True Then
-                    SyncLock WritelogQ
-                        WritelogQ.Dequeue()
-                    End SyncLock
+                    WritelogQ.Dequeue()
                 End If
+                End SyncLock
             Catch ex As ThreadInterruptedException
             Catch ex As Exception
             End Try
@@ -220,6 +226,13 @@ Public Class SurvLogger
             sw.Close()
         Catch
             Return False
+        Finally
+            If sw IsNot Nothing Then
+                Try
+                    sw.Close()
+                Catch
+                End Try
+            End If
         End Try
         Return True
     End Function
