@@ -49,6 +49,7 @@ Partial Public Class SurMessageListner
             destination = gCommModule.session.GetTopic(Subject)
             listener = gCommModule.session.CreateConsumer(destination)
             AddHandler listener.Listener, AddressOf OnActiveMqMessageReceived
+            Return True
         Catch ex As Exception
             Throw ex
         End Try
