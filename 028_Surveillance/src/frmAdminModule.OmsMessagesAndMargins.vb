@@ -67,8 +67,8 @@ Partial Public Class frmAdminModule
     ''' </summary>
     Private Sub cgdTradableExchanges_AfterScroll(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RangeEventArgs) Handles cgdTradableExchanges.AfterScroll
         chkMinOrdVal.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MinOrdVal").Left + 91, 78)
-        chkMaxOrdVal.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdVal").Left + 90, 78)
-        chkMaxOrderQty.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdQty").Left + 60, 78)
+        chkMaxOrdVal.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdVal").Left + 94, 78)
+        chkMaxOrderQty.Location = New Point(cgdTradableExchanges.ColumnCollection.Item("MaxOrdQty").Left + 70, 78)
 
 
     End Sub
@@ -419,13 +419,13 @@ Partial Public Class frmAdminModule
     End Sub
 
     ''' <summary>
-    ''' And binds tighter than Or, so the prompt shows when recovery is "0" whatever flat holds, or
+    ''' And binds tighter than Or, so the prompt shows when recovery is "0" whatever number flat holds, or
     ''' when recovery is blank and flat is non-zero. Both sides of Or are always evaluated. 6 is the
     ''' Yes result.
     ''' </summary>
     Private Sub txtFlat_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFlat.Leave
         Dim intDialogResult As Int32
-        If txtFlat.Text <> "" Then
+        If txtFlat.Text <> "" AndAlso txtFlat.Text <> "." Then
             If txtRecovery.Text = "0" Or txtRecovery.Text.Trim = "" And CDbl(txtFlat.Text) <> 0 Then
                 intDialogResult = MessageBox.Show("Recovery field is empty. Do you want to assign flat?", "Data Required", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 If intDialogResult = 6 Then
