@@ -157,7 +157,7 @@ Partial Public Class frmAdminModule
 
                 lintcntr = lintcntr + 1
             Next
-            Me.cgdDPDetails.Enabled = False
+            Me.cgdBankDetails.Enabled = False
         Catch ex As Exception
             gCommModule.HandleExecption(ex.Message + " :: " + ex.Source + " ::Sub FillUserDetails... ")
         End Try
