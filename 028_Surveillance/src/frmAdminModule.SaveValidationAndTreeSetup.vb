@@ -194,7 +194,7 @@ Partial Public Class frmAdminModule
                 parentUser = strParentUsers
                 ' An empty zonal manager makes the return value empty. The parentDealers and
                 ' parentUser fields are still filled.
-                If ldtParDealers.Rows(0)("zonalmanager") = "" Or ldtParDealers.Rows(0)("zonalmanager") Is Nothing Then
+                If IsDBNull(ldtParDealers.Rows(0)("zonalmanager")) OrElse ldtParDealers.Rows(0)("zonalmanager") Is Nothing OrElse ldtParDealers.Rows(0)("zonalmanager") = "" Then
                     strParentUsers = ""
                 End If
             End If
@@ -273,7 +273,7 @@ Partial Public Class frmAdminModule
                 End If
             Next
         Next
-        Return lobjTreeNode
+        Return iChildNode
     End Function
 
     Private Sub InitialiseTreeView(ByVal TabName As String)
@@ -504,8 +504,8 @@ Partial Public Class frmAdminModule
                 If gCommModule.giRoleID < 20 Then
                     If psButtonFlag = "E" Then Exit Try
                     Dim iNode As TreeNode = tvwUsers.GetNodeAt(e.X, e.Y)
-                    iNode.BackColor = Color.Transparent
                     If IsNothing(iNode) Then Exit Try
+                    iNode.BackColor = Color.Transparent
                     If gCommModule.gsAccessRights <> "NOACCESS" Then
                         ShowPopUp(iNode, New Point(e.X, e.Y))
                     End If
