@@ -37,9 +37,11 @@ Partial Public Class frmAdminModule
                         pobjDB.InsertSQLToDT(psExecuteDML, "Query", "")
                         psQueryExecuteResult = GetSingleFieldString("SpRenameUser", "p_UserCode", CStr(lobjActive.Tag.Usercode), "p_UserName", UCase(e.Label.Trim))
                         ' The confirmation appears only when the result text contains SUCCESS; any
-                        ' other result gives no message and leaves the edited label in place.
+                        ' other result gives no message and restores the old label.
                         If InStr(psQueryExecuteResult, "SUCCESS") > 0 Then
                             MsgBox("Renamed Successfully..", MsgBoxStyle.Information)
+                        Else
+                            e.CancelEdit = True
                         End If
                     Else
                         MsgBox("UserName Already Exists..", MsgBoxStyle.Information)
@@ -55,6 +57,8 @@ Partial Public Class frmAdminModule
                         psQueryExecuteResult = GetSingleFieldString("SpRenameRole", "p_Role", CStr(lobjActive.Tag.UserGroup), "p_RoleName", UCase(e.Label.Trim))
                         If InStr(psQueryExecuteResult, "SUCCESS") > 0 Then
                             MsgBox("Renamed Successfully..", MsgBoxStyle.Information)
+                        Else
+                            e.CancelEdit = True
                         End If
                     Else
                         MsgBox("RoleName Already Exists..", MsgBoxStyle.Information)
