@@ -21,7 +21,7 @@ Partial Public Class frmAdminModule
             Dim llngStartId As Long
 
 
-            If tabUserRights.SelectedTab.Name = "tabGeoArea" Then Exit Sub
+            If tabUserRights.SelectedTab.Name = "tabGeoArea" Then Exit Try
             ' Tag is read late-bound, so a node whose Tag has no UserGroup member throws at run
             ' time and ends up in the Catch below.
             If e.Node.Level >= 1 Then
@@ -172,7 +172,7 @@ Partial Public Class frmAdminModule
                     For Each dr In dt.Rows
                         lobjChildNode = New TreeNode
                         lobjChildNode.Text = StrConv(dr.Item("UserCode"), VbStrConv.Uppercase)
-                        lobjChildNode.Tag = New User(dr.Item("UserCode"), dr.Item("UserName"), dr.Item("RoleId"), "CORPORATEDEALER", dr.Item("RoleLevel"), "", "", " ")
+                        lobjChildNode.Tag = New User(dr.Item("UserCode"), dr.Item("UserName"), dr.Item("RoleId"), "RESEARCHUSERS", dr.Item("RoleLevel"), "", "", " ")
                         lobjChildNode.ImageIndex = 2
                         lobjChildNode.SelectedImageIndex = 2
                         e.Node.Nodes.Add(lobjChildNode)
