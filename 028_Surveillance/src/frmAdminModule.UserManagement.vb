@@ -294,7 +294,7 @@ Partial Public Class frmAdminModule
             cgdTradableExchanges(lI, "ITCLIENT") = False
             cgdTradableExchanges(lI, "MinOrdVal") = 0
             ' Stored value is divided by 100000 for display, e.g. 2500000 shows as 25.
-            cgdTradableExchanges(lI, "MaxOrdVal") = IIf(ldrow("V.MAXIMUMORDERVALUE") Is Nothing, 0, ldrow("V.MAXIMUMORDERVALUE")) / 100000
+            cgdTradableExchanges(lI, "MaxOrdVal") = IIf(IsDBNull(ldrow("V.MAXIMUMORDERVALUE")), 0, ldrow("V.MAXIMUMORDERVALUE")) / 100000
             cgdTradableExchanges(lI, "MaxOrdQty") = ldrow("V.MAXIMUMORDERQTY")
             cgdTradableExchanges(lI, "Platinum") = False
             cgdTradableExchanges(lI, "FUTBUY") = False
