@@ -148,7 +148,7 @@ Partial Public Class frmAdminModule
         If Not String.IsNullOrEmpty(UserRow("MobileClient").ToString().Trim()) Then
             chkMobileClient.Checked = CBool(UserRow("MobileClient") & "")
         End If
-        If UserRow("ITCLIENT") = 1 Then
+        If Val(UserRow("ITCLIENT") & "") = 1 Then
             chkITClient.Checked = True
         Else
             chkITClient.Checked = False
@@ -206,7 +206,7 @@ Partial Public Class frmAdminModule
         If Not String.IsNullOrEmpty(UserRow("SecWiseMarginCheckReq").ToString().Trim()) Then
             chkSecwiseMarginChk.Checked = CBool(UserRow("SecWiseMarginCheckReq") & "")
         Else
-            chkVenueWiseMarginChk.Checked = False
+            chkSecwiseMarginChk.Checked = False
         End If
         If Not String.IsNullOrEmpty(UserRow("FLIPTHICK").ToString().Trim()) Then
             If UserRow("FLIPTHICK") = 1 Then
@@ -239,7 +239,7 @@ Partial Public Class frmAdminModule
         If Not String.IsNullOrEmpty(UserRow("COLLATERALTYPE").ToString().Trim()) Then
             If UserRow("COLLATERALTYPE") > 0 Then
                 chkCollateralFactor.Checked = True
-                txtFixedMargin.Text = Convert.ToDecimal(UserRow("COLLATERALFIXEDMARGIN")).ToString("0.00")
+                txtFixedMargin.Text = Convert.ToDecimal(IIf(String.IsNullOrEmpty(UserRow("COLLATERALFIXEDMARGIN").ToString()), 0, UserRow("COLLATERALFIXEDMARGIN"))).ToString("0.00")
                 txtFixedMargin.Enabled = True
                 ' Outside view mode, an existing collateral setting is locked, so it cannot be
                 ' changed in that mode.
@@ -277,7 +277,7 @@ Partial Public Class frmAdminModule
                 ' 0.25 shows as 25.00.
                 txtFlat.Text = (Convert.ToDecimal(UserRow("COLLATERALFLATPCT")) * 100).ToString("0.00")
                 txtRecovery.Text = (Convert.ToDecimal(UserRow("COLLATERALRECOVERYPCT")) * 100).ToString("0.00")
-                If UserRow("UNSETTLEDFLAG") = 1 Then
+                If Val(UserRow("UNSETTLEDFLAG") & "") = 1 Then
                     chkUnSettled.Checked = True
                 Else
                     chkUnSettled.Checked = False
@@ -320,8 +320,8 @@ Partial Public Class frmAdminModule
         ' This runs after the collateral type blocks. A type of 0 with a fixed margin above zero
         ' is shown as fixed-margin collateral, overriding the unchecked state set for type 0
         ' above.
-        If (Convert.ToDecimal(IIf(String.IsNullOrEmpty(UserRow("COLLATERALFIXEDMARGIN")), 0, UserRow("COLLATERALFIXEDMARGIN"))) > 0 _
-            And UserRow("COLLATERALTYPE") = 0) Then
+        If (Convert.ToDecimal(IIf(String.IsNullOrEmpty(UserRow("COLLATERALFIXEDMARGIN").ToString()), 0, UserRow("COLLATERALFIXEDMARGIN"))) > 0 _
+            AndAlso UserRow("COLLATERALTYPE") = 0) Then
             chkCollateralFactor.Checked = True
             txtFixedMargin.Text = Convert.ToDecimal(UserRow("COLLATERALFIXEDMARGIN")).ToString("0.00")
             radFixedMargin.Checked = True
