@@ -510,6 +510,7 @@ Partial Public Class frmAdminModule
 
         For Each strMsg In Strarr
 
+            count = False
             If Not strMsg = "" Then
                 For Each tmp As String In listparentUsers.Items
                     If tmp.Trim.ToUpper = strMsg.ToString Then
