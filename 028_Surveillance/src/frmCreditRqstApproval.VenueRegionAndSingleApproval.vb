@@ -156,7 +156,7 @@ Partial Public Class frmCreditRqstApproval
                 ' drops the message.
                 Dim Region As String = strRegion.Split("|")(0)
                 strRegion = strRegion.Split("|")(1)
-                Dim RegionId As String = strRegion.Substring(0, strRegion.Length)
+                Dim RegionId As String = strRegion.Replace(vbNullChar, "")
                 strRegion = strRegion.Replace(vbNullChar, "")
                 ' Quoted to match the quoted names used for the region filter, so that one region
                 ' name inside another does not match.
@@ -204,7 +204,6 @@ Partial Public Class frmCreditRqstApproval
                         Dim Str As String
                         For Each Str In ReqData.Split("|")
                             Products = Str.Split(",")
-                            flag = True
 
                             Dim productvalue As String = Products(0)
                             For Each PID As String In m_Product.Keys
@@ -214,6 +213,7 @@ Partial Public Class frmCreditRqstApproval
 
                                     Row("Producttype") = PID
                                     If Double.TryParse(Products(1), dblRequestedAccount) Then
+                                        flag = True
                                         ' Stored as a positive amount. The sign only sets TYPE
                                         ' below, so "X,-5000" gives 5000 with TYPE "P".
                                         Row("Requested Amount") = Math.Abs(dblRequestedAccount)
@@ -287,7 +287,7 @@ Partial Public Class frmCreditRqstApproval
                             For Each CROId As KeyValuePair(Of Short, Short) In pdReqColIndex
                                 If Row(CROId.Value).Equals(DBNull.Value) Then
 
-                                ElseIf Row(CROId.Value).Equals(0) Then
+                                ElseIf Row(CROId.Value).Equals(0.0) Then
 
                                 Else
                                     bodyText.Append(" ")
