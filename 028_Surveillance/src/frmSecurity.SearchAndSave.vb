@@ -192,6 +192,8 @@ Partial Class frmSecurity
                     ' Cancel is set after the update is sent, so the handler takes no further save
                     ' step for this tab.
                     e.Cancel = True
+                Else
+                    e.Cancel = True
                 End If
 
             ElseIf tabSecurity.SelectedTab.Name = "tpgAllowdeniedsecuritytrading" Then
@@ -287,7 +289,7 @@ Partial Class frmSecurity
             MessageBox.Show("Data Updated Successfully", "Updated", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
-            HandleError(ex)
+            Throw
         End Try
     End Sub
 
