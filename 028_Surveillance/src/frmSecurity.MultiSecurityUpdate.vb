@@ -356,10 +356,10 @@ Partial Public Class frmSecurity
                     ' For every venue except DGCX, the TotalMargin cell loaded above is replaced
                     ' with VarMargin plus AddBrokerMgn, so 20 and 5 show as 25. DGCX rows show 0.
                     dblVarMargin = 0
-                    dblVarMargin = (ldr.Item("VARMGN") & "")
+                    dblVarMargin = IIf(ldr.Item("VARMGN") Is DBNull.Value, 0, ldr.Item("VARMGN") & "")
 
                     dblAddBrokerMgn = 0
-                    dblAddBrokerMgn = (ldr.Item("AddBrokerMgn") & "")
+                    dblAddBrokerMgn = IIf(ldr.Item("AddBrokerMgn") Is DBNull.Value, 0, ldr.Item("AddBrokerMgn") & "")
                     If ldr.Item("VENUECODE").ToString.Trim <> "DGCX" Then
                         dblTotalMargin = dblVarMargin + dblAddBrokerMgn
 
