@@ -88,7 +88,7 @@ Partial Public Class frmSecurity
                     ' Row 0 is the header row, so copying starts at row 1 and covers every data
                     ' row, including the edited one.
                     For i = 1 To cgdSecurity.Rows - 1
-                        cgdSecurity.Item(i, colName) = dt.ToString("h:MM:ss tt")
+                        cgdSecurity.Item(i, colName) = dt.ToString("h:mm:ss tt")
                     Next
                 End If
             Else
@@ -140,7 +140,7 @@ Partial Public Class frmSecurity
                 Dim i As Integer
                 For i = 1 To cgdSecurity.Rows - 1
                     If colName.Equals("SessionEndTime") Then
-                        cgdSecurity.Item(i, colName) = dt.ToString("h:MM:ss tt")
+                        cgdSecurity.Item(i, colName) = dt.ToString("h:mm:ss tt")
                     ElseIf colName.Equals("SecStat") Then
                         cgdSecurity.Item(i, colName) = Rvalue
                     End If
@@ -311,7 +311,7 @@ Partial Public Class frmSecurity
                     .AddParam("p_Securitycode", Symbol, DbType.String)
                     .AddParam("p_Scripcode", obj.txtScripCode.Text.Trim, DbType.String)
                     .AddParam("p_Instrumenttype", obj.cmbInstType.SelectedItem.ToString(), DbType.String)
-                    .AddParam("p_Strikeprice", 0, DbType.Int32)
+                    .AddParam("p_Strikeprice", Strike, DbType.Int32)
                     .AddParam("p_ExpirationDate", ExpDate, DbType.String)
                     .AddParam("p_Callput", optCP, DbType.String)
                     .AddParam("p_Style", optSTYLE, DbType.String)
