@@ -396,8 +396,10 @@ Partial Public Class frmSecurity
             frmall.Icon = Me.Icon
             ' This runs modally, so this screen waits until the list is closed.
             frmall.ShowDialog()
+            frmall.Dispose()
             frmall = Nothing
         Catch ex As Exception
+            If frmall IsNot Nothing Then frmall.Dispose()
             frmall = Nothing
             gCommModule.pLogger.WriteLine(LogType.Error, "Error in Button6_Click() infrm security:" + ex.Message)
         End Try
