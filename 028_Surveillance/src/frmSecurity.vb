@@ -366,9 +366,9 @@ Partial Public Class frmSecurity
             e.Cancel = True
             Exit Sub
         Catch ex As Exception
-            ' Failures are only logged. The user gets no message, and some deletes may already
-            ' have run.
+            ' Failures are logged and shown to the user. Some deletes may already have run.
             gCommModule.pLogger.WriteLine(LogType.Error, "Error in frmallowtrading in btnDeleteAll_Click():" + ex.Message)
+            Message.Message.HandleError(ex)
         End Try
     End Sub
 
@@ -400,7 +400,7 @@ Partial Public Class frmSecurity
             txtDailyPriceRange.Text = e.Result.Item("DailyPriceRange") & ""
             ' The stored haircut is a fraction shown here as a percentage with two decimals, so
             ' 0.125 shows as "12.50".
-            If e.Result("HAIRCUTPERCENTAGE") IsNot Nothing Then
+            If e.Result("HAIRCUTPERCENTAGE") IsNot Nothing AndAlso Not IsDBNull(e.Result("HAIRCUTPERCENTAGE")) Then
                 txtCollatteralPercentage.Text = (Convert.ToDecimal(e.Result.Item("HAIRCUTPERCENTAGE") & "") * 100).ToString("0.00")
             End If
 
