@@ -103,6 +103,7 @@ Public Class gDBClass
             pobjcom.CommandText = lsSQL
             ' The reader stays open for the caller, who must close it before the connection can
             ' run another command.
+            pObjDR = Nothing
             pObjDR = pobjcom.ExecuteReader
 
             Return pObjDR
@@ -322,8 +323,8 @@ Public Class gDBClass
                             gsServiceURLOrConnectionString = "SERVER=(DESCRIPTION=(ADDRESS=(PROTOCOL=TCP)(HOST=" + StrServerArr(0).Trim.ToString + ")(PORT=" + StrPortNoArr(0).Trim.ToString + "))(ADDRESS=(PROTOCOL=TCP)(HOST=" + StrServerArr(1).Trim.ToString + ")(PORT=" + StrPortNoArr(1).Trim.ToString + "))(CONNECT_DATA=(SERVER = DEDICATED)(SERVICE_NAME=" + My.MySettings.Default.Database + ")(FAILOVER_MODE =(TYPE = SELECT)(METHOD = BASIC)(RETRIES = 180)(DELAY = 5))));uid=" + My.MySettings.Default.UserID + ";pwd=" + My.MySettings.Default.Password + ";"
                         End If
                     Else
-                        ' With a single entry, the raw Server and DBPortNo settings go in unsplit.
-                        gsServiceURLOrConnectionString = "SERVER=(DESCRIPTION=(ADDRESS=(PROTOCOL=TCP)(HOST=" + My.MySettings.Default.Server + ")(PORT=" + My.Settings.DBPortNo + "))(CONNECT_DATA=(SERVICE_NAME=" + My.MySettings.Default.Database + ")));uid=" + My.MySettings.Default.UserID + ";pwd=" + My.MySettings.Default.Password + ";"
+                        ' Otherwise only the first entry of the Server and DBPortNo settings is used.
+                        gsServiceURLOrConnectionString = "SERVER=(DESCRIPTION=(ADDRESS=(PROTOCOL=TCP)(HOST=" + StrServerArr(0).Trim + ")(PORT=" + StrPortNoArr(0).Trim + "))(CONNECT_DATA=(SERVICE_NAME=" + My.MySettings.Default.Database + ")));uid=" + My.MySettings.Default.UserID + ";pwd=" + My.MySettings.Default.Password + ";"
                     End If
 
                 Else
@@ -359,6 +360,7 @@ Public Class gDBClass
             Dim lDTBranches As New DataTable
 
             lDTBranches = GetDT("Select AgentRef from Agents (nolock) Where IsBranch = 'Y' Order By AgentRef")
+            If lDTBranches Is Nothing Then lDTBranches = New DataTable
             For Each lDRW As DataRow In lDTBranches.Rows
                 Dim lDR As DataRow = gObjDTQuerys.NewRow
                 ' The DML is stored as a quoted string literal with its quotes doubled. Updated
@@ -431,9 +433,8 @@ Public Class gDBClass
             If ds.Tables(0).Rows.Count > 0 Then
                 For Each dr In ds.Tables(0).Rows
                     ts = Trim(dr(0) & "")
-                    ' Only the database value is upper-cased, so StrVal finds a match only when it
-                    ' is already in upper case.
-                    If ts.ToUpper.Trim = StrVal.Trim Then
+                    ' Both values are upper-cased, so the match ignores case.
+                    If ts.ToUpper.Trim = StrVal.Trim.ToUpper Then
                         Retval = False
                         ' Exit Try jumps straight to the Return with Retval False.
                         Exit Try
@@ -448,8 +449,8 @@ Public Class gDBClass
             ds.Dispose()
             lobjcmd = Nothing
         Catch ex As Exception
-            ds.Dispose()
-            Retval = ""
+            If ds IsNot Nothing Then ds.Dispose()
+            Retval = False
 
         End Try
         Return Retval
