@@ -1047,12 +1047,12 @@ Namespace C1.Win.C1FlexGrid
                 Return True
             End If
             Dim ed As Control
+            Dim list As String = If(CellAt(row, col, False)?.Style?.ComboList, column.ComboList)
             If column.Editor IsNot Nothing Then
                 ed = column.Editor
                 _editorParent = ed.Parent
-            ElseIf column.ComboList <> "" AndAlso column.ComboList <> "..." Then
+            ElseIf list <> "" AndAlso list <> "..." Then
                 Dim cb As New ComboBox()
-                Dim list As String = column.ComboList
                 cb.DropDownStyle = If(list.StartsWith("|"), ComboBoxStyle.DropDown, ComboBoxStyle.DropDownList)
                 For Each item As String In list.TrimStart("|"c).Split("|"c)
                     cb.Items.Add(item)

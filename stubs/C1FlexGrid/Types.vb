@@ -137,6 +137,7 @@ Namespace C1.Win.C1FlexGrid
         Private _display As DisplayEnum?
         Private _wordWrap As Boolean?
         Friend Grid As C1FlexGridBase
+        Public ComboList As String
 
         Public Sub New(ByVal name As String)
             _name = name
