@@ -8,7 +8,8 @@ Namespace Surveillance028
     ''' User Settings (frmAdminModule) from the program's Master menu, with the program's toolbar,
     ''' against MariaDB (db/12_user_admin.sql): Add with no node chosen, a dealer added under a branch
     ''' (its location picked), modified and deleted from its right-click item, a required field left
-    ''' empty, a user found with Find and deleted from the toolbar, a user found with Find and modified, the screen closed.
+    ''' empty, a user found with Find and deleted from the toolbar, a user found with Find and modified (its flat
+    ''' collateral box left with only a dot), the screen closed.
     ''' </summary>
     Public Class AdminModuleTests
 
@@ -127,6 +128,12 @@ Namespace Surveillance028
                 ClickToolbar(bar.tsBtnFind)
                 Assert.Equal("TRADER ONE", Field(Of TextBox)(frm, "txtUserName").Text)
                 ClickToolbar(bar.tsBtnModify)
+                ' collateral by flat, the flat box left with only a dot in it: nothing asked, no error
+                Field(Of CheckBox)(frm, "chkCollateralFactor").Checked = True
+                Field(Of RadioButton)(frm, "radFlat").Checked = True
+                Field(Of TextBox)(frm, "txtFlat").Text = "."
+                GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Field(Of TextBox)(frm, "txtFlat"), {EventArgs.Empty})
+                Field(Of CheckBox)(frm, "chkCollateralFactor").Checked = False
                 Field(Of TextBox)(frm, "txtCity").Text = "PUNE"
                 ClickToolbar(bar.tsBtnSave)
                 Assert.Equal("40|PUNE", CStr(Sql("SELECT CONCAT(RoleId,'|',City) FROM Users WHERE UserCode='trader1'")))
