@@ -118,15 +118,19 @@ Namespace Surveillance028
                     Dim frm As Form = Open(main)
                     conn.Start()
                     Dim oms As Apache.NMS.ISession = conn.CreateSession()
-                    Dim msg As Apache.NMS.IMessage = oms.CreateMapMessage()
-                    Dim props() As String = {"Region", "40|R1", "CRRequest", "1,2500", "ReqId", "7201", "ReqTime", Now.ToString(),
-                        "OrderingUserCode", "CL7201", "EnteringUserCode", "dealer1", "RequesterRemarks", "urgent", "ChequeBounce", "N",
-                        "PendingCheque", "N", "Noofreq", "1", "ClientType", "CLI-RETAIL"}
-                    For i As Integer = 0 To props.Length - 1 Step 2
-                        msg.Properties.SetString(props(i), props(i + 1))
+                    Dim producer As Apache.NMS.IMessageProducer = oms.CreateProducer(oms.GetTopic(MainWindow.CreditRequestTopic))
+                    For Each req As String() In {New String() {"7202", "9,700"}, New String() {"7201", "1,2500"}}   ' 9 is no product: no row for 7202
+                        Dim msg As Apache.NMS.IMessage = oms.CreateMapMessage()
+                        Dim props() As String = {"Region", "40|R1", "CRRequest", req(1), "ReqId", req(0), "ReqTime", Now.ToString(),
+                            "OrderingUserCode", "CL" & req(0), "EnteringUserCode", "dealer1", "RequesterRemarks", "urgent", "ChequeBounce", "N",
+                            "PendingCheque", "N", "Noofreq", "1", "ClientType", "CLI-RETAIL"}
+                        For i As Integer = 0 To props.Length - 1 Step 2
+                            msg.Properties.SetString(props(i), props(i + 1))
+                        Next
+                        producer.Send(msg)
                     Next
-                    oms.CreateProducer(oms.GetTopic(MainWindow.CreditRequestTopic)).Send(msg)
                     Wait(Function() RowOf(frm, 7201) >= 0)
+                    Assert.Equal(-1, RowOf(frm, 7202))
                     Assert.Equal("CNC", Cell(frm, 7201, "ProductType"))
                     Assert.Equal(2500.0, CDbl(Cell(frm, 7201, "Requested Amount")))
                     Wait(Function() main.Controls.OfType(Of StatusStrip).First().Items("lblStatus").Text = "CL7201 CNC Amount 2500")
