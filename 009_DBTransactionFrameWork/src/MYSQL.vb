@@ -218,8 +218,10 @@ Public Class MYSQL
         Get
             Dim Connection As MySqlConnection = GetConnection()
             If Connection.State <> ConnectionState.Open Then
+                Connection.Close()
                 Return False
             Else
+                Connection.Close()
                 Return True
             End If
         End Get
