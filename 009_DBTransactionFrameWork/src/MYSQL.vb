@@ -390,7 +390,7 @@ Start:
                 End If
                 Throw New DBException(sqlEx.Number, sqlEx.Message)
             Finally
-                cmdDBCommand.Connection.Close()
+                Connection.Close()
             End Try
         End If
         Return InsertOMSReport(DBCommand)
