@@ -576,10 +576,17 @@ Start:
             DisplayData(cmd)
         End If
         cmd.Connection = GetConnection()
-        cmd.CommandType = CommandType.StoredProcedure
-        ' A procedure that returns no row yields Nothing, which converts to 0.
-        lngRetVal = CType(cmd.ExecuteScalar(), Long)
-        cmd.Connection.Close()
+        Try
+            cmd.CommandType = CommandType.StoredProcedure
+            ' A procedure that returns no row yields Nothing, which converts to 0; a NULL value
+            ' gives 0 too.
+            Dim Scalar As Object = cmd.ExecuteScalar()
+            If Not IsDBNull(Scalar) Then
+                lngRetVal = CType(Scalar, Long)
+            End If
+        Finally
+            cmd.Connection.Close()
+        End Try
         Return lngRetVal
     End Function
 
@@ -591,10 +598,13 @@ Start:
             DisplayData(cmd)
         End If
         cmd.Connection = GetConnection()
-        cmd.CommandType = CommandType.StoredProcedure
-        ' Concatenating with "" turns Nothing or DBNull into an empty string.
-        sRetVal = CType(cmd.ExecuteScalar() & "", String)
-        cmd.Connection.Close()
+        Try
+            cmd.CommandType = CommandType.StoredProcedure
+            ' Concatenating with "" turns Nothing or DBNull into an empty string.
+            sRetVal = CType(cmd.ExecuteScalar() & "", String)
+        Finally
+            cmd.Connection.Close()
+        End Try
         Return sRetVal & ""
     End Function
 
