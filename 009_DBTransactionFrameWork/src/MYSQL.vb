@@ -471,7 +471,7 @@ Start:
         Dim param As MySqlParameter
         sCommandString = "exec " & Command.CommandText & " "
         For Each param In Command.Parameters
-            sCommandString = sCommandString & "@" & param.ParameterName & "="
+            sCommandString = sCommandString & IIf(param.ParameterName.StartsWith("@"), "", "@") & param.ParameterName & "="
             Select Case param.DbType
                 Case DbType.Date, DbType.DateTime
                     If IsDate(param.Value) Then
