@@ -22,6 +22,8 @@ Public Class MySqlPathTests
                    "INSERT INTO T009Order (OrderKey, Batch, Qty) VALUES (OrderKey, Batch, Qty); END")
         db.Execute("CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_T009GetBatch(IN Batch VARCHAR(40)) " &
                    "SELECT OrderKey FROM T009Order o WHERE o.Batch = Batch")
+        db.Execute("CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_T009MaxKey(IN Batch VARCHAR(40)) " &
+                   "SELECT MAX(o.OrderKey) FROM T009Order o WHERE o.Batch = Batch")
         db.Execute("CREATE OR REPLACE PROCEDURE FLIP_SURVEILLANCE_T009KeyOf(IN KeyName VARCHAR(50)) " &
                    "SELECT k.NewKey FROM KeyTable k WHERE k.KeyName = KeyName")
         Return db
@@ -53,5 +55,13 @@ Public Class MySqlPathTests
         Dim keyOf As New DBCommand With {.SPName = "T009KeyOf"}
         keyOf.AddParam("KeyName", "T009Rollback", DbType.String)
         Assert.Equal(0L, IDB.GetSingleLong(keyOf))
+    End Sub
+
+    <Fact>
+    Public Sub GetSingleLongOfANullValueIsZero()
+        ' The highest key of a batch without orders is NULL.
+        Dim maxKey As New DBCommand With {.SPName = "T009MaxKey"}
+        maxKey.AddParam("Batch", Guid.NewGuid().ToString(), DbType.String)
+        Assert.Equal(0L, IDB.GetSingleLong(maxKey))
     End Sub
 End Class
