@@ -29,9 +29,11 @@ Partial Public Class Handler
                 ' Appending "" turns Nothing into an empty string, so an unset or empty
                 ' AccessibleName falls back to the form title.
                 sTmpName = IIf(Not objForm.AccessibleName & "" = "", objForm.AccessibleName, objForm.Text)
-                ' Late bound: the MDI parent must expose sProjectName, and a form without an MDI
-                ' parent fails here.
-                sProjectName = CType(Parent.sProjectName & "", String)
+                ' Late bound: the MDI parent must expose sProjectName; a form without an MDI parent
+                ' keeps the project name already set.
+                If Parent IsNot Nothing Then
+                    sProjectName = CType(Parent.sProjectName & "", String)
+                End If
                 ' When rights are refused, the method returns before any buttons, handlers or
                 ' toolbar wiring are added.
                 If Not GetAccessRights(objForm.Text, sTmpName) Then
