@@ -74,7 +74,7 @@ Public Class HandlerTests
 
     <Fact>
     Public Sub UnlockScreenListsLockedModulesAndUnlocksTheTickedOne()
-        Sql("REPLACE INTO ModuleLock VALUES (1105,1,'otheruser',42,NOW())")
+        Sql("REPLACE INTO ModuleLock VALUES (1105,1,'otheruser',42,NOW()), (1106,1,'otheruser',43,NOW())")
         InProgram(Sub(main, seen)
             ClickMenu(main, "Window", "Unlock Screens")
             Dim frm As Form = main.MdiChildren.First(Function(f) f.Name = "frmUnlockModule")
@@ -83,9 +83,10 @@ Public Class HandlerTests
             Dim row As Integer = Enumerable.Range(1, grd.Rows - 1).First(Function(r) CStr(grd(r, "ModuleName") & "") = "User Settings")
             Assert.Equal("otheruser|Surveillance", grd(row, "User") & "|" & grd(row, "Project"))
             grd(row, "Unlock") = True
+            grd(Enumerable.Range(1, grd.Rows - 1).First(Function(r) CStr(grd(r, "ModuleName") & "") = "Security"), "Unlock") = True   ' two ticked, unlocked in one save
             Ctl(Of Button)(frm, "cmdSave").PerformClick()
             Assert.Equal({"Successfully unlocked"}, seen)
-            Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM ModuleLock WHERE ModuleId=1105")))
+            Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM ModuleLock WHERE ModuleId IN (1105,1106)")))
         End Sub)
     End Sub
 End Class
