@@ -6,7 +6,7 @@ Imports AutoUpdaterLib
 Imports Xunit
 
 Public Class LibUpdateTests
-    Private Const Xml As String = "<Updates><Updater><ExeName>Trade</ExeName><ExeVersion>{0}</ExeVersion><DllVersion>{1}</DllVersion><ReportVersion>1.0.0</ReportVersion>" &
+    Private Const Xml As String = "<Updates><Updater><ExeName>Trade</ExeName><ExeVersion>{0}</ExeVersion><DllVersion>{1}</DllVersion><ReportVersion>1.0.0</ReportVersion><DBVersion>{1}</DBVersion><ScriptZipName>Sql.zip</ScriptZipName>" &
         "<ExeZipName>Exe.zip</ExeZipName><DllZipName>Dll.zip</DllZipName><ReportZipName>Rpt.zip</ReportZipName></Updater><AutoUpdater><AutoUpdaterVersion>1.0</AutoUpdaterVersion></AutoUpdater></Updates>"
 
     ''' <summary>
@@ -14,7 +14,7 @@ Public Class LibUpdateTests
     ''' holding Update.xml at the local versions, and answers the windows it opens: the update
     ''' offer with the given button, any message box with Close.
     ''' </summary>
-    Private Shared Function Run(ByVal serverExe As String, ByVal serverDll As String, ByVal button As String, ByRef exeDir As String) As String
+    Private Shared Function Run(ByVal serverExe As String, ByVal serverDll As String, ByVal button As String, ByRef exeDir As String, Optional ByVal sqlScript As Boolean = False) As String
         Dim web As String = Path.Combine(Path.GetTempPath(), "upd_web_" & Guid.NewGuid.ToString("N"))
         exeDir = Path.Combine(Path.GetTempPath(), "upd_exe_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(web) : Directory.CreateDirectory(exeDir)
@@ -64,7 +64,7 @@ Public Class LibUpdateTests
         Try
             Environment.CurrentDirectory = exeDir
             t.Start()
-            Dim upd As New LibUpdate("http://127.0.0.1:" & port & "/", "Trade", exeDir, "1.0.0.0", "Update", False, "")
+            Dim upd As New LibUpdate("http://127.0.0.1:" & port & "/", "Trade", exeDir, "1.0.0.0", "Update", sqlScript, "")
             upd.ShowSlashStatus = True ' the splash ends every other process of the same name: under Mono, all of mono
             Return upd.UploadLoad()
         Finally
@@ -95,5 +95,14 @@ Public Class LibUpdateTests
         Assert.Equal("False", Run("1.0.0.0", "1.0.0", "BtnUpdateNow", exeDir))
         Assert.Equal("old", File.ReadAllText(Path.Combine(exeDir, "Trade.dll")))
         Assert.False(File.Exists(Path.Combine(exeDir, "Dll.zip")))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateWithTheScriptOptionUpdatesTheExeAndLeavesAnOlderScriptAlone()
+        Dim exeDir As String = Nothing
+        Assert.Equal("Success", Run("1.0.1.0", "0.9.10", "BtnUpdateNow", exeDir, True))
+        Dim ds As New DataSet()
+        ds.ReadXml(Path.Combine(exeDir, "Update.Xml"))
+        Assert.Equal("1.0.0", ds.Tables("Updater").Rows(0)("DBVersion"))
     End Sub
 End Class
