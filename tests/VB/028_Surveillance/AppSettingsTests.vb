@@ -36,6 +36,9 @@ Namespace Surveillance028
                 Ctl(Of Button)(frm, "btnSave").PerformClick()
                 Wait(Function() OmsAdmin().Count >= before + 9)
                 Assert.All(OmsAdmin().Skip(before), Sub(m) Assert.Equal("RMS.UPD.REQ SETTINGSUPD", m))
+                ' the auto square-off page saved before its Fill (no rows) leaves the saves below their schema
+                Ctl(Of TabControl)(frm, "TabControlRMS").SelectedTab = Ctl(Of TabPage)(frm, "TabPageAutosquareoff")
+                Ctl(Of Button)(frm, "btnSave").PerformClick()
                 ' Settings first: it also stores the two MTM keys of the OMS page
                 tree.SelectedNode = tree.Nodes(0).Nodes("NodeSettings")
                 Ctl(Of CheckBox)(frm, "chkTradinginFAOBanned").Checked = banned
@@ -48,7 +51,8 @@ Namespace Surveillance028
                 Ctl(Of CheckBox)(frm, "chkincludeMTM").Checked = True
                 Ctl(Of RadioButton)(frm, "rbRMS").Checked = True
                 Ctl(Of Button)(frm, "btnSave").PerformClick()
-                Assert.Equal({"Updated Successfully", "Updated Successfully", "Updated Successfully...", "Updated Successfully..."}, seen.ToArray())
+                Assert.Equal({"Updated Successfully", "Changes will effect only either after the EOD/Restarting the RMS. Are You Sure To Continue?", "Updated Successfully",
+                              "Updated Successfully", "Updated Successfully...", "Updated Successfully..."}, seen.ToArray())
 
                 frm.Close()
                 frm = Open(main)
