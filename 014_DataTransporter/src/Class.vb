@@ -306,19 +306,15 @@ Public Class SQLDB
                     lObjDA.Fill(lObjDS, "Table")
                     lObjDA.Dispose()
                 ElseIf lObjRequest.RequestType = "StoredProcedure" Then
-                    Dim lObjEnumerator As System.Collections.IEnumerator = lObjRequest.pobjParamValue.Values.GetEnumerator()
                     ' One command object serves every queued procedure, so its parameters are
                     ' reset before deriving those of the next procedure.
                     lObjCmd.Parameters.Clear()
                     lObjCmd.CommandText = lObjRequest.Header
                     lObjCmd.CommandType = CommandType.StoredProcedure
                     SqlCommandBuilder.DeriveParameters(lObjCmd)
-                    ' Moves onto the first value.
-                    lObjEnumerator.MoveNext()
                     ' Hashtable key k goes to parameter k+1, past the return value at index 0.
                     For lii As Integer = 1 To lObjRequest.pobjParamValue.Count Step 1
                         lObjCmd.Parameters(lii).Value = lObjRequest.pobjParamValue(lii - 1)
-                        lObjEnumerator.MoveNext()
                     Next
                     lObjCmd.ExecuteNonQuery()
                 End If
