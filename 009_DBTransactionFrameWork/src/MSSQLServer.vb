@@ -198,8 +198,6 @@ Public Class SQLServer
         ' Begin transaction
         tx = cnConnection.BeginTransaction
 
-        cmCommand = New SqlCommand
-
         Try
 
             'Build command

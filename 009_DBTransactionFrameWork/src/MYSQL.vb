@@ -368,7 +368,6 @@ Start:
         If OMSContionHelper.OMService = False Then
             Dim Connection As MySqlConnection = GetConnection()
             Dim Transaction As MySqlTransaction = Connection.BeginTransaction
-            cmdDBCommand = New MySqlCommand
             Try
                 cmdDBCommand = CreateCommand(DBCommand, True)
                 cmdDBCommand.Transaction = Transaction

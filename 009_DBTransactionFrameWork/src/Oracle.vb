@@ -217,7 +217,7 @@ Public Class Oracle
         Dim Connection As Data.OracleClient.OracleConnection = GetConnection()
         Dim Transaction As Data.OracleClient.OracleTransaction
         Transaction = Connection.BeginTransaction
-        Dim oCommand As New Data.OracleClient.OracleCommand
+        Dim oCommand As Data.OracleClient.OracleCommand
 
         Try
             ' False skips the output cursors, since this call reads no result.
