@@ -52,10 +52,6 @@ Public Class MYSQLLog
     ''' Logs a single command, putting in generated keys first when a key result is given.
     ''' </summary>
     Private Sub AddCommandInLog(ByRef Command As IDbCommand, ByVal LogDBCommand As DBCommand, ByVal DBKeyResult As DBKeyResult)
-        Dim ms As New MemoryStream()
-        Dim bf As New BinaryFormatter
-        Dim param As DBCmdParam
-
         If DBKeyResult Is Nothing = False Then
             LogDBCommand = CreateLogCommand(LogDBCommand, DBKeyResult)
         End If
@@ -255,10 +251,6 @@ Public Class OracleLog
     End Function
 
     Private Sub AddCommandInLog(ByRef Command As IDbCommand, ByVal LogDBCommand As DBCommand, ByVal DBKeyResult As DBKeyResult)
-        Dim ms As New MemoryStream()
-        Dim bf As New BinaryFormatter
-        Dim param As DBCmdParam
-
         If DBKeyResult Is Nothing = False Then
             LogDBCommand = CreateLogCommand(LogDBCommand, DBKeyResult)
         End If

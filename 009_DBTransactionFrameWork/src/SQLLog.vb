@@ -35,8 +35,6 @@ Public Class SQLLog
 
     'Modifies the Data in DBCommand for adding to Log Table.
     Private Sub AddCommandInLog(ByRef Command As IDbCommand, ByVal LogDBCommand As DBCommand, ByVal DBKeyResult As DBKeyResult)
-        Dim CommandStream As New IO.MemoryStream
-        Dim Formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
         If Not DBKeyResult Is Nothing Then
             LogDBCommand = CreateLogCommand(LogDBCommand, DBKeyResult)
         End If
