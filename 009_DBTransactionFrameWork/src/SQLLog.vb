@@ -18,10 +18,10 @@ Public Class SQLLog
                 Dim DBCommandParam As DBCmdParam
 
                 For Each DBCommandParam In DBCommandParams
-                    Dim intYear As Short
-                    For intYear = 0 To lstKeyValue.Count - 1
-                        If TypeOf DBCommandParam.Value Is String AndAlso DBCommandParam.Value.ToUpper = lstKeyValue(intYear).AliasName.ToUpper Then
-                            DBCommandParam.Value = lstKeyValue(intYear).KeyValue
+                    Dim intKey As Short
+                    For intKey = 0 To lstKeyValue.Count - 1
+                        If TypeOf DBCommandParam.Value Is String AndAlso DBCommandParam.Value.ToUpper = lstKeyValue(intKey).AliasName.ToUpper Then
+                            DBCommandParam.Value = lstKeyValue(intKey).KeyValue
                         End If
                     Next
 
