@@ -1052,11 +1052,7 @@ Public Class CTExcel
 
     Private Function ConvertToAlpha(ByVal liInt As Integer) As String
         Dim lcdouble As Object
-        Dim ltemp As Integer
         Dim lcReturnCol As String
-
-        Dim lcReturnString As String = ""
-        ltemp = 1
 
         If Len(liInt) > 16 Or liInt Like "*[!0-9]*" Then
             lcReturnCol = "###"
