@@ -650,7 +650,6 @@ Start:
                 replyString = replyString & "" & strParamPrefix & "" & prmlang.ParameterName & "" & Chr(31).ToString & "" & CStr(intLangId) & "" & Chr(30).ToString
             End If
             oDs = objImplimentation.getData(replyString)
-            Dim errstr As String = ""
             ' Only tables named Result through Result6 are copied, in that order. Any other table
             ' is dropped, and an empty reply gives an empty DataSet.
             If oDs.Tables.Count > 0 Then
