@@ -626,8 +626,7 @@ Start:
                 ' parameter as name, unit separator (Chr 31) and value, ending in a record
                 ' separator (Chr 30). For example, schema "sales_", prefix "p" and Id=5 give
                 ' "sales_GetOrders", GS, "pId", US, "5", RS.
-                Dim spnamequery As String = Schema & "" & DBCommand.SPName & "" & Chr(29).ToString
-                replyString = spnamequery
+                replyString = Schema & "" & DBCommand.SPName & "" & Chr(29).ToString
                 For Each DBCmdParam In cmdParam
                     Dim prmParam As New MySqlParameter
                     prmParam.ParameterName = strParamPrefix & DBCmdParam.ParamName
@@ -640,8 +639,7 @@ Start:
                     replyString = replyString & strParamPrefix & DBCmdParam.ParamName & "" & Chr(31).ToString & "" & prmParam.Value & "" & Chr(30).ToString
                 Next
             Else
-                Dim spnamequery As String = Schema & "" & DBCommand.SPName
-                replyString = spnamequery
+                replyString = Schema & "" & DBCommand.SPName
             End If
             If DBCommand.AddLanguageInSP = True Then
                 Dim prmlang As New MySqlParameter
@@ -690,8 +688,7 @@ Start:
             cmdParam = DBCommand.GetParam
             Dim replyString As String
             If Not cmdParam Is Nothing Then
-                Dim spnamequery As String = Schema & "" & DBCommand.SPName & "" & Chr(29).ToString
-                replyString = spnamequery
+                replyString = Schema & "" & DBCommand.SPName & "" & Chr(29).ToString
                 For Each DBCmdParam In cmdParam
                     Dim prmParam As New MySqlParameter
                     prmParam.ParameterName = strParamPrefix & DBCmdParam.ParamName
@@ -703,8 +700,7 @@ Start:
                     replyString = replyString & strParamPrefix & DBCmdParam.ParamName & "" & Chr(31).ToString & "" & prmParam.Value & "" & Chr(30).ToString
                 Next
             Else
-                Dim spnamequery As String = Schema & "" & DBCommand.SPName
-                replyString = spnamequery
+                replyString = Schema & "" & DBCommand.SPName
             End If
             If DBCommand.AddLanguageInSP = True Then
                 Dim prmlang As New MySqlParameter
