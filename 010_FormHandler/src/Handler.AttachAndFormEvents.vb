@@ -51,8 +51,8 @@ Partial Public Class Handler
             End If
 
             'For displaying buttons in single row
-            lngCommandTop = objForm.Height - 23 + 10
-            objForm.Height = objForm.Height + 23 + 30
+            lngCommandTop = objForm.Height - BUTTON_HIGHT + 10
+            objForm.Height = objForm.Height + BUTTON_HIGHT + 30
             ' Manual is required for the Left and Top below to take effect.
             objForm.StartPosition = FormStartPosition.Manual
             objForm.Left = 0 : objForm.Top = 0

@@ -70,8 +70,8 @@ Partial Public Class Handler
         Dim btn As New Button
         With btn
             .Name = strName
-            .Width = 70
-            .Height = 23
+            .Width = BUTTON_WIDTH
+            .Height = BUTTON_HIGHT
             .Top = lngCommandTop
             .Visible = True
             .Text = strText
@@ -491,11 +491,11 @@ Partial Public Class Handler
     ''' </summary>
     Private Sub LocateButton(ByVal lngFormWidth As Long)
         cmdAdd.Left = 10
-        cmdModify.Left = cmdAdd.Left + 70
-        cmdDelete.Left = cmdModify.Left + 70
+        cmdModify.Left = cmdAdd.Left + BUTTON_WIDTH
+        cmdDelete.Left = cmdModify.Left + BUTTON_WIDTH
         cmdClose.Left = lngFormWidth - 90
-        cmdCancel.Left = cmdClose.Left - 70
-        cmdSave.Left = cmdCancel.Left - 70
+        cmdCancel.Left = cmdClose.Left - BUTTON_WIDTH
+        cmdSave.Left = cmdCancel.Left - BUTTON_WIDTH
     End Sub
 
     ''' <summary>
