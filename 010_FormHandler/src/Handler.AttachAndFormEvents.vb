@@ -287,7 +287,7 @@ Partial Public Class Handler
         Dim cParent As Object
         'code added for Keyboard action for Delete control paste of grid
         ' get which grid have focus and current row
-        If e.Control And e.KeyCode = 46 And bEnableCtrlDelGrid = True Then
+        If e.Control And e.KeyCode = Keys.Delete And bEnableCtrlDelGrid = True Then
             cParent = CType(sender, Form).ActiveControl
             ' Matched by the runtime type name, so a class derived from the grid does not match.
             If CStr(TypeName(cParent)).ToUpper = "C1FLEXGRIDCLASSIC" Then
