@@ -138,7 +138,7 @@ Partial Public Class Handler
             ButtonFlag = CurrentEvent.AuditTrail
         End If
 
-        Select Case CType(ButtonFlag, Handler.CurrentEvent)
+        Select Case ButtonFlag
             Case CurrentEvent.Add, CurrentEvent.Modify
                 UpdateButtonStatus(False)
             Case CurrentEvent.AuditTrail
@@ -251,10 +251,10 @@ Partial Public Class Handler
                 Me.UpdateFormLog()
             End If
         Else
-            Select Case CType(ButtonFlag, Handler.CurrentEvent)
+            Select Case ButtonFlag
                 Case CurrentEvent.Add, CurrentEvent.Modify
                     Result = MsgYesNoCancel("Do you want to save data", "Confirm")
-                    Select Case CType(Result, MsgBoxResult)
+                    Select Case Result
                         Case MsgBoxResult.Yes
                             Dim tmpEvent As System.EventArgs
                             'Update the data
@@ -290,7 +290,7 @@ Partial Public Class Handler
         If e.Control And e.KeyCode = Keys.Delete And bEnableCtrlDelGrid = True Then
             cParent = CType(sender, Form).ActiveControl
             ' Matched by the runtime type name, so a class derived from the grid does not match.
-            If CStr(TypeName(cParent)).ToUpper = "C1FLEXGRIDCLASSIC" Then
+            If TypeName(cParent).ToUpper = "C1FLEXGRIDCLASSIC" Then
                 ' Rows up to and including iBelowRow are never removed.
                 If Not (cParent.Row <= iBelowRow) Then
                     cParent.RemoveItem(cParent.row)
