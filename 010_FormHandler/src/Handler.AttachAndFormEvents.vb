@@ -501,8 +501,6 @@ Partial Public Class Handler
     ''' and 600x900 into 300x200 gives 133x200. A square image goes through the height branch.
     ''' </summary>
     Public Shared Function GetResizedImage(ByVal oImage As Stream, ByVal ImgHeight As Integer, ByVal ImgWidth As Integer, ByVal oFormat As System.Drawing.Imaging.ImageFormat) As System.Drawing.Image
-        Dim oImageStream As New MemoryStream
-
         Dim CurrentImage As Image = Image.FromStream(oImage)
         If CurrentImage.Width > ImgWidth Or CurrentImage.Height > ImgHeight Then
 

@@ -15,7 +15,6 @@ Partial Public Class Handler
     Public Function UnLockModule() As UnLockResult
 
         Dim strCommand As New DBTransactionFrameWork.DBCommand
-        Dim output As New DBTransactionFrameWork.DBTransactInfo
         strCommand.SPName = "spUnLockModule"
         strCommand.AddParam("moduleid", iModuleId, DbType.Int64)
         strCommand.AddParam("usercode", UserCode, DbType.String)

@@ -639,7 +639,6 @@ Partial Public Class Handler
     ''' <remarks>Execute this at form load to lock the module. Because , this module cant be used by another user</remarks>
     Public Function LockModule() As LockResult
         Dim lDBCommand As New DBTransactionFrameWork.DBCommand
-        Dim DBTran As New DBTransactionFrameWork.DBTransactInfo
         Dim idt As DataTable
 
         lDBCommand.SPName = "spLockModule"

@@ -312,8 +312,6 @@ Partial Public Class Handler
     Public Sub SetNarration(ByVal obj As Object, ByVal strNarration As String)
         Dim CurData As String
         Dim Narration As String
-        Dim DBCommand As New DBCommand
-        DBCommand = New DBCommand
 
         CurData = TypeName(obj).ToUpper()
         Select Case CurData
@@ -333,15 +331,9 @@ Partial Public Class Handler
     ''' Numeric values are stored as text in the same "value,narration" form as control values.
     ''' </summary>
     Public Sub SetNarration(ByVal lValue As Long, ByVal strNarration As String)
-        Dim DBCommand As New DBCommand
-        DBCommand = New DBCommand
-
         arr.Add(CStr(lValue) & "," & strNarration)
     End Sub
     Public Sub SetNarration(ByVal sValue As String, ByVal strNarration As String)
-        Dim DBCommand As New DBCommand
-        DBCommand = New DBCommand
-
         arr.Add(sValue & "," & strNarration)
     End Sub
     Private bEnableCtrlDelGrid As Boolean
