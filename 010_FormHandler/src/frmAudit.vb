@@ -272,7 +272,6 @@ Public Class frmAudit
         Dim nProj As TreeNode
         oData = New DBTransactionFrameWork.DBCommand
         Dim dtrow As DataRow
-        Dim dcIndex As Integer
 
         ' The audit connection is built once, on first use, from the company's audit settings.
         ' When there are no settings, the main connection is reused and bSetAuditTrail is set.
@@ -368,7 +367,6 @@ Public Class frmAudit
         Dim strNarration As String
         Dim lvwNode As ListViewItem
         Dim i As Integer
-        Dim thelvwItem As ListViewItem
 
         Cursor = Cursors.WaitCursor
         oData.SPName = "spSelectAuditForms"
@@ -718,7 +716,6 @@ Public Class frmAudit
 
     Private Sub FormActivate(ByVal Sender As Object, ByVal e As EventArgs)
         EnableDisableToolBar(Sender, False)
-        Dim frm As Form = Sender
     End Sub
 
     Private Sub FormDeactivate(ByVal Sender As Object, ByVal e As EventArgs)
@@ -757,7 +754,7 @@ Public Class frmAudit
             Dim arrTypes(), arrClass(), objClass As Object
             Dim objForm As Handler
             Dim typItem, typForm As System.Type
-            Dim strNameSpace, strFormFullName As String
+            Dim strFormFullName As String
             Dim dtExe As New DataTable
             Dim dtTag As New DataTable
             Dim oForm As Form
@@ -875,7 +872,7 @@ Public Class frmAudit
         Dim txt As TextBox
         Dim txtRich As RichTextBox
         Dim oData As DBTransactionFrameWork.DBCommand
-        Dim dtForms, dtGrid As DataTable
+        Dim dtForms As DataTable
         Dim ctr As Integer
         Dim GridCount As Short
         Dim dtp As DateTimePicker
@@ -1158,7 +1155,7 @@ Public Class frmAudit
         LabelDiffColor = lblChange.ForeColor
         Dim dsDiff As New DataSet
         Dim oData As New DBTransactionFrameWork.DBCommand
-        Dim iCtr, i, iNewChange As Integer
+        Dim iCtr, i As Integer
         Dim lngCurrentTextLength1, lngCurrentTextLength2 As Long
 
         oData.SPName = "spGetLocalControlDifference"
@@ -1512,12 +1509,9 @@ Public Class frmAudit
             Dim blnExchanged As Boolean = False
             Dim rhtCompareLeft, rhtCompareRight As RichTextBox
             Dim spc As SplitContainer
-            Dim ChangeColor, NoChangeColor As Color
             Dim tbpCompareTab As TabPage
             ' Compare needs exactly two selected entries; any other count does nothing.
             If lvwList.SelectedItems.Count = 2 Then
-
-                Dim sText As String
 
                 lngID1 = lvwList.SelectedItems(0).SubItems(0).Tag
                 lngID2 = lvwList.SelectedItems(1).SubItems(0).Tag
