@@ -402,7 +402,6 @@ Partial Public Class Handler
     ''' </summary>
     Public Sub SaveAuditTrail()
         Try
-            DBkeyResult = New DBTransactionFrameWork.DBKeyResult
             DBkeyResult = ATIDB.Execute(DBTran)
             DBkeyResult = Nothing
             lDBCommand = Nothing
@@ -599,7 +598,7 @@ Partial Public Class Handler
     Public ReadOnly Property GetUserAccessLocation() As String
         Get
             Dim strValue As String = ""
-            Dim strCommand As New DBTransactionFrameWork.DBCommand
+            Dim strCommand As DBTransactionFrameWork.DBCommand
 
             ' Single quotes in the user code are doubled before going into the where text.
             strCommand = SubSearch("AccessLocations", "wUserlocationsNew", "UserCode='" & Replace(strUserCode, "'", "''") & "'")
@@ -626,7 +625,7 @@ Partial Public Class Handler
     Public ReadOnly Property GetUserAccessLocationId() As String
         Get
             Dim strValue As String = ""
-            Dim strCommand As New DBTransactionFrameWork.DBCommand
+            Dim strCommand As DBTransactionFrameWork.DBCommand
 
             ' The comparison is exact and case-sensitive. Only SUBBROKER reads the branch table.
             If UserType = "SUBBROKER" Then
@@ -644,7 +643,7 @@ Partial Public Class Handler
     Public ReadOnly Property GetUserAccessRegionId() As String
         Get
             Dim strValue As String = ""
-            Dim strCommand As New DBTransactionFrameWork.DBCommand
+            Dim strCommand As DBTransactionFrameWork.DBCommand
 
             strCommand = SubSearch("RegionId", "wUserlocationsNew", "UserCode='" & Replace(strUserCode, "'", "''") & "'")
             strValue = "" & IDB.GetSingleString(strCommand)
@@ -662,19 +661,14 @@ Partial Public Class Handler
     ''' ToolBarbtnFind keeps its value when no handle button is given.
     ''' </summary>
     Private Sub InitializeMenu_ToolBar()
-        tlbMainToolStrip = New ToolStrip
         tlbMainToolStrip = tlbHandleToolStrip
 
-        mnuAdd = New ToolStripMenuItem
         mnuAdd = mnuHandleAdd
 
-        mnuModify = New ToolStripMenuItem
         mnuModify = mnuHandleModify
 
-        mnuDelete = New ToolStripMenuItem
         mnuDelete = mnuHandleDelete
 
-        mnuFind = New ToolStripMenuItem
         mnuFind = mnuHandleFind
 
         If Not ToolBarHandlebtnFind Is Nothing Then

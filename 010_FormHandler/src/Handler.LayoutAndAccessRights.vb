@@ -517,7 +517,7 @@ Partial Public Class Handler
 
             Dim lDRRow As DataRow
             Dim lDBCommand As New DBTransactionFrameWork.DBCommand
-            Dim ldt As New DataTable
+            Dim ldt As DataTable
 
             If bUserControlExist = False Then
                 'Check from Database
@@ -545,7 +545,7 @@ Partial Public Class Handler
                 End If
 
                 If CacheUserRights.Columns.Contains("AddRight") = False Then
-                    Dim lCol As New DataColumn
+                    Dim lCol As DataColumn
 
                     For Each lColNew As DataColumn In ldt.Columns
                         lCol = New DataColumn

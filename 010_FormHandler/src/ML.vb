@@ -56,7 +56,7 @@ Public Class frmUnlockModule
 
         Try
             Dim HasTrue As Boolean
-            Dim Command As New DBTransactionFrameWork.DBCommand
+            Dim Command As DBTransactionFrameWork.DBCommand
             Dim Transact As New DBTransactionFrameWork.DBTransactInfo
             Dim Result As DBTransactionFrameWork.DBKeyResult
             Me.Cursor = Cursors.WaitCursor

@@ -13,7 +13,7 @@ Public Class frmAuditTrailSettings
 
             Dim objDBInfo As New DBTransactionFrameWork.DBTransactInfo
             Dim objCmd As New DBTransactionFrameWork.DBCommand
-            Dim objResult As New DBTransactionFrameWork.DBKeyResult
+            Dim objResult As DBTransactionFrameWork.DBKeyResult
 
             ' The delete for this company is queued before the insert and both run in one
             ' transaction, so the company keeps only the row written below.
