@@ -365,8 +365,6 @@ Partial Public Class FlipAppSettings
                     ' The OMS cache clear is requested only once basketmodify has been set by
                     ' loading a basket.
                     If basketmodify Then
-                        Dim Adminmessage As OMSAdminMsgDTO = New OMSAdminMsgDTO
-                        Dim omsmsg As OMSMsgDTO = New OMSMsgDTO
                         Dim iMapMessage As Apache.NMS.IMapMessage
                         iMapMessage = session.CreateMapMessage()
                         iMapMessage.Properties.SetString("MessageType", "CLRCACHE")

@@ -136,7 +136,6 @@ Partial Public Class FlipAppSettings
     ''' </summary>
     Public Sub Fillgrid(ByVal Dt As DataTable, ByVal lstview As ListBox)
         Try
-            Dim i As Integer = 1
             lstview.Items.Clear()
             For Each row As DataRow In Dt.Rows
                 lstview.Items.Add(row("CODE"))
@@ -282,7 +281,6 @@ Partial Public Class FlipAppSettings
     Private Function GetBasketDT() As DataTable
         Dim colChk, colScripCode, colVenueCode, colSymbolList, colInstType, colSecCode As DataColumn
         Dim dtBasket As DataTable
-        Dim i As Integer = 1
         dtBasket = New DataTable
         colChk = New DataColumn(" ")
         colChk.DataType = System.Type.GetType("System.Boolean")
@@ -307,8 +305,6 @@ Partial Public Class FlipAppSettings
     'for add button from searching
     Private Sub addsearchdata(ByVal dt As DataTable)
         Try
-            Dim j As Integer
-            j = 1
             Dim dtid As DataTable
             dtid = New DataTable
             dtid = GetBasketDT()
