@@ -118,7 +118,6 @@ Partial Public Class frmAdminModule
     Private Sub cgdBankDetails_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdBankDetails.CellButtonClick
         Try
 
-            Dim llngcurTradeSeqno As Long = 0
             Dim objsrchargs As New SubSearchArgs
             Dim objCmd As New DBCommand
             objCmd.SPName = "SPGETBANKDETAILS"

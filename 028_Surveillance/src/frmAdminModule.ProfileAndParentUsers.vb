@@ -31,7 +31,6 @@ Partial Public Class frmAdminModule
 
     Private Sub cgdTradableExchanges_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cgdTradableExchanges.CellButtonClick
         Try
-            Dim trn As DBCommand = New DBCommand
             Dim objFormHandlerSubSearchArgs = New SubSearchArgs
 
             If e.Col = cgdTradableExchanges.ColumnCollection.IndexOf("CTCLUserID") Then
@@ -216,7 +215,6 @@ Partial Public Class frmAdminModule
     End Sub
 
     Private Sub listparentUsers_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles listparentUsers.MouseClick
-        Dim count As Integer = 0
         Dim user As String
         user = listparentUsers.SelectedItem
     End Sub

@@ -18,7 +18,6 @@ Partial Public Class frmAdminModule
             Me.Cursor = Cursors.WaitCursor
             tvwUsers.Enabled = False
             Dim lobjChildNode As TreeNode
-            Dim llngStartId As Long
 
 
             If tabUserRights.SelectedTab.Name = "tabGeoArea" Then Exit Try
