@@ -58,7 +58,6 @@ Partial Public Class frmCreditRqstApproval
             ' Entries from gsProduts are merged into m_Product. Keys already present keep their
             ' existing values, so duplicates are skipped rather than raising an error.
             If ProductT = True Then
-                Dim nLst As New List(Of Integer)
                 For Each de In gsProduts
                     If Not m_Product.ContainsKey(de.Key) Then
                         m_Product.Add(de.Key, de.Value)
