@@ -230,8 +230,6 @@ Partial Public Class FlipAppSettings
                 ' clear two cached tables, SecurityCltPdtWise and then UserPdtProperties. If
                 ' either request gets no reply, it is logged as Failed and the user is told, but
                 ' nothing is undone.
-                Dim Adminmessage As OMSAdminMsgDTO = New OMSAdminMsgDTO
-                Dim omsmsg As OMSMsgDTO = New OMSMsgDTO
                 Dim iMapMessage As Apache.NMS.IMapMessage
                 iMapMessage = session.CreateMapMessage()
                 iMapMessage.Properties.SetString("MessageType", "CLRCACHE")
@@ -245,8 +243,6 @@ Partial Public Class FlipAppSettings
                 Else
                     InsertLog("BASKETMAPPING", "CLRCACHE  BASKET MAPPING:SecurityCltPdtWise ", "Success", "BASKET MAPPING Updated")
                 End If
-                Adminmessage = New OMSAdminMsgDTO
-                omsmsg = New OMSMsgDTO
                 iMapMessage = session.CreateMapMessage()
                 iMapMessage.Properties.SetString("MessageType", "CLRCACHE")
                 iMapMessage.Properties.SetString("TableName", "UserPdtProperties")

@@ -68,10 +68,6 @@ Partial Public Class FlipAppSettings
                     ' basket is gone from the list whether or not OMS replies.
                     gCommModule.FillBaskets(cmb_basket)
 
-                    Dim oAdminMsg As OMSAdminMsgDTO
-                    oAdminMsg = New OMSAdminMsgDTO
-                    Dim oOMSMsg As OMSMsgDTO
-                    oOMSMsg = New OMSMsgDTO
                     '15-Oct-2012 -BasketDeleting,BasketChange In CLR Cache
                     Dim MapMssg As Apache.NMS.IMapMessage
                     Dim MapRplyMssg As Apache.NMS.IMessage

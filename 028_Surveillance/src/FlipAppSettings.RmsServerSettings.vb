@@ -255,14 +255,12 @@ Partial Public Class FlipAppSettings
                 Dim reply As Apache.NMS.IMessage
                 Dim keyvalue As String
 
-                Dim adminMsgDTO As OMSAdminMsgDTO
                 Dim requestMap As IMapMessage
                 Dim request As String = ""
                 Dim updateSubjectMsg As String
                 Dim actionResponse As OMSMsgDTO
                 Dim keyresponse As String
                 request = "RMS.UPD.REQ"
-                adminMsgDTO = New OMSAdminMsgDTO
                 requestMap = session.CreateMapMessage
 
                 ' Every key must contain "|"; otherwise indexing element 1 throws. The empty Catch
