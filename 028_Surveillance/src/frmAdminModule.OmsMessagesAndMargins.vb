@@ -147,8 +147,6 @@ Partial Public Class frmAdminModule
     ''' sends only MessageType.
     ''' </summary>
     Private Sub SendModifyMsgToOms(ByVal p_Usercode As String, ByVal p_venuecode As String, ByVal p_TableName As String)
-        Dim animsg As OMSAdminMsgDTO
-        animsg = New OMSAdminMsgDTO
         Dim _objMsgRequestMap As General.RequestMap
         _objMsgRequestMap = New General.RequestMap
         Dim lstrmessage As String
