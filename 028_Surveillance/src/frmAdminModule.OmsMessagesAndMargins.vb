@@ -418,15 +418,14 @@ Partial Public Class frmAdminModule
 
     ''' <summary>
     ''' And binds tighter than Or, so the prompt shows when recovery is "0" whatever number flat holds, or
-    ''' when recovery is blank and flat is non-zero. Both sides of Or are always evaluated. 6 is the
-    ''' Yes result.
+    ''' when recovery is blank and flat is non-zero. Both sides of Or are always evaluated.
     ''' </summary>
     Private Sub txtFlat_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFlat.Leave
         Dim intDialogResult As Int32
         If txtFlat.Text <> "" AndAlso txtFlat.Text <> "." Then
             If txtRecovery.Text = "0" Or txtRecovery.Text.Trim = "" And CDbl(txtFlat.Text) <> 0 Then
                 intDialogResult = MessageBox.Show("Recovery field is empty. Do you want to assign flat?", "Data Required", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-                If intDialogResult = 6 Then
+                If intDialogResult = DialogResult.Yes Then
 
                     txtRecovery.Text = txtFlat.Text
                 End If
