@@ -155,7 +155,7 @@ Partial Public Class frmCreditRqstApproval
                         lcNewRow("AppUserCode") = tr("ApprovedUserCode")
 
 
-                        If CType(tr("Status"), Integer) = 0 Then
+                        If CType(tr("Status"), Integer) = frmCreditRqstApproval.ApprovalStatus.Pending Then
                             lcstatuscheck = True
                         Else
                             lcstatuscheck = False
@@ -183,7 +183,7 @@ Partial Public Class frmCreditRqstApproval
 
                     Else
 
-                        If CType(tr("Status"), Integer) = 0 Then
+                        If CType(tr("Status"), Integer) = frmCreditRqstApproval.ApprovalStatus.Pending Then
                             lcstatuscheck = True
                         Else
                             lcstatuscheck = False
@@ -249,7 +249,7 @@ Partial Public Class frmCreditRqstApproval
                         lcNewRow("Requested Amount") = Math.Abs(tdecreqAmount)
                         lcNewRow("ReqRemarks") = tr("RequesterRemarks")
                         lcNewRow("AppUserCode") = tr("ApprovedUserCode")
-                        If CType(tr("Status"), Integer) = 0 Then
+                        If CType(tr("Status"), Integer) = frmCreditRqstApproval.ApprovalStatus.Pending Then
                             lcstatuscheck = True
                         Else
                             lcstatuscheck = False
@@ -259,7 +259,7 @@ Partial Public Class frmCreditRqstApproval
                         lcNewRow("Status") = [Enum].GetName(GetType(frmCreditRqstApproval.ApprovalStatus), CType(tr("Status"), Integer))
                         lcNewRow("AppRemarks") = tr("ApproverRemarks")
                         lcNewRow("RoleId") = tr("ROLEID")
-                        If tr("Status") <> 0 Then
+                        If tr("Status") <> frmCreditRqstApproval.ApprovalStatus.Pending Then
                             lcNewRow("Approved Amount") = Math.Abs(tdecapdAmount)
                         Else
                             lcNewRow("Approved Amount") = Math.Abs(tdecreqAmount)
@@ -289,7 +289,7 @@ Partial Public Class frmCreditRqstApproval
                         Dim tdecapdAmount As Decimal
                         Decimal.TryParse(tr("ReqAmount").ToString, tdecapdAmount)
                         Decimal.TryParse(tr("ApprovedAmount").ToString, tdecreqAmount)
-                        If CType(tr("Status"), Integer) = 0 Then
+                        If CType(tr("Status"), Integer) = frmCreditRqstApproval.ApprovalStatus.Pending Then
                             lcstatuscheck = True
                         Else
                             lcstatuscheck = False
