@@ -306,7 +306,6 @@ Partial Public Class FlipAppSettings
     Private Sub addsearchdata(ByVal dt As DataTable)
         Try
             Dim dtid As DataTable
-            dtid = New DataTable
             dtid = GetBasketDT()
 
             For Each row As DataRow In dt.Rows

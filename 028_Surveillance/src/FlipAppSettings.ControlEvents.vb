@@ -301,7 +301,7 @@ Partial Public Class FlipAppSettings
             paramObject.p_intMisc2 = Flag
 
             Dim clsRMSDBReports As New RMSDBReports
-            Dim dtloaddata As New DataTable
+            Dim dtloaddata As DataTable
 
             dtloaddata = clsRMSDBReports.GetBlokUsers(paramObject)
             ' An empty result table makes Rows(0) throw, which lands in the Catch and the function
