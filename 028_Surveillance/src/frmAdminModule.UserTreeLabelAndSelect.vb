@@ -166,7 +166,7 @@ Partial Public Class frmAdminModule
                         ' users' details only when validateUser allows.
                         If giRoleID >= 20 Then
                             If lobjEditNode.Tag.UserCode.Trim <> gsUser Then
-                                If Not validateUser(lobjEditNode.Tag.UserCode.Trim, CStr(0)) Then
+                                If Not validateUser(lobjEditNode.Tag.UserCode.Trim, "0") Then
                                     MessageBox.Show("You are not authorized to access " & lobjEditNode.Tag.UserCode.Trim, "Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     Exit Sub
                                 End If
@@ -198,7 +198,7 @@ Partial Public Class frmAdminModule
                 ElseIf tabUserRights.SelectedTab.Name = "tabUserDetails" Then
                     If giRoleID >= 20 Then
                         If lobjEditNode.Tag.UserCode.Trim <> gsUser Then
-                            If Not validateUser(lobjEditNode.Tag.UserCode.Trim, CStr(0)) Then
+                            If Not validateUser(lobjEditNode.Tag.UserCode.Trim, "0") Then
                                 MessageBox.Show("You are not authorized to access " & lobjEditNode.Tag.UserCode.Trim, "Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             End If
