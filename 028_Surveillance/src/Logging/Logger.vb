@@ -116,20 +116,20 @@ Public Class Logger
         Try
 
             SyncLock WritelogQ
-            WritelogQ.Enqueue(m)
+                WritelogQ.Enqueue(m)
 
-            ' A live worker is sleeping or busy. Interrupt wakes it, or makes its next Sleep throw
-            ' at once, so it picks up the new message.
-            If LogMsgQThread IsNot Nothing Then
-                If LogMsgQThread.IsAlive Then
-                    LogMsgQThread.Interrupt()
-                    Exit Sub
+                ' A live worker is sleeping or busy. Interrupt wakes it, or makes its next Sleep throw
+                ' at once, so it picks up the new message.
+                If LogMsgQThread IsNot Nothing Then
+                    If LogMsgQThread.IsAlive Then
+                        LogMsgQThread.Interrupt()
+                        Exit Sub
+                    End If
                 End If
-            End If
 
-            LogMsgQThread = New Threading.Thread(AddressOf WriteLogLine)
-            LogMsgQThread.IsBackground = True
-            LogMsgQThread.Start()
+                LogMsgQThread = New Threading.Thread(AddressOf WriteLogLine)
+                LogMsgQThread.IsBackground = True
+                LogMsgQThread.Start()
             End SyncLock
         Catch ex As Exception
             MessageBox.Show(ex.StackTrace.ToString)
@@ -151,25 +151,25 @@ Public Class Logger
                 ' Peek rather than Dequeue, so a message whose write fails stays at the head and
                 ' is retried on the next pass.
                 SyncLock WritelogQ
-                Dim m As LogMsg = WritelogQ.Peek
-                Dim dt As Date = DateTime.Now.Add(dtNow)
-                ' The time uses a 12-hour clock with AM/PM and no date; the date comes only from
-                ' the file name.
-                Dim msg As String = dt.ToString("hh:mm:ss.fff tt ")
-                Select Case m.L_Type
-                    Case LogType.Info
-                        msg &= "INFO : "
-                    Case LogType.Warning
-                        msg &= "WARN : "
-                    Case LogType.Error
-                        msg &= "FATAL:"
-                    Case Else
-                End Select
-                msg &= m.L_Msg
+                    Dim m As LogMsg = WritelogQ.Peek
+                    Dim dt As Date = DateTime.Now.Add(dtNow)
+                    ' The time uses a 12-hour clock with AM/PM and no date; the date comes only from
+                    ' the file name.
+                    Dim msg As String = dt.ToString("hh:mm:ss.fff tt ")
+                    Select Case m.L_Type
+                        Case LogType.Info
+                            msg &= "INFO : "
+                        Case LogType.Warning
+                            msg &= "WARN : "
+                        Case LogType.Error
+                            msg &= "FATAL:"
+                        Case Else
+                    End Select
+                    msg &= m.L_Msg
 
-                If _writelog(msg) = True Then
-                    WritelogQ.Dequeue()
-                End If
+                    If _writelog(msg) = True Then
+                        WritelogQ.Dequeue()
+                    End If
                 End SyncLock
             Catch ex As Threading.ThreadInterruptedException
 

@@ -147,27 +147,27 @@ Public Class SurvLogger
                 SyncLock WritelogQ
                     log = WritelogQ.Peek()
 
-                ' The time is taken when the line is written, not when it was queued. It uses a
-                ' 12-hour clock with AM/PM.
-                Dim strTime As String = DateTime.Now.Add(dtNow).ToString("hh:mm:ss.fff tt ")
+                    ' The time is taken when the line is written, not when it was queued. It uses a
+                    ' 12-hour clock with AM/PM.
+                    Dim strTime As String = DateTime.Now.Add(dtNow).ToString("hh:mm:ss.fff tt ")
 
-                Select Case log.L_Type
-                    Case SurvLogType.Info
-                        strTime += "INFO : "
-                        Exit Select
-                    Case SurvLogType.Warning
-                        strTime += "WARN : "
-                        Exit Select
-                    Case SurvLogType.Error
-                        strTime += "FATAL:"
-                        Exit Select
-                End Select
+                    Select Case log.L_Type
+                        Case SurvLogType.Info
+                            strTime += "INFO : "
+                            Exit Select
+                        Case SurvLogType.Warning
+                            strTime += "WARN : "
+                            Exit Select
+                        Case SurvLogType.Error
+                            strTime += "FATAL:"
+                            Exit Select
+                    End Select
 
-                strTime += log.L_Msg
+                    strTime += log.L_Msg
 
-                If _writelog(strTime) = True Then
-                    WritelogQ.Dequeue()
-                End If
+                    If _writelog(strTime) = True Then
+                        WritelogQ.Dequeue()
+                    End If
                 End SyncLock
             Catch ex As ThreadInterruptedException
             Catch ex As Exception
