@@ -143,9 +143,8 @@ Public Class SurvLogger
                     Thread.Sleep(Timeout.Infinite)
                 End If
 
-                Dim log As SurvLogMsg
                 SyncLock WritelogQ
-                    log = WritelogQ.Peek()
+                    Dim log As SurvLogMsg = WritelogQ.Peek()
 
                     ' The time is taken when the line is written, not when it was queued. It uses a
                     ' 12-hour clock with AM/PM.
