@@ -321,7 +321,7 @@ Public Class SaveAndRestore3
     End Sub
 
     'To Load Column Details which user changed
-    Public Sub LoadColumnDtls(ByVal FormName As String, ByVal flexgrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByVal flexgrid1 As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByRef ColWidth As List(Of Integer), ByRef isMbpRestre__1 As String, ByRef formSize As List(Of Integer))
+    Public Sub LoadColumnDtls(ByVal FormName As String, ByVal flexgrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByVal flexgrid1 As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByRef ColWidth As List(Of Integer), ByRef isMbpRestre As String, ByRef formSize As List(Of Integer))
 
         Dim xNode As XmlNode
         Dim xNodeDet As XmlNode
@@ -333,7 +333,6 @@ Public Class SaveAndRestore3
         Dim frmNamecName As String = Nothing
         Dim FrmWidth As Integer
         Dim FrmHeight As Integer
-        Dim isMbpRestre As String
         Dim xNodeform As XmlNodeList = m_xmlDoc.SelectNodes("/FormInformation/FormColumnDetails")
         Try
             If xNodeform Is Nothing = False Then
@@ -357,7 +356,6 @@ Public Class SaveAndRestore3
                                             For Each xNodeColumn In xnodColumns
                                                 ColWidth.Add(Integer.Parse(xNodeColumn.Attributes.GetNamedItem("Width").Value))
                                                 isMbpRestre = xNodeColumn.Attributes.GetNamedItem("isMBPRestore").Value
-                                                isMbpRestre__1 = isMbpRestre
                                                 FrmWidth = Integer.Parse(xNodeColumn.Attributes.GetNamedItem("FormWidth").Value)
                                                 formSize.Add(FrmWidth)
                                                 FrmHeight = Integer.Parse(xNodeColumn.Attributes.GetNamedItem("FormHeight").Value)
