@@ -67,9 +67,9 @@ Partial Public Class frmSecurity
             Try
                 Dim parts() As String
                 Dim secvalue As String
-                If CType(cgdSecurity.GetData(e.Row, e.Col), Object) IsNot Nothing Then
-                    If CType(cgdSecurity.GetData(e.Row, e.Col), Object).ToString.Contains(".") Then
-                        parts = CType(cgdSecurity.GetData(e.Row, e.Col), Object).ToString.Split(".")
+                If cgdSecurity.GetData(e.Row, e.Col) IsNot Nothing Then
+                    If cgdSecurity.GetData(e.Row, e.Col).ToString.Contains(".") Then
+                        parts = cgdSecurity.GetData(e.Row, e.Col).ToString.Split(".")
                         If parts(1).Length > 2 Then
                             secvalue = parts(1).Substring(0, 2)
                             cgdSecurity.SetData(e.Row, e.Col, parts(0) + "." + secvalue)
