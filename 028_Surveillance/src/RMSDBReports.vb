@@ -9,7 +9,6 @@ Public Class RMSDBReports
         Dim objData As New Data.DataTable
         Dim objSQL As New DBTransactionFrameWork.DBCommand
 
-        Dim strSchemaCode As String = gCommModule.IDB.Schema
         ' The schema is a property of the shared gCommModule.IDB object, so the procedure name is
         ' resolved against FLIP_SURVEILLANCE here.
         gCommModule.IDB.Schema = "FLIP_SURVEILLANCE"
@@ -34,8 +33,6 @@ Public Class RMSDBReports
         Dim objData As New Data.DataTable
         Dim objSQL As New DBTransactionFrameWork.DBCommand
 
-        Dim strSchemaCode As String = gCommModule.IDB.Schema
-
         objSQL.SPName = "SPSecurityExpoLimit"
         objSQL.AddParam("P_TYPE", RptPara.p_msgType, DbType.String)
         objSQL.AddParam("P_VENUECODE", RptPara.p_venue, DbType.String)
@@ -54,8 +51,6 @@ Public Class RMSDBReports
     Public Function sp_GETDEALERMTMLIMIT(RptPara As DBConnection.Class.RptParameter) As DataTable
         Dim objData As New Data.DataTable
         Dim objSQL As New DBTransactionFrameWork.DBCommand
-
-        Dim strSchemaCode As String = gCommModule.IDB.Schema
 
         objSQL.SPName = "sp_GETDEALERMTMLIMIT"
         objSQL.AddParam("p_Type", RptPara.p_msgType, DbType.String)
