@@ -145,7 +145,7 @@ Partial Public Class frmSecurity
             IstabSecurity = True
 
             Dim bFilterHide As Boolean = False
-            Dim liCount, li7, li1 As Integer
+            Dim li1 As Integer
             ' The original size and positions are captured before the filter logic below may shift
             ' the grid and the check box by 30 pixels.
             intcgdSecurityHeight = Me.cgdSecurity.Height
