@@ -29,12 +29,9 @@ Public Class SQLServer
             Connection = GetConnection()
             ' GetConnection throws when the open fails, so a failed connect surfaces as an
             ' exception rather than False.
-            If Connection.State <> ConnectionState.Open Then
-                Connection.Close()
-                Return False
-            End If
+            Dim bOpen As Boolean = (Connection.State = ConnectionState.Open)
             Connection.Close()
-            Return True
+            Return bOpen
         End Get
     End Property
     Public Property ParamPrefix() As String Implements IDBOperation.ParamPrefix

@@ -217,13 +217,9 @@ Public Class MYSQL
     Public ReadOnly Property TestConnection() As Boolean Implements IDBOperation.TestConnection
         Get
             Dim Connection As MySqlConnection = GetConnection()
-            If Connection.State <> ConnectionState.Open Then
-                Connection.Close()
-                Return False
-            Else
-                Connection.Close()
-                Return True
-            End If
+            Dim bOpen As Boolean = (Connection.State = ConnectionState.Open)
+            Connection.Close()
+            Return bOpen
         End Get
     End Property
 
