@@ -18,6 +18,7 @@ Public Class CTExcelTests
         Dim fees As DataTable = ds.Tables.Add("Fees")
         fees.Columns.Add("Kind", GetType(String))
         fees.Rows.Add("Clearing")
+        ds.Tables.Add("Limits").Columns.Add("Venue", GetType(String))   ' no rows: its sheet holds the header only
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xls")
 
         Dim excel As New CTExcel.CTExcel
@@ -41,24 +42,6 @@ Public Class CTExcelTests
         Assert.Equal(40.0, eval.Evaluate(sheet.GetRow(3).GetCell(1)).NumberValue)
         Assert.Equal(6.5, eval.Evaluate(sheet.GetRow(3).GetCell(2)).NumberValue)
         Assert.Equal("Clearing", book.GetSheetAt(1).GetRow(1).GetCell(0).StringCellValue)
-    End Sub
-
-    <Fact>
-    Public Sub CreateExcelWritesAnEmptyTableAsItsHeader()
-        Dim ds As New DataSet
-        ds.Tables.Add("Trades").Columns.Add("Qty", GetType(Integer))
-        ds.Tables("Trades").Rows.Add(10)
-        ds.Tables.Add("Fees").Columns.Add("Kind", GetType(String))
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xls")
-
-        Dim excel As New CTExcel.CTExcel
-        excel.CreateExcel(ds, "A1", False, file)
-
-        Dim book As IWorkbook
-        Using fs As New IO.FileStream(file, IO.FileMode.Open, IO.FileAccess.Read)
-            book = WorkbookFactory.Create(fs)
-        End Using
-        IO.File.Delete(file)
-        Assert.Equal("Kind", book.GetSheetAt(1).GetRow(0).GetCell(0).StringCellValue)
+        Assert.Equal("Venue", book.GetSheetAt(2).GetRow(0).GetCell(0).StringCellValue)
     End Sub
 End Class
