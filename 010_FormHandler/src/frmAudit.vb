@@ -799,8 +799,11 @@ Public Class frmAudit
                         ' right after it.
                         Handler.IncludeUserRights = False
 
-                        oForm.Show()
-                        Handler.IncludeUserRights = blnTmp
+                        Try
+                            oForm.Show()
+                        Finally
+                            Handler.IncludeUserRights = blnTmp
+                        End Try
 
                         With oForm
                             .FormBorderStyle = FormBorderStyle.FixedSingle
