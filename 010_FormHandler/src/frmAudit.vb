@@ -1778,6 +1778,7 @@ Public Class frmAudit
             Dim i As Short
             ' All deletions go into one DBTransactInfo and run in a single Execute.
             For i = 0 To lvwList.SelectedItems.Count - 1
+                oData = New DBTransactionFrameWork.DBCommand
                 oData.SPName = "spDeleteLogDetails"
                 oData.AddLanguageInSP = False
                 oData.AddParam("LogID", lvwList.SelectedItems(i).SubItems(0).Tag, DbType.Int64)
