@@ -496,9 +496,10 @@ Partial Public Class Handler
     End Function
 
     ''' <summary>
-    ''' Only shrinks; an image within both limits comes back as it is. The longer side is fitted to
-    ''' its limit and the other side follows from the ratio. 1200x800 into 300x300 gives 300x200,
-    ''' and 600x900 into 300x200 gives 133x200. A square image goes through the height branch.
+    ''' Only shrinks; an image within both limits comes back as it is. The side that is furthest
+    ''' over its limit is fitted to it and the other side follows from the ratio. 1200x800 into
+    ''' 300x300 gives 300x200, 600x900 into 300x200 gives 133x200, and 1200x800 into 1300x300
+    ''' gives 450x300. When both sides are over by the same ratio, the height branch is taken.
     ''' </summary>
     Public Shared Function GetResizedImage(ByVal oImage As Stream, ByVal ImgHeight As Integer, ByVal ImgWidth As Integer, ByVal oFormat As System.Drawing.Imaging.ImageFormat) As System.Drawing.Image
         Dim CurrentImage As Image = Image.FromStream(oImage)
@@ -508,7 +509,7 @@ Partial Public Class Handler
             Dim heightRatio As Single
             Dim resizedHeight As Integer
             Dim resizedWidth As Integer
-            If CurrentImage.Width > CurrentImage.Height Then
+            If ImgWidth / CurrentImage.Width < ImgHeight / CurrentImage.Height Then
                 resizedWidth = ImgWidth
                 widthRatio = ImgWidth / CurrentImage.Width
                 resizedHeight = Convert.ToInt32(CurrentImage.Height * widthRatio)
