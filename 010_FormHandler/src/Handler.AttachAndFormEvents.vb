@@ -268,11 +268,10 @@ Partial Public Class Handler
                             End If
                         Case MsgBoxResult.Cancel
                             e.Cancel = True
+                            Exit Sub
                     End Select
 
             End Select
-            ' Also reached after a Cancel answer, when e.Cancel is already set and the form stays
-            ' open.
             If KeepFormLog Then
                 Me.UpdateFormLog()
             End If
