@@ -436,9 +436,16 @@ namespace OMSMessagingAPI.Services
             }
             else
             {
-                // This branch returns the reply without building feAdmTopic or authTopic, so
-                // subscribeToService afterwards passes them as null.
-                return transporter.requestReply(asReqTopic, authReqDTO, omsConfig.getTimeOut());
+                // The reply is the same AuthenticationResponseDTO without encoding, so the update
+                // topics that subscribeToService listens on are built here too.
+                var response = (Messages.AS.Response.AuthenticationResponseDTO)transporter.requestReply(
+                      asReqTopic, authReqDTO, omsConfig.getTimeOut());
+                if (response.getDTOHeader().getErrorCode() == 0)
+                {
+                    feAdmTopic = new OMSTopic(response, omsConfig.getFeAdminTopic() ?? "OMS.FE.UPD");
+                    authTopic = new OMSTopic(response.getDTOHeader().getSessionKey());
+                }
+                return response;
             }
         }
 
