@@ -28,6 +28,10 @@ namespace OMSMessagingAPI.Util
             try
             {
                 MemoryStream cMemoryStream = new MemoryStream();
+                // The two-byte zlib header goes first, as the OMS server writes it and
+                // decompressBytes skips it.
+                cMemoryStream.WriteByte(0x78);
+                cMemoryStream.WriteByte(0x9C);
                 DeflateStream cDeflateStream;
                 cDeflateStream = new DeflateStream(cMemoryStream, CompressionMode.Compress);
                 cDeflateStream.Write(bytes, 0, bytes.Length);                
