@@ -375,7 +375,7 @@ namespace OMSMessagingAPI.Messages
         /// <summary>
         /// Maps a type name to a new, empty DTO. The comparison is an exact, case-sensitive ordinal
         /// match, and only the text "NewOrderRequestDTO" is recognised. For that name the object
-        /// comes from getNewOrderResponseDTO, so a caller gets a NewOrderResponseDTO typed as
+        /// comes from getNewOrderDTO, so a caller gets the new-order request typed as
         /// OMSDTO. Any other string, an empty string or null falls through to return null, so
         /// callers must check the result before using it.
         /// </summary>
@@ -383,7 +383,7 @@ namespace OMSMessagingAPI.Messages
         {
             if (objName == "NewOrderRequestDTO")
             {
-                return getNewOrderResponseDTO();
+                return getNewOrderDTO();
             }
             // Reached for every name not matched above. No exception is thrown, so an unknown name
             // shows up later as a null dereference in the caller rather than here.
