@@ -877,7 +877,7 @@ namespace LorvaNor
             linestudy = true;
             lineitems += 1;
             string LineId = lineitems.ToString();
-            m_stockchart.DrawLineStudy(StudyType.STUDY_ERROR_CHANNEL, LineId);
+            m_stockchart.DrawLineStudy(StudyType.STUDY_REGRESSION_TREND, LineId);
         }
 
         private void errorChannelsToolStripMenuItem_Click(object sender, EventArgs e)
@@ -885,7 +885,7 @@ namespace LorvaNor
             linestudy = true;
             lineitems += 1;
             string LineId = lineitems.ToString();
-            m_stockchart.DrawLineStudy(StudyType.STUDY_REGRESSION_TREND, LineId);
+            m_stockchart.DrawLineStudy(StudyType.STUDY_ERROR_CHANNEL, LineId);
         }
 
         #endregion
