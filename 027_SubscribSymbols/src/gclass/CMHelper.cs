@@ -33,9 +33,8 @@ namespace SubscribSymbols.gclass
                 {
                     fileInLine = ssymbols.ReadLine();
 
-                    // An empty line throws IndexOutOfRange here, which the general catch only
-                    // logs, so every line after it is never loaded.
-                    if (fileInLine[0] == '#') continue;
+                    // Empty lines are skipped like comments, as in ParseSymbols.
+                    if (fileInLine.Length == 0 || fileInLine[0] == '#') continue;
 
        
                     fileLineList = fileInLine.Split(new Char[] { '|' });

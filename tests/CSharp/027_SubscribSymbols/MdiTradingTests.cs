@@ -105,5 +105,25 @@ namespace Tests.SubscribSymbols
             Assert.Equal("Insufficient buying power", MdiTrading.ErrCodes.m_Errorcode[103]);
             Assert.Contains("conn_Ready", fx.Area.Messages);
         }
+
+        [Fact]
+        public void SectorListIsReadPastABlankLine()
+        {
+            string appPath = MdiTrading.AppPath, dir = Path.Combine(Path.GetTempPath(), "sectors" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(Path.Combine(dir, "Config"));
+            File.WriteAllText(Path.Combine(dir, "Config", "SecuritySector_Subsector.txt"), "1|Energy\n\n2001|IT Services\n");
+            try
+            {
+                MdiTrading.AppPath = dir;
+                SectorNames.ParseSector();
+                Assert.Equal("IT Services", SectorNames.m_SectorList[2001]);
+            }
+            finally
+            {
+                MdiTrading.AppPath = appPath;
+                SectorNames.ParseSector();
+                Directory.Delete(dir, true);
+            }
+        }
     }
 }
