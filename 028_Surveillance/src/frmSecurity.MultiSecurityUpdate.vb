@@ -77,9 +77,7 @@ Partial Public Class frmSecurity
                         Catch ex As Exception
                             lsTotalMargin = 0
                         End Try
-                        ' Only the total margin is formatted to two decimals: 12.34 becomes 0.1234
-                        ' and is sent as "0.12". The other margins are sent at full precision.
-                        objRequestMap.SetString("TotalMGN", lsTotalMargin.ToString("0.00"))
+                        objRequestMap.SetString("TotalMGN", lsTotalMargin)
                     End If
 
                     If Val(cgdSecurity(Maxrows, "AddBrokerMgn")) > 0 Then

@@ -81,7 +81,7 @@ Namespace Surveillance028
 
         <Fact>
         Public Sub TickedSecuritiesAreSentToTheOmsAndTheGridCopiedToExcel()
-            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('NSE', '92511', 'T25A', 'EQ', 'EQ', 0.1, 0.2, 0.05), ('NSE', '92512', 'T25B', 'EQ', 'EQ', 0.12, 0, 0), ('NSE', '92513', 'T25C', 'EQ', 'EQ', 0.14, 0.3, 0)")
+            Sql("REPLACE INTO Security (VenueCode, VenueScripCode, SecurityCode, Series, InstrumentType, ScripMgn, VarMgn, AddBrokerMgn) VALUES ('NSE', '92511', 'T25A', 'EQ', 'EQ', 0.1, 0.2, 0.05), ('NSE', '92512', 'T25B', 'EQ', 'EQ', 0.12, 0, 0), ('NSE', '92513', 'T25C', 'EQ', 'EQ', 0.14, 0.305, 0)")
             Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "t25-security.xls")
             IO.File.Delete(file)
             InProgram(Sub(main, seen)
@@ -101,7 +101,7 @@ Namespace Surveillance028
                 Assert.Equal({"OMS.CONFIG SECUPD Security", "OMS.CONFIG SECUPD Security"}, OmsAdmin().Skip(before).ToArray())
                 Assert.Equal({"Updated", "Updated", ""}, {g(a, "stat"), g(c, "stat"), g(RowOf(g, "venuescripcode", "92512"), "stat") & ""})
                 Assert.StartsWith("Success", LastLog("SECUPD"))
-                Assert.Contains("VenueScripCode=''92513'' EUser=''admin'' ScripMGN=''0.14'' TotalMGN=''0.30''", LastLog("SECUPD"))
+                Assert.Contains("VenueScripCode=''92513'' EUser=''admin'' ScripMGN=''0.14'' TotalMGN=''0.305''", LastLog("SECUPD"))
 
                 ' Copy To Excel (the grid's menu) to a new workbook, read back
                 g.ContextMenuStrip.Items("mnuCopyToExcel").PerformClick()
