@@ -51,6 +51,9 @@ Partial Public Class frmSecurity
 
             Next
             For Each item As String In ListBox2.Items
+                ' The delete, the bypass list and the per-row inserts of one item run in one
+                ' transaction, so a failed insert leaves the item's stored settings as they were.
+                Dim Transact As New DBTransactionFrameWork.DBTransactInfo
                 Dim cmd = New DBTransactionFrameWork.DBCommand
                 cmd = New DBTransactionFrameWork.DBCommand
 
@@ -70,7 +73,7 @@ Partial Public Class frmSecurity
                 ' This DELETE goes out with blank security fields for the whole item and venue,
                 ' ahead of the per-row "I" calls below for the same item, so keep it first.
                 cmd.AddParam("P_IOD", "DELETE", DbType.String)
-                gCommModule.IDB.Execute(cmd)
+                Transact.AddDBCommand(cmd)
                 cmd = New DBTransactionFrameWork.DBCommand
 
 
@@ -86,7 +89,7 @@ Partial Public Class frmSecurity
                 cmd.AddParam("P_MISC2", "", DbType.String)
                 cmd.AddParam("P_MISC3", "", DbType.String)
                 cmd.AddParam("P_MISC4", "", DbType.String)
-                gCommModule.IDB.Execute(cmd)
+                Transact.AddDBCommand(cmd)
 
 
                 Try
@@ -128,10 +131,11 @@ Partial Public Class frmSecurity
                     cmd2.AddParam("P_STATUS", cgdTradableExchanges.GetData(i, "Status") & "", DbType.String)
                     cmd2.AddParam("P_STRIKEPRICE", cgdTradableExchanges.GetData(i, "Strikeprice") & "", DbType.String)
                     cmd2.AddParam("P_IOD", "I", DbType.String)
-                    gCommModule.IDB.Execute(cmd2)
+                    Transact.AddDBCommand(cmd2)
 
 
                 Next
+                gCommModule.IDB.Execute(Transact)
 
             Next
             ' Locations and regions get a single cache-clear request after the loop, keyed on the
@@ -150,8 +154,8 @@ Partial Public Class frmSecurity
             End If
             MessageBox.Show("Data saved sucessfully", "Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
-            ' A failure stops at the current item, and items handled before it keep what was
-            ' already written.
+            ' A failure stops at the current item, whose writes are rolled back, and items
+            ' handled before it keep what was already written.
             MessageBox.Show("Updation failed", "Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
             gCommModule.pLogger.WriteLine(LogType.Error, "Error in frmallowtrading in btnUpdate_Click():" + ex.Message)
         End Try

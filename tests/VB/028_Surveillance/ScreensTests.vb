@@ -158,6 +158,11 @@ Namespace Surveillance028
                 g.Rows = 1
                 Ctl(Of ListBox)(frm, "ListBox2").SelectedItem = "MUMBAI"
                 Assert.Equal("T25DEN", g(RowOf(g, "Venuescripcode", "92531"), "Securitycode"))
+                ' a status too long for the table fails the save, and the location keeps what it had
+                g(RowOf(g, "Venuescripcode", "92531"), "Status") = "DENIED"
+                ClickToolbar(main.objEventHandler.tsBtnSave)
+                Assert.Contains("Updation failed", seen)
+                Assert.Equal("T", Sql("SELECT Status FROM WithdrawnSecurity WHERE DataType = 'L' AND DataValue = 'MUMBAI' AND ScripCode = '92531'"))
             End Sub)
         End Sub
 
