@@ -557,7 +557,10 @@ Public Class SerializableDictionary(Of TKey, TValue)
         End If
         ' Expected layout inside the root element is Root, then one Item per entry holding Key
         ' and Value. Each of those wraps the element XmlSerializer writes for TKey or TValue,
-        ' matching what WriteXml produces.
+        ' matching what WriteXml produces. An empty dictionary's Root is self-closing and has no
+        ' end tag of its own.
+        reader.MoveToContent()
+        Dim rootWasEmpty As Boolean = reader.IsEmptyElement
         reader.ReadStartElement("Root")
         While reader.NodeType <> XmlNodeType.EndElement
             reader.ReadStartElement("Item")
@@ -574,6 +577,11 @@ Public Class SerializableDictionary(Of TKey, TValue)
             ' Root tag.
             reader.MoveToContent()
         End While
+        If Not rootWasEmpty Then
+            reader.ReadEndElement()
+        End If
+        ' The dictionary element's own end tag, so the reader is left where the enclosing
+        ' object's next member starts.
         reader.ReadEndElement()
     End Sub
 
