@@ -283,6 +283,7 @@ Partial Public Class FlipAppSettings
                     bSuccess = False
                 Else
                     actionResponse = New OMSMsgDTO
+                    Call New OMSAdminMsgDTO().SetAmqAdminMessageDTO(reply, actionResponse)
                     If actionResponse.getErrorCode <> 0 Then
                         InsertLog("SETTINGSUPD", updateSubjectMsg.ToString, "Failed", " Not Updated : ErrorCode: " & actionResponse.getErrorCode & " Error : " & actionResponse.getMessage)
                         ' Leaving here means the remaining keys are neither sent nor saved, and
@@ -526,6 +527,7 @@ Partial Public Class FlipAppSettings
                 Return False
             Else
                 actionResponse = New OMSMsgDTO
+                adminMsgDTO.SetAmqAdminMessageDTO(reply, actionResponse)
                 If actionResponse.getErrorCode <> 0 Then
                     InsertLog(DTOValue.getMessageType(), responseProcessed.ToString, "Failed", " Not Updated : ErrorCode: " & actionResponse.getErrorCode & vbLf & "ErrorMeassage: " & actionResponse.getMessage)
                     MessageBox.Show("Not Updated : ErrorCode: " & actionResponse.getErrorCode & " Error : " & actionResponse.getMessage)
