@@ -85,11 +85,11 @@ Namespace My
             End Get
         End Property
 
-        ''' <summary>How buying-power updates are keyed: PRODUCT or VENUE.</summary>
-        <Global.System.Configuration.ApplicationScopedSetting(), Global.System.Configuration.DefaultSettingValue("PRODUCT")> _
-        Public ReadOnly Property BPUpdationProductORVenue() As String
+        ''' <summary>True when buying-power updates (BPUPD) carry the admin deposit and withdrawal fields.</summary>
+        <Global.System.Configuration.ApplicationScopedSetting(), Global.System.Configuration.DefaultSettingValue("True")> _
+        Public ReadOnly Property BPUpdationProductORVenue() As Boolean
             Get
-                Return CType(Me("BPUpdationProductORVenue"), String)
+                Return CType(Me("BPUpdationProductORVenue"), Boolean)
             End Get
         End Property
 

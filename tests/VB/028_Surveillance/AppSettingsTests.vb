@@ -97,5 +97,22 @@ Namespace Surveillance028
                 Assert.True(Ctl(Of CheckBox)(frm, "chkSelectSpan").Checked)
             End Sub)
         End Sub
+
+        <Fact>
+        Public Sub ClientBlockedForTheDayIsSentToTheRmsAndListedUntilUnblocked()
+            InProgram(Sub(main, seen)
+                Dim frm As FlipAppSettings = Open(main)
+                Ctl(Of TabControl)(frm, "TabControlRMS").SelectedTab = Ctl(Of TabPage)(frm, "TabPageBlockingandUnBlocking")
+                Dim before As Integer = OmsAdmin().Count
+                Ctl(Of TextBox)(frm, "txtusercode").Text = "t60blk"
+                Ctl(Of Button)(frm, "btnInsertclient").PerformClick()
+                Assert.Equal({"Updated Successfully..."}, seen.ToArray())
+                Assert.Equal({"RMS.UPD.REQ BlockSqroffOrder"}, OmsAdmin().Skip(before).ToArray())
+                Assert.Contains("T60BLK", Ctl(Of ListBox)(frm, "lstboxusers").Items.Cast(Of Object)().Select(Function(o) o.ToString().ToUpper()))
+                Ctl(Of TextBox)(frm, "txtusercode").Text = "t60blk"
+                Ctl(Of Button)(frm, "btnDeleteClient").PerformClick()
+                Assert.DoesNotContain("T60BLK", Ctl(Of ListBox)(frm, "lstboxusers").Items.Cast(Of Object)().Select(Function(o) o.ToString().ToUpper()))
+            End Sub)
+        End Sub
     End Class
 End Namespace
