@@ -7,6 +7,9 @@
 set -u
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all BROWSER="$PWD/stubs/browser/browser.sh"
+# Mono's file dialogs open on the folder they last used or, where that is gone, on the desktop folder; a missing
+# desktop folder stops them at a message box (a fresh machine has none)
+mkdir -p "$HOME/Desktop"
 dotnet build Trading.slnx -nologo -v:q -clp:ErrorsOnly || exit 1
 # each run starts from this checkout's code and data files: the database is dropped, the broker and the stand-ins
 # are stopped (those serving a port: what listens on it), and scripts/services.sh starts them again
