@@ -196,7 +196,7 @@ Partial Public Class frmCreditRqstApproval
                         lcRowToFilter(0)("Status") = [Enum].GetName(GetType(frmCreditRqstApproval.ApprovalStatus), CType(tr("Status"), Integer))
                         lcRowToFilter(0)("AppRemarks") = tr("ApproverRemarks")
                         Dim lcOldReqValue As String = lcRowToFilter(0)(pdReqColIndex(CType(tr("VenueId"), Short)))
-                        Dim lcOldAppoveValue As String = lcRowToFilter(0)(pdAppColIndex(CType(tr("VenueId"), Short)))
+                        Dim lcOldAppoveValue As String = lcRowToFilter(0)(pdAppColIndex(CType(tr("VenueId"), Short))).ToString
                     End If
                 Else
 
