@@ -184,8 +184,8 @@ Public Class MySetting
             End If
             m_xmlRoot = m_xmlDoc.DocumentElement
             ' For a newly created file every key is absent, so each getter returns its fallback.
-            ' These are empty text, "False" for flags, "1" for CompanyId and 100 for
-            ' DefaultDPAmount.
+            ' These are empty text, "False" for flags ("True" for TeminalAlert), "1" for CompanyId
+            ' and 100 for DefaultDPAmount.
             SettingsLoad()
         Catch ex As Exception
             ' Only the message is logged; the exception is not passed on.
@@ -1994,11 +1994,11 @@ Public Class MySetting
         End Try
     End Function
     ''' <summary>
-    ''' Returns the trimmed text as stored, or an empty string when the element is missing. Unlike
-    ''' the other flag getters, it does not convert the text to Boolean.
+    ''' Like the other flag getters, returns the stored flag as "True" or "False"; when the element
+    ''' is missing or its text is not a Boolean, "True", the field's default.
     ''' </summary>
     Private Function GetTeminalAlert() As String
-        Dim TeminalAlert As String = ""
+        Dim TeminalAlert As Boolean = True
         Try
             Dim xmlNode As XmlNode
             xmlNode = m_xmlDoc.SelectSingleNode("/Settings/General/TeminalAlert")
@@ -2312,8 +2312,7 @@ Public Class MySetting
         ' ExpiryQuery is a Boolean passed to a String parameter, so it is stored as "True" or
         ' "False".
         SetExpiryQuery(ExpiryQuery)
-        ' Stored as "True" or "False". GetTeminalAlert hands that text back unconverted, and
-        ' SettingsLoad converts it.
+        ' Stored as "True" or "False", which GetTeminalAlert reads back.
         SetTeminalAlert(TeminalAlert)
     End Sub
     ''' <summary>
@@ -2371,9 +2370,10 @@ Public Class MySetting
             ' GetDefaultDPAmount never throws. A missing or unparsable value arrives here as 100.
             DefaultDPAmount = GetDefaultDPAmount()
             AdminMsgClients = GetAdminMsgClients()
-            ' ExpiryQuery and TeminalAlert receive the raw element text rather than a converted
-            ' Boolean. Text that does not convert to Boolean throws here and ends the load; this
-            ' includes the empty string returned for a missing element.
+            ' ExpiryQuery receives the raw element text rather than a converted Boolean. Text that
+            ' does not convert to Boolean throws here and ends the load; this includes the empty
+            ' string returned for a missing element. TeminalAlert receives "True" or "False" (True
+            ' for a missing element).
             ExpiryQuery = GetExpiryQuery()
             TeminalAlert = GetTeminalAlert()
 

@@ -62,6 +62,25 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
+        Public Sub SettingsFileWithoutTheTerminalAlertKeepsItsBackOfficeAndSmsKeysOnSave()
+            Dim file As String = IO.Path.GetTempFileName()
+            Try
+                IO.File.WriteAllText(file, "<Settings><DBConnection /><MailFileUpload /><Customize><sms_user>smsu</sms_user></Customize><General><ExpriyQuery>False</ExpriyQuery></General>" &
+                                     "<BackOfficeConnection><backoffice_server>bo01</backoffice_server></BackOfficeConnection></Settings>")
+                Dim settings As MySetting = CType(Activator.CreateInstance(GetType(MySetting), True), MySetting)
+                settings.LoadSettings(file)
+                Assert.Equal("bo01", settings.backoffice_server)
+                Assert.True(settings.TeminalAlert)
+                settings.SaveSettings()
+                Dim saved As String = IO.File.ReadAllText(file)
+                Assert.Contains("<backoffice_server>bo01</backoffice_server>", saved)
+                Assert.Contains("<sms_user>smsu</sms_user>", saved)
+            Finally
+                IO.File.Delete(file)
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub ToolbarExitClosesTheProgramsWindowAndLogsOutOfTheOms()
             Dim main As MainWindow = StartProgram("admin", "admin")
             Dim logouts As Func(Of Integer) = Function() OmsLog().Count(Function(l) l.Trim().EndsWith("OMS.AS.REQ type 4 from admin"))
