@@ -263,8 +263,8 @@ Partial Public Class FlipAppSettings
                 request = "RMS.UPD.REQ"
                 requestMap = session.CreateMapMessage
 
-                ' Every key must contain "|"; otherwise indexing element 1 throws. The empty Catch
-                ' below then skips that key and moves to the next one.
+                ' Every key must contain "|"; otherwise indexing element 1 throws. The Catch below
+                ' then clears bSuccess and moves to the next key.
                 Dim keyValArray() As String = key.Split("|")
                 With requestMap.Properties
                     .SetString("MessageType", "SETTINGSUPD")
@@ -294,12 +294,12 @@ Partial Public Class FlipAppSettings
                     End If
                 End If
             Catch ex As Exception
-
+                bSuccess = False
             End Try
 
         Next
-        ' Shown only when every key got a reply and none returned a non-zero error code. An
-        ' exception inside the loop does not clear bSuccess.
+        ' Shown only when every key got a reply, none returned a non-zero error code and none
+        ' threw.
         If bSuccess Then
             MessageBox.Show("Updated Successfully", gCommModule.gsTitle)
         End If
