@@ -79,6 +79,11 @@ namespace LorvaNor
                 MessageBox.Show(MdiTrading.resources.GetString("message65"), MdiTrading.resources.GetString("message61"), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MdiTrading.msgOptions);
                 return;
             }
+            if (cmbSeries.Enabled && cmbSeries.SelectedItem == null)
+            {
+                MessageBox.Show(MdiTrading.resources.GetString("message62"), MdiTrading.resources.GetString("message61"), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MdiTrading.msgOptions);
+                return;
+            }
 
             m_Symbol = cmbSymbol.SelectedItem.ToString();
             if (cmbInstType.Enabled)
@@ -908,7 +913,7 @@ namespace LorvaNor
                 if (m_endofDay.Checked)
                     m_stockchart.AddSymbolObjectFromFile(1, m_stockchart.GetValue(m_stockchart.Symbol + ".high", x) + 10, x, Environment.CurrentDirectory + "\\Flag.bmp", symbolName, "Buy MSFT here");
                 else
-                    m_stockchart.AddSymbolObjectFromFile(1, m_stockchart.GetValue("Last Traded Price---" + m_stockchart.Symbol, x) + 10, x*x, Environment.CurrentDirectory + "\\Flag.bmp", symbolName, "Buy MSFT here");
+                    m_stockchart.AddSymbolObjectFromFile(1, m_stockchart.GetValue("Last Traded Price---" + m_stockchart.Symbol, x) + 10, x, Environment.CurrentDirectory + "\\Flag.bmp", symbolName, "Buy MSFT here");
             }
             catch
             {

@@ -132,6 +132,18 @@ namespace Tests.LorvaNor
             }
         }
 
+        [Fact]
+        public void IntradayMarkerSitsOnTheRecordItsValueComesFrom()
+        {
+            Ctl<RadioButton>("m_intraDay").Checked = true;
+            var drawing = (ToolStripMenuItem)Ctl<MenuStrip>("menuStrip1").Items["drawingToolStripMenuItem"];
+            drawing.DropDownItems["addFileBMPSymbolToolStripMenuItem"].PerformClick();
+            // the stand-in keeps its chart objects to itself
+            var objects = (System.Collections.IDictionary)g.m_stockchart.GetType().GetField("objects", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(g.m_stockchart);
+            object marker = objects["Buy 10"];
+            Assert.Equal(10, marker.GetType().GetField("Record").GetValue(marker));
+        }
+
         // The text of a message box (Mono's message box form keeps it in a field of its own).
         private static string MessageText(Form box)
         {
