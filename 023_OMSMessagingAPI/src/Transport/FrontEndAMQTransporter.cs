@@ -1561,8 +1561,8 @@ namespace OMSMessagingAPI.Transport
                         producer.DeliveryMode = MsgDeliveryMode.NonPersistent;
                         producer.Send(objActiveMQTextMessage);
 
-                        // When isApi is false there is no wait, and the registry is read straight
-                        // after sending.
+                        // When isApi is false no reply is wanted: the method returns null at once,
+                        // after removing its registry entry and releasing the monitor.
                         if (isApi)
                         {
                             int timeout = 0;
@@ -1575,6 +1575,15 @@ namespace OMSMessagingAPI.Transport
                             }
                             catch (ThreadInterruptedException)
                             { }
+                        }
+                        else
+                        {
+                            lock (subscriberRegistry)
+                            {
+                                subscriberRegistry.Remove(correlationID);
+                            }
+                            Monitor.Exit(monitor);
+                            return null;
                         }
 
                         lock (subscriberRegistry)

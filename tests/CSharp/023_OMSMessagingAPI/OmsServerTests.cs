@@ -88,6 +88,17 @@ namespace Tests
       Assert.Equal( 0, services.logout( logout ).getDTOHeader().getErrorCode() );
     }
 
+    // OrderStatus sends and looks for no reply (nothing answers it here)
+    [Fact]
+    public void OrderStatusReturnsWithoutAReply()
+    {
+      Connect();
+      Login( services, "trader1", "trader1pw" );
+      OrderStatusRequest status = new OrderStatusRequest();
+      status.setTransID( 1 );
+      services.OrderStatus( status, OMSConfig.getInstance() );
+    }
+
     class Listener : OMSMessageListener
     {
       public OMSDTO Last;
