@@ -281,10 +281,9 @@ namespace OMSMessagingAPI.Util
                     {
                         varName = varName.Substring(3);
                         int sNo = dictionary.getFieldID(varName);
-                        // If the dictionary does not know the name, sNo is 0 and the check looks
-                        // at the field count in slot 0. That slot is an int, so the count is
-                        // passed to the setter.
-                        if (map[sNo] != null)
+                        // A field ID of 0 means the dictionary does not know the name. Slot 0 is
+                        // kept for the field count, so such setters are skipped.
+                        if (sNo != 0 && map[sNo] != null)
                         {
                             Object[] param = new Object[1];
                             // Numbers are matched by their exact runtime type. For example, an

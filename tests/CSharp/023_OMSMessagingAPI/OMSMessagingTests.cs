@@ -1,5 +1,6 @@
 using System;
 using OMSMessagingAPI.Messages.Order;
+using OMSMessagingAPI.Messages.AS.Request;
 using OMSMessagingAPI.Messages.Order.Request;
 using OMSMessagingAPI.Util;
 using Xunit;
@@ -36,6 +37,17 @@ namespace Tests
       Assert.Equal( 20.0, second.getQty() );
       Assert.Equal( 101.25, second.getPrice() );
       Assert.Equal( new DateTime( 2024, 3, 28, 15, 30, 0 ), second.getExpirationDate() );
+    }
+
+    // ResetPasswordRequestDTO has setters (setUserID, setDOB) that the field dictionary does not name
+    [Fact]
+    public void MapperLeavesSettersOutsideTheDictionaryAlone()
+    {
+      OMSMessageMapper mapper = new OMSMessageMapper();
+      ResetPasswordRequestDTO reset = new ResetPasswordRequestDTO();
+      reset.getDTOHeader().setLoginID( "dealer1" );
+      ResetPasswordRequestDTO back = (ResetPasswordRequestDTO)mapper.mapToDTO( mapper.dTOToMap( reset ) );
+      Assert.Equal( "dealer1", back.getDTOHeader().getLoginID() );
     }
   }
 }
