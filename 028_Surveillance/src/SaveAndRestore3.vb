@@ -740,7 +740,7 @@ Public Class SaveAndRestore3
 
                         xNodeCol = Nothing
                         'CFlexgrid1
-                        xNodeCol = m_xmlDoc.SelectSingleNode("/FormInformation/FormColumnDetails[@Name='" & frmName & "']/ColumnDetails[@Name='" & Convert.ToString(DirectCast(c1FlexGrid1, System.Windows.Forms.Control).Name) & "']") 'Searching the Column Details of this form Whether it is already saved or not
+                        If c1FlexGrid1 Is Nothing = False Then xNodeCol = m_xmlDoc.SelectSingleNode("/FormInformation/FormColumnDetails[@Name='" & frmName & "']/ColumnDetails[@Name='" & Convert.ToString(DirectCast(c1FlexGrid1, System.Windows.Forms.Control).Name) & "']") 'Searching the Column Details of this form Whether it is already saved or not
                         If xNodeCol Is Nothing = False Then
                             Dim cName As String = xNodeCol.Attributes.GetNamedItem("Name").Value
                             If cName.Equals(DirectCast(c1FlexGrid1, System.Windows.Forms.Control).Name) Then
@@ -748,7 +748,7 @@ Public Class SaveAndRestore3
                             End If
                         End If
                         InitColumn(m_xmlDoc, c1FlexGrid, formName, isMBPRestore, xNode)
-                        InitColumn(m_xmlDoc, c1FlexGrid1, formName, isMBPRestore, xNode)
+                        If c1FlexGrid1 Is Nothing = False Then InitColumn(m_xmlDoc, c1FlexGrid1, formName, isMBPRestore, xNode)
                     End If
 
                 Next
