@@ -676,7 +676,7 @@ Public Class SaveAndRestore3
         If c1Flex1 Is Nothing = False Then
             Dim FrmDe1 As XmlElement = doc.CreateElement("ColumnDetails")
             If status = True Then
-                FrmDe1.SetAttribute("Name", frmName.Name & DirectCast(c1Flex1, System.Windows.Forms.Control).Name)
+                FrmDe1.SetAttribute("Name", DirectCast(c1Flex1, System.Windows.Forms.Control).Name)
             Else
                 FrmDe1.SetAttribute("Name", DirectCast(c1Flex1, System.Windows.Forms.Control).Name)
             End If

@@ -167,6 +167,40 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
+        Public Sub ColumnWidthsSavedAgainAreReadBackOnceWithTheirNewValues()
+            Dim store As New SaveAndRestore3
+            Dim Grid As Func(Of String, Integer, C1.Win.C1FlexGrid.Classic.C1FlexGridClassic) =
+                Function(name, width)
+                    Dim g As New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = name, .Cols = 2}
+                    g.ColumnCollection(0).Width = width
+                    g.ColumnCollection(1).Width = width + 1
+                    Return g
+                End Function
+            Dim Saved As Func(Of String, C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, Integer()) =
+                Function(form, g)
+                    Dim widths As New List(Of Integer), mbp As String = Nothing
+                    store.LoadColumnDtls(form, g, Nothing, widths, mbp, New List(Of Integer))
+                    Return widths.ToArray()
+                End Function
+            Try
+                ' a form with one grid (the second grid Nothing) saved again: its new widths
+                Dim one As New Form With {.Name = "T25One"}
+                store.setColumnDetails(Grid("grdOne", 50), Nothing, one, False)
+                Dim g1 = Grid("grdOne", 70)
+                store.setColumnDetails(g1, Nothing, one, False)
+                Assert.Equal({70, 71}, Saved("T25One", g1))
+                ' a new form with two grids, saved again: each grid's new widths once
+                Dim two As New Form With {.Name = "T25Two"}
+                store.setColumnDetails(Grid("grdA", 40), Grid("grdB", 30), two, False)
+                Dim a = Grid("grdA", 80)
+                store.setColumnDetails(a, Grid("grdB", 90), two, False)
+                Assert.Equal({80, 81, 90, 91}, Saved("T25Two", a))
+            Finally
+                IO.File.Delete(store.m_FileName)
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub CurrencyOpenPositionStoresTheMaximumExposureAndClearsTheOmsCache()
             Sql("REPLACE INTO UnderScripMaxExposure (VenueCode, Symbol, MaxExposure, ExposureUsed) VALUES ('NSE', 'T25CUR', 1000, 100)")
             InProgram(Sub(main, seen)
