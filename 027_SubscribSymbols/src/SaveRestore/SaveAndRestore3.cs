@@ -702,7 +702,7 @@ namespace SubscribSymbols.SaveRestore
                 XmlElement clsDetails1 = doc.CreateElement("ColumnDetails");
 
                 if (status)
-                    clsDetails1.SetAttribute("Name", frmName.Name + c1Flex1.Name); //Setting the name of the flexgrid to the Attribute name of  the flexgrid details node
+                    clsDetails1.SetAttribute("Name", c1Flex1.Name); //Setting the name of the flexgrid to the Attribute name of  the flexgrid details node
                 else
                     clsDetails1.SetAttribute("Name", c1Flex1.Name); //Setting the name of the flexgrid to the Attribute name of  the flexgrid details node
 
