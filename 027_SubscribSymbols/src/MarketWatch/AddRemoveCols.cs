@@ -560,7 +560,7 @@ namespace SubscribSymbols.MarketWatch
 
         /// <summary>
         /// Restores the standard visibility and widths, then closes. Non-watch grids are also
-        /// saved.
+        /// saved, when a saver was given.
         /// </summary>
         private void btnSetDefault_Click(object sender, EventArgs e)
         {
@@ -609,7 +609,7 @@ namespace SubscribSymbols.MarketWatch
                 else { HideFAOColumns(); }
                 #endregion 
             }
-            else if (formName.Name.Equals("IndexPopUp"))
+            else if (formName != null && formName.Name.Equals("IndexPopUp"))
             {
                 // The hidden state of row 0 is read before the style clear and is applied again
                 // afterwards. It is only ever set back to hidden, never unhidden.
@@ -672,7 +672,8 @@ namespace SubscribSymbols.MarketWatch
             else
             {
                 flxClassic.Clear(C1.Win.C1FlexGrid.ClearFlags.Style);
-                widthDict();
+                // The grid-only overload of AddColumnToList gives no form, width table or saver.
+                if (formName != null) { widthDict(); }
 
                 foreach (Column col in flxClassic.ColumnCollection)
                 {
@@ -689,8 +690,11 @@ namespace SubscribSymbols.MarketWatch
                 {
                     flxClassic.set_ColHidden(flxClassic.ColumnCollection.IndexOf("Key"), true);
                 }
-                saveandrestre.Save(formName, flxClassic, watchGrid, false);
-                saveandrestre.CloseFile();
+                if (saveandrestre != null)
+                {
+                    saveandrestre.Save(formName, flxClassic, watchGrid, false);
+                    saveandrestre.CloseFile();
+                }
 
             }
 

@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using System.IO;
 using System.Resources;
 using System.Threading;
+using System.Windows.Forms;
+using C1.Win.C1FlexGrid.Classic;
 using PluginInterface;
 using SubscribSymbols.gclass;
 using SubscribSymbols.MarketWatch;
@@ -124,6 +126,31 @@ namespace Tests.SubscribSymbols
                 SectorNames.ParseSector();
                 Directory.Delete(dir, true);
             }
+        }
+
+        [Fact]
+        public void ResetToDefaultOfTheGridOnlyFieldChooserShowsItsColumns()
+        {
+            C1FlexGridClassic grid = new C1FlexGridClassic();
+            grid.Rows = 1;
+            grid.Cols = 2;
+            grid.set_TextMatrix(0, 0, "Symbol");
+            grid.set_TextMatrix(0, 1, "Qty");
+            grid.set_ColHidden(1, true);
+            AddRemoveCols chooser = new AddRemoveCols();
+            Exception thrown = null;
+            System.Windows.Forms.Timer t = new System.Windows.Forms.Timer { Interval = 100 };
+            t.Tick += (s, e) =>
+            {
+                if (!chooser.Visible) return;
+                t.Stop();
+                try { ((Button)chooser.Controls.Find("btnSetDefault", true)[0]).PerformClick(); }
+                catch (Exception ex) { thrown = ex; chooser.Close(); }
+            };
+            t.Start();
+            try { chooser.AddColumnToList(ref grid, false); } finally { t.Dispose(); }
+            Assert.Null(thrown);
+            Assert.False(grid.get_ColHidden(1));
         }
     }
 }
