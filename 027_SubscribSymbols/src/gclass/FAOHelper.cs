@@ -147,8 +147,10 @@ namespace SubscribSymbols.gclass
                         {
                             secCodeDictionary.Add(securityName, venueScripCode);
                         }
-                        // sector and subSector are fields, not locals. An empty or unknown id
-                        // keeps the value from the previous row instead of clearing it.
+                        // sector and subSector are fields, not locals, so they are cleared for
+                        // each row: an empty or unknown id leaves them null.
+                        sector = null;
+                        subSector = null;
                         if (!strEachFaoSymbol[12].Trim().Equals(""))
                         {
                             int secId = int.Parse(strEachFaoSymbol[12].Trim());

@@ -129,6 +129,29 @@ namespace Tests.SubscribSymbols
         }
 
         [Fact]
+        public void FoSymbolWithoutASectorCodeGetsNoSector()
+        {
+            string appPath = MdiTrading.AppPath, dir = Path.Combine(Path.GetTempPath(), "fosymbols" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(Path.Combine(dir, "Config"));
+            File.WriteAllText(Path.Combine(dir, "Config", "symbol_list_nsefo_1.csv"), "#header|1.1||1\n" +
+                "NSEFO,35002,FUTSTK,RELIANCE,XX,Reliance Industries Futures,31DEC2026,0,250,,1,1,1,1001,2695.00,2205.00,10,,,,,,,,,,,,0.05,2450.00,1,,,,,,,\n" +
+                "NSEFO,35003,FUTIDX,BANKNIFTY,XX,Bank Nifty Futures,31DEC2026,0,25,,1,1,,,55000.00,45000.00,1,,,,,,,,,,,,0.05,50000.00,1,,,,,,,\n");
+            try
+            {
+                MdiTrading.AppPath = dir;
+                FAOHelper fo = new FAOHelper();
+                fo.ParseSymbol("NSEFO");
+                Assert.Equal("Energy", fo.GetFAOSymbol("RELIANCE").m_sector);
+                Assert.Null(fo.GetFAOSymbol("BANKNIFTY").m_sector);
+            }
+            finally
+            {
+                MdiTrading.AppPath = appPath;
+                Directory.Delete(dir, true);
+            }
+        }
+
+        [Fact]
         public void ResetToDefaultOfTheGridOnlyFieldChooserShowsItsColumns()
         {
             C1FlexGridClassic grid = new C1FlexGridClassic();
