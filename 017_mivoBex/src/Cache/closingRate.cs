@@ -47,7 +47,8 @@ namespace mivoBex.Cache
                     }
 
                     // Peeks under the lock. The item leaves the queue only after a
-                    // successful write, so a failed write is retried on the next pass.
+                    // successful write, so a failed write is retried once update queues the
+                    // next price.
                     scripLTPrice ltPriceProber;
                     lock (scripLTpriceQ)
                     {
@@ -62,6 +63,10 @@ namespace mivoBex.Cache
                         scripLTpriceQ.Dequeue();
                         Monitor.Exit(scripLTpriceQ);
                     }   
+                    else
+                    {
+                        Thread.Sleep(Timeout.Infinite);
+                    }
                 }
                 catch (ThreadInterruptedException)
                 {
