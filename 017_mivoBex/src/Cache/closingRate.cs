@@ -220,9 +220,9 @@ namespace mivoBex.Cache
             {
                 // A zero or multiple row count is logged, but the method still returns true so the
                 // item is dequeued. Only exceptions cause a retry.
-                OleDbCommand cmd = new OleDbCommand(@"UPDATE SECURITY SET CLOSINGRATE=@CLOSINGRATE WHERE VENUE=@VENUE AND VENUESCRIPCODE=@VENUESCRIPCODE");
+                OleDbCommand cmd = new OleDbCommand(@"UPDATE SECURITY SET CLOSINGRATE=@CLOSINGRATE WHERE VENUECODE=@VENUECODE AND VENUESCRIPCODE=@VENUESCRIPCODE");
                 cmd.Parameters.AddWithValue("@CLOSINGRATE", LTPrice.lastTradedprice);
-                cmd.Parameters.AddWithValue("@VENUE", LTPrice.venue);
+                cmd.Parameters.AddWithValue("@VENUECODE", LTPrice.venue);
                 cmd.Parameters.AddWithValue("@VENUESCRIPCODE", LTPrice.venueScripCode);
 
                 int chk = database.executeCommand(cmd);
