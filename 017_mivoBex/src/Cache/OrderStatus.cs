@@ -1925,10 +1925,15 @@ namespace mivoBex.Cache
                     check.Parameters.AddWithValue("@STYLE", ConversionStatus.getStyle());
                     check.Parameters.AddWithValue("@ENTERINGUSERCODE", MdiTrading.loginID);
                 }
-                // These quantity and value parameters come in the middle of both statements. The
-                // UPDATE's SET list also names BOUGHTQTY, SOLDQTY, BUYVALNEW, SELLVALNEW,
-                // PENDINGBOUGHTQTY, PENDINGSOLDQTY and BOOKEDPANDL, which this method does not
-                // bind.
+                // Quantities and values are bound in the SET order of the UPDATE, which also
+                // matches the middle of the INSERT. A conversion carries no pending quantities,
+                // booked P&L or reply type, so those are written as 0.
+                check.Parameters.AddWithValue("@BOUGHTQTY", isParent ? ConversionStatus.getFrmBuyQty().ToString() : ConversionStatus.getToBuyQty().ToString());
+                check.Parameters.AddWithValue("@SOLDQTY", isParent ? ConversionStatus.getFrmSellQty().ToString() : ConversionStatus.getToSellQty().ToString());
+                check.Parameters.AddWithValue("@BUYVALNEW", isParent ? ConversionStatus.getFrmBuyVal().ToString() : ConversionStatus.getToBuyVal().ToString());
+                check.Parameters.AddWithValue("@SELLVALNEW", isParent ? ConversionStatus.getFrmSellVal().ToString() : ConversionStatus.getToSellVal().ToString());
+                check.Parameters.AddWithValue("@PENDINGBOUGHTQTY", "0");
+                check.Parameters.AddWithValue("@PENDINGSOLDQTY", "0");
                 check.Parameters.AddWithValue("@RECEIVEDBUYQTY", isParent ? ConversionStatus.getFrmReceivedBuyQty().ToString() : ConversionStatus.getToReceivedBuyQty().ToString());
                 check.Parameters.AddWithValue("@RECEIVEDSELLQTY", isParent ? ConversionStatus.getFrmReceivedSellQty().ToString() : ConversionStatus.getToReceivedSellQty().ToString());
                 check.Parameters.AddWithValue("@RECEIVEDBUYVAL", isParent ? ConversionStatus.getFrmReceivedBuyVal().ToString() : ConversionStatus.getToReceivedBuyVal().ToString());
@@ -1937,6 +1942,7 @@ namespace mivoBex.Cache
                 check.Parameters.AddWithValue("@CONVERTEDSELLQTY", isParent ? ConversionStatus.getFrmConvertedSellQty().ToString() : ConversionStatus.getToConvertedSellQty().ToString());
                 check.Parameters.AddWithValue("@CONVERTEDBUYVAL", isParent ? ConversionStatus.getFrmConvertedBuyVal().ToString() : ConversionStatus.getToConvertedBuyVal().ToString());
                 check.Parameters.AddWithValue("@CONVERTEDSELLVAL", isParent ? ConversionStatus.getFrmConvertedSellVal().ToString() : ConversionStatus.getToConvertedSellVal().ToString());
+                check.Parameters.AddWithValue("@BOOKEDPANDL", "0");
                 check.Parameters.AddWithValue("@LASTTRADEPRICE", ConversionStatus.getClosingRate().ToString());
                 if (iRecordExists <= 0)
                 {
@@ -1947,6 +1953,7 @@ namespace mivoBex.Cache
                     check.Parameters.AddWithValue("@GENNUM", "1");
                     check.Parameters.AddWithValue("@GENDEN", "1");
                     check.Parameters.AddWithValue("@LOTSIZE", ConversionStatus.getUnits().ToString());
+                    check.Parameters.AddWithValue("@ORDERREPLYTYPE", 0);
                 }
                 else
                 {

@@ -121,6 +121,19 @@ namespace Tests.MivoBex
             Assert.Equal("RELIANCE", position["SECURITYCODE"]);
             Assert.Equal(40, Convert.ToInt32(position["BOUGHTQTY"]));
             Assert.Equal(10000, Convert.ToDouble(position["BUYVALNEW"]), 3);
+
+            // converting 15 of them to product 1 updates this position and adds the other one
+            global::SubscribSymbols.gclass.MdiTrading.loginID = global::SubscribSymbols.gclass.MdiTrading.loginID ?? "D01";
+            ProductTypeConversionResponseDTO conv = new ProductTypeConversionResponseDTO();
+            conv.setOrderingUserCode("C001"); conv.setVenueCode("NSE"); conv.setVenueScripCode("2885"); conv.setSecurityCode("RELIANCE");
+            conv.setSeries("EQ"); conv.setInstrumentType(""); conv.setCallPut(""); conv.setStyle(""); conv.setFromProductType(2); conv.setToProductType(1);
+            conv.setFrmBuyQty(40); conv.setFrmBuyVal(10000); conv.setFrmConvertedSellQty(15); conv.setToReceivedBuyQty(15);
+            cache.orderStatus.InsertProductConversion(conv, true);
+            cache.orderStatus.InsertProductConversion(conv, false);
+            DataTable positions = cache.GetNetPosition();
+            Assert.Equal(40, Convert.ToInt32(positions.Select("PRODUCTTYPE=2").Single()["BOUGHTQTY"]));
+            Assert.Equal(15, Convert.ToInt32(positions.Select("PRODUCTTYPE=2").Single()["CONVERTEDSELLQTY"]));
+            Assert.Equal(15, Convert.ToInt32(positions.Select("PRODUCTTYPE=1").Single()["RECEIVEDBUYQTY"]));
         }
 
         [Fact]
