@@ -672,6 +672,7 @@ Start:
             End If
             Return NewDs
         Catch ex As Exception
+            Throw New DBException(2000, ex.Message)
         End Try
 
     End Function

@@ -64,4 +64,15 @@ Public Class MySqlPathTests
         maxKey.AddParam("Batch", Guid.NewGuid().ToString(), DbType.String)
         Assert.Equal(0L, IDB.GetSingleLong(maxKey))
     End Sub
+
+    <Fact>
+    Public Sub ServiceModeWithoutItsServiceFailsInsteadOfReturningNoData()
+        IDB.OMSConnectionHelper(New OMSServiceHelper.OMSConnectionHelper With {.OMService = True})
+        Try
+            Dim ex As DBException = Assert.Throws(Of DBException)(Function() IDB.GetDS(New DBCommand With {.SPName = "T009MaxKey"}))
+            Assert.Equal(2000, ex.ErrorCode)
+        Finally
+            IDB.OMSConnectionHelper(New OMSServiceHelper.OMSConnectionHelper)
+        End Try
+    End Sub
 End Class
