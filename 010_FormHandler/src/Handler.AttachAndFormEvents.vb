@@ -96,6 +96,7 @@ Partial Public Class Handler
 
 
         Catch ex As Exception
+            Message.Message.HandleError(ex)
         Finally
 
         End Try
