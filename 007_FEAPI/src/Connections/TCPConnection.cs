@@ -231,11 +231,19 @@ namespace FEAPI.Connections
                     // The pending connect is left running; the socket is not closed here.
                     return Util.MakeErrorMessageBytes(ErrorCodes.CONNECTION_ERROR, "Timeout occured. Unable establish TCP connection.");
                 }
-                // One Receive of up to 1024 bytes. A longer reply, or one split across TCP
-                // segments, is cut off at what this call returns.
-                byte[] message = new byte[1024];
+                // Receives the 4-byte length prefix, then exactly the frame it announces, however
+                // the reply is split across TCP segments. What follows the frame stays on the
+                // socket for the receive loop that Subscribe starts.
+                byte[] message = new byte[4];
                 sendData(msg, oConfig.MessageTimeOut);
-                int bytesRec = oSocket.Receive(message, SocketFlags.None);
+                int bytesRec = 0;
+                int received;
+                while (bytesRec < message.Length && (received = oSocket.Receive(message, bytesRec, message.Length - bytesRec, SocketFlags.None)) > 0)
+                {
+                    bytesRec += received;
+                    if (bytesRec == 4)
+                        Array.Resize(ref message, 4 + IPAddress.NetworkToHostOrder(BitConverter.ToInt32(message, 0)));
+                }
                 // Needs at least the 4-byte length prefix; with exactly 4 bytes the result is an
                 // empty array.
                 if (bytesRec < 4)
@@ -243,8 +251,8 @@ namespace FEAPI.Connections
                     Logger.Error("Invalid response from server. Bytes received:{0}", bytesRec);
                     return Util.MakeErrorMessageBytes(ErrorCodes.CONNECTION_ERROR, "Invalid response received from server.");
                 }
-                // The prefix value is not checked against bytesRec; everything after the first 4
-                // bytes is returned. For example, 30 bytes received gives a 26-byte result.
+                // Everything after the first 4 bytes is returned. For example, a prefix of 26
+                // gives a 26-byte result, or fewer bytes if the server closed before sending them.
                 byte[] preData = new byte[bytesRec - 4];
                 System.Buffer.BlockCopy(message, 4, preData, 0, bytesRec - 4);
                 return preData;

@@ -168,6 +168,36 @@ namespace Tests
     }
 
     [Fact]
+    public void LoginReplyInTwoSegmentsIsReadWhole()
+    {
+      DataDictionary.setDefFile( Def );
+      MDSMsg reply = new MDSMsg();
+      reply.addField( "ERROR_CD", 0 );
+      reply.addField( "SESSION_KEY", "SPLITKEY" );
+      byte[] frame = new CodecImp().encodeData( reply );
+      TcpListener server = new TcpListener( IPAddress.Loopback, 0 );
+      server.Start();
+      new Thread( () =>
+      {
+        try
+        {
+          using ( Socket peer = server.AcceptSocket() )
+          {
+            byte[] buf = new byte[4096];
+            peer.Receive( buf );                                     // the LOGIN request
+            peer.Send( frame, 0, 6, SocketFlags.None );              // the reply in two segments
+            Thread.Sleep( 300 );
+            peer.Send( frame, 6, frame.Length - 6, SocketFlags.None );
+            while ( peer.Receive( buf ) > 0 ) { }
+          }
+        }
+        catch ( SocketException ) { }
+      } ) { IsBackground = true }.Start();
+      try { InSession( NewConfig( ConnectionProtocol.TCP, ( (IPEndPoint)server.LocalEndpoint ).Port ), s => Assert.Equal( "SPLITKEY", s.getSessionId() ) ); }
+      finally { server.Stop(); }
+    }
+
+    [Fact]
     public void HttpLoginStreamsUpdatesOnTheOpenResponse()
     {
       InSession( NewConfig( ConnectionProtocol.HTTP, 8003 ), s =>
