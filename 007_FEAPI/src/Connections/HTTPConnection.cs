@@ -98,12 +98,19 @@ namespace FEAPI.Connections
 				WebResponse response = request.GetResponse();
 				Stream responseStream = response.GetResponseStream();
 				state.WebResponseStream = responseStream;
-				byte[] buf = new byte[1024];
+				byte[] buf = new byte[4];
 
 				reqStream = state.WebResponseStream;
-				// Only this first read of up to 1024 bytes makes up the reply, and its first 4
-				// bytes are dropped. For example, 20 bytes read give a 16-byte reply.
-				int readcount = reqStream.Read(buf, 0, 1024);
+				// Reads the 4-byte length prefix, then exactly the frame it announces, however the
+				// reply is split; the prefix is dropped. What follows stays for Subscribe.
+				int readcount = 0;
+				int received;
+				while (readcount < buf.Length && (received = reqStream.Read(buf, readcount, buf.Length - readcount)) > 0)
+				{
+					readcount += received;
+					if (readcount == 4)
+						Array.Resize(ref buf, 4 + IPAddress.NetworkToHostOrder(BitConverter.ToInt32(buf, 0)));
+				}
 				byte[] mbuf = new byte[readcount - 4];
 						
 				Buffer.BlockCopy(buf, 4, mbuf, 0, readcount - 4);
