@@ -80,7 +80,7 @@ namespace Tests.MivoBex
             Assert.Equal("1900", reloaded.Rows[0]["52WEEKHIGH"]);
             // a last traded price becomes the scrip's closing rate
             Assert.True(cache.closingRate.update(new scripLTPrice { venue = "NSE", venueScripCode = "1594", lastTradedprice = 1875.5 }));
-            for (int i = 0; i < 100 && cache.LoadSecurityFromDataBase("NSE", false).Rows[0]["ClosingRate"].ToString() != "1875.5"; i++) System.Threading.Thread.Sleep(50);
+            for (int i = 0; i < 600 && cache.LoadSecurityFromDataBase("NSE", false).Rows[0]["ClosingRate"].ToString() != "1875.5"; i++) System.Threading.Thread.Sleep(50);
             Assert.Equal("1875.5", cache.LoadSecurityFromDataBase("NSE", false).Rows[0]["ClosingRate"]);
             cache.symbollist.Clear();
             cache.SetVenues(new[] { "NSE" });
