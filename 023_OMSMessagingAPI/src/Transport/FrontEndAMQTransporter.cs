@@ -1561,8 +1561,8 @@ namespace OMSMessagingAPI.Transport
                         producer.DeliveryMode = MsgDeliveryMode.NonPersistent;
                         producer.Send(objActiveMQTextMessage);
 
-                        // When isApi is false no reply is wanted: the method returns null at once,
-                        // after removing its registry entry and releasing the monitor.
+                        // When isApi is false no reply is wanted: there is no wait, and null is
+                        // returned once the registry entry is removed.
                         if (isApi)
                         {
                             int timeout = 0;
@@ -1576,15 +1576,6 @@ namespace OMSMessagingAPI.Transport
                             catch (ThreadInterruptedException)
                             { }
                         }
-                        else
-                        {
-                            lock (subscriberRegistry)
-                            {
-                                subscriberRegistry.Remove(correlationID);
-                            }
-                            Monitor.Exit(monitor);
-                            return null;
-                        }
 
                         lock (subscriberRegistry)
                         {
@@ -1594,7 +1585,7 @@ namespace OMSMessagingAPI.Transport
                         AMQMessageOMSDTOMapper requestMapper1 = AMQMessageOMSDTOMapper.getInstance();
                     
                     Monitor.Exit(monitor);
-                    return requestMapper1.getMSGDTO(response);
+                    return isApi ? requestMapper1.getMSGDTO(response) : null;
                     }
                     catch (InvalidCastException jmsex)
                     {
