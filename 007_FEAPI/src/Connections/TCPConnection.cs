@@ -266,6 +266,11 @@ namespace FEAPI.Connections
                 return Util.MakeErrorMessageBytes(ErrorCodes.CONNECTION_ERROR, sockEx.Message);
 
             }
+            catch (FormatException fmtEx)
+            {
+                // The host name did not resolve (logged above) and is no IP address either.
+                return Util.MakeErrorMessageBytes(ErrorCodes.CONNECTION_ERROR, fmtEx.Message);
+            }
         }
 
         public void InteruptPacketProcessingThread()

@@ -168,6 +168,15 @@ namespace Tests
     }
 
     [Fact]
+    public void ConnectToUnresolvableHostGivesConnectionError()
+    {
+      Config cfg = NewConfig( ConnectionProtocol.TCP, 6000 );
+      cfg.HostNameOrAddress = "no-such-host.invalid";
+      Session s = SessionManager.getInstance().CreateSession( cfg );
+      Assert.Equal( ErrorCodes.CONNECTION_ERROR, (int)s.Connect().getField( "ERROR_CD" ).GetFirstElement() );
+    }
+
+    [Fact]
     public void LoginReplyInTwoSegmentsIsReadWhole()
     {
       DataDictionary.setDefFile( Def );
