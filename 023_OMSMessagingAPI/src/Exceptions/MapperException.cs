@@ -3,8 +3,8 @@ using System;
 namespace OMSMessagingAPI.Exceptions
 {
     /// <summary>
-    /// Raised for DTO/message mapping failures; it keeps its own code and category fields, separate
-    /// from any held by the base class.
+    /// Raised for DTO/message mapping failures; its setters set the base class's code and category
+    /// too, so a catch as FrontEndException reads the same values.
     /// </summary>
     public class MapperException : FrontEndException
     {
@@ -41,6 +41,7 @@ namespace OMSMessagingAPI.Exceptions
         public void setErrorCode(int errorCode)
         {
             this.errorCode = errorCode;
+            base.setErrorCode(errorCode);
         }
 
         public int getErrorCategory()
@@ -51,6 +52,7 @@ namespace OMSMessagingAPI.Exceptions
         public void setErrorCategory(int errorCategory)
         {
             this.errorCategory = errorCategory;
+            base.setErrorCategory(errorCategory);
         }
 
 
