@@ -28,10 +28,10 @@ Partial Public Class FlipAppSettings
     Dim strproductname As String = ""
     Dim dictproduct As New Dictionary(Of String, String)
     ''' <summary>
-    ''' The pattern is unanchored. It matches any text that contains two digits, a colon and two
-    ''' digits, so "09:30" passes and "9:30" fails.
+    ''' The pattern takes the whole text as two digits, a colon and two digits, so "09:30"
+    ''' passes and "9:30" or "09:30x" fails.
     ''' </summary>
-    Dim timevalidator As Regex = New Regex("[0-9][0-9]:[0-9][0-9]")
+    Dim timevalidator As Regex = New Regex("^[0-9][0-9]:[0-9][0-9]$")
 
     Dim commoditygroups As New ArrayList
     Dim HT_GroupCode As New Hashtable

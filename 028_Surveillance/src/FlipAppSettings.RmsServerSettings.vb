@@ -29,10 +29,10 @@ Partial Public Class FlipAppSettings
             Return False
         End If
 
-            ' The pattern only needs a dd:dd:dd run somewhere in the text. Splitting on ":" must
-            ' then give exactly three parts. For example "09:15:00" gives 9, 15 and 0 and passes,
-            ' while "24:00:00" fails on the hour check.
-            If (Regex.IsMatch(txtRMSStartTime.Text, "[0-9][0-9]:[0-9][0-9]:[0-9][0-9]", RegexOptions.IgnoreCase)) Then
+            ' The pattern takes the whole text as dd:dd:dd, so a stray character gets the format
+            ' message. Splitting on ":" must then give exactly three parts. For example "09:15:00"
+            ' gives 9, 15 and 0 and passes, while "24:00:00" fails on the hour check.
+            If (Regex.IsMatch(txtRMSStartTime.Text, "^[0-9][0-9]:[0-9][0-9]:[0-9][0-9]$", RegexOptions.IgnoreCase)) Then
                 Dim L_arrTime() As String = txtRMSStartTime.Text.Split(":")
                 If txtRMSStartTime.Text.Split(":").Length = 3 Then
                     ' Each part must be in range: hours 0-23, minutes and seconds 0-59.
@@ -71,7 +71,7 @@ Partial Public Class FlipAppSettings
             txtRMSEndTime.Focus()
             Return False
         End If
-        If (Regex.IsMatch(txtRMSEndTime.Text, "[0-9][0-9]:[0-9][0-9]:[0-9][0-9]", RegexOptions.IgnoreCase)) Then
+        If (Regex.IsMatch(txtRMSEndTime.Text, "^[0-9][0-9]:[0-9][0-9]:[0-9][0-9]$", RegexOptions.IgnoreCase)) Then
             Dim L_arrTime() As String = txtRMSEndTime.Text.Split(":")
             If txtRMSEndTime.Text.Split(":").Length = 3 Then
                 If Integer.Parse(L_arrTime(0)) < 0 Or Integer.Parse(L_arrTime(0)) > 23 Then
@@ -108,7 +108,7 @@ Partial Public Class FlipAppSettings
             txtMVCalcStartTime.Focus()
             Return False
         End If
-        If (Regex.IsMatch(txtMVCalcStartTime.Text, "[0-9][0-9]:[0-9][0-9]:[0-9][0-9]", RegexOptions.IgnoreCase)) Then
+        If (Regex.IsMatch(txtMVCalcStartTime.Text, "^[0-9][0-9]:[0-9][0-9]:[0-9][0-9]$", RegexOptions.IgnoreCase)) Then
             Dim L_arrTime() As String = txtMVCalcStartTime.Text.Split(":")
             If txtMVCalcStartTime.Text.Split(":").Length = 3 Then
                 If Integer.Parse(L_arrTime(0)) < 0 Or Integer.Parse(L_arrTime(0)) > 23 Then
@@ -145,7 +145,7 @@ Partial Public Class FlipAppSettings
             txtMVCalcEndTime.Focus()
             Return False
         End If
-        If (Regex.IsMatch(txtMVCalcEndTime.Text, "[0-9][0-9]:[0-9][0-9]:[0-9][0-9]", RegexOptions.IgnoreCase)) Then
+        If (Regex.IsMatch(txtMVCalcEndTime.Text, "^[0-9][0-9]:[0-9][0-9]:[0-9][0-9]$", RegexOptions.IgnoreCase)) Then
             Dim L_arrTime() As String = txtMVCalcEndTime.Text.Split(":")
             If txtMVCalcEndTime.Text.Split(":").Length = 3 Then
                 If Integer.Parse(L_arrTime(0)) < 0 Or Integer.Parse(L_arrTime(0)) > 23 Then

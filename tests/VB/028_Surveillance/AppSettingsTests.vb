@@ -65,6 +65,17 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
+        Public Sub RmsTimeWithAStrayCharacterIsRefusedWithTheFormatMessage()
+            InProgram(Sub(main, seen)
+                Dim frm As FlipAppSettings = Open(main)
+                Ctl(Of TabControl)(frm, "TabControlRMS").SelectedTab = Ctl(Of TabPage)(frm, "TabGeneral")
+                Ctl(Of TextBox)(frm, "txtRMSStartTime").Text = "09:15:00x"
+                Ctl(Of Button)(frm, "btnSave").PerformClick()
+                Assert.Equal({"The value should be in the format HH:mm:ss (24 Hrs)"}, seen.ToArray())
+            End Sub)
+        End Sub
+
+        <Fact>
         Public Sub BasketMappingNeedsAMarginTypeIsSavedAndReadBack()
             Sql("DELETE FROM BasketMappings WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
             Sql("DELETE FROM BasketMappingKeyValues WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
