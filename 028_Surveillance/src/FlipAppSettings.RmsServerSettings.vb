@@ -404,6 +404,10 @@ Partial Public Class FlipAppSettings
     ''' </summary>
     Private Sub btnadd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnadd.Click
         Dim L_blnFound As Boolean = False
+        If cmbAgrigropus.SelectedItem Is Nothing Then
+            MessageBox.Show("Please select any group for add", "Flip Surveillance", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
         For L_i As Integer = 1 To cgdagricommgroups.Rows - 1
             If cmbAgrigropus.SelectedItem.ToString.Trim = cgdagricommgroups.GetData(L_i, "agricommoditygroups").ToString.Trim Then
                 cgdagricommgroups.Row = L_i

@@ -76,6 +76,18 @@ Namespace Surveillance028
         End Sub
 
         <Fact>
+        Public Sub AddWithNoCommodityGroupToPickAsksForOne()
+            Sql("DELETE FROM RMSCommodityGroups")
+            Sql("UPDATE RMSServerSettings SET KeyValue = 'AGRI' WHERE KeyName = 'AGRICOMMODITYGROUPS'")
+            InProgram(Sub(main, seen)
+                Dim frm As FlipAppSettings = Open(main)
+                Ctl(Of TabControl)(frm, "TabControlRMS").SelectedTab = Ctl(Of TabPage)(frm, "tpgcommoditygroups")
+                Ctl(Of Button)(frm, "btnadd").PerformClick()
+                Assert.Equal({"Please select any group for add"}, seen.ToArray())
+            End Sub, "INSERT IGNORE INTO RMSCommodityGroups VALUES ('AGRI'), ('BULLION'), ('ENERGY'), ('METAL'); UPDATE RMSServerSettings SET KeyValue = '' WHERE KeyName = 'AGRICOMMODITYGROUPS'")
+        End Sub
+
+        <Fact>
         Public Sub BasketMappingNeedsAMarginTypeIsSavedAndReadBack()
             Sql("DELETE FROM BasketMappings WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
             Sql("DELETE FROM BasketMappingKeyValues WHERE ClientType = 'CLI-ONLINE' AND ProductType = '1'")
