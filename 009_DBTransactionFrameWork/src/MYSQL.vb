@@ -159,16 +159,18 @@ Public Class MYSQL
             cmdDBCommand = CreateCommand(objDBCommand, True)
             oXmlString = InsertOMSReport(objDBCommand)
             ' "0" is success. "-1" also comes from InsertOMSReport's own catch. Any other reply is
-            ' passed back as the error text. Result is overwritten on every pass, so it reflects
-            ' the last command.
+            ' passed back as the error text. The first failure ends the batch, as an error does
+            ' without the service, so the result and message are those of the failed command.
             If oXmlString = "0" Then
                 objDBKeyResult.Result = DBKeyResult.ExecuteResult.Success
             ElseIf oXmlString = "-1" Then
                 objDBKeyResult.Result = DBKeyResult.ExecuteResult.Failure
                 objDBKeyResult.ErrorMsg = "Failed to Save"
+                Exit For
             Else
                 objDBKeyResult.Result = DBKeyResult.ExecuteResult.Failure
                 objDBKeyResult.ErrorMsg = oXmlString
+                Exit For
             End If
         Next
         Return objDBKeyResult

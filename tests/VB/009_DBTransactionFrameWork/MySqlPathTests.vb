@@ -75,4 +75,43 @@ Public Class MySqlPathTests
             IDB.OMSConnectionHelper(New OMSServiceHelper.OMSConnectionHelper)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Stands in for the OMS service: keeps every request and answers each save with the next reply.
+    ''' </summary>
+    Private Class ServiceStandIn
+        Implements IRequest
+        Public ReadOnly Requests As New List(Of String)
+        Public ReadOnly Replies As New Queue(Of Integer)
+
+        Public Function getData(ByVal QuearyString As String) As DataSet Implements IRequest.getData
+            Requests.Add(QuearyString)
+            Return New DataSet
+        End Function
+
+        Public Function InsertData(ByVal QuearyString As String) As Integer Implements IRequest.InsertData
+            Requests.Add(QuearyString)
+            Return Replies.Dequeue()
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub ServiceModeBatchWithAFailedSaveIsAFailure()
+        Dim service As New ServiceStandIn
+        service.Replies.Enqueue(-1)
+        service.Replies.Enqueue(0)
+        DBTransactionFrameWork.MYSQL.objImplimentation = service
+        IDB.OMSConnectionHelper(New OMSServiceHelper.OMSConnectionHelper With {.OMService = True})
+        Try
+            Dim tran As New DBTransactInfo
+            tran.AddDBCommand(Order(1L, "first", 1D))
+            tran.AddDBCommand(Order(2L, "second", 1D))
+            Dim result As DBKeyResult = IDB.Execute(tran)
+            Assert.Equal(DBKeyResult.ExecuteResult.Failure, result.Result)
+            Assert.Equal("Failed to Save", result.ErrorMsg)
+        Finally
+            IDB.OMSConnectionHelper(New OMSServiceHelper.OMSConnectionHelper)
+            DBTransactionFrameWork.MYSQL.objImplimentation = Nothing
+        End Try
+    End Sub
 End Class
