@@ -342,8 +342,7 @@ Public Class SQLServer
                     End If
                     tx = Nothing
                 End If
-                ' This DBException is caught by the outer handler, so callers get code 2000
-                ' carrying the SQL message, not the SQL error number.
+                ' The outer handler rethrows this DBException as it is, with the SQL error number.
                 Throw New DBException(SqlExc.Number, SqlExc.Message)
             Finally
                 If Not cmCommand.Connection Is Nothing Then
@@ -357,6 +356,7 @@ Public Class SQLServer
                 End If
                 tx = Nothing
             End If
+            If TypeOf ex Is DBException Then Throw
             Throw New DBException(2000, ex.Message)
         Finally
             ' The connection may already be closed by the inner Finally; closing it again has

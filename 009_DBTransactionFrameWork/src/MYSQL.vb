@@ -126,7 +126,7 @@ Public Class MYSQL
                         End If
                         ' Clearing the reference stops the outer handler from rolling back a
                         ' second time. The DBException thrown here is also caught by the outer
-                        ' Catch, which rethrows it with code 2000 and the same message.
+                        ' Catch, which rethrows it as it is, keeping the server's number.
                         Transaction = Nothing
                     End If
                     Throw New DBException(sqlEx.Number, sqlEx.Message)
@@ -145,6 +145,7 @@ Public Class MYSQL
                     End If
                     Transaction = Nothing
                 End If
+                If TypeOf ex Is DBException Then Throw
                 Throw New DBException(2000, ex.Message)
             Finally
                 If Not cmdDBCommand.Connection Is Nothing Then

@@ -298,8 +298,9 @@ Public Class Oracle
 
     ''' <summary>
     ''' Generates keys, then runs every command with the keys filled in, all in one transaction.
-    ''' Any failure rolls back the key generation as well. Every error, an Oracle error too, reaches
-    ''' the caller as 2000 with its message, as on the other databases.
+    ''' Any failure rolls back the key generation as well. A DBException (an Oracle error, a key
+    ''' generator check) reaches the caller with its own code, any other error as 2000, as on the
+    ''' other databases.
     ''' </summary>
     Public Overridable Function Execute(ByVal DBTransactInfo As DBTransactInfo) As DBKeyResult Implements IDBOperation.Execute
         Dim Transaction As Data.OracleClient.OracleTransaction
@@ -358,6 +359,7 @@ Public Class Oracle
                 If Not IsNothing(Transaction.Connection) Then Transaction.Rollback()
                 Transaction = Nothing
             End If
+            If TypeOf ex Is DBException Then Throw
             Throw New DBException(2000, ex.Message)
         Finally
             If Not Command.Connection Is Nothing Then

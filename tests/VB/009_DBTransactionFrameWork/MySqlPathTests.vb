@@ -46,7 +46,8 @@ Public Class MySqlPathTests
         tran.AddDBCommand(Order("##Key##", batch, 1D))
         tran.AddDBCommand(Order("##Key##", batch, -1D))
         Dim ex As DBException = Assert.Throws(Of DBException)(Function() IDB.Execute(tran))
-        Assert.Equal(2000, ex.ErrorCode)
+        ' 1644 is the server's number for an error the procedure signals.
+        Assert.Equal(1644, ex.ErrorCode)
         Assert.Contains("Quantity below zero", ex.Message)
         Dim rows As New DBCommand With {.SPName = "T009GetBatch"}
         rows.AddParam("Batch", batch, DbType.String)
