@@ -644,7 +644,7 @@ Start:
                 Dim prmlang As New MySqlParameter
                 prmlang.ParameterName = strParamPrefix & "LangId"
                 prmlang.Value = intLangId
-                replyString = replyString & "" & strParamPrefix & "" & prmlang.ParameterName & "" & Chr(31).ToString & "" & CStr(intLangId) & "" & Chr(30).ToString
+                replyString = replyString & "" & prmlang.ParameterName & "" & Chr(31).ToString & "" & CStr(intLangId) & "" & Chr(30).ToString
             End If
             oDs = objImplimentation.getData(replyString)
             ' Only tables named Result through Result6 are copied, in that order. Any other table
@@ -706,7 +706,7 @@ Start:
                 Dim prmlang As New MySqlParameter
                 prmlang.ParameterName = strParamPrefix & "LangId"
                 prmlang.Value = intLangId
-                replyString = replyString & "" & strParamPrefix & "" & prmlang.ParameterName & "" & Chr(31).ToString & "" & CStr(intLangId) & "" & Chr(30).ToString
+                replyString = replyString & "" & prmlang.ParameterName & "" & Chr(31).ToString & "" & CStr(intLangId) & "" & Chr(30).ToString
             End If
             ' The service's integer reply is returned as text. Any exception, including a missing
             ' objImplimentation, becomes "-1".

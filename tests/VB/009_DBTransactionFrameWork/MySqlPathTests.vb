@@ -115,4 +115,25 @@ Public Class MySqlPathTests
             DBTransactionFrameWork.MYSQL.objImplimentation = Nothing
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ServiceModeSendsTheLanguageWithTheParameterPrefixOnce()
+        Dim service As New ServiceStandIn
+        service.Replies.Enqueue(0)
+        DBTransactionFrameWork.MYSQL.objImplimentation = service
+        IDB.OMSConnectionHelper(New OMSServiceHelper.OMSConnectionHelper With {.OMService = True})
+        IDB.ParamPrefix = "p"
+        Try
+            Dim cmd As DBCommand = Order(1L, "first", 1D)
+            cmd.AddLanguageInSP = True
+            IDB.GetDS(cmd)
+            IDB.Execute(cmd)
+            Assert.Equal(2, service.Requests.Count)
+            Assert.All(service.Requests, Sub(r) Assert.EndsWith(Chr(30) & "pLangId" & Chr(31) & CStr(IDB.LangId) & Chr(30), r))
+        Finally
+            IDB.ParamPrefix = ""
+            IDB.OMSConnectionHelper(New OMSServiceHelper.OMSConnectionHelper)
+            DBTransactionFrameWork.MYSQL.objImplimentation = Nothing
+        End Try
+    End Sub
 End Class
