@@ -422,17 +422,16 @@ namespace mivoBex.Cache
                     }
                 }
 
-                // The version row is updated with the group 1 commands, so the version moves only
-                // if that batch succeeds.
+                // The version row is updated last, on its own, so the version moves only if both
+                // groups succeed.
                 OleDbCommand updateSchema = new OleDbCommand("Update SchemaVersion Set Version=@Version");
                 updateSchema.Parameters.AddWithValue("@Version", version);
-                scriptCommands.Add(updateSchema);
 
-                // Group 2 runs only after group 1 succeeds. If group 2 fails, the local version
-                // has already been moved forward.
+                // Group 2 runs only after group 1 succeeds. If group 2 fails, the version stays
+                // where it was (group 1's changes stay committed).
                 if (database.executeCommand(scriptCommands))
                 {
-                    return messages.database.executeCommand(scriptCommandsa);                    
+                    return messages.database.executeCommand(scriptCommandsa) && database.executeCommand(new List<OleDbCommand> { updateSchema });
                 }
                 else
                 {

@@ -137,6 +137,18 @@ namespace Tests.MivoBex
         }
 
         [Fact]
+        public void SchemaVersionStaysWhenTheMessageDatabasePartFails()
+        {
+            // a new cache file beside the message file, which already holds its tables: group 2 fails
+            string again = Path.Combine(dir, "again");
+            Directory.CreateDirectory(again);
+            File.WriteAllBytes(Path.Combine(again, "cache.mdb"), new byte[0]);
+            mivoBexCache fresh = new mivoBexCache(Path.Combine(again, "cache.mdb"), Path.Combine(dir, "messages.mdb"), "admin", "", again, new OrderStatus());
+            Assert.False(fresh.UpdateLocalDBSchema(Schema(), 1));
+            Assert.Equal(0, fresh.GetSchemaVersion());
+        }
+
+        [Fact]
         public void AllUsersIntradayPositionListsEachUserWithTrades()
         {
             cache.orderStatus.EnteringUserCode = "D01";
