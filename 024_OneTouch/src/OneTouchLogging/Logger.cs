@@ -184,9 +184,10 @@ namespace OneTouchLogging
 
                     if (_writelog(Message) == true)
                     {
-                        System.Threading.Monitor.Enter(WritelogQ);
-                        WritelogQ.Dequeue();
-                        System.Threading.Monitor.Exit(WritelogQ);
+                        lock (WritelogQ)
+                        {
+                            WritelogQ.Dequeue();
+                        }
                     }
                 }
                 catch (ThreadInterruptedException)
