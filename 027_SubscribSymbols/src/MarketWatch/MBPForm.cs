@@ -194,6 +194,7 @@ namespace SubscribSymbols.MarketWatch
                 colorFont.Clear();
 
                 colDetails.Clear();
+                new SubscribSymbols.SaveRestore.SaveAndRestore3().LoadCols(this.Name, fgcMBPFAO, fgcValues, ref colDetails, ref colWidth, ref colorFont, true);
                 if (!isMbpRestre && colWidth.Count != 0)
                 {
 

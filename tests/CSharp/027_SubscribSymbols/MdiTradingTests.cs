@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.IO;
 using System.Resources;
 using System.Threading;
@@ -8,6 +9,7 @@ using C1.Win.C1FlexGrid.Classic;
 using PluginInterface;
 using SubscribSymbols.gclass;
 using SubscribSymbols.MarketWatch;
+using SubscribSymbols.SaveRestore;
 using Xunit;
 
 namespace Tests.SubscribSymbols
@@ -174,6 +176,31 @@ namespace Tests.SubscribSymbols
             try { chooser.AddColumnToList(ref grid, false); } finally { t.Dispose(); }
             Assert.Null(thrown);
             Assert.False(grid.get_ColHidden(1));
+        }
+
+        [Fact]
+        public void MarketDepthOpensWithItsSavedColoursAndWidths()
+        {
+            byte[] kept = File.Exists("FormInformation") ? File.ReadAllBytes("FormInformation") : null;
+            MBPForm saved = new MBPForm(), reopened = new MBPForm();
+            Func<Form, C1FlexGridClassic> depth = f => (C1FlexGridClassic)f.Controls.Find("fgcMBPFAO", true)[0];
+            try
+            {
+                depth(saved).set_ColWidth(0, 91);
+                depth(saved).BackColor = Color.FromArgb(255, 10, 20, 30);
+                SaveAndRestore3 store = new SaveAndRestore3();
+                store.Save(saved, depth(saved), (C1FlexGridClassic)saved.Controls.Find("fgcValues", true)[0], true);
+                store.CloseFile();
+                reopened.Show();
+                Assert.Equal(91, depth(reopened).get_ColWidth(0));
+                Assert.Equal(Color.FromArgb(255, 10, 20, 30).ToArgb(), depth(reopened).BackColor.ToArgb());
+            }
+            finally
+            {
+                reopened.Close();
+                saved.Dispose();
+                if (kept != null) File.WriteAllBytes("FormInformation", kept); else File.Delete("FormInformation");
+            }
         }
     }
 }
