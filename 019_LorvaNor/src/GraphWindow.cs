@@ -536,22 +536,31 @@ namespace LorvaNor
                 // A loaded chart opens in its own SavedChart window and leaves this chart
                 // unchanged.
                 w.m_stockchart1.LoadFile(fileLocation);
-                XmlReader ReadFile = XmlReader.Create(fileLocation.Remove(fileLocation.Length - 4) + "file.xml");
-                // ReadElementString reads in document order, so these reads must stay in the same
-                // order as the writes in save.
-                ReadFile.ReadStartElement();
-                company = ReadFile.ReadElementString("Exchange");
-                SYMBOL = ReadFile.ReadElementString("Symbol");
-                date = ReadFile.ReadElementString("Today");
-                from = ReadFile.ReadElementString("From");
-                to = ReadFile.ReadElementString("To");
-                // "True" matches bool.ToString(), which is what save wrote for the intraday flag.
-                if (ReadFile.ReadElementString("Intraday").Equals("True"))
-                    dateType = "IntraDay Display on " + date;
-                else
-                    dateType = "EndOfDay Display  From " + from + " To " + to;
-                w.rtxtLoadedChart.Text = "Company Name- " + company + " : " + SYMBOL + "\t\t" + dateType;
-                ReadFile.Close();
+                // Without its details file the chart still opens, with an empty description,
+                // after a message naming the file that could not be read.
+                try
+                {
+                    XmlReader ReadFile = XmlReader.Create(fileLocation.Remove(fileLocation.Length - 4) + "file.xml");
+                    // ReadElementString reads in document order, so these reads must stay in the
+                    // same order as the writes in save.
+                    ReadFile.ReadStartElement();
+                    company = ReadFile.ReadElementString("Exchange");
+                    SYMBOL = ReadFile.ReadElementString("Symbol");
+                    date = ReadFile.ReadElementString("Today");
+                    from = ReadFile.ReadElementString("From");
+                    to = ReadFile.ReadElementString("To");
+                    // "True" matches bool.ToString(), which is what save wrote for the intraday flag.
+                    if (ReadFile.ReadElementString("Intraday").Equals("True"))
+                        dateType = "IntraDay Display on " + date;
+                    else
+                        dateType = "EndOfDay Display  From " + from + " To " + to;
+                    w.rtxtLoadedChart.Text = "Company Name- " + company + " : " + SYMBOL + "\t\t" + dateType;
+                    ReadFile.Close();
+                }
+                catch (Exception ex)
+                {
+                    MessageBox.Show(ex.Message, MdiTrading.resources.GetString(MdiTrading.AppName), MessageBoxButtons.OK, MessageBoxIcon.Stop, MessageBoxDefaultButton.Button1, MdiTrading.msgOptions);
+                }
                 w.Show();
             }
         }

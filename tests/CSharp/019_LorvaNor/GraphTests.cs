@@ -58,21 +58,22 @@ namespace Tests.LorvaNor
             }
         }
 
-        // Runs action; the first modal window it opens is handed to onModal (which must close it).
-        private static void WithModal(Action action, Action<Form> onModal)
+        // Runs action; the modal windows it opens are handed in turn to onModal (each must close its window).
+        private static void WithModal(Action action, params Action<Form>[] onModal)
         {
             var open = Application.OpenForms.Cast<Form>().ToList();
+            int next = 0;
             var timer = new Timer { Interval = 200 };
             timer.Tick += (s, e) =>
             {
                 Form f = Application.OpenForms.Cast<Form>().FirstOrDefault(x => !open.Contains(x) && x.Visible);
                 if (f == null) return;
-                timer.Stop();
-                onModal(f);
+                open.Add(f);
+                if (++next == onModal.Length) timer.Stop();
+                onModal[next - 1](f);
             };
             timer.Start();
-            action();
-            timer.Dispose();
+            try { action(); } finally { timer.Dispose(); }
         }
 
         private void ShowEod(DateTime from, DateTime to)
@@ -124,6 +125,28 @@ namespace Tests.LorvaNor
             try
             {
                 Assert.Equal("Company Name- NSE : TCS\t\tEndOfDay Display  From 01-06-2020 To 03-06-2020", w.rtxtLoadedChart.Text);
+                Assert.Equal(3335.0, w.m_stockchart1.GetValue("TCS.close", 3));
+            }
+            finally
+            {
+                w.Close();
+            }
+        }
+
+        [Fact]
+        public void SavedChartWithoutItsDetailsFileStillOpens()
+        {
+            ShowEod(new DateTime(2020, 6, 1), new DateTime(2020, 6, 3));
+            WaitFor(() => g.m_stockchart.GetValue("TCS.close", 3) != -987654321);
+            string file = Path.Combine(Path.GetTempPath(), "graph" + Guid.NewGuid().ToString("N").Substring(0, 8) + ".scf"), shown = null;
+            var items = Ctl<MenuStrip>("menuStrip1").Items.Cast<ToolStripMenuItem>().First(i => i.Name == "fileToolStripMenuItem").DropDownItems;
+            WithModal(() => items["saveCharfToolStripMenuItem"].PerformClick(), f => ChooseFile(f, file));
+            File.Delete(file.Remove(file.Length - 4) + "file.xml");
+            WithModal(() => items["loadChartToolStripMenuItem"].PerformClick(), f => ChooseFile(f, file), f => { shown = MessageText(f); f.Close(); });
+            SavedChart w = Application.OpenForms.OfType<SavedChart>().Last();
+            try
+            {
+                Assert.Contains("file.xml", shown);
                 Assert.Equal(3335.0, w.m_stockchart1.GetValue("TCS.close", 3));
             }
             finally
