@@ -11,7 +11,6 @@ Public Class SaveAndRestore3
     Private m_xmlDoc As XmlDocument
     Private m_xmlRoot As XmlNode = Nothing
     Private m_fstream As FileStream
-    Private status As Boolean
 
     Public Sub New()
         m_xmlDoc = New XmlDocument
@@ -675,11 +674,7 @@ Public Class SaveAndRestore3
 
         If c1Flex1 Is Nothing = False Then
             Dim FrmDe1 As XmlElement = doc.CreateElement("ColumnDetails")
-            If status = True Then
-                FrmDe1.SetAttribute("Name", DirectCast(c1Flex1, System.Windows.Forms.Control).Name)
-            Else
-                FrmDe1.SetAttribute("Name", DirectCast(c1Flex1, System.Windows.Forms.Control).Name)
-            End If
+            FrmDe1.SetAttribute("Name", DirectCast(c1Flex1, System.Windows.Forms.Control).Name)
             FrmDet.AppendChild(FrmDe1)
             Xnod.AppendChild(FrmDet)
             For i As Integer = 0 To c1Flex1.Cols - 1
@@ -755,9 +750,7 @@ Public Class SaveAndRestore3
                 If isExist.Equals(Boolean.Parse("False")) Then
                     SetColumn(FrmDet, m_xmlDoc, m_xmlRoot, c1FlexGrid, formName, isMBPRestore, c1FlexGrid1)
                 End If
-                status = True
             Else
-                status = False
                 SetColumn(FrmDet, m_xmlDoc, m_xmlRoot, c1FlexGrid, formName, isMBPRestore, c1FlexGrid1)
             End If
 

@@ -18,8 +18,6 @@ namespace SubscribSymbols.SaveRestore
         private XmlNode m_xmlRoot;
         private FileStream m_fstream;
 
-        private bool status;
-
         /// <summary>
         /// Constructor which inilaizes the XmlDocument and opens a file. This constructor is to be 
         /// called while any of the Save functions is to be called.
@@ -701,10 +699,7 @@ namespace SubscribSymbols.SaveRestore
             {
                 XmlElement clsDetails1 = doc.CreateElement("ColumnDetails");
 
-                if (status)
-                    clsDetails1.SetAttribute("Name", c1Flex1.Name); //Setting the name of the flexgrid to the Attribute name of  the flexgrid details node
-                else
-                    clsDetails1.SetAttribute("Name", c1Flex1.Name); //Setting the name of the flexgrid to the Attribute name of  the flexgrid details node
+                clsDetails1.SetAttribute("Name", c1Flex1.Name); //Setting the name of the flexgrid to the Attribute name of  the flexgrid details node
 
 
                 FrmDet.AppendChild(clsDetails1);
@@ -791,12 +786,10 @@ namespace SubscribSymbols.SaveRestore
                     {
                         SetColumn(frmColDetails, m_xmlDoc, m_xmlRoot, c1FlexGrid, formName, isMBPRestore, c1FlexGrid1);
                     }
-                    status = true;
                 }
 
                 else
                 {
-                    status = false;
                     SetColumn(frmColDetails, m_xmlDoc, m_xmlRoot, c1FlexGrid, formName, isMBPRestore, c1FlexGrid1);
                 }
                 m_xmlDoc.Save(m_FileName);
