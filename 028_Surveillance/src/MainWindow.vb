@@ -529,7 +529,10 @@ Partial Public Class MainWindow
     Public Sub SetMdiStatusMsg(ByVal StatusMsg As MsgStruct) Implements IPluginHost.SetMdiStatusMsg
         If IsDisposed Then Exit Sub     ' the feed's thread may still report after the window has closed
         If StatusStrip.InvokeRequired Then
-            StatusStrip.BeginInvoke(New Action(Of MsgStruct)(AddressOf SetMdiStatusMsg), StatusMsg)
+            Try
+                StatusStrip.BeginInvoke(New Action(Of MsgStruct)(AddressOf SetMdiStatusMsg), StatusMsg)
+            Catch ex As InvalidOperationException When Not StatusStrip.IsHandleCreated     ' closed between the check and the call
+            End Try
             Exit Sub
         End If
         lblStatus.Text = StatusMsg.Msg
